@@ -1,0 +1,63 @@
+Partial Class FrmMDL
+	Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+	Public WithEvents _cmdFirstAM_1 As System.Windows.Forms.Button
+	Public WithEvents _cmdGoAM_1 As System.Windows.Forms.Button
+	Public WithEvents _txtPageNumberAM_1 As System.Windows.Forms.TextBox
+	Public WithEvents vsElastic8 As System.Windows.Forms.Label
+	Public WithEvents _lblTotalPagesAM_1 As System.Windows.Forms.Label
+	Public WithEvents _vseAddModify_1 As System.Windows.Forms.Panel
+	Public WithEvents _txtPageNumberAM_0 As System.Windows.Forms.TextBox
+	Public WithEvents _cmdGoAM_0 As System.Windows.Forms.Button
+	Public WithEvents _cmdFirstAM_0 As System.Windows.Forms.Button
+	Public WithEvents _cmdPreviousAM_0 As System.Windows.Forms.Button
+	Public WithEvents _cmdNextAM_0 As System.Windows.Forms.Button
+	Public WithEvents _cmdLastAM_0 As System.Windows.Forms.Button
+	Public WithEvents vsElastic7 As System.Windows.Forms.Label
+	Public WithEvents _lblTotalPagesAM_0 As System.Windows.Forms.Label
+	Public WithEvents _vseAddModify_0 As System.Windows.Forms.Panel
+	Public WithEvents chkAllAcc As System.Windows.Forms.CheckBox
+	Public WithEvents vsElastic5 As System.Windows.Forms.Panel
+	Public WithEvents _MdlTab_TabPage0 As System.Windows.Forms.TabPage
+	Public WithEvents cmdRefresh1 As System.Windows.Forms.Button
+	Public WithEvents cmdCancel As System.Windows.Forms.Button
+	Public WithEvents cmdschedule As System.Windows.Forms.Button
+	Public WithEvents Frame1 As System.Windows.Forms.Panel
+	Public WithEvents txtname As System.Windows.Forms.Label
+	Public WithEvents _MdlTab_TabPage1 As System.Windows.Forms.TabPage
+	Public WithEvents lblRecordPosMDll As System.Windows.Forms.Label
+	Public WithEvents txtstatusgrp As System.Windows.Forms.Label
+	Public WithEvents btnmoreinfo As System.Windows.Forms.Button
+	Public WithEvents cmdDelStatus As System.Windows.Forms.Button
+	Public WithEvents vseback As System.Windows.Forms.Panel
+	Public WithEvents cmbBatchStatusMI As System.Windows.Forms.ComboBox
+	Public WithEvents vsElastic12 As System.Windows.Forms.Panel
+	Public WithEvents cmbBatchStatus1 As System.Windows.Forms.ComboBox
+	Public WithEvents cmbBatchStatus As System.Windows.Forms.ComboBox
+	Public WithEvents LabelStartDate As System.Windows.Forms.Label
+	Public WithEvents LabelEndDate As System.Windows.Forms.Label
+	Public WithEvents vseUnattended As System.Windows.Forms.Panel
+	Public WithEvents _cmdsrch_2 As System.Windows.Forms.Button
+	Public WithEvents _cmdsrch_3 As System.Windows.Forms.Button
+	Public WithEvents cmbsort As System.Windows.Forms.ComboBox
+	Public WithEvents chkAllRevisions As System.Windows.Forms.CheckBox
+	Public WithEvents txtrcvr As System.Windows.Forms.TextBox
+	Public WithEvents vsElastic18 As System.Windows.Forms.Label
+	Public WithEvents txtbegin As System.Windows.Forms.TextBox
+	Public WithEvents txtgroup As System.Windows.Forms.TextBox
+	Public WithEvents txtstatus As System.Windows.Forms.TextBox
+	Public WithEvents vseSearch As System.Windows.Forms.Panel
+	Public WithEvents txtPageNumberMDll As System.Windows.Forms.TextBox
+	Public WithEvents cmdGoMDll As System.Windows.Forms.Button
+	Public WithEvents cmdLastMDll As System.Windows.Forms.Button
+	Public WithEvents cmdNextMDll As System.Windows.Forms.Button
+	Public WithEvents cmdPreviousMDll As System.Windows.Forms.Button
+	Public WithEvents cmdFirstMDll As System.Windows.Forms.Button
+	Public WithEvents lblTotalPagesMDll As System.Windows.Forms.Label
+	Public WithEvents vseButtonsMDLL As System.Windows.Forms.Panel
+	Public WithEvents _MdlTab_TabPage2 As System.Windows.Forms.TabPage
+	Public WithEvents cmdConfigClose As System.Windows.Forms.Button
+	Public WithEvents cmdconfig As System.Windows.Forms.Button
+	Public WithEvents _MdlTab_TabPage3 As System.Windows.Forms.TabPage
+#End Region 
+End Class

@@ -1,0 +1,59 @@
+Partial Class Frmcustomer
+    Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+    Public WithEvents vsElastic5 As System.Windows.Forms.Panel
+	Public WithEvents btnMDLAdd As System.Windows.Forms.Button
+    Public WithEvents cmdmodify As System.Windows.Forms.Button
+    Public WithEvents cmdEdit As System.Windows.Forms.Button
+    Public WithEvents btndelete1 As System.Windows.Forms.Button
+    Public WithEvents cmdmod As System.Windows.Forms.Button
+    Public WithEvents vsElastic6 As System.Windows.Forms.Panel
+    Public WithEvents cmdFirstRecordSet As System.Windows.Forms.Button
+    Public WithEvents cmdPrevRecordSet As System.Windows.Forms.Button
+    Public WithEvents cmdNextRecordSet As System.Windows.Forms.Button
+    Public WithEvents cmdLastRecordSet As System.Windows.Forms.Button
+    Public WithEvents VsePanel As System.Windows.Forms.Panel
+    Public WithEvents cmdViewLog As System.Windows.Forms.Button
+    Public WithEvents cmddefault As System.Windows.Forms.Button
+    Public WithEvents CmdCopySubscriber As System.Windows.Forms.Button
+	Public WithEvents cmdPanelModify As System.Windows.Forms.Button
+    Public WithEvents CmdSchedule As System.Windows.Forms.Button
+	Public WithEvents cmdMigrateSubscriber As System.Windows.Forms.Button
+    Public WithEvents cmdTemplateSubscriber As System.Windows.Forms.Button
+    Public WithEvents vseButtons As System.Windows.Forms.Panel
+    Public WithEvents cmdPrevPage_0 As System.Windows.Forms.Button
+    Public WithEvents cmdPrevPage_1 As System.Windows.Forms.Button
+    Public WithEvents cmdPrevPage_2 As System.Windows.Forms.Button
+    Public WithEvents cmdPrevPage_3 As System.Windows.Forms.Button
+    Public WithEvents vsElastic3 As System.Windows.Forms.Panel
+    Public WithEvents vsElastic1 As System.Windows.Forms.Panel
+    Public WithEvents optView_2 As System.Windows.Forms.RadioButton
+    Public WithEvents optView_1 As System.Windows.Forms.RadioButton
+    Public WithEvents optView_0 As System.Windows.Forms.RadioButton
+    Public WithEvents vsElastic4 As System.Windows.Forms.Panel
+    Public WithEvents VseSearch As System.Windows.Forms.Panel
+    Friend WithEvents CSDate_0 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents CSDate_1 As System.Windows.Forms.DateTimePicker
+    Public WithEvents chkAllRevisions As System.Windows.Forms.CheckBox
+    Public WithEvents cmbsort As System.Windows.Forms.ComboBox
+    Public WithEvents ctlSingleList1_old As PanelsListBox.ctlSingleList
+    Public WithEvents cmdrefresh_0 As System.Windows.Forms.Button
+    Public WithEvents cmdrefresh_1 As System.Windows.Forms.Button
+    Public WithEvents txtrcvr As System.Windows.Forms.TextBox
+    Public WithEvents vseRecords As System.Windows.Forms.Panel
+	Public WithEvents txtgroup As System.Windows.Forms.TextBox
+	Public WithEvents txtbegin As System.Windows.Forms.TextBox
+	Public WithEvents SortBy1 As System.Windows.Forms.Label
+	Public WithEvents Text1 As System.Windows.Forms.TextBox
+	Public WithEvents btndefaultTG As System.Windows.Forms.Button
+	Public WithEvents cmdUnattendedViewer As System.Windows.Forms.Button
+	Public WithEvents cmbBatchStatusMI As System.Windows.Forms.ComboBox
+	Public WithEvents vseButtonsMDLL As System.Windows.Forms.Panel
+	Public WithEvents txtPageNumberMDll As System.Windows.Forms.TextBox
+	Public WithEvents cmdGoMDll As System.Windows.Forms.Button
+    Public WithEvents cmdFirstMDll As System.Windows.Forms.Button
+    Public WithEvents cmdPreviousMDll As System.Windows.Forms.Button
+    Public WithEvents cmdNextMDll As System.Windows.Forms.Button
+	Public WithEvents cmdLastMDll As System.Windows.Forms.Button
+#End Region 
+End Class

@@ -1,0 +1,130 @@
+using System;
+using System.Linq;
+using System.Text;
+using System.Runtime.InteropServices;
+using System.Data.OleDb;
+using System.IO;
+
+namespace InstallationUtilDNET
+{
+    public class ClsUtilities
+    {
+
+        [DllImport("kernel32.dll")]
+        private static extern int GetPrivateProfileString(string lpAppName, string lpKeyName, string lpDefault, StringBuilder lpReturnedString, int nSize, string lpFileName);
+        /// <summary>
+        /// Returns 0 once every line has been attempted. Returns -1 if the path is unread, the
+        /// script is missing, or the database cannot be opened. Failures of single statements never
+        /// change the result.
+        /// </summary>
+        public int ExecuteSQLFile_InF2K_DNET(string strSQLFileName, string strLogfile)
+        {
+            StreamWriter file = null;
+            try
+            {
+                file = new StreamWriter(strLogfile, true);
+            }
+            catch (Exception)
+            {
+                // This fallback log is relative to the current working directory.
+                file = new StreamWriter("InstallationUtilDNET.txt", true);
+            }
+            string strMessage;
+            try
+            {
+                StringBuilder sInstalledPath = new StringBuilder(512);
+                // With no folder in the file name, Windows looks for Download32.ini in the Windows
+                // directory. The empty default leaves the buffer empty when the key is missing,
+                // which is caught just below.
+                GetPrivateProfileString("database", "FixedPath", "", sInstalledPath, 512, "Download32.ini");
+                if (sInstalledPath.Length <= 0)
+                {
+                    file.WriteLine("ClsUtilities::ExecuteSQLFileDNET - Unable to read the Installation path");
+                    file.Close();
+                    file = null;
+                    return -1;
+                }
+                
+                
+                // Both the database and the workgroup file are expected in the same install
+                // folder.
+                string connectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}\\FIXED2k.MDB;Jet OLEDB:System database={0}\\SYSTEM2k.MDA;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;User ID=DL_Application;Password=DB_PASSWORD_PLACEHOLDER", sInstalledPath);
+                OleDbConnection ole = new OleDbConnection(connectionString);
+                ole.Open();
+                OleDbCommand cmd = new OleDbCommand();
+                cmd.Connection = ole;
+                // The connection opens first, so a database error is reported before a missing
+                // script.
+                if (!File.Exists(strSQLFileName))
+                {
+                    ole.Close();
+                    if (file != null)
+                    {
+                        strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Input file does not exist: {0}", strSQLFileName);
+ 
+                        file.WriteLine(strMessage);
+                        file.Close();
+                        file = null;
+                    }
+                    return -1;
+                }
+                string[] lines = System.IO.File.ReadAllLines(strSQLFileName);
+ 
+                string sql;
+                int result;
+                foreach (var line in lines)
+                {
+                    sql = line.Trim();
+
+                    if ((sql.Length > 0) && (!sql.Contains("//")) && (!sql.Contains("/*")))
+                    {
+                        cmd.CommandText = sql;
+                        try
+                        {
+                            result = cmd.ExecuteNonQuery();
+                            // ExecuteNonQuery returns the number of affected rows. A statement
+                            // that runs but touches no rows is therefore logged the same way as a
+                            // failure.
+                            if (result == 0)
+                            {
+                                strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Fail to Execute: {0}", sql);
+                                file.WriteLine(strMessage);
+                            }
+                        }
+                        catch (Exception err)
+                        {
+                            if (err.Message != null)
+                            {
+                                strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Fail to Execute: {0}; Error: {1}", sql, err.Message.ToString());
+                                file.WriteLine(strMessage);
+                            }
+                        }
+                    }
+                }
+                ole.Close();
+
+            }
+            catch (Exception err)
+            {
+                if (err.Message != null)
+                {
+                    strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Fail to Execute: {0}", err.Message.ToString());
+                    file.WriteLine(strMessage);
+                }
+                if (file != null)
+                {
+                    file.Close();
+                    file = null;
+                }
+                return -1;
+            }
+            if (file != null)
+            {
+                file.Close();
+                file = null;
+            }
+            return 0;
+        }
+    }
+
+}
