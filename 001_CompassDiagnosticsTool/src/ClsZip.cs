@@ -46,7 +46,8 @@ namespace CompassDiagnosticsTool
                 // thread.
                 FrmProgress.GetMainFrm().BeginInvoke(FrmProgress.GetMainFrm()._ValueBar, 1);
                 MessageBox.Show("Click on OK to generate the Compass_Log.clg file in the %TEMP%\\COMPASS_LOG directory." + Environment.NewLine + "Please e-mail the file along with screen shot of the error to TechSupport." + Environment.NewLine + "If the output folder is not launched automatically please type %TEMP%\\COMPASS_LOG in RUN.","CompassDiagnosticsTool");
-                Process.Start(ClassFiles.ClsCommon.ZipOutStorePath);
+                // The folder is opened by the file browser, found on the path like any program.
+                Process.Start(new ProcessStartInfo("explorer.exe", ClassFiles.ClsCommon.ZipOutStorePath) { UseShellExecute = false });
                 // The application exits only after a successful save; on an exception it stays
                 // open.
                 System.Windows.Forms.Application.Exit();

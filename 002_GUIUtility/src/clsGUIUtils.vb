@@ -99,8 +99,13 @@ Imports Microsoft.VisualBasic.Compatibility
     End Sub
 
 
+    ''' <summary>
+    ''' Puts the form in the middle of the screen's working area.
+    ''' </summary>
     Public Sub centerform(ByRef f As System.Windows.Forms.Form)
-
+        Dim area As System.Drawing.Rectangle = Screen.PrimaryScreen.WorkingArea
+        f.Left = area.Left + (area.Width - f.Width) \ 2
+        f.Top = area.Top + (area.Height - f.Height) \ 2
     End Sub
 
     ''' <summary>

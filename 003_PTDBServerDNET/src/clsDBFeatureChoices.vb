@@ -110,5 +110,6 @@ RaiseError:
     Public Sub New()
         MyBase.New()
         Class_Initialize_Renamed()
+        Main()
     End Sub
 End Class

@@ -192,23 +192,21 @@ Module GetVersion
 
         lngCount = 0
 
-        sTemp = Dir(DirPath, FileAttribute.Archive Or FileAttribute.Normal Or FileAttribute.Hidden Or FileAttribute.ReadOnly Or FileAttribute.System)
-
-        If sTemp <> "" Then
-            sAllFiles(0) = sTemp
-
-            Do
-                ' Dir with no argument continues the search started above; any other Dir call made
-                ' during this loop would start a new search.
-                sTemp = Dir()
-                If sTemp = "" Then Exit Do
-                ' sAllFiles(0) is always filled here, so this is UBound + 1; after three names the
-                ' fourth goes to index 3.
+        ' The folder and the pattern match names without regard to case, as Dir does on Windows.
+        Dim strPattern As String = LCase(IO.Path.GetFileName(DirPath.Replace("\", "/")))
+        Dim strFolder As String = IO.Path.GetDirectoryName(DirPath.Replace("\", "/"))
+        For Each sTemp In IO.Directory.GetDirectories(IO.Path.GetDirectoryName(strFolder))
+            If String.Compare(IO.Path.GetFileName(sTemp), IO.Path.GetFileName(strFolder), True) = 0 Then strFolder = sTemp
+        Next
+        For Each sTemp In IO.Directory.GetFiles(strFolder)
+            sTemp = IO.Path.GetFileName(sTemp)
+            If LCase(sTemp) Like strPattern Then
+                ' sAllFiles(0) is filled first; each later name goes to UBound + 1.
                 lngCount = CInt(IIf(sAllFiles(0) = "", 0, UBound(sAllFiles) + 1))
                 ReDim Preserve sAllFiles(lngCount)
                 sAllFiles(lngCount) = sTemp
-            Loop
-        End If
+            End If
+        Next
         AllFiles = Compatibility.VB6.CopyArray(sAllFiles)
         Exit Function
 
@@ -279,8 +277,8 @@ SysInfoErr:
 
 	''' <summary>
 	''' Fills only Comments, FileVersion and ProductVersion; the other FILEINFO fields keep what the
-	''' caller passed in. Returns eOK when the file has version data and a readable Translation
-	''' block, even if some strings are missing, which then stay vbNullString.
+	''' caller passed in. Returns eOK when the file has version data (FileVersionInfo), even if
+	''' some strings are missing, which then stay vbNullString.
 	''' </summary>
 	Function GetFileVersionInformation(ByRef pstrFieName As String, ByRef tFileInfo As FILEINFO) As VerisonReturnValue
 		On Error GoTo LocalError
@@ -305,107 +303,13 @@ SysInfoErr:
 		tFileInfo.Comments = vbNullString
 		tFileInfo.ProductVersion = vbNullString
 
-		' Try To Get The Size Of The Version Info Data
-		lInputLength = GetFileVersionInfoSize(pstrFieName, lInputHandle)
-
-		' Did the Dll return version data ?
-		If lInputLength >= 1 Then
-
-			' Initialize The File Buffer To The Exact Size Of The File Version Data
-			ReDim sFilebuffer(lInputLength)
-
-			' Read The Version Data Into The File Buffer
-			lReturn = GetFileVersionInfo(pstrFieName, 0, lInputLength, sFilebuffer(0))
-
-			' Check For Error On Reading File Version Data
-			If lReturn = 0 Then Exit Function
-
-			' Obtain Version Information (Block Header)
-			lReturn = VerQueryValue(sFilebuffer(0), "\VarFileInfo\Translation", lifitrans, lInputLength)
-
-			' Check If Language Info Is Supported
-			If lReturn = 0 Then Exit Function
-
-			' Get The CodePage ID for the BLOCK HEADER ID
-			ReDim b(255)
-			' Only the first four bytes copied from the address VerQueryValue returned are read
-			' below. lInputLength now holds the size of the Translation data, not the size of the
-			' file buffer.
-			MoveMemory(b(0), lifitrans, lInputLength)
-			' The first Translation entry is a language word then a code-page word, each stored
-			' low byte first. This puts the language in the high half and the code page in the low
-			' half, so bytes 09 04 B0 04 give 040904B0.
-			iTemp = b(2) + b(3) * &H100 + b(0) * &H10000 + b(1) * &H1000000
-			s = Hex(iTemp)
-
-			' Pad The CodePage ID To Eight Digits
-			While Len(s) < 8
-				' Hex drops leading zeros, but a StringFileInfo block name is always eight hex
-				' digits, so a value of &H904B0 must become 000904B0.
-				s = "0" & s
-			End While
-
-			' Get The Comments From File Header Data
-			sOriginalFilePath = New String(Chr(0), 255)
-
-			' Builds a path such as \StringFileInfo\040904B0\Comments inside the same version
-			' buffer.
-			sTemp = "\StringFileInfo\" & s & "\Comments"
-			lReturn = VerQueryValue(sFilebuffer(0), sTemp, lifitrans, lInputLength)
-
-			' Trim Up The Comments
-			If lReturn Then
-				' The 255 nul characters give lstrcpy a buffer to write into, and cutting at the
-				' first nul keeps only the copied text.
-				lstrcpy(sOriginalFilePath, lifitrans)
-				sOriginalFilePath = Mid(sOriginalFilePath, 1, InStr(sOriginalFilePath, Chr(0)) - 1)
-				tFileInfo.Comments = sOriginalFilePath
-			End If
-			If sOriginalFilePath = vbNullString Then
-				' Fall Back To The Version Comments
-				sOriginalFilePath = New String(Chr(0), 255)
-				sTemp = "\StringFileInfo\" & s & "\VersionComments"
-				lReturn = VerQueryValue(sFilebuffer(0), sTemp, lifitrans, lInputLength)
-				If lReturn = 0 Then
-					GetFileVersionInformation = VerisonReturnValue.eNoVersion
-				Else
-
-					' Trim Up The Version Comments
-					lstrcpy(sOriginalFilePath, lifitrans)
-					sOriginalFilePath = Mid(sOriginalFilePath, 1, InStr(sOriginalFilePath, Chr(0)) - 1)
-					tFileInfo.Comments = sOriginalFilePath
-				End If
-			End If
-
-			' Get The File Version From File Header Data
-			sOriginalFilePath = New String(Chr(0), 255)
-
-			sTemp = "\StringFileInfo\" & s & "\FILEVERSION"
-			lReturn = VerQueryValue(sFilebuffer(0), sTemp, lifitrans, lInputLength)
-
-			' Trim Up The File Version
-			If lReturn Then
-				lstrcpy(sOriginalFilePath, lifitrans)
-				sOriginalFilePath = Mid(sOriginalFilePath, 1, InStr(sOriginalFilePath, Chr(0)) - 1)
-				tFileInfo.FileVersion = sOriginalFilePath
-			End If
-
-			'Get the product version
-			sOriginalFilePath = New String(Chr(0), 255)
-
-			sTemp = "\StringFileInfo\" & s & "\ProductVersion"
-			lReturn = VerQueryValue(sFilebuffer(0), sTemp, lifitrans, lInputLength)
-
-			' Trim Up The Product Version
-			If lReturn Then
-				lstrcpy(sOriginalFilePath, lifitrans)
-				sOriginalFilePath = Mid(sOriginalFilePath, 1, InStr(sOriginalFilePath, Chr(0)) - 1)
-				tFileInfo.ProductVersion = sOriginalFilePath
-			End If
-
-			'Got all of the info I need, return successful
-			GetFileVersionInformation = VerisonReturnValue.eOK
-		End If
+		' The file's version resource, read through FileVersionInfo; a file without one keeps eNoVersion.
+		Dim info As FileVersionInfo = FileVersionInfo.GetVersionInfo(pstrFieName)
+		If info.FileVersion Is Nothing And info.ProductVersion Is Nothing Then Exit Function
+		tFileInfo.Comments = info.Comments
+		tFileInfo.FileVersion = info.FileVersion
+		tFileInfo.ProductVersion = info.ProductVersion
+		GetFileVersionInformation = VerisonReturnValue.eOK
 		' Leaves before the handler. An error anywhere jumps to LocalError, which returns quietly
 		' with eNoVersion and whatever fields were already filled.
 		Exit Function

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Partial Module HelpViewer
+Partial Public Module HelpViewer
 
 	''' <summary>
 	''' Created by HelpViewer_Initialize and released by HelpViewer_ShutDown. ShowHelp uses
@@ -10,7 +10,6 @@ Partial Module HelpViewer
 	Private m_objHtmlHelp As CompassHelpViewer.clsHtmlHelp
 	Private objCompassUtil As CompassUtil.Common
 
-	Public Declare Function GetPrivateProfileString Lib "kernel32"  Alias "GetPrivateProfileStringA"(ByVal lpApplicationName As String, ByVal lpKeyName As Object, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
 	' Help Initialisation And ShutDown
 	Public Function HelpViewer_Initialize() As Short

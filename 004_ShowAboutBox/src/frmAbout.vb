@@ -33,12 +33,17 @@ Friend Class frmAbout
 
     Private xmlDoc As New Xml.XmlDocument
 
-    Private Declare Function BringWindowToTop Lib "user32" (ByVal hWnd As Integer) As Integer
+    ' user32's BringWindowToTop, on the .NET control that owns the handle.
+    Private Function BringWindowToTop(ByVal hWnd As Integer) As Integer
+        Control.FromHandle(New IntPtr(hWnd)).BringToFront()
+        Return 1
+    End Function
     ''' <summary>
-    ''' The relative library path is resolved from the process's current directory, not from this
-    ''' assembly's folder.
+    ''' InstallationUtil.dll's look-up of a DSN's details, from the ODBC ini file.
     ''' </summary>
-    Private Declare Function GETDSNDetails Lib "..\DLL\InstallationUtil.dll" (ByVal strDSN As String, ByVal strKey As String) As String
+    Private Function GETDSNDetails(ByVal strDSN As String, ByVal strKey As String) As String
+        Return ODBCUtil.InstallationUtil.GETDSNDetails(strDSN, strKey)
+    End Function
 
     Private Function GetDBReleaseVersion() As String
         ' Any error returns Nothing, which InitializeListView treats as no database version row.
@@ -109,11 +114,11 @@ GetDBReleaseVersion_Error:
 
         Dim iniFile As New SystemUtilityDNET.clsIniFile
 
-        ' The help file and the help-topic XML both come from this folder. A missing XML file
-        ' raises and ends Load through its error handler.
+        ' The help file and the help-topic XML both come from this folder. Without the XML file the
+        ' form has no help topics.
         Dim strHelpFilepath As String = iniFile.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
         HelpProvider1.HelpNamespace = strHelpFilepath & "\Compass20Help.chm"
-        xmlDoc.Load(strHelpFilepath & "\compass2Help.xml")
+        If IO.File.Exists(strHelpFilepath & "\compass2Help.xml") Then xmlDoc.Load(strHelpFilepath & "\compass2Help.xml")
         Dim parentFormNode As XmlNode = xmlDoc.SelectSingleNode("Compass2Help/" & "ParentForm[@Name='" & Me.Name & "']")
         If Not parentFormNode Is Nothing Then
             Dim formhelpTopicID As String
@@ -143,7 +148,7 @@ GetDBReleaseVersion_Error:
                 ' This is ADT but just make the patch PICTURE if ADT is Active
                 Dim cpdbap As New PTDBServerDNET.clsDBProduct()
                 Dim sActiveComp As String = ""
-                sActiveComp = cpdbap.DBActiveCompaniesNOParents
+                sActiveComp = cpdbap.get_DBActiveCompaniesNOParents()
                 ' An active company 107 clears the ADT flag. The compass.bmp header and the
                 ' omitted installation-type row therefore apply only when that company is
                 ' inactive.
@@ -318,12 +323,13 @@ ReadRegistry_Error:
         Call HelpViewer_ShutDown()
     End Sub
 
-    Private Sub lstInfo_BeforeLabelEdit(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LabelEditEventArgs)
+    Private Sub lstInfo_BeforeLabelEdit(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LabelEditEventArgs) Handles lstinfo.BeforeLabelEdit
         Dim Cancel As Boolean = eventArgs.CancelEdit
 
     End Sub
 
-    Private Sub lstInfo_ItemClick(ByVal Item As System.Windows.Forms.ListViewItem)
+    Private Sub lstInfo_ItemClick(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lstinfo.ItemSelectionChanged
+        Dim Item As System.Windows.Forms.ListViewItem = eventArgs.Item
         'called when the user clicks on an item in the list view
         Item.Selected = False
     End Sub
@@ -482,9 +488,9 @@ InitializeListView_Error:
         maxHeight = PictureBox1.Height
         maxWidth = PictureBox1.Width
 
-        ' A missing or unreadable file raises here. That ends Load through its error handler
-        ' before the list view and buttons are set up.
-        img = Image.FromFile(Filepath)
+        ' Without the file the header stays empty.
+        If Not IO.File.Exists(Filepath) Then Exit Sub
+        img = Image.FromStream(IO.File.OpenRead(Filepath))
 
         ImageHeight = img.Height
         ImageWidth = img.Width

@@ -57,8 +57,8 @@ Module ImportExportOperator
         Try
             Dim rsetP, rsetS As New ADODB.Recordset
             mobjDBOperator = New DBPanelServerDNET.DBOperator
-            rsetP = mobjDBOperator.get_DBOperatorPropertiesOption(operatorId)
-            rsetS = mobjDBOperator.get_DBOperatorSecurityOptions(operatorId)
+            rsetP = mobjDBOperator.DBOperatorPropertiesOption(operatorId)
+            rsetS = mobjDBOperator.DBOperatorSecurityOptions(operatorId)
 
             item = Nothing
             If (Not rsetP Is Nothing) Then

@@ -4,19 +4,63 @@ Imports System.Runtime.InteropServices
 Public Class clsIniFile
 
     ''' <summary>
-    ''' The A aliases pass ANSI strings, so characters outside the current code page may not
-    ''' survive.
+    ''' kernel32's profile routines, in managed code. A file name without a folder is looked for in the
+    ''' Windows directory; names and sections match without regard to case.
     ''' </summary>
-    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias _
-    "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
+    Private Function WritePrivateProfileString(ByVal lpApplicationName As String, _
     ByVal lpKeyName As String, ByVal lpString As String, _
     ByVal lpName As String) As Integer
+        Dim lines As New List(Of String)
+        Dim path As String = ProfilePath(lpName)
+        Dim i As Integer, sectionEnd As Integer = -1
+        If IO.File.Exists(path) Then lines.AddRange(IO.File.ReadAllLines(path))
+        For i = 0 To lines.Count - 1
+            If lines(i).Trim().StartsWith("[") Then
+                If sectionEnd >= 0 Then Exit For
+                If String.Compare(lines(i).Trim().Trim("["c, "]"c), lpApplicationName, True) = 0 Then sectionEnd = i + 1
+            ElseIf sectionEnd >= 0 And lines(i).Trim() <> "" Then
+                sectionEnd = i + 1
+                If String.Compare(lines(i).Split("="c)(0).Trim(), lpKeyName, True) = 0 Then
+                    lines.RemoveAt(i)
+                    sectionEnd = i
+                    Exit For
+                End If
+            End If
+        Next
+        If sectionEnd < 0 Then
+            lines.Add("[" & lpApplicationName & "]")
+            sectionEnd = lines.Count
+        End If
+        If lpString IsNot Nothing Then lines.Insert(sectionEnd, lpKeyName & "=" & lpString)
+        IO.File.WriteAllLines(path, lines.ToArray())
+        WritePrivateProfileString = 1
+    End Function
 
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias _
-    "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
+    Private Function GetPrivateProfileString(ByVal lpApplicationName As String, _
     ByVal lpKeyName As String, ByVal lpDefault As String, _
-    ByVal lpReturnedString As String, ByVal nSize As Integer, _
+    ByRef lpReturnedString As String, ByVal nSize As Integer, _
     ByVal lpFileName As String) As Integer
+        Dim inSection As Boolean
+        Dim path As String = ProfilePath(lpFileName)
+        If IO.File.Exists(path) Then
+            For Each line As String In IO.File.ReadAllLines(path)
+                line = line.Trim()
+                If line.StartsWith("[") Then
+                    inSection = String.Compare(line.Trim("["c, "]"c), lpApplicationName, True) = 0
+                ElseIf inSection And line.Contains("=") AndAlso String.Compare(line.Split("="c)(0).Trim(), lpKeyName, True) = 0 Then
+                    lpDefault = line.Substring(line.IndexOf("=") + 1).Trim()
+                    Exit For
+                End If
+            Next
+        End If
+        lpReturnedString = Left(lpDefault, nSize - 1)
+        GetPrivateProfileString = Len(lpReturnedString)
+    End Function
+
+    Private Function ProfilePath(ByVal lpFileName As String) As String
+        If InStr(lpFileName, "\") = 0 And InStr(lpFileName, "/") = 0 Then lpFileName = Environ("windir") & "\" & lpFileName
+        ProfilePath = lpFileName.Replace("\"c, IO.Path.DirectorySeparatorChar)
+    End Function
 
     Public Sub ini_write(ByVal section As String, ByVal key As String, ByVal stringvalue As Object)
         Dim val As String
@@ -40,7 +84,7 @@ Public Class clsIniFile
         End If
     End Sub
 
-    Public Function ini_get(ByVal section As String, ByVal key As String, ByVal Default_Renamed As String) As String
+    Public Function ini_get(ByVal section As String, ByVal key As String, Optional ByVal Default_Renamed As String = "") As String
 
         On Error GoTo hell
 

@@ -371,13 +371,7 @@ End Sub
         Dim os_type As OSVERSIONINFO
 
         On Error GoTo LError
-        ' The size must be set before calling GetVersionExA: 5 Integers (20 bytes) plus 128
-        ' one-byte ANSI characters gives 148.
-        os_type.dwOSVersionInfoSize = 148
-        ' This fills the 128-character inline buffer that the marshaller expects for szCSDVersion.
-        os_type.szCSDVersion = Space(128) ' Allocate a fixed length buffer
-        Dim num As Short = GetVersionExA(os_type)
-        getVersion = os_type.dwPlatformId
+        getVersion = Environment.OSVersion.Platform
         Exit Function
 
 LError:
@@ -486,12 +480,8 @@ LError:
         CN_Buffer = Space(255)
         Buf_Len = 255
 
-        RetStr = GetComputerName(CN_Buffer, Buf_Len)
-        If RetStr <> 0 Then
-            ' GetComputerNameA writes a null-terminated name, so only the text before the first
-            ' Chr(0) is kept. On failure the error is raised, logged locally, and the function
-            ' returns Nothing.
-            ComputerName = Strings.Left(CN_Buffer, InStr(CN_Buffer, Chr(0)) - 1)
+        ComputerName = Environment.MachineName
+        If ComputerName <> "" Then
             LogTraceInfo(0, "ComputerName", "ComputerName = " & ComputerName)
         Else
             Err.Raise(Err.LastDllError, , "A system call returned an error code of " & Err.LastDllError)

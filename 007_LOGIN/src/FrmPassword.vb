@@ -293,6 +293,7 @@ ErrHandler:
                     SetEvent(m_lUnloadEvt)
                 Else
                     LogTraceInfo(0, "Login.ocx->frmPassword->btnOk_Click", "  b4 unload me ")
+                    Me.Close()
                 End If
             End If
         Else
@@ -314,6 +315,7 @@ ErrHandler:
                 SetEvent(m_lUnloadEvt)
             Else
                 LogTraceInfo(0, "Login.ocx->frmPassword->btnOk_Click", "  b4 unload me ")
+                Me.Close()
             End If
         End If
 
@@ -997,12 +999,6 @@ ErrHandler:
 
 Err_Handler_Exit:
 
-        ' Closing drops the request reference, so Component must be called again before the form
-        ' is shown a second time.
-        If Not mobjLoginRequest Is Nothing Then
-            mobjLoginRequest = Nothing
-        End If
-
         If Not m_objReg Is Nothing Then
             m_objReg = Nothing
         End If
@@ -1427,7 +1423,7 @@ ErrHandler:
             cmdstr = "SELECT name FROM master.dbo.sysdatabases where name not in ('master','model','msdb','pubs','tempdb','Northwind','Resource','Distribution','ReportServer$" & strdb & "','ReportServer$" & strdb & "TempDB')order by name"
 
         End If
-        rdoDatabases.Open(cmdstr, connect_out)
+        rdoDatabases = DatabaseList(connect_out)
 
 
 2:

@@ -22,11 +22,11 @@ namespace ODBCUtil {
 		private const string REGPATH_COMPASSINSTALLATION = @"SOFTWARE\Honeywell\Installation_Compass";
 
 		[DllImport("odbc32.dll", CharSet = CharSet.Ansi, EntryPoint = "SQLDriverConnect", ExactSpelling = true, SetLastError = true)]
-		static extern short SQLDriverConnect(int ConnectionHandle, int WindowHandle, [MarshalAs(UnmanagedType.VBByRefStr)] ref string InConnectionString, Int16 StringLength1, [MarshalAs(UnmanagedType.VBByRefStr)] ref string OutConnectionString, Int16 BufferLength, ref Int16 StringLength2Ptr, Int16 DriverCompletion);
+		static extern short SQLDriverConnect(IntPtr ConnectionHandle, IntPtr WindowHandle, [MarshalAs(UnmanagedType.VBByRefStr)] ref string InConnectionString, Int16 StringLength1, [MarshalAs(UnmanagedType.VBByRefStr)] ref string OutConnectionString, Int16 BufferLength, ref Int16 StringLength2Ptr, Int16 DriverCompletion);
 		[DllImport("odbc32.dll", CharSet = CharSet.Ansi, EntryPoint = "SQLAllocHandle", ExactSpelling = true, SetLastError = true)]
-		static extern short SQLAllocHandle(Int16 HandleType, int InputHandle, ref int OutputHandlePtr);
+		static extern short SQLAllocHandle(Int16 HandleType, IntPtr InputHandle, ref IntPtr OutputHandlePtr);
 		[DllImport("odbc32.dll", CharSet = CharSet.Ansi, EntryPoint = "SQLSetEnvAttr", ExactSpelling = true, SetLastError = true)]
-		static extern short SQLSetEnvAttr(int EnvironmentHandle, short Attri, short ValuePtr, short StringLength);
+		static extern short SQLSetEnvAttr(IntPtr EnvironmentHandle, short Attri, IntPtr ValuePtr, short StringLength);
 
 		[ DllImport( "kernel32", 
 			             CharSet = CharSet.Auto, 
@@ -39,21 +39,6 @@ namespace ODBCUtil {
 						 [ MarshalAs ( UnmanagedType.VBByRefStr ) ] ref string lpReturnedString,
 						 int nSize,
 						 [ MarshalAs ( UnmanagedType.VBByRefStr ) ] ref string lpFileName );
-
-			[ DllImport ( @"..\DLL\InstallationUtil.dll", 
-				          CharSet = CharSet.Ansi, 
-				          EntryPoint = "GetDSNServer", 
-				          ExactSpelling = true, SetLastError = true )]
-
-			static extern string GetDSNServer ( [MarshalAs ( UnmanagedType.VBByRefStr )] ref string strDSN );
-
-			[ DllImport ( @"..\DLL\InstallationUtil.dll", 
-				          CharSet = CharSet.Ansi, 
-				          EntryPoint = "GetDSNDatabase", 
-				          ExactSpelling = true, SetLastError = true )]
-
-			static extern string GetDSNDatabase ( [MarshalAs ( UnmanagedType.VBByRefStr )] ref string strDSN );
-
 
 		public string ReadConnection(string folderPath, int formHandle) {
 			string strIn = string.Empty;
@@ -70,10 +55,10 @@ namespace ODBCUtil {
 			// With no saved file the driver dialog is shown and its result is saved; otherwise the
 			// saved text is decrypted and no dialog appears.
 			if (!My.MyProject.Computer.FileSystem.FileExists(strFileName)) {
-				int nativestrOut;
-				int lngEnv = 0;
-				nativestrOut = 0;
-				Int16 returnVal = SQLAllocHandle(SQL_HANDLE_ENV, 0, ref lngEnv);
+				IntPtr nativestrOut;
+				IntPtr lngEnv = IntPtr.Zero;
+				nativestrOut = IntPtr.Zero;
+				Int16 returnVal = SQLAllocHandle(SQL_HANDLE_ENV, IntPtr.Zero, ref lngEnv);
 				// A failed step is only logged and the next step still runs with a zero handle, so
 				// the real failure shows up at SQLDriverConnect.
 				if (returnVal != SQL_SUCCESS & returnVal != SQL_SUCCESS_WITH_INFO) {
@@ -81,7 +66,7 @@ namespace ODBCUtil {
 				}
 				// The ODBC version must be set on the environment before a connection handle can
 				// be allocated from it.
-				returnVal = SQLSetEnvAttr(lngEnv, SQL_ATTR_ODBC_VERSION, SQL_OV_ODBC2, SQL_IS_INTEGER);
+				returnVal = SQLSetEnvAttr(lngEnv, SQL_ATTR_ODBC_VERSION, (IntPtr)SQL_OV_ODBC2, SQL_IS_INTEGER);
 				if (returnVal != SQL_SUCCESS & returnVal != SQL_SUCCESS_WITH_INFO) {
 					WriteLog("ReadConnection:" + folderPath + ":" + formHandle + ":Unable to allocate an Environment for ODBC Error No:" + returnVal);
 				}
@@ -94,7 +79,7 @@ namespace ODBCUtil {
 				string strPrompt = new string('\0', 1050);
 				// strIn is empty, so SQL_DRIVER_COMPLETE makes the driver prompt the user,
 				// parented to formHandle.
-				returnVal = SQLDriverConnect(nativestrOut, formHandle, ref strIn, checked((short)Strings.Len(strIn)), ref strPrompt, checked((short)Strings.Len(strPrompt)), ref strOut, SQL_DRIVER_COMPLETE);
+				returnVal = SQLDriverConnect(nativestrOut, (IntPtr)formHandle, ref strIn, checked((short)Strings.Len(strIn)), ref strPrompt, checked((short)Strings.Len(strPrompt)), ref strOut, SQL_DRIVER_COMPLETE);
 				if (returnVal != SQL_SUCCESS & returnVal != SQL_SUCCESS_WITH_INFO) {
 					WriteLog("ReadConnection:" + folderPath + ":" + formHandle + ":Unable to Connect to ODBC data source Error No:" + returnVal);
 					if (returnVal == SQL_ERROR) {

@@ -1,6 +1,6 @@
 Imports ADODB
 
-Public Interface _IPanelSpecifics
+Public Interface IPanelSpecifics
 
 
     Sub adjustScreenVars(ByRef RecPanelValues As Recordset, ByVal e2_new As Short, ByVal NorvibexWordsCount As Short)
@@ -24,6 +24,16 @@ Public Interface _IPanelSpecifics
     Function PanelTypeLevelValidation(ByVal GlobalFeatureId As Integer, ByVal repeat As Short, ByRef old_value As Object, ByRef new_value As Object) As Short
 
     Function XtraDescription(ByVal GlobalFeatureId As Integer, ByVal repeat As Short, ByRef old_value As Object, ByRef new_value As Object, ByVal bit_changed As Short) As String
+
+    ''' <summary>
+    ''' The decode routine to use for a feature on this panel, given the one the feature table names.
+    ''' </summary>
+    Function get_RealDecodeRoutine(ByVal GlobalFeatureId As Integer, ByVal DecodeRoutineId As Short, ByVal RecPanelValues As Recordset, ByVal Panel_Name_id As Integer) As Short
+
+    ''' <summary>
+    ''' The panel's active zones as the DDE link reports them, from its values in display order.
+    ''' </summary>
+    Function get_DDEActiveZones(ByVal RecPanelValues As Recordset, ByVal CorrectDisplay As Recordset, ByVal RecWords As Recordset) As String
 
 
 End Interface

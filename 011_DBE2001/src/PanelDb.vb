@@ -40,7 +40,12 @@ Friend Module PanelDb
     Public gStr_connect_E2 As String
     Public gStr_connect_E2_write As String
 
-    Public Declare Function GetDesktopWindow Lib "user32.dll" () As Integer
+    ''' <summary>
+    ''' The owner window handed to GetSqlPath: 0, the desktop (user32 is not there under Mono).
+    ''' </summary>
+    Public Function GetDesktopWindow() As Integer
+        Return 0
+    End Function
 
     ''' <summary>
     ''' Returns -1 when CN is open. If CN is passed as Nothing, a connection is opened with

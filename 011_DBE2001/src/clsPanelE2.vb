@@ -21,18 +21,15 @@ Imports ADODB
             set_E2_connection_strings("e2001.mdb")
         End If
         
-        Dim CDset As DBPanelServerDNET.clsDisconnectedRecordset
-        CDset = New DBPanelServerDNET.clsDisconnectedRecordset
-
         Dim rs As New ADODB.Recordset
-
-        rs = CDset.Execute(StrSQL)
+        rs.CursorLocation = CursorLocationEnum.adUseClient
+        rs.Open(StrSQL, gStr_connect_E2, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockBatchOptimistic)
+        rs.ActiveConnection = Nothing
         ' The return value keeps its own reference, so clearing rs afterwards does not affect what
         ' the caller receives.
         GetPanelIdFromPanelE2 = rs
         
         rs = Nothing
-        CDset = Nothing
         
         Exit Function
         

@@ -60,8 +60,8 @@ Public Class FrmDevIPMap
 
             ' Both lookups always run, and a result of -1 means the value is already in use; the
             ' address message wins when both clash, so only one message is shown.
-            intRetValDev = mStation.get_ComputerDeviceInUse(IPIndex, DeviceName)
-            intRetVal = mStation.get_ComputerIPAddrInUse(IPIndex, IpAddr)
+            intRetValDev = mStation.ComputerDeviceInUse(IPIndex, DeviceName)
+            intRetVal = mStation.ComputerIPAddrInUse(IPIndex, IpAddr)
 
             If intRetVal = -1 Then
                 MsgBox(Internationalization.I18N(580, "IPAddress") & "-" & IpAddr & Internationalization.I18N(574, " already in use"), MsgBoxStyle.Critical, VALIDATE_CAPTION)

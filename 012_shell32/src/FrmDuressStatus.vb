@@ -386,7 +386,7 @@ TheError:
             If typVal.AllRevs = -1 Then ' "all Revisions is checked do the search for all revisions
                 objRs = New ADODB.Recordset
                 objProducts = New clsProducts
-                objRs = objProducts.get_PanelTypeAllRevs(typVal.ptrid)
+                objRs = objProducts.PanelTypeAllRevs(typVal.ptrid)
                 If Not objRs Is Nothing Then
                     Dim AR
                     ' GetRows returns a [field, row] array, so UBound on dimension 2 is the last
@@ -427,7 +427,7 @@ TheError:
         End If
         ' nPageNo selects which page the server returns. TotalRowCount is the total across all
         ' pages and drives the page count.
-        dsSubscriberList = objServer.get_AllSubscribers_Paging(typVal.Index, _
+        dsSubscriberList = objServer.AllSubscribers_Paging(typVal.Index, _
                                                                typVal.rcvr, _
                                                                typVal.begin, _
                                                                PRTID, _

@@ -64,7 +64,7 @@ Partial Friend Class FrmMDL
                     tmpstr = VB.Left(combopanel1.Panel_rev_text, itmp)
                     rsLclGlbl = New ADODB.Recordset
                     cPanelTypeRev = New PTServerDNET.clsProducts
-                    rsLclGlbl = cPanelTypeRev.get_PanelTypeAllRevs(lngLoad_PanelTypeRevID)
+                    rsLclGlbl = cPanelTypeRev.PanelTypeAllRevs(lngLoad_PanelTypeRevID)
                     If Not rsLclGlbl Is Nothing Then
                         lcllocVar = rsLclGlbl.GetRows(, , "panel_type_rev_id")
                         idx = UBound(lcllocVar, 2)

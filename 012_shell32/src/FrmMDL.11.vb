@@ -69,7 +69,7 @@ Partial Friend Class FrmMDL
 					sPanel = Microsoft.VisualBasic.Left(Me.combopanel.Panel_rev_text, iDashPos)
 					prset = New ADODB.Recordset
 					ePanels = New PTServerDNET.clsProducts
-					prset = ePanels.get_PanelTypeAllRevs(iPanelTypeRevId)
+					prset = ePanels.PanelTypeAllRevs(iPanelTypeRevId)
 					If Not prset Is Nothing Then
 						' GetRows returns a 2-D array with fields in the first dimension and rows
 						' in the second. Rows 12, 15 and 17 build "12,15,17,".

@@ -468,12 +468,12 @@ ErrorHandler:
         strSqlP = strSqlP & "WHERE Panel_Type_Rev_Id = " & lParentPanelTypeRevId & " AND "
         strSqlP = strSqlP & "Comm_Feature_Id = 3"
         lValueParent = 0
-        If (cls.General(strSql, rst) = True) Then
+        rst = cls.GenQryExecute(strSql) : If Not rst Is Nothing Then
             If rst.RecordCount = 0 Then
                 ' The first recordset is closed before rst is reused for the parent query.
                 rst.Close()
                 rst = Nothing
-                If (cls.General(strSqlP, rst) = True) Then
+                rst = cls.GenQryExecute(strSqlP) : If Not rst Is Nothing Then
                     If rst.RecordCount <> 0 Then
                         lValueParent = rst.Fields("Value").Value
                     End If

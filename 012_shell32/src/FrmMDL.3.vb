@@ -216,7 +216,7 @@ Partial Friend Class FrmMDL
 					Dim ptr_rs, ptr_rec As ADODB.Recordset
 					ptr_rs = New ADODB.Recordset
 					PanelServer = New PTServerDNET.clsProducts
-					ptr_rs = PanelServer.get_PanelTypeAllRevs(PTR_ID)
+					ptr_rs = PanelServer.PanelTypeAllRevs(PTR_ID)
 					If Not ptr_rs Is Nothing Then
 						Dim arrPTRS(,) As Object
 						' rc becomes a comma list of every revision id of this panel type.

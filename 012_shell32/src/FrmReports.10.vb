@@ -19,17 +19,6 @@ Partial Public Class FrmReports
 	Inherits System.Windows.Forms.Form
 
 	'Added for getting the actual value from DECODE OCX
-	'Added for storing the Uncompressed E2 data
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> _
-	Private uncompressedE2() As Byte
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> _
-	Dim varByteArray() As Byte  'Concatenated Text Variant
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> _
-	Dim varByteArray1() As Byte  'Weights for Variant length
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> _
-	Dim varByteArray2() As Byte 'Zone Configuration Byte Array
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> _
-	Dim varByteArray3() As Byte 'ES Type Array Byte Array
 	
     'Added for adding Alpha Words
 	Public Function Get_Gfid_Value_Zones(ByVal i1 As Integer, ByVal Z As Integer) As Boolean

@@ -15,15 +15,6 @@ Partial Public Class FrmReports
 
 #Region "Declaration"
 
-    ''' <summary>
-    ''' Marshalled as SAFEARRAY because these buffers go to the DECODEUTILLib COM objects.
-    ''' </summary>
-    <MarshalAsAttribute(UnmanagedType.SafeArray)> Private compressedE2() As Byte
-    <MarshalAsAttribute(UnmanagedType.SafeArray)> Private uncompressedE2() As Byte
-
-    <MarshalAsAttribute(UnmanagedType.SafeArray)> Private varByteArray() As Byte
-    <MarshalAsAttribute(UnmanagedType.SafeArray)> Private varByteArray1() As Byte
-
 #End Region
 
     Private Function DatesValidation() As Boolean

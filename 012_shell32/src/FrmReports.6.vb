@@ -6,10 +6,6 @@ Imports System.IO
 Partial Public Class FrmReports
 	Inherits System.Windows.Forms.Form
 
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> Dim compressedE2() As Byte
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> Dim uncompressedE2() As Byte
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> Dim compressedE2Focus() As Byte
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.SafeArray)> Dim uncompressedE2Focus() As Byte
 
 
     Public Sub saveUserReportFocus()

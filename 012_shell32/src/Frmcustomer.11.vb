@@ -87,7 +87,7 @@ Partial Friend Class Frmcustomer
                 If objSort.AllRevs = -1 Then
                     'Call a stored procedure that returns all revisions of the specified panel type.
                     'The method will either return the RecordsetClass obj or nothing
-                    rsPanelTypeRevs = objPanelType.get_PanelTypeAllRevs(objSort.ptrid)
+                    rsPanelTypeRevs = objPanelType.PanelTypeAllRevs(objSort.ptrid)
                     If Not rsPanelTypeRevs Is Nothing Then
                         'Puts the retrieved records into an array of object
                         varPnlTypeRevIDs = rsPanelTypeRevs.GetRows(-1, ADODB.BookmarkEnum.adBookmarkFirst, "panel_type_rev_id")

@@ -5,7 +5,6 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class Frmcustomer
 	Inherits System.Windows.Forms.Form
 
-    Private Const QS_PAINT As Integer = 32
 
 
     ''' <summary>

@@ -9,7 +9,6 @@ Partial Friend Class Frmcustomer
 	Inherits System.Windows.Forms.Form
 #Region "Declarations"
 
-	Const INFINITE As Integer = 65535
 
 	'Selected Account ID  AND Rev ID
 

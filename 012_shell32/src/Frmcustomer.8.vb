@@ -8,7 +8,6 @@ Partial Friend Class Frmcustomer
     Inherits System.Windows.Forms.Form
 
 
-    Private Const QS_PAINT As Integer = 32
 
 
     Private Function LastCommunication() As String

@@ -6,18 +6,6 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class frmMDI
     Inherits System.Windows.Forms.Form
 
-#Region "Windows API Codes"
-    ''' <summary>
-    ''' Signals a kernel event by handle. Used below to pulse the named event that brings the
-    ''' scheduler UI forward.
-    ''' </summary>
-    Private Declare Function SetEvent Lib "kernel32" (ByVal hEvent As Integer) As Integer
-#End Region
-    ''' <summary>
-    ''' Used here as the option code for the scheduler (CMU) session. The same value 32 is also
-    ''' accepted by the munattendedOptions check before launching.
-    ''' </summary>
-    Private Const QS_PAINT As Integer = 32
 
     '- Flag to check if panel is in use
 

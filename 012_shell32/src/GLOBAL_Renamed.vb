@@ -578,7 +578,9 @@ Partial Module GLOBAL_Renamed
     '--------------------------------------
     Private Declare Function OpenMutex Lib "kernel32" Alias "OpenMutexA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
     Private Declare Function OpenEvent Lib "kernel32" Alias "OpenEventA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-    Public Declare Function GetDesktopWindow Lib "user32.dll" () As Integer
+    Public Function GetDesktopWindow() As Integer ' the desktop: user32 is not there under Mono
+        Return 0
+    End Function
     ' Windows API declared for Windows 7 to locate where to place Message Box owned by a perform.
     Private Declare Function IsUserAnAdmin Lib "shell32" Alias "#680" () As Integer
     ''' <summary>

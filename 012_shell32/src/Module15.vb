@@ -751,7 +751,7 @@ Proc_Err:
 			k = k + 1
 			printer_called.CurrentY = save_y
 			save_x = xLeft + (i - 1) * BoxSpacing
-			printer_called.Line(False, save_x, yTop, True, xWidth, yHeight, old_color, False, False)
+			printer_called.Line(False, save_x, yTop, True, xWidth, yHeight, old_color, True, False)
 
 			If PD Then
 				slice = Mid(Value, k, 1)

@@ -47,7 +47,7 @@ Module Products
                                      g_strCompaniesSupported
             End If
 
-            grecAllProducts = mObjProducts.ProductsList(0, g_strCmdLineHybrid)
+            grecAllProducts = mObjProducts.get_ProductsList(0, g_strCmdLineHybrid)
 
         End If
 
@@ -411,7 +411,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
         objPanelType = New clsPanelType
-        mObjPanelType = objPanelType.PanelType(panel_type_rev_id)
+        mObjPanelType = objPanelType.get_PanelType(panel_type_rev_id)
         If Not mObjPanelType Is Nothing Then
             SchedulerEXEName = mObjPanelType.CommSchedulerFileStr(panel_type_rev_id)
         End If

@@ -18,15 +18,8 @@ Partial Friend Class Frmcustomer
 
     'from scheduler downloader
     'from scheduler downloader
-    ''' <summary>
-    ''' The path is relative, so the working directory at the time of the first call decides which
-    ''' DLL is loaded.
-    ''' </summary>
-    Private Declare Function SetDSNDatabase Lib "..\DLL\InstallationUtil.dll" (ByVal strDSN As String, ByVal strDatabase As String) As Integer
 
 
-    'to support mouse clicks calculation
-    Private Const QS_PAINT As Integer = 32
 
     Private Sub txtPageNumberMDll_KeyDown(ByVal sender As Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtPageNumberMDll.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode

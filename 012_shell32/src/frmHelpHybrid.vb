@@ -25,7 +25,7 @@ Friend Class frmHelpHybrid
 
         ' The export button is shown only when "/DEVELOP" appears anywhere in the command line, in
         ' any letter case.
-        If InStr(1, Command$(), "/DEVELOP", CompareMethod.Text) <> 0 Then
+        If InStr(1, VB.Command(), "/DEVELOP", CompareMethod.Text) <> 0 Then
             listBtn.Visible = True
         Else
             listBtn.Visible = False

@@ -8,15 +8,6 @@ Partial Friend Class frmMDI
     Inherits System.Windows.Forms.Form
 
 
-    Private Const QS_ALLINPUT As Integer = &HFF
-
-    Private Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
-
-    Private Declare Function MsgWaitForMultipleObjects Lib "user32" (ByVal nCount As Integer, ByRef pHandles As Integer, ByVal fWaitAll As Integer, ByVal dwMilliseconds As Integer, ByVal dwWakeMask As Integer) As Integer
-
-    Private Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef lpMsg As msg, ByVal hwnd As Integer, ByVal wMsgFilterMin As Integer, ByVal wMsgFilterMax As Integer, ByVal wRemoveMsg As Integer) As Integer
-    Private Declare Function DispatchMessage Lib "user32" Alias "DispatchMessageA" (ByRef lpMsg As msg) As Integer
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
 
     Private Function GetFilePath() As String
         Dim FileExportPath As String

@@ -6,9 +6,6 @@ Partial Friend Class frmMDI
     Inherits System.Windows.Forms.Form
 #Region " Windows API Constants "
 #End Region
-#Region " Windows API Functions "
-    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer) As Integer
-#End Region
 #Region " Windows API Structures "
     Private Structure msg
         Dim hwnd As Integer
@@ -232,7 +229,7 @@ ErrHandler:
 
         Dim objDBProduct As PTDBServerDNET.clsDBProduct = New PTDBServerDNET.clsDBProduct
         ' strCompanies is used only by the Norvibex check near the end.
-        Dim strCompanies As String = objDBProduct.DBActiveCompaniesNOParents
+        Dim strCompanies As String = objDBProduct.get_DBActiveCompaniesNOParents()
         objDBProduct = Nothing
 
         If g_IsIntl Or g_IsEvdario Then

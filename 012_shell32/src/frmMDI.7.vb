@@ -3,14 +3,6 @@ Imports PanelServerDNET
 Partial Friend Class frmMDI
     Inherits System.Windows.Forms.Form
 
-    Private Const MUTEX_ALL_ACCESS As Single = &H1F0001
-
-    Private Const EVENT_ALL_ACCESS As Integer = &H1F0003
-
-    Private Declare Function OpenMutex Lib "kernel32" Alias "OpenMutexA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-    Private Declare Function OpenEvent Lib "kernel32" Alias "OpenEventA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
-    Private Declare Function SetEvent Lib "kernel32" (ByVal hEvent As Integer) As Integer
 
     Private Sub setupToolBar()
         On Error GoTo ErrorHandler

@@ -121,7 +121,7 @@ LoadCurrentPageError: 'the alternative if a crash isn't desired
                 'UPGRADE_WARNING: Couldn't resolve default property of object p_ptr. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                 p_ptr = New PTServerDNET.clsProducts
                 'UPGRADE_WARNING: Couldn't resolve default property of object p_ptr.get_PanelTypeAllRevs. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                rs = p_ptr.get_PanelTypeAllRevs(llpanel_type_rev_id)
+                rs = p_ptr.PanelTypeAllRevs(llpanel_type_rev_id)
                 If Not rs Is Nothing Then
                     'UPGRADE_WARNING: Couldn't resolve default property of object rs.GetRows. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                     avarPanels = rs.GetRows(, ADODB.BookmarkEnum.adBookmarkFirst, "panel_type_rev_id")
@@ -178,10 +178,10 @@ LoadCurrentPageError: 'the alternative if a crash isn't desired
         ' path.
         If blnPriroza = False Then
             'UPGRADE_WARNING: Couldn't resolve default property of object db_ptr.get_AllTemplatesForPaging(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            mrecTemplateSubscribers = db_ptr.get_AllTemplatesForPaging(intListCount, txtTemplateNameBegin.Text, list_id, templateMaxPageNo)
+            mrecTemplateSubscribers = db_ptr.AllTemplatesForPaging(intListCount, txtTemplateNameBegin.Text, list_id, templateMaxPageNo)
         Else
             'UPGRADE_WARNING: Couldn't resolve default property of object db_ptr.get_AllTemplatesForPaging(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            mrecTemplateSubscribers_pri = db_ptr.get_AllTemplatesForPaging_pri(intListCount, txtTemplateNameBegin.Text, list_id, templateMaxPageNo)
+            mrecTemplateSubscribers_pri = db_ptr.AllTemplatesForPaging_pri(intListCount, txtTemplateNameBegin.Text, list_id, templateMaxPageNo)
         End If
 
 
@@ -189,7 +189,7 @@ LoadCurrentPageError: 'the alternative if a crash isn't desired
 
         If blnPriroza = False Then
             'UPGRADE_WARNING: Couldn't resolve default property of object db_ptr.get_AllTemplatesForPaging(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            mrecTemplateSubscribers = db_ptr.get_AllTemplatesForPaging(intListCount, txtTemplateNameBegin.Text, list_id, templateMaxPageNo)
+            mrecTemplateSubscribers = db_ptr.AllTemplatesForPaging(intListCount, txtTemplateNameBegin.Text, list_id, templateMaxPageNo)
 
             If Not mrecTemplateSubscribers Is Nothing Then
                 If mrecTemplateSubscribers.RecordCount > 0 Then

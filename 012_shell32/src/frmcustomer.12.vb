@@ -9,7 +9,6 @@ Imports DBPanelServerDNET.clsDBPanelServer
 Partial Friend Class Frmcustomer
     Inherits System.Windows.Forms.Form
 
-    Private Const QS_ALLINPUT As Integer = &HFF
     'VSTS 7731 -- based on user enum selection appropriate functionalities are performed
 
     Public Sub UpdateControlsForPiranha()

@@ -226,42 +226,42 @@ ErrorHandler:
 		If frmMDI.blnEventOperatorCalled = False Then
 			If gObjCurrentOperator Is Nothing = False Then
 				'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				SUB_MASTER = gObjCurrentOperator.get_SecurityOption(1) 'security number for users option
+				SUB_MASTER = gObjCurrentOperator.SecurityOption(1) 'security number for users option
 				'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				SUB_RESTORE_DELETE = CStr(gObjCurrentOperator.get_SecurityOption(16)) 'security number for RESTORE/DELETE
+				SUB_RESTORE_DELETE = CStr(gObjCurrentOperator.SecurityOption(16)) 'security number for RESTORE/DELETE
 				'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				SUB_CONVERT = CStr(gObjCurrentOperator.get_SecurityOption(18)) 'security number for CONVERT
+				SUB_CONVERT = CStr(gObjCurrentOperator.SecurityOption(18)) 'security number for CONVERT
 				'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				SUB_ImportExport = CStr(gObjCurrentOperator.get_SecurityOption(22) ) 'security number for Import Export
+				SUB_ImportExport = CStr(gObjCurrentOperator.SecurityOption(22) ) 'security number for Import Export
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				SUB_EDIT_IMPORT_SUBSCRIBER = CStr(gObjCurrentOperator.get_SecurityOption(21) ) 'security number for EDIT- IMPORT SUBSCRIBER SOURCE
+				SUB_EDIT_IMPORT_SUBSCRIBER = CStr(gObjCurrentOperator.SecurityOption(21) ) 'security number for EDIT- IMPORT SUBSCRIBER SOURCE
 
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				SUB_PRINT = gObjCurrentOperator.get_SecurityOption(17) 'security number for PRINTS
+				SUB_PRINT = gObjCurrentOperator.SecurityOption(17) 'security number for PRINTS
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_TEMPLATE_SCREEN = gObjCurrentOperator.get_SecurityOption(14) 'security number for template screen of users option
+                SUB_TEMPLATE_SCREEN = gObjCurrentOperator.SecurityOption(14) 'security number for template screen of users option
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_COMMUNICATIONS = gObjCurrentOperator.get_SecurityOption(23) 'security number for communications
+                SUB_COMMUNICATIONS = gObjCurrentOperator.SecurityOption(23) 'security number for communications
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_REPORT = gObjCurrentOperator.get_SecurityOption(24) 'security number for reports
+                SUB_REPORT = gObjCurrentOperator.SecurityOption(24) 'security number for reports
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_REPORT = gObjCurrentOperator.get_SecurityOption(24) '25 new reports
+                SUB_REPORT = gObjCurrentOperator.SecurityOption(24) '25 new reports
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_DEVICE_OR_IP = gObjCurrentOperator.get_SecurityOption(25) 'security number for device and IP des
+                SUB_DEVICE_OR_IP = gObjCurrentOperator.SecurityOption(25) 'security number for device and IP des
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_MIGRATE_ACC = gObjCurrentOperator.get_SecurityOption(27) 'security number for migrate accoun
+                SUB_MIGRATE_ACC = gObjCurrentOperator.SecurityOption(27) 'security number for migrate accoun
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_READ_ONLY = gObjCurrentOperator.get_SecurityOption(26) 'security number for Read only
+                SUB_READ_ONLY = gObjCurrentOperator.SecurityOption(26) 'security number for Read only
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_EDIT_SUBSCRIBER = gObjCurrentOperator.get_SecurityOption(9) 'security number for subscriber optio
+                SUB_EDIT_SUBSCRIBER = gObjCurrentOperator.SecurityOption(9) 'security number for subscriber optio
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_ADD_SUBSCRIBER = gObjCurrentOperator.get_SecurityOption(8) 'security number for subscriber option
+                SUB_ADD_SUBSCRIBER = gObjCurrentOperator.SecurityOption(8) 'security number for subscriber option
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_ACCESS_PANELS = gObjCurrentOperator.get_SecurityOption(11) 'security number for initiate panels popup menu access
+                SUB_ACCESS_PANELS = gObjCurrentOperator.SecurityOption(11) 'security number for initiate panels popup menu access
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_VIEW_USER_CODE = gObjCurrentOperator.get_SecurityOption(13) 'security number for user import export option
+                SUB_VIEW_USER_CODE = gObjCurrentOperator.SecurityOption(13) 'security number for user import export option
                 'UPGRADE_WARNING: Couldn't resolve default property of object gObjCurrentOperator.SecurityOption. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                SUB_ZONE_SCREEN_ENABLED = gObjCurrentOperator.get_SecurityOption(2) 'security number for editing file in subscriber screen for opener_group, opener_emp,Closer_group,closer_emp
+                SUB_ZONE_SCREEN_ENABLED = gObjCurrentOperator.SecurityOption(2) 'security number for editing file in subscriber screen for opener_group, opener_emp,Closer_group,closer_emp
 			End If
 			
 			
@@ -542,7 +542,7 @@ Get_Security_AccessErr:
         Dim strActiveCompaniesNoParent_Renamed As String = ""
 
 		objDB = New PTDBServerDNET.clsDBProduct
-		strActiveCompaniesNoParent_Renamed = objDB.DBActiveCompaniesNOParents
+		strActiveCompaniesNoParent_Renamed = objDB.get_DBActiveCompaniesNOParents()
         LogTraceInfo(0, "Download32.exe->Main", "strActiveCompaniesNoParent =  " & strActiveCompaniesNoParent_Renamed)
 		' With no active company, startup ends here, before the login dialog is shown.
 		If strActiveCompaniesNoParent_Renamed = String.Empty Then

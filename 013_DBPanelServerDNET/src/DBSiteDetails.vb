@@ -17,11 +17,6 @@ Imports ADODB
     Const DB_JOB_STT_PROCESSING As Short = 2
     Const DB_JOB_STT_RESCHEDULING As Short = 1
 
-    ''' <summary>
-    ''' IsMSDE uses this to mask the password in a connection string before it is written to the
-    ''' trace log.
-    ''' </summary>
-    Private Declare Ansi Function ReplacePasswordWithStarInConnString Lib "..\DLL\InstallationUtil.dll" (ByRef strConnectionString As String) As String
 
 	Public WriteOnly Property SessionConnect() As ADODB.Recordset
 		Set(ByVal Value As ADODB.Recordset)

@@ -2213,7 +2213,7 @@ errors:
             Dim objconn As System.Data.Odbc.OdbcConnection
             Dim objcmd As System.Data.Odbc.OdbcCommand
             Dim cn As ADODB.Connection
-            Dim cnGates As System.Data.OleDb.OleDbConnection
+            Dim cnGates As System.Data.Odbc.OdbcConnection
             On Error GoTo errors
 
             If subscriber_status = 1 Then
@@ -2238,7 +2238,7 @@ errors:
                 If Right(szCSIDStr, 1) = "," Then szCSIDStr = Left(szCSIDStr, Len(szCSIDStr) - 1)
             End If
             cn = New ADODB.Connection
-            cnGates = New System.Data.OleDb.OleDbConnection
+            cnGates = New System.Data.Odbc.OdbcConnection
             If cn Is Nothing Then Exit Property
 
             da = New System.Data.Odbc.OdbcDataAdapter

@@ -11,7 +11,6 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 <System.Runtime.InteropServices.ProgIdAttribute("DBSubscriber_NET.DBSubscriber")> Public Class DBSubscriber
 
 
-    Private Declare Function ReplacePasswordWithStarInConnString Lib "..\DLL\InstallationUtil.dll" (ByVal strConnectionString As String) As String
     ''' <summary>
     ''' Unattended_Batches.State values used by MarkJobsForDeletion.
     ''' </summary>
@@ -146,8 +145,8 @@ L1:
         objPanel = New DBPanel
         ' A source revision of 0 or less stops the copy with 718. Differing revisions stop it
         ' with 717. Both checks come before any write.
-        panel_type_rev_id = objPanel.DBPanelTypeRevision(from_panel_id)
-        to_panel_type_rev_id = objPanel.DBPanelTypeRevision(to_panel_id)
+        panel_type_rev_id = objPanel.get_DBPanelTypeRevision(from_panel_id)
+        to_panel_type_rev_id = objPanel.get_DBPanelTypeRevision(to_panel_id)
         objPanel = Nothing
 
         'precondition:  Panel_type and Panel_times_Revision must be the same
@@ -981,7 +980,7 @@ L1:
 
                                     lval = Value.Fields(lfieldname).Value
                                     ' Values whose text form is empty are stored as NULL.
-                                    If CStr(lval) = "" Then
+                                    If "" & lval = "" Then
                                         recPanel.Fields(lfieldname).Value = DBNull.Value
                                     Else
                                         recPanel.Fields(lfieldname).Value = lval
@@ -1369,7 +1368,7 @@ L1:
         objdbpanel = New DBPanel
         ' The panel's e2 file name is passed to set_E2_connection_strings before
         ' gStr_connect_E2_write is read.
-        pe2file = objdbpanel.e2_fileName(panel_id)
+        pe2file = objdbpanel.get_e2_fileName(panel_id)
         'Calling the common fucntion to set the connection strings.
         Call set_E2_connection_strings(pe2file)
 

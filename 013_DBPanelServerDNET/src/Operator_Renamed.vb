@@ -495,4 +495,15 @@ ErrHandler:
 			GoTo Exit_enable_security
 		End If
 	End Function
+
+	''' <summary>
+	''' The Stamina array scan the callers above name: index of the first entry with option_id, or -1.
+	''' </summary>
+	Function DxArrayScanNum(ByRef SecurityOptions() As SecurityOptionProps, ByVal option_id As Integer) As Integer
+		Dim i As Integer
+		For i = 0 To UBound(SecurityOptions)
+			If SecurityOptions(i).option_id = option_id Then Return i
+		Next
+		Return -1
+	End Function
 End Module

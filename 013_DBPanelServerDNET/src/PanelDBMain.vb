@@ -43,11 +43,11 @@ Module PanelDBMain
     Public Const REGKEY_HISTORY As String = "HistoryOS"
     Public Const REGKEY_PANELSUPP As String = "PanelSuppOS"
     Public Const download_caption As String = "Compass 2.0 Downloader"
-    Public Const SUBSCRIBER_STATUS_MARKED_FOR_DELETE As Short = 0
+    Public Const SUBSCRIBER_STATUS_DELETED As Short = 0
     Public Const SUBSCRIBER_STATUS_NORMAL_ACCOUNT As Short = 1
     Public Const SUBSCRIBER_STATUS_TEMPLATE As Short = 2
     Public Const SUBSCRIBER_EVDARIO_PANELS As Short = 4
-    Public Const SUBSCRIBER_EVDARIO_TEMPLATE As Short = 5
+    Public Const SUBSCRIBER_STATUS_TEMPLATE_EVDARIO As Short = 5
     Public g_IsEvdario As Boolean
     Public gobjCompassError As clsAppError
     Public Const UNATTENDED_SERVER_USER As Short = -2
@@ -63,6 +63,8 @@ Module PanelDBMain
     Public Const CMD_INSERT As Short = 1
     Public Const CMD_UPDATE As Short = 2
     Public Const CMD_DELETE As Short = 3
+    Public Const RC_SUCCESS As Short = -1
+    Public Const TRACE_LEVEL_0 As Short = 0
     Public objTrace As TracesLib.Diagnose
     Public Const SHELL_TRACE_LOG As Short = 0 'ABOvE C++
     Public Const USER_INTERACTION_TRACE_LOG As Short = 7 'ABOvE C++
@@ -79,8 +81,19 @@ Module PanelDBMain
     ''' </summary>
     Public Event RecordsetError(ByRef ErrNum As Integer, ByRef sqlString As String)
 
-    Private Declare Function ReplacePasswordWithStarInConnString Lib "..\DLL\InstallationUtil.dll" (ByRef strConnectionString As String) As String
-    Public Declare Function GetDesktopWindow Lib "user32.dll" () As Integer
+    ''' <summary>
+    ''' The InstallationUtil.dll routine, in managed code: the connection string with each PWD= or
+    ''' Password= value replaced by stars, for traces.
+    ''' </summary>
+    Public Function ReplacePasswordWithStarInConnString(ByVal strConnectionString As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace("" & strConnectionString, "(?i)\b(PWD|Password)\s*=[^;]*", "$1=****")
+    End Function
+    ''' <summary>
+    ''' The owner window handed to GetSqlPath: 0, the desktop (user32 is not there under Mono).
+    ''' </summary>
+    Public Function GetDesktopWindow() As Integer
+        Return 0
+    End Function
 
     Public Function sql_now() As String
         'This function returns
@@ -584,6 +597,13 @@ l_ErrorHandler:
         Resume l_ExitFunction
         Resume
 
+    End Sub
+
+    ''' <summary>
+    ''' Runs Main before the module is first used, as the component's start-up did.
+    ''' </summary>
+    Sub New()
+        Main()
     End Sub
 
     Public Sub Main()

@@ -66,7 +66,7 @@ ErrHandler:
         Select Case Err.Number
 
             ' Only the cannot-connect error reaches listeners; other errors are only logged.
-            Case ErrorsDNET.COMPASS_DBPANEL_CANNOT_CONNECT_IS_DOWN
+            Case clsAppError.COMPASS_ERROR_CODES.ERR_NO_DATABASE_CONNECTION
                 RaiseEvent RecordsetError(Err.Number, sql)
 
         End Select

@@ -98,7 +98,7 @@ err_Renamed:
             ' TxtTOAccount is visible.
             If TxtTOAccount.Visible = True Then
                 objPTDBServer = New PTDBServerDNET.clsDBProduct
-                strActiveCompanies = objPTDBServer.DBActiveCompaniesNOParents
+                strActiveCompanies = objPTDBServer.get_DBActiveCompaniesNOParents()
                 ' While the BRARANIX company is active, the listed panel type revisions get an
                 ' account size of 4 instead of the size stored in the database.
                 If objPTDBServer.IsCompanyActive(BRARANIX, strActiveCompanies) Then
@@ -863,12 +863,12 @@ Error_Handler_Renamed:
     End Function
 #Region " transfer e2 data "
 
-    Private Sub txtFROMAccount_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtFROMAccount_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TxtFROMAccount.Enter
         TxtFROMAccount.SelectionStart = 0
         TxtFROMAccount.SelectionLength = TxtFROMAccount.MaxLength
     End Sub
 
-    Private Sub txtFROMAccount_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtFROMAccount_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles TxtFROMAccount.KeyPress
         ' Keeps digits, B to F (lower case is raised to upper), backspace and Ctrl+V. Every other
         ' key is dropped by setting Handled.
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
@@ -889,14 +889,14 @@ Error_Handler_Renamed:
         End If
     End Sub
 
-    Private Sub TxtFROMAccount_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
+    Private Sub TxtFROMAccount_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles TxtFROMAccount.MouseDown
         Dim button As Short = eventArgs.Button \ &H100000
         Dim shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim x As Single = Compatibility.VB6.Support.PixelsToTwipsX(eventArgs.X)
         Dim y As Single = Compatibility.VB6.Support.PixelsToTwipsY(eventArgs.Y)
     End Sub
 
-    Private Sub TxtFROMReceiver_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
+    Private Sub TxtFROMReceiver_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles TxtFROMReceiver.MouseDown
         Dim button As Short = eventArgs.Button \ &H100000
         Dim shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim x As Single = Compatibility.VB6.Support.PixelsToTwipsX(eventArgs.X)
@@ -984,12 +984,12 @@ Error_Handler_Renamed:
         End If
     End Sub
 
-    Private Sub txtFROMReceiver_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtFROMReceiver_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TxtFROMReceiver.Enter
         TxtFROMReceiver.SelectionStart = 0
         TxtFROMReceiver.SelectionLength = 6
     End Sub
 
-    Private Sub txtFROMReceiver_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtFROMReceiver_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles TxtFROMReceiver.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
         If KeyAscii = 39 Then
@@ -1115,6 +1115,10 @@ err_Renamed:
             If (KeyAscii <> 8) Then
                 KeyAscii = 0
             End If
+        End If
+        e.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            e.Handled = True
         End If
     End Sub
 
@@ -1271,7 +1275,7 @@ err_Renamed:
                         ' The E2 data is transferred first, then the new template is loaded and
                         ' the source template's account data is copied into it.
                         Subscriber_copy.TransferE2Data(mTemplate.Panel_ID, MobjSubscriber.GetPanelId)
-                        Subscriber_copy.Load(mCurrentSession, MobjSubscriber.GetPanelId, "", "")
+                        Subscriber_copy.Load(mCurrentSession, MobjSubscriber.GetAccountID, "", "")
 
                         LogTraceInfo(0, "GUIsubscriberTools->frmCustomerCopy->cmdok_click", "b4 objClsSubscriber.Copy")
 

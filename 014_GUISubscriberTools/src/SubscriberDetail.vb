@@ -28,7 +28,12 @@ Module SubscriberDetail
     ''' writes into lpReturnedString, which must be sized before the call.
     ''' </summary>
     Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer) As Integer
-    Public Declare Function GetWindowTextLength Lib "user32" Alias "GetWindowTextLengthA" (ByVal hWnd As Integer) As Integer
+    ''' <summary>Title length of the shown form at hWnd, 0 when no such form is shown (user32 is not there under Mono).</summary>
+    Public Function GetWindowTextLength(ByVal hWnd As Integer) As Integer
+        Dim f As System.Windows.Forms.Control = System.Windows.Forms.Control.FromHandle(New IntPtr(hWnd))
+        If f Is Nothing OrElse Not f.Visible Then Return 0
+        Return Len(f.Text)
+    End Function
     Private Declare Function SendMessageLong Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Declare Function DrawText Lib "user32" Alias "DrawTextA" (ByVal hdc As Integer, ByVal lpStr As String, ByVal nCount As Integer, ByRef lpRect As RECT, ByVal wFormat As Integer) As Integer
 
@@ -166,6 +171,25 @@ Module SubscriberDetail
     Public Const SUBSCRIBER_EDIT_EXISTING As Short = 1
     Public Const SUBSCRIBER_VIEW_EXISTING As Short = 0
     Public Const SUBSCRIBER_COPY As Short = 3
+    Public Const Acustomeradd As Short = SUBSCRIBER_ADD_NEW
+    Public Const Amodifycustomer As Short = SUBSCRIBER_EDIT_EXISTING
+    Public Const COMPASS_UNKNOWN As Short = SUBSCRIBER_VIEW_EXISTING
+    Public Const COMPASS_EDIT As Short = SUBSCRIBER_EDIT_EXISTING
+    Public Const COMPASS_ADD As Short = SUBSCRIBER_ADD_NEW
+    Public Const COM_SUCCESS As Integer = -1 ' RC_SUCCESS of the data servers
+    Public Const CMSISERVICE As Short = MTPANEL
+    Public Const P1_COMPANY As Short = P1PANEL
+    Public Const vbCtrlMask As Short = 2
+    Public Enum CompassAction
+        Insert = 1
+        Update = 2
+        Undelete = 3
+    End Enum
+    ''' <summary>Status written by frmTemplateAdd: a template edited by name stays a template (2), an ID-based one is 5.</summary>
+    Public Enum SubscriberStatus
+        active = 2
+        Template = 5
+    End Enum
 
     Public g_blnCancelPressed As Boolean ' bug 15802
     Public g_EditTextValue As String '
@@ -203,15 +227,14 @@ Module SubscriberDetail
     Public g_panel_name_id As Short
 
     ''' <summary>
-    ''' Reads or sets a combo box's dropped-down list width in pixels through the CB_GETDROPPEDWIDTH
-    ''' and CB_SETDROPPEDWIDTH messages.
+    ''' Reads or sets a combo box's dropped-down list width in pixels.
     ''' </summary>
     Public Property DropDownWidth(ByVal cboThis As System.Windows.Forms.ComboBox) As Integer
         Get
-            DropDownWidth = SendMessageLong(cboThis.Handle.ToInt32, CB_GETDROPPEDWIDTH, 0, 0)
+            DropDownWidth = cboThis.DropDownWidth
         End Get
         Set(ByVal Value As Integer)
-            SendMessageLong(cboThis.Handle.ToInt32, CB_SETDROPPEDWIDTH, Value, 0)
+            cboThis.DropDownWidth = Value
         End Set
     End Property
 
@@ -235,12 +258,10 @@ Module SubscriberDetail
         cboThis.FindForm.Font = VB6.FontChangeItalic(cboThis.FindForm.Font, cboThis.Font.Italic)
         cboThis.FindForm.Font = VB6.FontChangeGdiCharSet(cboThis.FindForm.Font, cboThis.Font.GdiCharSet)
         oFont = Nothing
-        lHDC = cboThis.FindForm.CreateGraphics.GetHdc.ToInt32
 
         For i = 0 To cboThis.Items.Count - 1
-            ' DT_CALCRECT only measures, without drawing. tR keeps its left edge and gets a new
-            ' right edge for each item.
-            DrawText(lHDC, VB6.GetItemString(cboThis, i), -1, tR, DT_CALCRECT)
+            ' tR keeps its left edge and gets a new right edge for each item.
+            tR.Right_Renamed = tR.Left_Renamed + System.Windows.Forms.TextRenderer.MeasureText(VB6.GetItemString(cboThis, i), cboThis.FindForm.Font).Width
             lW = tR.Right_Renamed - tR.Left_Renamed + 8
             If lW > lWidth Then
                 lWidth = lW
@@ -400,7 +421,7 @@ L1:
             MobjProducts = New PTServerDNET.clsProducts
         End If
 
-        get_MaxAccountSize = MobjProducts.MaxAccountSize
+        get_MaxAccountSize = MobjProducts.get_MaxAccountSize()
     End Function
 
 
@@ -414,7 +435,7 @@ L1:
         'Type No1 of hybrid applicatios
         Dim FuncCode As Integer
         ' FuncCode is never assigned, so ProductsList always receives 0 here.
-        rstcomp = MobjProducts.ProductsList(FuncCode, strCmdLineHybrid)
+        rstcomp = MobjProducts.get_ProductsList(FuncCode, strCmdLineHybrid)
         get_panels_recordset = rstcomp
         ' Clearing rstcomp drops only the local reference; the function result still holds the
         ' recordset.

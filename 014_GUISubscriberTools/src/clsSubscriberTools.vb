@@ -101,7 +101,7 @@ ErrorHandler:
             Dim SAVE_READ_ONLY As Object
             savePrint = SUB_PRINT
             SAVE_READ_ONLY = SUB_EDIT_SUBSCRIBER
-            newForm.btnmodifyok.PerformClick()
+            CType(System.Windows.Forms.Control.FromHandle(New IntPtr(lADDFormHwnd)), frmCustomerAdd).btnmodifyok.PerformClick()
             SUB_PRINT = savePrint
             SUB_EDIT_SUBSCRIBER = SAVE_READ_ONLY
         End If
@@ -441,7 +441,7 @@ ErrorHandler:
 
         objPTDBServer = New PTDBServerDNET.clsDBProduct
 
-        strActiveCompanies = objPTDBServer.DBActiveCompaniesNOParents
+        strActiveCompanies = objPTDBServer.get_DBActiveCompaniesNOParents()
 
 
         If (IsMTpanel(panel_type_rev_id) = True) Then
@@ -760,7 +760,7 @@ ErrorHandler:
             Dim SAVE_READ_ONLY As Object
             savePrint = SUB_PRINT
             SAVE_READ_ONLY = SUB_EDIT_SUBSCRIBER
-            newForm.btnmodifyok.PerformClick()
+            CType(System.Windows.Forms.Control.FromHandle(New IntPtr(lADDFormHwnd)), frmCustomerAdd).btnmodifyok.PerformClick()
             SUB_PRINT = savePrint
             SUB_EDIT_SUBSCRIBER = SAVE_READ_ONLY
         End If

@@ -96,7 +96,6 @@ Err_CmdCancel_Click_Renamed:
 		Dim lngret As Integer
 		Dim lngretStatus As Short
 
-		Dim objPanelCommand As PanelServer.clsPanels
 		Dim objPanel As PanelServer.clsPanel
 		Dim istatus As Integer
 		Dim fldPanelStatus As ADODB.Field
@@ -309,7 +308,7 @@ new_truegrid_setup_columns_Error:  'if an error happens, report the error instea
     Private Sub bind_template_grid()
         ' Called only on the recordset path, when blnpriroza is False.
         Dim rsclone As New ADODB.Recordset
-        rsclone = mrecTemplateSubscribers_pri.Clone()
+        rsclone = mrecTemplateSubscribers.Clone()
         fldPTRID = rsclone.Fields("panel_type_rev_id")
         fldAccountid = rsclone.Fields("account_id")
         fldbusiness = rsclone.Fields("business")

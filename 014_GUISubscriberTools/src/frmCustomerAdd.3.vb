@@ -202,7 +202,7 @@ Partial Friend Class frmCustomerAdd
                 End If
 
                 objPTDBServer = New PTDBServerDNET.clsDBProduct
-                strActiveCompanies = objPTDBServer.DBActiveCompaniesNOParents
+                strActiveCompanies = objPTDBServer.get_DBActiveCompaniesNOParents()
                 ' When company 5 is active, the listed revisions use 4 digit accounts and all
                 ' others take their size from the database. IsFocus below overrides either with 4.
                 If (objPTDBServer.IsCompanyActive(5, strActiveCompanies) <> 0) Then

@@ -18,7 +18,7 @@ Partial Friend Class frmCustomerAdd
     'To Display the MAC Address Change Warning Message to user
 
 
-    Dim blnpriroza As Boolean	'/To Avoid the Setting tee Last picked value UDF Requirement.
+    Dim blnpriroza As Boolean = True	'/To Avoid the Setting tee Last picked value UDF Requirement.
     'GUI RELATED OBJECTS
 
 #Region "Windows Form Designer generated code "
@@ -108,7 +108,7 @@ ResumeNext:
         On Error GoTo Handle_Error
         ' If the lookup raises an error, Resume Next lands on Exit Function and -1 is returned.
         Check_Duplicate_Phone_number = -1 'Defaulting to avoid possiblity of compiler warings
-        Check_Duplicate_Phone_number = mCurrentSession.Station.get_PhoneNumberInUse(mPanel_Id, phone_number)
+        Check_Duplicate_Phone_number = mCurrentSession.Station.PhoneNumberInUse(mPanel_Id, phone_number)
         Exit Function
 Handle_Error:
         Select Case Err.Number
@@ -120,7 +120,7 @@ Handle_Error:
     Private Function Check_Duplicate_GSM_PhoneNo(ByVal phone_number As String) As Short
         On Error GoTo Handle_Error
         Check_Duplicate_GSM_PhoneNo = -1 'Defaulting to avoid possiblity of compiler warings
-        Check_Duplicate_GSM_PhoneNo = mCurrentSession.Station.get_GSMPhoneNo_InUse(mPanel_Id, phone_number)
+        Check_Duplicate_GSM_PhoneNo = mCurrentSession.Station.GSMPhoneNo_InUse(mPanel_Id, phone_number)
         Exit Function
 
 Handle_Error:
@@ -134,7 +134,7 @@ Handle_Error:
     Private Function Check_Duplicate_SIMICCID(ByVal SIMICCID As String) As Short
         On Error GoTo Handle_Error
         Check_Duplicate_SIMICCID = -1 'Defaulting to avoid possiblity of compiler warings
-        Check_Duplicate_SIMICCID = mCurrentSession.Station.get_SIM_ICCID_InUse(mPanel_Id, SIMICCID)
+        Check_Duplicate_SIMICCID = mCurrentSession.Station.SIM_ICCID_InUse(mPanel_Id, SIMICCID)
         Exit Function
 
 Handle_Error:

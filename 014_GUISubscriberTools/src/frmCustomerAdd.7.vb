@@ -4,11 +4,11 @@ Imports ADODB
 Imports System.Data.SqlClient
 Imports Microsoft.VisualBasic.Compatibility
 Imports System
-Imports Interop.COMPASSCOMMONUTILLib
-Imports Interop.CM3000UTILITYCOMPONENTSLib
-Imports Interop.INTERNATIONALIZATIONLib
-Imports Interop.FIXEDDBCACHELib
-Imports Interop.DECODEUTILLib
+Imports COMPASSCOMMONUTILLib
+Imports CM3000UTILITYCOMPONENTSLib
+Imports INTERNATIONALIZATIONLib
+Imports FIXEDDBCACHELib
+Imports DECODEUTILLib
 
 Partial Friend Class frmCustomerAdd
 	Inherits System.Windows.Forms.Form

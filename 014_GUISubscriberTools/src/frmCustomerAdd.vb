@@ -156,7 +156,6 @@ Partial Class frmCustomerAdd
     Dim mSiteIPAddress As DeviceIP_Structure
 
     Dim LANGUAGE As String
-    Dim blnpriyanka As Boolean = True
 
     ' Localized MAC Address
     Private Const TCPIP_MAC_ADDR_HI As String = "00D02D" ' Chip
@@ -187,6 +186,8 @@ Partial Class frmCustomerAdd
     ''' A Declare inside a class is Public by default, so other code can call this user32 import
     ''' through the form. It takes no arguments and returns the desktop window handle.
     ''' </summary>
-    Declare Function GetDesktopWindow Lib "user32" () As Integer
+    Function GetDesktopWindow() As Integer ' the desktop: user32 is not there under Mono
+        Return 0
+    End Function
 #End Region
 End Class

@@ -18,7 +18,7 @@ Partial Class frmTemplateAdd
 	'Required by the Windows Form Designer
 	Private components As System.ComponentModel.IContainer
 	Public ToolTip1 As System.Windows.Forms.ToolTip
-	Public ctlPanelsList1 As PanelsListBox.ctlPanelsList
+	Public WithEvents ctlPanelsList1 As PanelsListBox.ctlPanelsList
     Public WithEvents TxtPanelDescrpt As System.Windows.Forms.TextBox
 	Public WithEvents cmdcancel As System.Windows.Forms.Button
 	Public WithEvents cmdok As System.Windows.Forms.Button

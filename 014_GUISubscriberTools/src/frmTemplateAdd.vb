@@ -246,9 +246,9 @@ ErrorHandler:
         Resume ExitLine
     End Sub
 
-    Private Sub ctlPanelsList1_ChangeId(ByRef nRevID As Short, ByRef nEventType As Short, ByRef varData As Object)
+    Private Sub ctlPanelsList1_ChangeId(ByVal eventSender As System.Object, ByVal eventArgs As ChangeIdEventArgs) Handles ctlPanelsList1.ChangeId
         If IsPiranhaPanel(ctlPanelsList1.panel_type_rev_id) Then
-            If nRevID = 1 And nEventType = CntlEvents.Combo Then
+            If eventArgs.nRevID = 1 And eventArgs.nEventType = CntlEvents.Combo Then
                 MsgBox(I18N(127, "Piranha does not support this feature"), CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, MsgBoxStyle), DOWNLOAD_CAPTION)
             End If
             ' For a Piranha panel the list is always refreshed, but the message appears only for

@@ -11,25 +11,6 @@ Partial Friend Class FrmImportDefinitions
 	'**|            This screen allows the user to maintain the
 	'**|            import source tables and fields.
 	'**|
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Public WithEvents LstSelectedFields As System.Windows.Forms.ListBox
-    Public WithEvents LstImportFields As System.Windows.Forms.ListBox
-    Public WithEvents BtnSave As System.Windows.Forms.Button
-	Friend WithEvents _optFormat_2 As System.Windows.Forms.RadioButton
-	Friend WithEvents _optFormat_0 As System.Windows.Forms.RadioButton
-	Friend WithEvents _optFormat_1 As System.Windows.Forms.RadioButton
-	Friend WithEvents _cmbDelimiter_3 As System.Windows.Forms.RadioButton
-	Friend WithEvents _cmbDelimiter_2 As System.Windows.Forms.RadioButton
-	Friend WithEvents _cmbDelimiter_1 As System.Windows.Forms.RadioButton
-	Friend WithEvents _cmbDelimiter_0 As System.Windows.Forms.RadioButton
-	Friend WithEvents ChkAllowOverride As System.Windows.Forms.CheckBox
-	Friend WithEvents ChkCRBetweenRecords As System.Windows.Forms.CheckBox
-	Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
-	Public WithEvents lstImpSources As System.Windows.Forms.ListBox
-	Dim lPrevIndex As Integer 'save listbox index to use on character delimited Delete
-	Dim Ignore_changes As Short
-	Dim Dirty_flag_OneSide As Short
 #If Not UNIT_TEST_SETUP Then 'DO NOT UNIT TEST THIS FORM 
     ''' <summary>
     ''' Counts the selected-fields list, not the import source list.

@@ -387,7 +387,7 @@ ErrorHandler:
 		LstSelectedFields.Items.Clear()
 
 		If Import_Source_ID Then
-			RS = objClsImport.get_AllFields(Import_Source_ID)
+			RS = objClsImport.AllFields(Import_Source_ID)
 
 			Do While Not RS.EOF
 

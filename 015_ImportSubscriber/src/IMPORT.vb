@@ -54,6 +54,50 @@ Module IMPORT
 	'IMPORT DEFN file column order
 	
     Public Const FLD_IMP_ACTION_REPORT_FORMAT As Short = 19
+	' Field_ID values of Import_sources_Fields.
+	Public Enum IMPORT_FIELD
+		FLD_IMP_BUSINESS = 1
+		FLD_IMP_LAST_NAME
+		FLD_IMP_FIRST_NAME
+		FLD_IMP_ADDRESS1
+		FLD_IMP_ADDRESS2
+		FLD_IMP_CITY
+		FLD_IMP_STATE
+		FLD_IMP_ZIP
+		FLD_IMP_ZIP_EXT
+		FLD_IMP_VOICE_PHONE
+		FLD_IMP_FAX
+		FLD_IMP_NOTES
+		FLD_IMP_FIELD1
+		FLD_IMP_FIELD2
+		FLD_IMP_RECV_GROUP
+		FLD_IMP_ACCOUNT_NUMBER
+		FLD_IMP_PHONE
+		FLD_IMP_PANEL_NAME
+		FLD_IMP_ACTION_REPORT_FORMAT
+		FLD_IMP_CLASS
+	End Enum
+	' Stored File_type values (the format option index): 0 delimited, 1 fixed length, 101 Excel.
+	Public Const EXPORT_FORMAT_DELIMITED As Short = 0
+	Public Const EXPORT_FORMAT_FLE_DEFINED As Short = 1
+	Public Enum eImpFileTypes
+		IMP_DELIMITED = EXPORT_FORMAT_FLE_DEFINED ' delimited by field length
+	End Enum
+	Public Enum ImportActions
+		Ignore = 0
+		AddOnly = 1
+		UpdateOnly = 2
+		Add_Update = 3
+		Delete = 4
+	End Enum
+	Public Enum ExportMethod
+		e_export_method_disk = -1 ' g_nExportMode of the export
+	End Enum
+	Public Const LENGTHOF_EMPTY As Short = 0
+	Public Const TRISTATE_TRUE As Boolean = True
+	Public Const TRISTATE_FALSE As Boolean = False
+	Public Const RGB_BLACK As Integer = &H0
+	Public Const RGB_RED As Integer = &HFF
 
 	''' <summary>
 	''' Returns the one-character field delimiter chosen on the form. Comma is returned when no
@@ -411,3 +455,28 @@ err_Renamed:
 	End Sub
 	
 End Module
+
+' String ids of the field names in the language files.
+Friend Class CM2000
+	Friend Enum StringID
+		IDS_OPT_INTVLS_IMP = 1
+		IDS_LAST_NAME_IMP
+		IDS_FIRST_NAME_IMP
+		IDS_ADDRESS_LINE1_IMP
+		IDS_ADDRESS_LINE2_IMP
+		IDS_CITY_IMP
+		IDS_STATE_IMP
+		IDS_ZIP_IMP
+		IDS_ZIP_PLUS_4_IMP
+		IDS_VOICE_PHONE_IMP
+		IDS_FAX_IMP
+		IDS_NOTES_IMP
+		IDS_FIELD1_IMP
+		IDS_FIELD2_IMP
+		IDS_RECEIVER_GROUP_IMP
+		IDS_ACCOUNT_NUMBER_IMP
+		IDS_PANEL_PHONE_IMP
+		IDS_PANEL_NAME_IMP
+		IDS_MAC_ADDRESS_IMP
+	End Enum
+End Class

@@ -56,7 +56,7 @@ Module global_Renamed
 	Public Const FIELD_IMPORT_ACTION As Integer = 19
 
     Public mCurrentSession As SessionServer.clsSession
-    Public mobjCompassErrRes As CompassErrorsDNET.clsAppError
+    Public mobjCompassErrRes As New CompassErrorsDNET.clsAppError
 
     Public gIS() As Import_Source_Structure
     Public Const ARR_GIS As Short = 1

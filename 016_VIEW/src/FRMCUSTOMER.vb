@@ -118,6 +118,7 @@ Partial Public Class FrmCustomer
     Private bmk As Object
     Private intCol As Short  'Column selected by the user
     Private strLayoutName As String 'Last Modified Layout Name
+    Private mLastRcvr, mLastBegin As String 'Receiver and search text of the last search that found rows
 
     Private m_dateStartDateTime As Date
     Private m_dateEndDateTime As Date

@@ -128,6 +128,24 @@ ErrHandler:
 		Resume ExitHere
 	End Function
 
+	''' <summary>
+	''' The ORDER BY of the log view for the sort column order_by_index 0 to 7, in the same
+	''' wording as the job view's, so that the sort combo follows it. BEGIN and the flag leave the
+	''' order as it is.
+	''' </summary>
+	Private Function Order_Clause(ByRef order_by_index As Short, ByRef BEGIN As String, ByVal bStatusFirst As Short) As String
+		Select Case order_by_index
+			Case 1 : Order_Clause = " ORDER BY Subscriber_status, Subscriber.last_name"
+			Case 2 : Order_Clause = " ORDER BY Subscriber_status, Subscriber.first_name"
+			Case 3 : Order_Clause = " ORDER BY Subscriber_status, Subscriber.zip"
+			Case 4 : Order_Clause = " ORDER BY Subscriber_status, Subscriber.business"
+			Case 5 : Order_Clause = " ORDER BY panel.panel_phone"
+			Case 6 : Order_Clause = " ORDER BY Subscriber_status, subscriber.user_field1"
+			Case 7 : Order_Clause = " ORDER BY Subscriber_status, subscriber.user_field2"
+			Case Else : Order_Clause = " ORDER BY Subscriber_status, Subscriber.receiver_group, Subscriber.account_number"
+		End Select
+	End Function
+
 	Public Sub UnattendedView()
 
 		CmdCopy.Text = I18N(171, "Information")

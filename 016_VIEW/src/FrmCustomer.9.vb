@@ -202,4 +202,56 @@ erreur:
 		Go
 	End Enum
 
+    ''' <summary>
+    ''' Returns the model's partition value, falling back to the parent model only when the model
+    ''' itself has no row. Returns 0 when neither has a row, a query fails or an error occurs.
+    ''' </summary>
+    Function GetPartitionConfig(ByVal lPanelTypeRevID As Integer, ByVal lParentPanelTypeRevId As Integer) As Short
+        On Error GoTo ErrorHandler
+
+        Dim rst As ADODB.Recordset
+        Dim cls As DBOperator
+        Dim strSql As String, strSqlP As String
+        Dim lValueParent As Short
+
+        cls = New DBOperator
+        strSql = "SELECT Value FROM Comm_Product_Specs "
+        strSql = strSql & "WHERE Panel_Type_Rev_Id = " & lPanelTypeRevID & " AND "
+        strSql = strSql & "Comm_Feature_Id = 3"
+        strSqlP = "SELECT Value FROM Comm_Product_Specs "
+        strSqlP = strSqlP & "WHERE Panel_Type_Rev_Id = " & lParentPanelTypeRevId & " AND "
+        strSqlP = strSqlP & "Comm_Feature_Id = 3"
+        lValueParent = 0
+        rst = cls.GenQryExecute(strSql) : If Not rst Is Nothing Then
+            If rst.RecordCount = 0 Then
+                ' The first recordset is closed before rst is reused for the parent query.
+                rst.Close()
+                rst = Nothing
+                rst = cls.GenQryExecute(strSqlP) : If Not rst Is Nothing Then
+                    If rst.RecordCount <> 0 Then
+                        lValueParent = rst.Fields("Value").Value
+                    End If
+                End If
+            Else
+                lValueParent = rst.Fields("Value").Value
+            End If
+        End If
+        If Not rst Is Nothing Then
+            rst.Close()
+            rst = Nothing
+        End If
+        GetPartitionConfig = lValueParent
+
+TryExit:
+        If Not cls Is Nothing Then
+            cls = Nothing
+        End If
+        Exit Function
+
+ErrorHandler:
+        MsgBox(CStr(Err.Number) & vbCr & ErrorToString, MsgBoxStyle.Information, "GetPartitionConfig")
+        Resume TryExit
+
+        Resume
+    End Function
 End Class

@@ -113,7 +113,7 @@ cmdPrintLog_Click_Error:
         Call SetI8NModule("Shell32", "Viewer")
         LoadInitStrings(Me)
         Call HelpViewer.HelpViewer_Initialize()
-        HelpViewer.GenerateHelpIds(Me)
+        HelpViewer.GenerateHelpIds(Me, 0)
         HelpViewer.SubClassingControlsKeyDown(Me)
         Call SetListboxScrollbar(lstResults)
         lblPartition.Text = ""

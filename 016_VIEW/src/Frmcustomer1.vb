@@ -648,4 +648,48 @@ Form_Unload_Error:
 
     End Sub
 
+    ''' <summary>
+    ''' Sets the search box length to what the subscriber column chosen in cmbsort holds.
+    ''' </summary>
+    Private Sub set_txtbegin_length()
+        Select Case cmbsort.SelectedIndex
+            Case 0
+                txtbegin.MaxLength = IIf(gAllowLargeAcctNums <> 0, 10, 4)
+            Case 1
+                txtbegin.MaxLength = IIf(g_isPAC, 50, 20)
+            Case 2
+                txtbegin.MaxLength = IIf(g_isPAC, 50, 15)
+            Case 3
+                txtbegin.MaxLength = 7
+            Case 4
+                txtbegin.MaxLength = IIf(g_isPAC, 24, 30)
+            Case 5
+                txtbegin.MaxLength = 20
+            Case 6, 7
+                txtbegin.MaxLength = IIf(g_isPAC, 20, 50)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Makes the subscriber of the current grid row the one that the detail, schedule, batch and
+    ''' delete jobs act on.
+    ''' </summary>
+    Private Sub GetAccountDetails()
+        gSubscriberDetails = gSubscriberPanel(tg_customer.CurrentRow.Index)
+    End Sub
+
+    ''' <summary>
+    ''' Returns -1 when the grid has a current row that holds a subscriber, else 0.
+    ''' </summary>
+    Private Function ValidRecord() As Short
+        ValidRecord = tg_customer.CurrentRow IsNot Nothing AndAlso tg_customer.CurrentRow.Index < gSubscriberPanelCount
+    End Function
+
+    ''' <summary>
+    ''' Stores a grid layout as the user's preference preference_id (3, 6 or 7).
+    ''' </summary>
+    Private Sub set_customer_layout(ByVal preference_id As Integer, ByVal user_id As Integer, ByVal layout As String)
+        set_user_preferences(preference_id, user_id, layout)
+    End Sub
+
 End Class

@@ -57,6 +57,7 @@ Module GLOBAL_Renamed
 
 
     Public blnSupport16BitApps As Boolean = False
+    Public gADT As Short
     Public gSubscriberDetails As Subscriber_Panel_structure
     Public nDeleteOption As Short
     Public g_IsTemplateID As Boolean
@@ -509,7 +510,7 @@ Module GLOBAL_Renamed
     Public Const CHILD_APP_WAIT As Short = 2
     Public Const CHILD_APP_ATTENDED As Short = 4
 
-    Public m_lMutex As Integer
+    Public m_lMutex As Object
 
     Public Structure PROCESS_INFORMATION
         Dim hProcess As Integer
@@ -1097,7 +1098,7 @@ ErrorHandler:
         ' The handle is kept in m_lMutex for the life of the process. A second start opens the
         ' same named mutex without owning it, so duplicates are detected by secondinstance, not
         ' here.
-        m_lMutex = CreateMutex(0, 1, VIEWER_MUTEX)
+        m_lMutex = New System.Threading.Mutex(True, VIEWER_MUTEX)
         Internationalization.InitLocalizer()
         Internationalization.SetI8NModule("Shell32", "Viewer")
         g_IsTemplateID = False
@@ -1110,7 +1111,7 @@ ErrorHandler:
         ' strActiveCompanies is still empty here, so the list is always read from the product
         ' server.
         If strActiveCompanies = "" Then
-            strActiveCompanies = objDBProduct.DBActiveCompaniesNOParents
+            strActiveCompanies = objDBProduct.get_DBActiveCompaniesNOParents()
         End If
         objDBProduct = Nothing
         If IsCompanyActive(NORVIBEX, strActiveCompanies) Or IsCompanyActive(43, strActiveCompanies) Or IsCompanyActive(42, strActiveCompanies) Or IsCompanyActive(BRARANIX, strActiveCompanies) Then
@@ -1136,7 +1137,7 @@ ErrorHandler:
             If develop = 0 Then
                 ' Outside develop mode the working drive and folder become the exe folder, so
                 ' relative paths resolve there.
-                ChDrive(Left(My.Application.Info.DirectoryPath, 2))
+                Directory.SetCurrentDirectory(Path.GetPathRoot(My.Application.Info.DirectoryPath))
                 ChDir(My.Application.Info.DirectoryPath)
             End If
             bitmap_Path = Module4.get_command_line_option("bitmaps", "bitmap_path", My.Application.Info.DirectoryPath & "\..\BITMAPS\", "\")

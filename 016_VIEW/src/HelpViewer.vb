@@ -270,7 +270,7 @@ ErrorHandler:    'Error trapping code.
 
 		' The return value counts the characters copied without the terminating null, so Left
 		' trims the padding.
-		nRet = GetPrivateProfileString(strModuleCaption, strCtrlId, strDefault, strBuffer, nSize, strFileName)
+		nRet = ShowAboutBox.HelpViewer.GetPrivateProfileString(strModuleCaption, strCtrlId, strDefault, strBuffer, nSize, strFileName)
 
 		If nRet > 0 Then
 			strCtrlCaption = Left(strBuffer, nRet)
@@ -290,4 +290,10 @@ ErrorHandler:
         Exit Function
     End Function
 
+	''' <summary>
+	''' The compiled help file: Compass20Help.chm in the ini's [helpfileinfo] helpfilepath folder.
+	''' </summary>
+	Private Function GetFilePath() As String
+		GetFilePath = objCompassUtil.ini_get("helpfileinfo", "helpfilepath", "c:\compass") & "\Compass20Help.chm"
+	End Function
 End Module

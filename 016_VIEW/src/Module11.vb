@@ -87,6 +87,8 @@ Module Module11
 	Public Declare Function ReadFile Lib "kernel32" (ByVal hFile As Integer, ByRef lpBuffer As Short, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
 	Public Declare Function ReadFile Lib "kernel32"  Alias "ReadFile"(ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
 	Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
+	Public Declare Function GlobalUnlock Lib "kernel32" (ByVal hMem As Integer) As Integer
+	Public Declare Function GlobalFree Lib "kernel32" (ByVal hMem As Integer) As Integer
 	Public Declare Function WriteFile Lib "kernel32"  Alias "WriteFile"(ByVal hFile As Integer, ByRef lpBuffer As Object, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
 	''' <summary>
 	''' CreateFileA is the ANSI entry point, so the port name is passed as an ANSI string.

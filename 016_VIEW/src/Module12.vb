@@ -68,7 +68,7 @@ ODBC_ODBC_DateToSQL_Err:
         If d <> 0 Then
             ts.year_Renamed = Year(d)
             ts.Month_Renamed = Month(d)
-            ts.Day_Renamed = Day(d)
+            ts.Day_Renamed = DateAndTime.Day(d)
             ts.hour_Renamed = Hour(d)
             ts.minute_Renamed = Minute(d)
             ts.second_Renamed = Second(d)
@@ -716,7 +716,7 @@ odbc_Connect_Err:
             ret_len = WriteFile(lf, ODBCInfo(0), strLen_towrite, i, 0)
             If ret_len Then
                 ret_len = FlushFileBuffers(lf)
-                ret_len = CloseHandle(lf)
+                ret_len = Module11.CloseHandle(lf)
             End If
         End If
     End Sub
@@ -843,7 +843,7 @@ JET_DateToSql_Err:
 
         fn_ret = ReadFile(fh, inData(0), filesize, ReadBinaryFile, 0)
         If fn_ret Then
-            fn_ret = CloseHandle(fh)
+            fn_ret = Module11.CloseHandle(fh)
             ' The array is trimmed to the bytes actually read and the count is returned. The
             ' handle is closed only when the read succeeds.
             ReDim Preserve inData(ReadBinaryFile - 1)
@@ -879,7 +879,7 @@ ReadBinaryFile_Err:
         '
         If fn_ret Then
             fn_ret = FlushFileBuffers(fh)
-            fn_ret = CloseHandle(fh)
+            fn_ret = Module11.CloseHandle(fh)
         End If
 
         Exit Function

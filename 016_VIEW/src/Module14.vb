@@ -223,7 +223,7 @@ init_ERR_HANDLER:
         ' In development, the source folder comes from the "programs"/"exepath" option instead of
         ' the application folder.
         If develop Or My.Application.Info.DirectoryPath = "C:\WORKDIR\DL\SHELL" Then
-            new_full_path = command_line_option("programs", "exepath", My.Application.Info.DirectoryPath & "\", "\")
+            new_full_path = get_command_line_option("programs", "exepath", My.Application.Info.DirectoryPath & "\", "\")
         Else
             new_full_path = My.Application.Info.DirectoryPath & "\"
         End If

@@ -877,7 +877,7 @@ ExitModule:
             Printer.CurrentY = yTop_orig
             ' Example: with xLeft 10 and BoxSpacing 2, the third box starts at 14.
             xleft_iter = xLeft + ((I - 1) * BoxSpacing)
-            Printer.Line(False, xleft_iter, yTop, True, xWidth, yHeight, circle, False, False)
+            Printer.Line(False, xleft_iter, yTop, True, xWidth, yHeight, circle, True, False)
             If PD Then
                 basic = Mid(Value, ktr2, 1)
                 If basic = MULTI_ON Then

@@ -829,7 +829,7 @@ PROC_ERR:
         Resume PROC_ERR_EXIT
     End Sub
 
-    Public Sub pseudoMsgBox(ByVal msg As String, ByRef iconDisplay As Short, ByVal titleText As String, ByVal Action As Object)
+    Public Sub pseudoMsgBox(ByVal msg As String, Optional ByRef iconDisplay As Short = 0, Optional ByVal titleText As String = "", Optional ByVal Action As Object = 0)
         On Error GoTo PROC_ERR
         ' replacement for messagebox - collects output for complete
         ' dumping to a file upon error
@@ -1000,8 +1000,7 @@ PROC_ERR:
 
     ''' <summary>
     ''' Path is ByRef, so the caller's string changes too. A trailing backslash is removed before
-    ''' OpenFile with OF_Parse, which builds the full path without opening the file. On -1 the path
-    ''' is returned with only the backslash removed.
+    ''' the full path is built, without opening the file; the result is cut to the given length.
     ''' </summary>
     Public Function parse_path(ByRef Path As String) As String
         Dim ofile As ApiDecs.OFSTRUCT
@@ -1015,7 +1014,7 @@ PROC_ERR:
         End If
 
         Try
-            retval = OpenFile(Path, ofile, ApiDecs.OF_Parse)
+            ofile.szPathName = System.Text.Encoding.Default.GetBytes(System.IO.Path.GetFullPath(Path) & vbNullChar)
         Catch exp As Exception
             System.Windows.Forms.MessageBox.Show(exp.Message)
         End Try
@@ -1025,7 +1024,7 @@ PROC_ERR:
             pseudoMsgBox("File " & UCase(Path) & " was not parsed.", vbCritical, "get_command_line", 1)
 
         Else
-            Path = (DxStrFromArray(ofile.szPathName, Len(Path)))
+            Path = Left(System.Text.Encoding.Default.GetString(ofile.szPathName).Split(vbNullChar)(0), Len(Path))
             Path = Trim(Path)
 
         End If

@@ -65,6 +65,9 @@ Module Module6
 '-------------------------------------------------------------------------
 
     Public Const SQL_NTS As Short = -3
+    Public Const SQL_SQLSTATE_SIZE As Short = 5
+    Public Const SQL_TRUE As Short = 1
+    Public Const SQL_FALSE As Short = 0
 
     '--------------------------------------
     '  return values

@@ -17,19 +17,12 @@ Friend Class frmMDI
 		Call LoadInitStrings(Me, False)
 		
 		ThisHwnd = Me.Handle.ToInt32
-		' GW_CHILD (5) gets the first child window; GW_HWNDNEXT (2) below moves to the next
-		' sibling.
-		nextwin = GetWindow(ThisHwnd, 5)
-		Do While nextwin <> 0
-			' The buffer holds 11 characters and at most 10 are read, which is enough for
-			' "MDIClient" (9 characters).
-			lpClassName = GetClassName(nextwin, framecaption.Value, 10)
+		For Each nextctl As Control In Me.Controls
 			'If we have hit the mdiclient window, get out.
-			If InStr(1, framecaption.Value, "MDIClient", CompareMethod.Text) >= 1 Then
-				Exit Do
+			If TypeOf nextctl Is MdiClient Then
+				Exit For
 			End If
-			nextwin = GetWindow(nextwin, 2)
-		Loop
+		Next
 		
 		mnuPrintSetup.Visible = True
 		FormSqlString()

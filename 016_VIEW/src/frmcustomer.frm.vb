@@ -128,7 +128,7 @@ Partial Public Class FrmCustomer
 		cmbBatchStatus.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(I18N(144, "Expired/Failed"), 4))
         ' The active company list is fetched only once and then kept in the global for later
         ' loads.
-        If g_strActiveCompanies = vbNullString Then g_strActiveCompanies = DBActiveCompaniesNOParents()
+        If g_strActiveCompanies = vbNullString Then g_strActiveCompanies = get_DBActiveCompaniesNOParents()
 
         If is_company_active(105, g_strActiveCompanies) Then
             bCysavexGeneric = True

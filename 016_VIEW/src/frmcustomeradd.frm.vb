@@ -9,7 +9,7 @@ Partial Friend Class frmcustomeradd
     Private Sub Print_Customer_Detail_page1(ByRef tabs() As Single)
         On Error GoTo ERROR_HANDLER
         ' tabs is zero-based, so this uses the third tab stop and needs at least three entries.
-        PrintData(I18N(268, "Notes:"), tabs(3 - 1))
+        PrintData(I18N(268, "Notes:"), tabs(3 - 1), 0, True, 0, " ", 0, "", 0, "")
 
 PROC_EXIT: 
         Exit Sub

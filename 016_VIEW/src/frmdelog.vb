@@ -435,7 +435,6 @@ ErrLine:
         Dim OperatorInstance As String
         Dim OperatorOpenedTime As Object
         Dim SQL As String
-        Dim dlc As GLOBAL_Renamed.DownloadCommandError_Structure
 
 
         On Error GoTo ErrLine
@@ -458,7 +457,6 @@ ErrLine:
             pnlGuage.Visible = True
         End If
 
-        Dim LSelectedPanelID As Auto_Download_Key
 
         For k = 1 To intRecordCount
 
@@ -537,7 +535,7 @@ DeleteOk:
 
                 '//...convert it for the transaction in the Unattended Log
 
-                DBRDate = DateSerial(Year(Now), Month(Now), Day(Now)).ToOADate
+                DBRDate = DateSerial(Year(Now), Month(Now), DateAndTime.Day(Now)).ToOADate
 
                 ' This is today's date plus the current hour and minute, with seconds dropped. At
                 ' 14:37:52 it gives today at 14:37.

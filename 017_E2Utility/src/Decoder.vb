@@ -4,7 +4,7 @@ Option Explicit
 Imports System.Runtime.InteropServices
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
-Public Module Decoder
+Partial Public Module Decoder
     Private Const PANEL_VALUE_FIELD_SIZE As Short = 255
     Public Const UNUSED_ADDRESS As Short = 255
 
@@ -124,12 +124,6 @@ Public Module Decoder
     Private Declare Function CallWindowProc Lib "user32" Alias "CallWindowProcA" (ByVal wndProc As VarPtrCallbackDelegate, ByRef var As Byte, ByVal unused1 As Integer, ByVal unused2 As Integer, ByVal unused3 As Integer) As Integer
     Private Declare Function CallWindowProc Lib "user32" Alias "CallWindowProcA" (ByVal wndProc As VarPtrCallbackDelegate, ByRef var As Short, ByVal unused1 As Integer, ByVal unused2 As Integer, ByVal unused3 As Integer) As Integer
     Private Declare Function CallWindowProc Lib "user32" Alias "CallWindowProcA" (ByVal wndProc As VarPtrCallbackDelegate, ByRef var As Integer, ByVal unused1 As Integer, ByVal unused2 As Integer, ByVal unused3 As Integer) As Integer
-    Public Declare Function CorrectDisplay Lib "..\DLL\Decode32.dll" Alias "_CorrectDisplay@12" (ByVal repeat_string As String, ByVal repeats As Short, ByRef RepeatStruct As DisplayRec) As Short
-    Public Declare Function e2_create Lib "..\DLL\Decode32.dll" Alias "_e2_create@48" (ByVal E2 As IntPtr, ByVal e2_length As Integer, ByVal old_e2 As IntPtr, ByVal old_e2_length As Integer, ByRef history_array() As clsHistory.HistoryProps, ByVal compare As Short, ByRef diff As Short, ByRef panel_feature_struct As panel_feature_structure, ByVal vb_begin As Integer, ByVal vb_len As Short, ByRef e2_error() As e2_error_structure, ByVal error_checking As Short) As Short
-    Public Declare Function e2_compare Lib "..\DLL\Decode32.dll" Alias "_e2_compare@36" (ByVal E2 As IntPtr, ByVal e2_length As Integer, ByVal old_e2 As IntPtr, ByVal old_e2_length As Integer, ByRef history_array() As clsHistory.HistoryProps, ByRef diff As Short, ByRef panel_feature_struct As Object, ByRef e2_error() As e2_error_structure, ByVal error_checking As Short) As Short
-    Public Declare Function e2_decode Lib "..\DLL\Decode32.dll" Alias "_e2_decode@24" (ByVal E2 As IntPtr, ByVal e2_length As Integer, ByRef panel_feature_struct As panel_feature_structure, ByVal vb_begin As Integer, ByVal vb_len As Short, ByRef e2_error() As e2_error_structure) As Short
-    Public Declare Function e2_getdefault Lib "..\DLL\Decode32.dll" Alias "_e2_getdefault@16" (ByRef panel_feature_struct As panel_feature_structure, ByVal vb_begin As Integer, ByVal vb_len As Short, ByVal error_checking As Short) As Short
-    Public Declare Function e2_validate Lib "..\DLL\Decode32.dll" Alias "_e2_validate@12" (ByRef panel_feature_struct As panel_feature_structure, ByVal vb_begin As Integer, ByVal vb_len As Short) As Short
 
     Private Function VarPtrCallback(ByVal address As Integer, ByVal unused1 As Integer, ByVal unused2 As Integer, ByVal unused3 As Integer) As Integer
         Return address
@@ -185,7 +179,7 @@ Public Module Decoder
         Dim idx As Short
         Dim field_len As Short
         Dim data_index As Short
-        Dim eData As Integer
+        Dim eData As Object
         Dim [myBase] As IntPtr
         Dim gfidString As String
         Dim My_history_array(0) As clsHistory.HistoryProps
@@ -307,7 +301,7 @@ Public Module Decoder
                                 ' The native routine gets the address of element 1 and a byte
                                 ' length, so repeats 1..n must be contiguous. Example: 3
                                 ' repeats give vblen 6.
-                                eData = Decoder.VarPtrShort(nArr(1))
+                                eData = nArr
                                 vblen = num_of_repeats * 2
                                 create_compare_return = e2_create(data_start, len_data_byte, [myBase], iBaseLength, return_array, Action, diffs, panelFeatures, eData, vblen, e2_error, error_checking_in_dll)
 
@@ -318,7 +312,7 @@ Public Module Decoder
                                     lArr(i) = CInt(fldCopy.Value)
                                     rsDecode.MoveNext()
                                 Next
-                                eData = Decoder.VarPtrInt(lArr(1))
+                                eData = lArr
                                 create_compare_return = e2_create(data_start, len_data_byte, [myBase], iBaseLength, return_array, Action, diffs, panelFeatures, eData, vblen, e2_error, error_checking_in_dll)
 
                             Case Else
@@ -354,7 +348,7 @@ Public Module Decoder
                                     Next
                                     rsDecode.MoveNext()
                                 Next
-                                eData = Decoder.VarPtrByte(bytArr(1))
+                                eData = bytArr
                                 create_compare_return = e2_create(data_start, len_data_byte, [myBase], iBaseLength, return_array, Action, diffs, panelFeatures, eData, vblen, e2_error, error_checking_in_dll)
 
                         End Select
@@ -586,10 +580,10 @@ ErrHandler:
                         vblen = repeats * 2
                         If E2_NEW Then
                             ReDim nArr(repeats)
-                            ret_val = e2_getdefault(panelFeatures, Decoder.VarPtrShort(nArr(1)), vblen, error_checking_in_dll)
+                            ret_val = e2_getdefault(panelFeatures, nArr, vblen, error_checking_in_dll)
                         Else
                             ReDim nArr(repeats)
-                            ret_val = e2_decode(E2_Data, data_len, panelFeatures, Decoder.VarPtrShort(nArr(1)), vblen, e2_error)
+                            ret_val = e2_decode(E2_Data, data_len, panelFeatures, nArr, vblen, e2_error)
                         End If
 
 
@@ -597,10 +591,10 @@ ErrHandler:
                         vblen = repeats * 4
                         If E2_NEW Then
                             ReDim lArr(repeats)
-                            ret_val = e2_getdefault(panelFeatures, Decoder.VarPtrInt(lArr(1)), vblen, error_checking_in_dll)
+                            ret_val = e2_getdefault(panelFeatures, lArr, vblen, error_checking_in_dll)
                         Else
                             ReDim lArr(repeats)
-                            ret_val = e2_decode(E2_Data, data_len, panelFeatures, Decoder.VarPtrInt(lArr(1)), vblen, e2_error)
+                            ret_val = e2_decode(E2_Data, data_len, panelFeatures, lArr, vblen, e2_error)
                         End If
 
                     Case Else
@@ -610,9 +604,9 @@ ErrHandler:
                             vblen = repeats * idx
                         End If
                         If E2_NEW Then
-                            ret_val = e2_getdefault(panelFeatures, Decoder.VarPtrByte(bytArr(1)), vblen, error_checking_in_dll)
+                            ret_val = e2_getdefault(panelFeatures, bytArr, vblen, error_checking_in_dll)
                         Else
-                            ret_val = e2_decode(E2_Data, data_len, panelFeatures, Decoder.VarPtrByte(bytArr(1)), vblen, e2_error)
+                            ret_val = e2_decode(E2_Data, data_len, panelFeatures, bytArr, vblen, e2_error)
                         End If
 
                 End Select

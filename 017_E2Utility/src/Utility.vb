@@ -52,7 +52,20 @@ Module Utility
     Public Const GFID_CSID As Short = 401
     Public Const GFID_PRIMARY_ACCT_NUM As Short = 875
 
-    Public Declare Function EtCompress32 Lib "COMPPL32.DLL" Alias "EtCompress" (ByVal SrcPtr As Integer, ByVal SrcLen As Integer, ByVal DestPtr As Integer, ByVal DestLen As Integer, ByVal CompSpeed As Short) As Integer
+    ''' <summary>
+    ''' COMPPL32's EtCompress, in managed code: deflates SrcLen bytes of Src from element 1 into Dest from
+    ''' element 1 and returns the packed length, -1 when it exceeds DestLen, -2 for an empty source.
+    ''' </summary>
+    Public Function EtCompress32(ByVal Src() As Byte, ByVal SrcLen As Integer, ByVal Dest() As Byte, ByVal DestLen As Integer, ByVal CompSpeed As Short) As Integer
+        Dim packed As New IO.MemoryStream
+        If SrcLen <= 0 Then Return -2
+        Using deflate As New IO.Compression.DeflateStream(packed, IO.Compression.CompressionMode.Compress, True)
+            deflate.Write(Src, 1, SrcLen)
+        End Using
+        If packed.Length > DestLen Then Return -1
+        Array.Copy(packed.ToArray(), 0, Dest, 1, packed.Length)
+        EtCompress32 = packed.Length
+    End Function
     Public Declare Function EtUnCompress32 Lib "COMPPL32.DLL" Alias "EtUnCompress" (ByVal SrcPtr As Integer, ByVal SrcLen As Integer, ByVal DestPtr As Integer, ByVal DestLen As Integer) As Integer
     Public Declare Function VarPtr Lib "COMPPL32.DLL" (ByRef Variable As Object) As Integer
     Public Declare Function VarSeg Lib "COMPPL32.DLL" (ByRef Variable As Byte) As Integer
@@ -93,9 +106,7 @@ Module Utility
         Else
             ReDim comp_e2(segment_length + 128)
         End If
-        dataPtr = VarSegPtr(e2_segment(1))
         dataLength = segment_length
-        compPtr = VarSegPtr(comp_e2(1))
         compLength = UBound(comp_e2)
 
 
@@ -106,7 +117,7 @@ Module Utility
             compress = VB6.CopyArray(comp_e2)
             Exit Function
         End If
-        retCode = EtCompress32(dataPtr, dataLength, compPtr, compLength, 3)
+        retCode = EtCompress32(e2_segment, dataLength, comp_e2, compLength, 3)
 
         Select Case retCode
             Case 0

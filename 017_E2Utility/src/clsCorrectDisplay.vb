@@ -83,11 +83,11 @@ error_handler:
                             display_values = IIf(IsDBNull(fieldDV.Value), "", fieldDV.Value)
                             ' Entries 1 to vals_total are read back after this call. A negative
                             ' result skips the feature and adds no rows for it.
-                            vals = Decoder.CorrectDisplay(display_values, vals_total, DisplayRecord(1))
+                            vals = Decoder.CorrectDisplay(display_values, vals_total, DisplayRecord)
                             If vals >= 0 Then
                                 With All
                                     For recinsert = 1 To vals_total
-                                        .AddNew(myfields, Array(gfid, recinsert, DisplayRecord(recinsert).DisplayIndex, DisplayRecord(recinsert).XtraIndex))
+                                        .AddNew(myfields, New Object() {gfid, recinsert, DisplayRecord(recinsert).DisplayIndex, DisplayRecord(recinsert).XtraIndex})
                                     Next recinsert
                                 End With
                             End If
@@ -96,7 +96,7 @@ error_handler:
                                 ' Without display data, repeat_count 3 gives rows (gfid,1,1,0),
                                 ' (gfid,2,2,0) and (gfid,3,3,0).
                                 For recinsert = 1 To vals_total
-                                    .AddNew(myfields, Array(gfid, recinsert, recinsert, 0))
+                                    .AddNew(myfields, New Object() {gfid, recinsert, recinsert, 0})
                                 Next recinsert
                             End With
                         End If

@@ -33,7 +33,7 @@ Imports Microsoft.VisualBasic.Compatibility
                     ReDim e2_arr(2)
                     e2_arr(1) = NewValue
                     data_type = &H4S
-                    return_code = Decoder.e2_validate(structPanelFeature, e2_arr(1), data_type)
+                    return_code = Decoder.e2_validate(structPanelFeature, e2_arr, 2)
                 Case Else
                     return_code = Decoder.e2_validate(structPanelFeature, NewValue, Len(NewValue))
             End Select

@@ -34,6 +34,8 @@ Module StaminaModule
 	Public Declare Function DxRemoveStr2 Lib "Stamin32" (ByRef Lin As String, ByVal Remove As String, ByVal CaseSens As Long) As String
 
 	'String formatting
-	Public Declare Function DxHexStr Lib "Stamin32" (ByVal Value As Long, ByVal Flags As Long) As String
+	Public Function DxHexStr(ByVal Value As Long, ByVal Flags As Long) As String
+		Return Hex(Value)
+	End Function
 	
 End Module

@@ -76,7 +76,7 @@ Imports PTServerDNET.clsPanelType
             ' DB OBJECTS:   DBPanelFeatures.bas - DBPanelFeatures            
 
             Dim DBPF As New PTDBServerDNET.clsDBPanelFeatures
-            GlobalDescription = DBPF.get_DBGlobalDescription(gfid)
+            GlobalDescription = DBPF.DBGlobalDescription(gfid)
             DBPF = Nothing
 
         End Get

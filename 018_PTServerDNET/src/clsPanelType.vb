@@ -159,7 +159,7 @@ EH:
             On Error GoTo EH
             al = New clsAlphaWords
             ' --- changes made for prototype starting here 
-            NorvibexWords = al.get_NorvibexWords(CInt(word_group_id))
+            NorvibexWords = al.NorvibexWords(CInt(word_group_id))
             ' --- changes made for prototype ending here 
             al = Nothing
 
@@ -233,7 +233,7 @@ EH:
             On Error GoTo EH
             al = New clsAlphaWords
             ' --- changes made for prototype starting here 
-            VoiceWords = al.get_VoicedWords(CInt(word_group_id))
+            VoiceWords = al.VoicedWords(CInt(word_group_id))
             ' --- changes made for prototype ending here 
             al = Nothing
 EXITP:
@@ -311,7 +311,7 @@ EH:
 
 
             PF = New ADODB.Recordset
-            PF = Me.PF.get_AllFeaturesRec(Me) ' --- changes made for prototype
+            PF = Me.PF.AllFeaturesRec(Me) ' --- changes made for prototype
 
             Dim vb_start As ADODB.Field
 
@@ -391,7 +391,7 @@ EH:
             End If
             ' global_feature_debug is passed straight through and is 0 when omitted; the features
             ' are fetched again on every read.
-            panelFeatures = Me.PF.get_AllFeaturesRec(Me, global_feature_debug)
+            panelFeatures = Me.PF.AllFeaturesRec(Me, global_feature_debug)
 
 EXITP:
             Exit Property
@@ -417,7 +417,7 @@ EH:
             End If
             ' A fresh fetch on every read, unlike FeatureChoices and NonE2Features, which are
             ' cached.
-            PF = Me.PF.get_AllFeaturesRec(Me)
+            PF = Me.PF.AllFeaturesRec(Me)
 
             PanelFeaturesArray = PF.GetRows
             PF = Nothing

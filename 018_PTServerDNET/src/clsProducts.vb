@@ -19,7 +19,7 @@ Public Class clsProducts
             Dim dbProduct As PTDBServerDNET.clsDBProduct
             Dim recx As New ADODB.Recordset
             dbProduct = New PTDBServerDNET.clsDBProduct
-            recx = dbProduct.DBPanelTypeAllRevs(panel_Type_rev_id)
+            recx = dbProduct.get_DBPanelTypeAllRevs(panel_Type_rev_id)
             PanelTypeAllRevs = recx
 Cleanup:
             ' Clearing the local only drops this reference; the recordset already assigned to the
@@ -139,7 +139,7 @@ EH:
         Dim dbProduct As New PTDBServerDNET.clsDBProduct
 
         LogTraceInfo(0, "PTServer->clsProducts->PanelNameRevs", "Function Entry")
-        PanelNameRevs = dbProduct.DBAllRevsForPanelName(panel_name_id)
+        PanelNameRevs = dbProduct.get_DBAllRevsForPanelName(panel_name_id)
 
         If Not dbProduct Is Nothing Then
             dbProduct = Nothing
@@ -163,7 +163,7 @@ EH:
         dbProduct = New PTDBServerDNET.clsDBProduct
         iPanelNameId = 0
 
-        iPanelNameId = dbProduct.DBPanelNameId(panel_Type_rev_id)
+        iPanelNameId = dbProduct.get_DBPanelNameId(panel_Type_rev_id)
 
         PanelNameId = iPanelNameId
 
@@ -238,7 +238,7 @@ EH:
 
         LogTraceInfo(0, "PTServer->clsProducts->get_MaxAccountSize", "Function Entry")
         get_MaxAccountSize = 4
-        sActiveCompanies = dbProduct.DBActiveCompanies
+        sActiveCompanies = dbProduct.get_DBActiveCompanies()
         ' The list and each id are wrapped in commas so only whole ids match. For example, "1,143"
         ' becomes ",1,143,", which contains ",1," but not ",43,". An empty list matches nothing
         ' and leaves the size at 4.
@@ -343,7 +343,7 @@ EH:
 
         ' Options is passed through to the database layer; an empty string is the default used by
         ' the lookup properties.
-        mrecDBProducts = dbProduct.DBProductsList(Options)
+        mrecDBProducts = dbProduct.get_DBProductsList(Options)
 
         dbProduct = Nothing
 

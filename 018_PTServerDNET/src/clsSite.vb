@@ -22,7 +22,7 @@ Public Class clsSite
     Public ReadOnly Property ActiveCompanies() As String
         Get
             Dim dbStamina As New PTDBServerDNET.clsDBProduct
-            ActiveCompanies = dbStamina.DBActiveCompanies
+            ActiveCompanies = dbStamina.get_DBActiveCompanies()
             If Not dbStamina Is Nothing Then
                 dbStamina = Nothing
             End If

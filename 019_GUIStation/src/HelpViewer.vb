@@ -8,6 +8,11 @@ Partial Module HelpViewer
 
     Private objCompassUtil As CompassUtil.Common
 
+    ' The help file's folder, from [helpfileinfo] helpfilepath.
+    Function GetFilePath() As String
+        GetFilePath = objCompassUtil.ini_get("helpfileinfo", "helpfilepath", "")
+    End Function
+
     ''' <summary>
     ''' ANSI entry point. It returns the count of characters copied into lpReturnedString, excluding
     ''' the terminating null, and copies lpDefault when the key is missing.

@@ -120,11 +120,9 @@ Errhandler:
         If strLangStr = Nothing Then
             If m_objLocalizer Is Nothing Then
                 m_objLocalizer = New INTERNATIONALIZATIONLib.LocalizerClass
-                If m_objLocalizer Is Nothing Then
-                    GoTo Leave
-                End If
             End If
-            strLangStr = m_objLocalizer.GetLocalString(strId, m_strModuleName, m_strSpecificSection)
+            ' Without a localizer strLangStr stays Nothing and the English text below is used.
+            If Not m_objLocalizer Is Nothing Then strLangStr = m_objLocalizer.GetLocalString(strId, m_strModuleName, m_strSpecificSection)
 
             If strLangStr = Nothing Then
                 ' No local string was found. Use the English string.

@@ -205,8 +205,7 @@ GoTo_Cancel:
                 FileClose(FielNum)
 End_Lable:
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-                ' Left 2 gives the drive, e.g. "C:" from "C:\Data".
-                ChDrive(VB.Left(CurrPath, 2))
+                ' ChDir with the full path sets the drive too.
                 ChDir(CurrPath)
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 mDisplayOperator.Load(User_id)
@@ -317,7 +316,6 @@ ExitOut:
             FileClose(FileNum)
         End If
         ' Restores the directory the open dialog may have changed.
-        ChDrive(VB.Left(CurrPath, 2))
         ChDir(CurrPath)
         If Not mObjOperator Is Nothing Then
             mObjOperator = Nothing

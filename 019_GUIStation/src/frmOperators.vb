@@ -42,6 +42,15 @@ Partial Friend Class frmOperators
     Public WithEvents timerLstOperators As System.Windows.Forms.Timer
     Dim mDisplaying_user_privileges As Short
     Dim Privilig_changes_made As Short
+    Dim LstOpKeyLastTime As Double ' type-ahead in the operators list
+    Dim LstOpKeyString As String
+    Enum changes_made
+        no = 0
+        yes = -1
+    End Enum
+    Enum SecurityOptionEnum
+        SECURITY_OPTION_ALLOW_UPDATE_OPERATOR = 1
+    End Enum
     Dim fromCloseButton As Short
     ''' <summary>
     ''' These values run consecutively from 0 to 10.

@@ -426,6 +426,53 @@ ErrorRoutine:
         Resume
 	End Sub
 
+    Public Sub SetComponent(ByRef CurrentSession As SessionServer.clsSession)
+        If Not CurrentSession Is Nothing Then
+            mobjSession = CurrentSession
+            mSessionOperator = CurrentSession.Operator_Renamed
+            mobjStation = CurrentSession.Station
+        End If
+    End Sub
+
+    Private Sub cmdAddClass_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAddClass.Click
+        ToolTip1.SetToolTip(cmdEditClass, I18N("frmStation.cmdEditClassAdd.Tooltip", "Save changes to the current class."))
+        ToolTip1.SetToolTip(cmdDeleteClass, I18N("frmStation.cmdDeleteClassAdd.Tooltip", "Cancel changes to current class."))
+        Add_Edit_Mode()
+        mClassEditMode = False
+        txtclass.Text = ""
+        txtclass.Focus()
+    End Sub
+
+    ' The inverse of Display_Mode: only the class text box and its Save/Cancel buttons stay usable.
+    Private Sub Add_Edit_Mode()
+        cmdAddClass.Visible = False
+        Microsoft.VisualBasic.Compatibility.VB6.SetDefault(cmdEditClass, True)
+        cmdEditClass.Text = I18N("frmStation.cmdEditClass.Save", "&Save")
+        cmdDeleteClass.Text = I18N(3, "&Cancel")
+        cmdEditClass.Enabled = True
+        cmdDeleteClass.Enabled = True
+        txtclass.Enabled = True
+        lstclass.Enabled = False
+        lstCSID.Enabled = False
+        _cmdAddCSID_0.Enabled = False
+        _cmdAddCSID_1.Enabled = False
+        _cmdAddCSID_2.Enabled = False
+        lstCorpCSID.Enabled = False
+        _cmdAddCSID_3.Enabled = False
+        _cmdAddCSID_4.Enabled = False
+        _cmdAddCSID_5.Enabled = False
+        txtcsid.Enabled = False
+        txtfield1.Enabled = False
+        txtfield2.Enabled = False
+        TxtLongDistAccess.Enabled = False
+        VSERedialer.Enabled = False
+        vseUnattended.Enabled = False
+        chkUnsolicited.Enabled = False
+        chkUnattended.Enabled = False
+        cmdok.Enabled = False
+        cmdcancel.Enabled = False
+    End Sub
+
     Private Sub Display_Mode()
         'lost focus temporarily
         On Error GoTo ErrorRoutine

@@ -202,7 +202,7 @@ SelIndEr:
         On Error GoTo TextChg_err
 
         ' The warning fires only at exactly 8 characters, with FBII active and outside form load.
-        If (Len(txtcsid.Text) = 8) And mobjSession.LocalOptions.FBIIIsActive And form_loading = 0 Then
+        If (Len(txtcsid.Text) = 8) And mobjSession.LocalOptions.DRAREREXIsActive And form_loading = 0 Then
             ' Option Compare Text makes this test case-insensitive, so a leading "f" also raises
             ' the warning.
             If Mid(txtcsid.Text, 1, 1) = "F" Then

@@ -216,7 +216,7 @@ Partial Friend Class frmStation
     End If
     _cmdAddCSID_0.Enabled = True ' cmdAddCSID(0)
     ' Delete is enabled only when the last slot holds a real CSID.
-    If GetItemString(lstCSID, lstCSID.Items.Count - 1) <> sNA Then
+    If Microsoft.VisualBasic.Compatibility.VB6.GetItemString(lstCSID, lstCSID.Items.Count - 1) <> sNA Then
       _cmdAddCSID_2.Enabled = True ' cmdAddCSID(2)
     Else
       _cmdAddCSID_2.Enabled = False ' cmdAddCSID(2)
@@ -230,7 +230,7 @@ Partial Friend Class frmStation
     End If
 
     ' Toggle CSID note on VSE
-    If mobjSession.LocalOptions.VartecIsActive Or mobjSession.LocalOptions.FBIIIsActive Or blnDevelop Then
+    If mobjSession.LocalOptions.VartecIsActive Or mobjSession.LocalOptions.DRAREREXIsActive Or blnDevelop Then
       lblCSID_note.Visible = True
       lblCSID_asterisk.Visible = True
     Else
@@ -290,8 +290,8 @@ Partial Friend Class frmStation
       _cmdAddCSID_2.Enabled = True
     End If
 
-    If GetItemString(lstCSID, lstCSID.SelectedIndex) <> sNA Then
-      txtCSIDn.Text = GetItemString(lstCSID, lstCSID.SelectedIndex)
+    If Microsoft.VisualBasic.Compatibility.VB6.GetItemString(lstCSID, lstCSID.SelectedIndex) <> sNA Then
+      txtCSIDn.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(lstCSID, lstCSID.SelectedIndex)
       _cmdAddCSID_1.Enabled = True
       _cmdAddCSID_2.Enabled = True
     Else
@@ -362,7 +362,7 @@ Partial Friend Class frmStation
         lstCorpCSID.SelectedIndex = 0
       End If
       _cmdAddCSID_3.Enabled = True ' cmdAddCSID(3)
-      If GetItemString(lstCorpCSID, lstCorpCSID.Items.Count - 1) <> sNA Then
+      If Microsoft.VisualBasic.Compatibility.VB6.GetItemString(lstCorpCSID, lstCorpCSID.Items.Count - 1) <> sNA Then
         _cmdAddCSID_5.Enabled = True ' cmdAddCSID(5)
       Else
         _cmdAddCSID_5.Enabled = False ' cmdAddCSID(5)
@@ -382,8 +382,8 @@ Partial Friend Class frmStation
         _cmdAddCSID_5.Enabled = True
       End If
 
-      If GetItemString(lstCorpCSID, lstCorpCSID.SelectedIndex) <> sNA Then
-        txtCorpCSIDn.Text = GetItemString(lstCorpCSID, lstCorpCSID.SelectedIndex)
+      If Microsoft.VisualBasic.Compatibility.VB6.GetItemString(lstCorpCSID, lstCorpCSID.SelectedIndex) <> sNA Then
+        txtCorpCSIDn.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(lstCorpCSID, lstCorpCSID.SelectedIndex)
         _cmdAddCSID_4.Enabled = True
         _cmdAddCSID_5.Enabled = True
       Else

@@ -21,6 +21,7 @@ Module station
 	''' Win32 list box message that sets the scrollable width in pixels.
 	''' </summary>
 	Public Const LB_SETHORIZONTALEXTENT As Integer = &H194
+	Public Const LB_FINDSTRINGEXACT As Integer = &H1A2
 	Public Const CAPTION_DELETE As String = "&Delete" 'UPGRADE_WARNING: Dim has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
 	
 	

@@ -1,7 +1,7 @@
 Public Class AddReceiverGroup
 
     Public mReceiverPhone_Structure As ReceiverPhone_Structure
-    Public mCtlRecvGrp As ctlReceiverGrp1
+    Public mCtlRecvGrp As ctlReceiverGroups
     Private xmlDoc As New Xml.XmlDocument
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
@@ -94,7 +94,7 @@ Public Class AddReceiverGroup
     ''' Load reads mCtlRecvGrp without a check, so the dialog must be opened through this method;
     ''' showing it any other way fails on a null reference.
     ''' </summary>
-    Public Sub ShowReceiver(ByVal CtlRecvGrp As ctlReceiverGrp1)
+    Public Sub ShowReceiver(ByVal CtlRecvGrp As ctlReceiverGroups)
         mCtlRecvGrp = CtlRecvGrp
         Me.ShowDialog()
     End Sub

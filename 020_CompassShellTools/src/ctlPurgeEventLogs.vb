@@ -183,7 +183,7 @@ ErrorHandler:
 ' Every path reaches this point, including validation failures and errors.
 ExitSub: 
 
-        pnlStatus.ForeColor = System.Drawing.ColorTranslator.FromOle(vbBlack)
+        pnlStatus.ForeColor = System.Drawing.Color.Black
 
         mCancel = 0
         frmReceiverAccount.Enabled = True

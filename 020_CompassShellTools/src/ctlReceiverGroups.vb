@@ -49,7 +49,7 @@ Imports VB = Microsoft.VisualBasic
        Private MaxTgRow As Integer
        Private MaxCol As Short
        Private blncmdOk As Boolean
-       Private intMode As Short 'Editmode
+       Friend intMode As Short 'Editmode
        Private intOrder As Short
        'Current records count as per the order chosen for display in the grid.
        Private intRecCount As Short
@@ -66,6 +66,13 @@ Imports VB = Microsoft.VisualBasic
        ' Temporary variable that holds the resource string for Audit trail
        Private strResInfo As String
        Private TagTextTemp As String
+
+       ' The current grid row as AddReceiverGroup reads it: (1,1) group, (2,0) primary and (2,1) secondary phone.
+       Friend ReadOnly Property RecvrArry(ByVal i As Short, ByVal j As Short) As String
+           Get
+               Return CStr(tg_Receiver.CurrentRow.Cells(2 * i + j - 2).Value)
+           End Get
+       End Property
 
        Public ReadOnly Property TagText() As String
            Get
@@ -188,14 +195,25 @@ ErrHandler:
        End Sub
 
        ''' <summary>
-       ''' OleDbDataAdapter.Fill copies the ADO recordset into a table named CS_Receiver. Callers
-       ''' reach it as Tables(0), and its column names come from the recordset fields.
+       ''' Copies the ADO recordset, field by field (OleDb is not there under Mono), into a table
+       ''' named CS_Receiver. Callers reach it as Tables(0), and its column names come from the
+       ''' recordset fields.
        ''' </summary>
        Public Overloads Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
-           Dim da As System.Data.OleDb.OleDbDataAdapter = New System.Data.OleDb.OleDbDataAdapter
            Dim dst As DataSet = New DataSet
+           Dim i As Integer
 
-           da.Fill(dst, rst, "CS_Receiver")
+           dst.Tables.Add("CS_Receiver")
+           For i = 0 To rst.Fields.Count - 1
+               dst.Tables(0).Columns.Add(rst.Fields(i).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(i).Value), GetType(String), rst.Fields(i).Value.GetType()))
+           Next
+           Do While Not rst.EOF
+               dst.Tables(0).Rows.Add(dst.Tables(0).NewRow())
+               For i = 0 To rst.Fields.Count - 1
+                   dst.Tables(0).Rows(dst.Tables(0).Rows.Count - 1)(i) = rst.Fields(i).Value
+               Next
+               rst.MoveNext()
+           Loop
            Return dst
        End Function
 
@@ -399,7 +417,7 @@ ErrHandler:
        ''' save through ValidateAndUpdate; all three then reload from the station and rebuild the
        ''' array.
        ''' </summary>
-       Private Sub cmdOkClick(ByRef intVal As Short)
+       Friend Sub cmdOkClick(ByRef intVal As Short)
            On Error GoTo ErrHandler
            Select Case intVal
                Case 0
@@ -521,7 +539,6 @@ ErrHandler:
            FileClose(CInt(cFileNum))
 
 RestoreDir:
-           ChDrive(VB.Left(strPresentDir, 2))
            ChDir(strPresentDir)
 ReleaseStation:
            ' The station is dropped here, and the reload below builds a new one through
@@ -598,9 +615,7 @@ CleanUp:
                blnContinue = 0
                FileClose(CInt(cFileNum))
            End If
-           ' The open dialog may have changed the current directory; this restores it.
-           ' VB.Left(..., 2) gives the drive part, such as "C:".
-           ChDrive(VB.Left(strPresentDir, 2))
+           ' The open dialog may have changed the current directory; this restores it, drive and all.
            ChDir(strPresentDir)
            Exit Sub
 
@@ -757,7 +772,7 @@ ErrHandler:
        ''' Builds one entry from the pending add or edit and passes it to validateBuffer_With_Sec,
        ''' which checks and saves it.
        ''' </summary>
-       Private Sub ValidateAndUpdate()
+       Friend Sub ValidateAndUpdate()
            On Error GoTo ErrHandler
            Dim r As ReceiverGroupTools.ReceiverPhone_Structure_With_Secondary
 
@@ -1507,7 +1522,7 @@ ErrHandler:
        '<Parameters>
        'Sender : The Search button
        '</Parameters>
-       Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+       Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click, btnAllAccounts.Click
            Dim drTemp As DataRow
            Dim drTempArray() As DataRow
            Dim dataset_FirstPage As New DataSet

@@ -71,9 +71,8 @@ Partial Friend Class frmPurgeHistory
                     Else
                         'Only search the DB if both values are completed.
                         lrstSubscribers = New DBSubscriber
-                        ' CInt raises an error on non-numeric text such as the default "All"; the
-                        ' error handler reports it and the exit block restores the form.
-                        llngPanelID = lrstSubscribers.FindPanelID(CInt(lstr), lstrAccount, "")
+                        ' No account id (0), so the panel is found by receiver group and account number.
+                        llngPanelID = lrstSubscribers.FindPanelID(0, lstr, lstrAccount)
                         If Not lrstSubscribers Is Nothing Then
                             lrstSubscribers = Nothing
                         End If

@@ -26,7 +26,7 @@ Friend Class frmReceiverGroups
 
         ' If the station returns Nothing, the grid keeps its previous data.
         If Not mrecReceiverGroups Is Nothing Then
-            tg_Receiver.DataSource = ConvertRecordsetToDataset(mrecReceiverGroups)
+            tg_Receiver.DataSource = ConvertRecordsetToDataset(mrecReceiverGroups).Tables(0)
             SetGridColumnWidth()
             tg_Receiver.Refresh()
 
@@ -35,14 +35,24 @@ Friend Class frmReceiverGroups
 	End Sub
 	
     Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As System.Data.DataSet
-        Dim da As System.Data.OleDb.OleDbDataAdapter
         Dim ds As DataSet
+        Dim I As Integer
 
-        da = New System.Data.OleDb.OleDbDataAdapter
         ds = New DataSet
-        ' The rows are copied into a DataSet table named CS_Receiver. The grid columns take the
-        ' recordset field names, which later code indexes as Receiver_Group and CS_Phone.
-        da.Fill(ds, rst, "CS_Receiver")
+        ' The rows are copied into a DataSet table named CS_Receiver, field by field (OleDb is not
+        ' there under Mono). The grid columns take the recordset field names, "Receiver Group" and
+        ' "Primary Phone Number", which later code indexes.
+        ds.Tables.Add("CS_Receiver")
+        For I = 0 To rst.Fields.Count - 1
+            ds.Tables(0).Columns.Add(rst.Fields(I).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(I).Value), GetType(String), rst.Fields(I).Value.GetType()))
+        Next I
+        Do While Not rst.EOF
+            ds.Tables(0).Rows.Add(ds.Tables(0).NewRow())
+            For I = 0 To rst.Fields.Count - 1
+                ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 1)(I) = rst.Fields(I).Value
+            Next I
+            rst.MoveNext()
+        Loop
 
         ConvertRecordsetToDataset = ds
     End Function
@@ -267,8 +277,8 @@ LocalError:
             ElseIf mEditMode = MODE_EDIT Then
                 ' This restores the saved values into whichever row is current now. That is only
                 ' correct if the current row has not changed since editing began.
-                tg_Receiver("Receiver_Group", tg_Receiver.CurrentRow.Index).Value = EditedMode.Receiver_Group
-                tg_Receiver("CS_Phone", tg_Receiver.CurrentRow.Index).Value = EditedMode.CS_Phone
+                tg_Receiver("Receiver Group", tg_Receiver.CurrentRow.Index).Value = EditedMode.Receiver_Group
+                tg_Receiver("Primary Phone Number", tg_Receiver.CurrentRow.Index).Value = EditedMode.CS_Phone
             End If
             Exit Sub
         Else
@@ -389,6 +399,15 @@ LocalError:
         Call SetEditMode(MODE_EDIT)
     End Sub
 
+    ' The current row is the selected mapping that Edit, Delete and the save work on; the new row has id 0.
+    Private Sub tg_Receiver_CurrentCellChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tg_Receiver.CurrentCellChanged
+        If tg_Receiver.CurrentRow Is Nothing Then Exit Sub
+        mSelectedReceiverGroupId = Val("" & tg_Receiver(0, tg_Receiver.CurrentRow.Index).Value)
+        mCurrentReceiverPhone.Receiver_CS_Phone_ID = mSelectedReceiverGroupId
+        mCurrentReceiverPhone.Receiver_Group = "" & tg_Receiver("Receiver Group", tg_Receiver.CurrentRow.Index).Value
+        mCurrentReceiverPhone.CS_Phone = "" & tg_Receiver("Primary Phone Number", tg_Receiver.CurrentRow.Index).Value
+    End Sub
+
     Private Sub tgReceiver_CS_phone_Fetch(ByRef row As Integer, ByRef Col As Short, ByRef Value As String)
         Exit Sub
     End Sub
@@ -409,8 +428,8 @@ LocalError:
 
         ' This id decides between insert and update later on. A value of 0 means a new row.
         mCurrentReceiverPhone.Receiver_CS_Phone_ID = mSelectedReceiverGroupId
-        mCurrentReceiverPhone.Receiver_Group = tg_Receiver("Receiver_Group", tg_Receiver.CurrentRow.Index).Value
-        mCurrentReceiverPhone.CS_Phone = tg_Receiver("CS_Phone", tg_Receiver.CurrentRow.Index).Value
+        mCurrentReceiverPhone.Receiver_Group = tg_Receiver("Receiver Group", tg_Receiver.CurrentRow.Index).Value
+        mCurrentReceiverPhone.CS_Phone = tg_Receiver("Primary Phone Number", tg_Receiver.CurrentRow.Index).Value
         MsgBox(I18N(89, "Validating Receiver Group: ") & mCurrentReceiverPhone.Receiver_Group & I18N(90, " and CS phone number: ") & mCurrentReceiverPhone.CS_Phone, MsgBoxStyle.Information, "ValidateAndUpdate")
         ' Validate the buffer data (the function does a save on success)
         If validateBuffer(mCurrentReceiverPhone) = 0 Then
@@ -461,7 +480,7 @@ LocalError:
 
         ' Next verify that we are not creating something that already exists
         If validateBuffer <> 0 Then
-            nResult = mDBStation.get_ReceiverGroupPhoneNumberInUse(nReceiverGroupID, sCS_Phone)
+            nResult = mDBStation.ReceiverGroupPhoneNumberInUse(nReceiverGroupID, sCS_Phone)
 
             ' -1 means the number is already in use. The message depends on whether this is a new
             ' row (id 0) or an existing one.

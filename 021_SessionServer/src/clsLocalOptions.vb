@@ -150,7 +150,7 @@ Option Explicit On
 	Public ReadOnly Property MaxAcctNumSize() As Short
 		Get
 			Dim ptDailup As New PTServerDNET.clsProducts
-			MaxAcctNumSize = ptDailup.MaxAccountSize
+			MaxAcctNumSize = ptDailup.get_MaxAccountSize()
 			'UPGRADE_NOTE: Object ptDailup may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 			ptDailup = Nothing
 		End Get

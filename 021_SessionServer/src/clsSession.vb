@@ -326,9 +326,7 @@ Imports SystemUtilityDNET
     ' same as local function.
     Public Function getOption(ByVal Key As String, ByVal optionName As String, Optional ByRef default_Renamed As String = "", Optional ByRef suffix As String = "") As Object
 
-        Dim sectionName As String
-
-        getOption = SessionMain.get_command_line_option(sectionName, Key, default_Renamed, suffix, Me)
+        getOption = SessionMain.get_command_line_option(Key, optionName, default_Renamed, suffix, Me)
 
 
     End Function

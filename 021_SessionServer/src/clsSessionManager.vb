@@ -36,7 +36,7 @@ Imports ADODB
             defBitmapPath = My.Application.Info.DirectoryPath & "\..\BITMAPS\"
             delimBitmapPath = "\"
 
-            vTemp = command_line_option(idxBitmapPath, KeyBitmapPath, defBitmapPath, delimBitmapPath, Nothing)
+            vTemp = get_command_line_option(idxBitmapPath, KeyBitmapPath, defBitmapPath, delimBitmapPath, Nothing)
             BitmapPath123 = CStr(vTemp)
             BitmapPath = BitmapPath123
         End Get

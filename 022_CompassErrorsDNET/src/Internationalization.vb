@@ -6,7 +6,7 @@ Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.Compatibility
 
-Module Internationalization
+Public Module Internationalization
    ''' <summary>
    ''' These are the type codes for Sprintf's nType and BuildFormat's nDataType; the code relies
    ''' only on their being distinct.
@@ -53,6 +53,15 @@ Module Internationalization
    ''' </summary>
    Public Const I18N_RERSOURCE_STRING As String = "_R"
    Public Const I18N_RERSOURCE_PREFIX As String = "R"
+
+   ''' <summary>
+   ''' Message ids that callers pass to I18N; each is looked up as "I18N_" &amp; its number, with the caller's English text as the fallback.
+   ''' </summary>
+   Public Enum I18N_MESSAGES
+      IDS_MSG_OPERATOR_ALREADY_EXIST = 1
+      IDS_MSG_2_0_ACD_COMM_CONN
+      IDS_MSG_CANNOT_DEOP_LAST_OPERATOR
+   End Enum
 
    '**********************************************************************************
    'external DLL used in GetLanguageString

@@ -2,7 +2,7 @@ using System;
 using System.Linq;
 using System.Text;
 using System.Runtime.InteropServices;
-using System.Data.OleDb;
+using System.Data.Odbc;
 using System.IO;
 
 namespace InstallationUtilDNET
@@ -10,8 +10,26 @@ namespace InstallationUtilDNET
     public class ClsUtilities
     {
 
-        [DllImport("kernel32.dll")]
-        private static extern int GetPrivateProfileString(string lpAppName, string lpKeyName, string lpDefault, StringBuilder lpReturnedString, int nSize, string lpFileName);
+        // kernel32's profile reader, in managed code: a file name without a folder is looked for in the Windows directory.
+        private static int GetPrivateProfileString(string lpAppName, string lpKeyName, string lpDefault, StringBuilder lpReturnedString, int nSize, string lpFileName)
+        {
+            string path = Path.Combine(Environment.GetEnvironmentVariable("windir") ?? "", lpFileName);
+            bool inSection = false;
+            string value = lpDefault;
+            foreach (string raw in File.Exists(path) ? File.ReadAllLines(path) : new string[0])
+            {
+                string line = raw.Trim();
+                if (line.StartsWith("["))
+                    inSection = string.Equals(line.Trim('[', ']'), lpAppName, StringComparison.OrdinalIgnoreCase);
+                else if (inSection && line.Contains("=") && string.Equals(line.Split('=')[0].Trim(), lpKeyName, StringComparison.OrdinalIgnoreCase))
+                {
+                    value = line.Substring(line.IndexOf('=') + 1).Trim();
+                    break;
+                }
+            }
+            lpReturnedString.Append(value.Length < nSize ? value : value.Substring(0, nSize - 1));
+            return lpReturnedString.Length;
+        }
         /// <summary>
         /// Returns 0 once every line has been attempted. Returns -1 if the path is unread, the
         /// script is missing, or the database cannot be opened. Failures of single statements never
@@ -46,12 +64,11 @@ namespace InstallationUtilDNET
                 }
                 
                 
-                // Both the database and the workgroup file are expected in the same install
-                // folder.
-                string connectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}\\FIXED2k.MDB;Jet OLEDB:System database={0}\\SYSTEM2k.MDA;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;User ID=DL_Application;Password=DB_PASSWORD_PLACEHOLDER", sInstalledPath);
-                OleDbConnection ole = new OleDbConnection(connectionString);
+                // The fixed database is reached through its ODBC data source.
+                string connectionString = "DSN=Fixed2k";
+                OdbcConnection ole = new OdbcConnection(connectionString);
                 ole.Open();
-                OleDbCommand cmd = new OleDbCommand();
+                OdbcCommand cmd = new OdbcCommand();
                 cmd.Connection = ole;
                 // The connection opens first, so a database error is reported before a missing
                 // script.

@@ -666,7 +666,7 @@ PROC_ERR:
 
         recpanel = New ADODB.Recordset
 
-        recpanel = sub1.get_PanelData(accountId)
+        recpanel = sub1.PanelData(accountId)
         If Not recpanel Is Nothing Then
             ret = populate_panel_structure(recpanel, pan, t2)
         End If
@@ -692,7 +692,7 @@ PROC_ERR:
 
         n_e2 = New DBPanelServerDNET.DBNonE2Data()
         recNonE2 = New ADODB.Recordset()
-        recNonE2 = n_e2.get_DBData(PanelID)
+        recNonE2 = n_e2.DBData(PanelID)
         ' The count is written as 0 when the panel has no feature rows, and the importer then
         ' reads no records.
         non_e2_length = 0
@@ -742,11 +742,11 @@ PROC_ERR:
         ' package unchanged.
         seg = New DBPanelServerDNET.DBe2Segment()
 
-        e2_new = seg.get_compressed_E2(PanelID, "e2_new")
-        e2_current = seg.get_compressed_E2(PanelID, "e2_current")
+        e2_new = seg.compressed_E2(PanelID, "e2_new")
+        e2_current = seg.compressed_E2(PanelID, "e2_current")
 
-        e2_upload = seg.get_compressed_E2(PanelID, "e2_upload")
-        e2_dos = seg.get_compressed_E2(PanelID, "e2_dos")
+        e2_upload = seg.compressed_E2(PanelID, "e2_upload")
+        e2_dos = seg.compressed_E2(PanelID, "e2_dos")
 
         seg = Nothing
 

@@ -32,7 +32,7 @@ Module PanelMain
     Public Const MIGRATE_PANELS As Short = 15
     Public Const RESTORE_DELETE As Short = 16
     Public Const PRINT_DATA As Short = 17
-    Public Const CONVERT As Short = 18
+    Public Const CONVERT_Renamed As Short = 18
     Public Const VIEW_CSID_IN_PANELS As Short = 19
     Public Const CHANGE_CSID_IN_PANELS As Short = 20
     Public Const EDIT_IMPORT_SUBSCRIBER As Short = 21

@@ -3240,7 +3240,7 @@ Saving_data:
             enc_return = create_compare_e2(rs, 1, "", "", Me.mE2_current, 0)
             If enc_return <> 0 Then
                 mPanelTypeRevId = saved_panel_type_rev_id
-                strResInfo = mobjCompassErrRes.get_Description(803)
+                strResInfo = mobjCompassErrRes.Description(803)
                 MsgBox(strResInfo, MsgBoxStyle.Critical)
                 GoTo Bye1
             End If

@@ -808,7 +808,7 @@ errHandler:
 
         On Error GoTo errHandler
         db_e2 = New DBPanelServerDNET.DBe2Segment
-        my_compressed_e2 = db_e2.get_compressed_E2(panel_id, e2_field)
+        my_compressed_e2 = db_e2.compressed_E2(panel_id, e2_field)
         'UPGRADE_WARNING: Couldn't resolve default property of object my_compressed_e2. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         If Utility.array_length(my_compressed_e2) = 0 Then
             error_return = -1

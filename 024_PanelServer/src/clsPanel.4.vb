@@ -210,7 +210,7 @@ Partial Public Class clsPanel
 		' belongs to, so the check at the top can detect a change.
 		If mRecPanelFeatures Is Nothing Then
 			mRecPanelFeatures = New ADODB.Recordset
-			mRecPanelFeatures = PT.get_panelFeatures(global_feature_debug)
+			mRecPanelFeatures = PT.panelFeatures(global_feature_debug)
 			If mRecPanelFeatures Is Nothing Then
 				create_compare_e2 = 2
 				Err.Raise(811)
@@ -539,7 +539,7 @@ get_e2Data_err:
 
         temp_data_segment = New DBPanelServerDNET.DBe2Segment
 
-        e2Data_exists = temp_data_segment.get_data_exists(panel_id, e2_field)
+        e2Data_exists = temp_data_segment.data_exists(panel_id, e2_field)
         temp_data_segment = Nothing
 
 e2Data_exists_exit:

@@ -305,7 +305,7 @@ Err_Renamed:
         ' mPanelTypeRevId is read here but not assigned in this method. The feature list comes
         ' from whatever revision it already holds.
         panelTypeObj = PT.get_PanelType(mPanelTypeRevId)
-        mRecPanelFeatures = panelTypeObj.get_panelFeatures(0)
+        mRecPanelFeatures = panelTypeObj.panelFeatures(0)
 
         x = New clsPanelValues
 

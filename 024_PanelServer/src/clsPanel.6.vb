@@ -248,7 +248,7 @@ Partial Public Class clsPanel
         Dim PT As New PTServerDNET.clsPanelType
         Dim objPanelTypeTmp1 As New PTServerDNET.clsPanelType
 
-        objPanelTypeTmp1 = PT.PanelType(lPanelTypeRevId)
+        objPanelTypeTmp1 = PT.get_PanelType(lPanelTypeRevId)
         GetPanelRevText = objPanelTypeTmp1.panel_name_rev_text
 
         If Not PT Is Nothing Then

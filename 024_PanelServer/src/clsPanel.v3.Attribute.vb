@@ -150,7 +150,7 @@ Partial Public Class clsPanel
 				' Panel features are fetched once per instance and reused for every decode.
 				If mRecPanelFeatures Is Nothing Then
 					mRecPanelFeatures = New ADODB.Recordset
-					mRecPanelFeatures = PT.get_panelFeatures(0)
+					mRecPanelFeatures = PT.panelFeatures(0)
 				End If
 				
 				
@@ -303,7 +303,7 @@ ErrHandler:
 		Dim Changed As Short
 		Dim searchString As String
 		
-		recFeatures = PT.get_panelFeatures(0)
+		recFeatures = PT.panelFeatures(0)
 		Dim recDisplayValues As New ADODB.Recordset
 		recDisplayValues = CorrectDisplay
 		
@@ -379,7 +379,7 @@ ErrHandler:
 		Dim objOperators As New DBPanelServerDNET.DBOperator
 		Dim searchString As String
 		Dim Changed As Short
-		recFeatures = PT.get_panelFeatures(0)
+		recFeatures = PT.panelFeatures(0)
 		Dim recDisplayValues As New ADODB.Recordset
 		recDisplayValues = CorrectDisplay
 		

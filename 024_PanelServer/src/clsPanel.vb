@@ -29,7 +29,7 @@ Partial Public Class clsPanel
     Private mtemp_currentE2 As E2Utility.clsE2
     Private mCompare_E2_Has_Error As Short 'Initialized to Zero when class_initialize called (more) or when program tries to decode
     'UPGRADE_WARNING: Event validationError may need to be declared with the WithEvents keyword in order to be handled. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
-    Public Event validationError()
+    Public Event validationError As validationErrorEventHandler
     Public PT As PTServerDNET.clsPanelType
     Private mRecPanelFeatures As ADODB.Recordset
     Private mRecSubscriber As ADODB.Recordset
@@ -46,7 +46,7 @@ Partial Public Class clsPanel
     'To capture messages to be shown to the user from server classes
     Private gServerMsgBox As String
 
-    Public Event NewDecode()
+    Public Event NewDecode As NewDecodeEventHandler
 
     Private strResInfo As String
 
@@ -170,7 +170,7 @@ PROC_ERR:
             Dim lclsHistory As New DBPanelServerDNET.DBHistory
 
             ' The dates are passed on in the same order, date_to first.
-            rstOriginal = lclsHistory.get_HistoryRec(panel_id, date_to, date_from)
+            rstOriginal = lclsHistory.HistoryRec(panel_id, date_to, date_from)
 
             ' When no history recordset comes back, Nothing is returned instead of a translated
             ' one.
@@ -190,7 +190,7 @@ PROC_ERR:
             Dim rstDates As New ADODB.Recordset
             Dim lclsHistory As New DBPanelServerDNET.DBHistory
 
-            rstDates = lclsHistory.get_Headings(panel_id)
+            rstDates = lclsHistory.Headings(panel_id)
             HistoryDates = rstDates
 
             lclsHistory = Nothing
@@ -247,7 +247,7 @@ ReadErr:
             'Think this is only needed when first used
             If PT Is Nothing Then
                 PT = New PTServerDNET.clsPanelType
-                mRecPanelFeatures = PT.get_panelFeatures(0)
+                mRecPanelFeatures = PT.panelFeatures(0)
             End If
 
             ' mE2_current must be set before this property is read.
@@ -272,7 +272,7 @@ ReadErr:
             If mRecGUINonE2Values Is Nothing Then
                 MobjNonE2 = New clsPanelNonE2
                 MobjNonE2.Parent = Me
-                mRecGUINonE2Values = MobjNonE2.decode(PT)
+                mRecGUINonE2Values = MobjNonE2.recValues(PT)
             End If
             NonE2PanelValues = mRecGUINonE2Values
         End Get
@@ -295,7 +295,7 @@ ReadErr:
             If MCorrectDisplay Is Nothing Then
                 MCorrectDisplay = New ADODB.Recordset
                 lobjCorrectDisplay = New E2Utility.clsCorrectDisplay
-                MCorrectDisplay = lobjCorrectDisplay.Get_All(PT.get_panelFeatures(0))
+                MCorrectDisplay = lobjCorrectDisplay.All(PT.panelFeatures(0))
                 lobjCorrectDisplay = Nothing
             End If
             'return the correct display recordset
@@ -326,7 +326,7 @@ PropErr:
         Dim panel_info As ADODB.Recordset
         Dim E As Short
 
-        panel_info = PT.get_panelFeatures(0)
+        panel_info = PT.panelFeatures(0)
 
         If Not mE2_current Is Nothing Then
             E = mE2_current.Validate(gfid, panel_info, newValue)

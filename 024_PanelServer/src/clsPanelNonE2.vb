@@ -190,7 +190,7 @@ ErrHandler:
         Dim recR As New ADODB.Recordset
         Dim DBNonE2 As New DBNonE2Data
 
-        recR = DBNonE2.get_DBData(panel_id)
+        recR = DBNonE2.DBData(panel_id)
         DBNonE2 = Nothing
 
         Get_DBNonE2PanelValues = recR

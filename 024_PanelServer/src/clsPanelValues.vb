@@ -50,7 +50,7 @@ ErrorHandler:
     ' -------------------------------------------------------------------------------------------------------------------------------
     ' Fast get value
     ' -------------------------------------------------------------------------------------------------------------------------------
-    Public Function GetValueFast(ByVal recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByRef Value) As Object
+    Public Function GetValueFast(ByVal recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByRef Value As Object) As Object
         Dim value_fld As ADODB.Field
 
         GetValueFast = False
@@ -75,7 +75,7 @@ ErrorHandler:
     ' -------------------------------------------------------------------------------------------------------------------------------
     ' get value
     ' -------------------------------------------------------------------------------------------------------------------------------
-    Public Function GetValue(ByVal recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByRef Value) As Object
+    Public Function GetValue(ByVal recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByRef Value As Object) As Object
         Dim searchstr As String
         Dim bm
 
@@ -116,7 +116,7 @@ ErrorHandler:
     ' -------------------------------------------------------------------------------------------------------------------------------
     ' fast let value
     ' -------------------------------------------------------------------------------------------------------------------------------
-    Public Function LetValueFast(ByRef recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByVal Value) As Object
+    Public Function LetValueFast(ByRef recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByVal Value As Object) As Object
         Dim value_fld As ADODB.Field
 
         LetValueFast = False
@@ -137,7 +137,7 @@ ErrorHandler:
     ' -------------------------------------------------------------------------------------------------------------------------------
     ' Let value
     ' -------------------------------------------------------------------------------------------------------------------------------
-    Public Function LetValue(ByRef recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByVal Value) As Object
+    Public Function LetValue(ByRef recPanelvalues As ADODB.Recordset, ByVal gfid As Integer, ByVal repeat As Short, ByVal Value As Object) As Object
         Dim searchstr As String
         Dim bm
 

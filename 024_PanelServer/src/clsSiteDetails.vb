@@ -57,7 +57,7 @@ Imports System.Runtime.InteropServices
                 If mobjDBSiteDetails Is Nothing Then
                     mobjDBSiteDetails = New DBSiteDetails
                 End If
-                mpanel_type_rev_id = mobjDBSiteDetails.get_Panel_Type_rev_id(mAMSiteID)
+                mpanel_type_rev_id = mobjDBSiteDetails.Panel_Type_rev_id(mAMSiteID)
             End If
             PanelTypeRevID = mpanel_type_rev_id
         End Get
@@ -252,7 +252,7 @@ Err_ExportFile:
                         Dim strMsg As String
                         Dim selVal_1 As Short
 
-                        mpanel_type_rev_id = mobjDBSiteDetails.get_Panel_Type_rev_id(mAMSiteID)
+                        mpanel_type_rev_id = mobjDBSiteDetails.Panel_Type_rev_id(mAMSiteID)
 
                         ' IN 96251 start. Make sure that if same panel type, account will be updated
                         If mpanel_type_rev_id <> lngPanelTypeRevId Then

@@ -1135,7 +1135,10 @@ Errhand:
     End Function
 
     Public Function Copy(ByVal accountId As Integer, Optional ByVal From_Receiver_Group As String = "", Optional ByVal From_account_number As String = "") As Short
-
+        If mobjDBSubscriber Is Nothing Then
+            mobjDBSubscriber = New DBPanelServerDNET.DBSubscriber
+        End If
+        Copy = mobjDBSubscriber.Copy(accountId, mAccountId)
     End Function
     Private mCurrentSession As Object
 
@@ -1537,8 +1540,8 @@ ErrSection:
             Dim clsPanelTypeChanged As New PTServerDNET.clsPanelType
 
 
-            clsPanelTypeOrig = clsPanelTypeHist.PanelType(mpanel_type_rev_id)
-            clsPanelTypeChanged = clsPanelTypePrev.PanelType(new_panel_type_rev_id)
+            clsPanelTypeOrig = clsPanelTypeHist.get_PanelType(mpanel_type_rev_id)
+            clsPanelTypeChanged = clsPanelTypePrev.get_PanelType(new_panel_type_rev_id)
 
             old_panel_name_id = clsPanelTypeOrig.panel_name_id
             old_panel_rev = clsPanelTypeOrig.panel_rev
@@ -2030,7 +2033,7 @@ ErrTrapExit:
         clsPanelTypeNew = New PTServerDNET.clsPanelType
         PanelTypeNew = New PTServerDNET.clsPanelType
 
-        PanelTypeNew = clsPanelTypeNew.PanelType(lPanelTypeRevId)
+        PanelTypeNew = clsPanelTypeNew.get_PanelType(lPanelTypeRevId)
         lCompanyId = PanelTypeNew.CompanyID
 
         If Not clsPanelTypeNew Is Nothing Then
@@ -2060,7 +2063,7 @@ Errhand:
         clsPanelTypeNew = New PTServerDNET.clsPanelType
         PanelTypeNew = New PTServerDNET.clsPanelType
 
-        PanelTypeNew = clsPanelTypeNew.PanelType(lPanelTypeRevId)
+        PanelTypeNew = clsPanelTypeNew.get_PanelType(lPanelTypeRevId)
         lPanelTypeId = PanelTypeNew.panel_name_id
 
         If Not clsPanelTypeNew Is Nothing Then
@@ -2090,7 +2093,7 @@ Errhand:
         clsPanelType = New PTServerDNET.clsPanelType
         PanelType = New PTServerDNET.clsPanelType
 
-        PanelType = clsPanelType.PanelType(lPanelTypeRevId)
+        PanelType = clsPanelType.get_PanelType(lPanelTypeRevId)
         PanelRevText = PanelType.panel_name_rev_text
 
         If Not clsPanelType Is Nothing Then
@@ -2545,12 +2548,12 @@ ErrSection:
     End Function
 
     Private Sub WritePTRID(ByVal NEWPTRID As Long)
-        Dim objInifile As SystemUtility.clsIniFile
+        Dim objInifile As SystemUtilityDNET.clsIniFile
         Dim strAPPath As String
         Dim fs As Object
         Dim af As System.IO.StreamWriter
 
-        objInifile = New SystemUtility.clsIniFile
+        objInifile = New SystemUtilityDNET.clsIniFile
         ' Any earlier file is removed first, so the file holds only this id.
         strAPPath = objInifile.ini_get("Programs", "exepath", "c:\compass\exe")
         strAPPath = strAPPath & "\migrate.txt"
@@ -2574,11 +2577,11 @@ ErrSection:
 
     Private Sub Deletefile()
 
-        Dim objInifile As SystemUtility.clsIniFile
+        Dim objInifile As SystemUtilityDNET.clsIniFile
         Dim strAPPath As String
         Dim fs As Object
 
-        objInifile = New SystemUtility.clsIniFile
+        objInifile = New SystemUtilityDNET.clsIniFile
         strAPPath = objInifile.ini_get("Programs", "exepath", "c:\compass\exe")
         strAPPath = strAPPath & "\migrate.txt"
 

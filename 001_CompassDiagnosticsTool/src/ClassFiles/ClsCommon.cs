@@ -300,7 +300,7 @@ namespace CompassDiagnosticsTool.ClassFiles
         /// ToolMainDirPath. Clearing the working directory therefore leaves any archive already
         /// written in place.
         /// </summary>
-        static string m_strZIPOutDir = Path.GetTempPath() + "COMPASS_LOG\\";
+        static string m_strZIPOutDir = Path.GetTempPath() + "COMPASS_LOG" + Path.DirectorySeparatorChar;
 
         /// <summary>
         /// Returns the absolute path where the files will be Zipped

@@ -1,0 +1,22 @@
+-- One operator ADMIN/ADMIN (plain passwords: secattrib.uinfo = 0) with every security option granted (-1 = true),
+-- this station and the corporate one, and one customer with its panel so that the jobs have something to work on.
+INSERT INTO users (User_ID, name, password, group_id, User_type_id) VALUES (1, 'ADMIN', 'ADMIN', NULL, 1);
+INSERT INTO user_security_options (User_ID, Global_Option_Id, Value) SELECT 1, Global_Options_Id, '-1' FROM fixed2k.Global_Security_Options;
+INSERT INTO secattrib VALUES (0);
+INSERT INTO station (Station_ID, Name, e2_file, Security_Level, User_field1_caption, User_field2_caption, CSID,
+  Write_CSID_on_Download, allow_unattended_modes) VALUES (1, 'STATION1', 'e20001.mdb', 0, 'User Field 1', 'User Field 2', '00000000', 0, 3);
+-- The corporate row as 013 DBStation.AddNewStation inserts it.
+INSERT INTO station (Station_ID,Name,e2_file,Security_Level,User_field1_caption,User_field2_caption,CSID,CSID2,CSID3,CSID4,CSID5,
+  CSID6,CSID7,long_dist_access,long_dist_carrier,Write_CSID_on_Download,allow_unattended_modes,upsize_ts) VALUES
+  (2,'Default','e20001.mdb',0,'user_field_1','user_field_2','FFFFFFFF','28C41A19','564B046E','C452B1F7','B7F1F328',NULL,NULL,NULL,811,0,NULL,NULL);
+INSERT INTO Class (Class_ID, Class_text) VALUES (1, 'None');
+INSERT INTO Global_Feature VALUES ('1', '0'), ('2', '0'), ('3', '0'), ('4', '0'), ('5', '0'), ('7', '0'), ('8', '0'), ('9', '0');
+INSERT INTO Receiver_CS_Phones (Receiver_Group, CS_Phone) VALUES ('A01001', '5550000');
+INSERT INTO Import_sources (Import_Source_ID, Description, Default_file_extension, File_type, Delimiters, CR_between_records,
+  Default_receiver_group, Allow_Override_receiver_group) VALUES (1, 'Comma delimited', 'csv', 0, ',', 1, 'A01001', 0);
+INSERT INTO Import_sources_Fields VALUES (1, 1, 6, 1), (1, 2, 10, 2), (1, 3, 30, 3);
+INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload) VALUES (1, 10, 'e20001.mdb', '5551234', 0);
+INSERT INTO panel_e2 (panel_id) VALUES (1);
+INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
+  first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
+  VALUES (1, 1, 'A01001', '1234', 1, '', 'Smith', 'John', '12345', 1, '2026-01-01', '2026-01-01', 0, 0);

@@ -1,0 +1,32 @@
+-- The plainest product rows: two active companies (one the child of the other) and an inactive one, two panel
+-- names with three revisions, their features, choices and words, CID codes, a release and the security options.
+INSERT INTO Companies VALUES (1, 'Company One', NULL, -1, 0), (2, 'Company Two', 1, -1, 0), (5, 'Company Five', NULL, 0, 0);
+INSERT INTO Releases VALUES ('2.0', '2026-01-01', '1', 'Generic');
+INSERT INTO panel_names VALUES (1, 'Panel One', 1, 1, 'Panel1.exe', 512, NULL, 256),
+  (2, 'Panel Two', 2, 2, 'Panel2.exe', 1024, NULL, 256);
+INSERT INTO Panel_type_revision VALUES (10, 1, NULL, 1, 0, 'Panel One Rev 1', 1, NULL, NULL, 0),
+  (11, 1, 10, 2, 0, 'Panel One Rev 2', 1, NULL, NULL, 0), (20, 2, NULL, 1, 0, 'Panel Two Rev 1', 2, NULL, NULL, 1);
+INSERT INTO [Global] (Global_Feature_ID, Description, English, Global_group_ID, hide_history) VALUES
+  (875, 'Account Number', 'Account Number', 1, 0), (605, 'Phone Number', 'Phone Number', 1, 0),
+  (100, 'Zone 1 Description', 'Zone 1 Description', 2, 0), (392, 'Panel Family', 'Panel Family', 3, -1);
+INSERT INTO Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, Display_index, Global_group_ID, vb_start,
+  vb_type_length, vb_structure, e2_byte_start, e2_nibble_length, e2_nibble_mask, e2_nibble_reverse, e2_nibble_binary,
+  e2_nibble_upper, e2_bit_start, e2_bit_length, value_min, value_max, value_invalid, conversion_space, repeat_count,
+  nibble_offset, bit_offset, default_value, decode_routine_id) VALUES
+  (10, 875, 1, 1, 1, 0, 4, 0, 1, 4, 15, 0, 0, 1, 0, 0, 0, 15, 15, 0, 1, 0, 0, '0000', 1),
+  (10, 100, 2, 2, 2, 4, 16, 0, 9, 0, 0, 0, 0, 0, 0, 0, 0, 255, 255, 0, 1, 0, 0, '', 1),
+  (11, 100, 2, 2, 2, 4, 16, 0, 9, 0, 0, 0, 0, 0, 0, 0, 0, 255, 255, 0, 1, 0, 0, 'ZONE 1', 1),
+  (20, 875, 1, 1, 1, 0, 6, 0, 1, 6, 15, 0, 0, 1, 0, 0, 0, 15, 15, 0, 1, 0, 0, '000000', 1);
+INSERT INTO non_e2_panel_features VALUES (10, 605, ''), (20, 605, '');
+INSERT INTO Feature_choices VALUES (1, 392, 1, NULL, NULL, '10;11'), (2, 392, 2, NULL, NULL, '20');
+INSERT INTO words VALUES (1, 'FRONT', 1, 1, 1), (1, 'BACK', 2, 2, 2), (1, 'DOOR', 3, 3, 3), (2, 'FRONT', 1, 1, 1),
+  (47, 'FRONT', 1, 1, 1), (53, 'FRONT', 1, 1, 1);
+INSERT INTO CID_Codes VALUES ('110', 'Fire', 'Fire'), ('120', 'Panic', 'Panic'), ('130', 'Burglary', 'Burglary');
+INSERT INTO StateData VALUES (10, 14, 0), (20, 51, 1);
+INSERT INTO Decode_Routines VALUES (1, 'None');
+INSERT INTO Comm_Product_Specs VALUES (10, 3, '0'), (20, 3, '1');
+INSERT INTO Preferences VALUES (1, 'Customer list order', '0');
+INSERT INTO UI_Features VALUES (31, 10, 4), (31, 11, 4), (31, 20, 6), (40001, 10, 0), (40001, 11, 0), (40001, 20, 1);
+-- Option ids as 005 ImportExportOperator maps them to slots: 1-11, then 13 on (12 is not used).
+INSERT INTO Global_Security_Options (Global_Options_Id, Description, [Default])
+  SELECT seq, CONCAT('Security option ', seq), 0 FROM seq_1_to_29 WHERE seq <> 12;

@@ -1,0 +1,9 @@
+-- Functions that the given SQL calls and MariaDB lacks (SQL Server and Jet names); loaded into every database.
+DELIMITER //
+CREATE FUNCTION GETDATE() RETURNS datetime NOT DETERMINISTIC RETURN NOW() //
+CREATE FUNCTION LEN(s text) RETURNS int DETERMINISTIC RETURN CHAR_LENGTH(RTRIM(s)) //
+CREATE FUNCTION IIF(c int, a text, b text) RETURNS text DETERMINISTIC RETURN IF(c, a, b) //
+CREATE FUNCTION CSTR(a text) RETURNS text DETERMINISTIC RETURN a //
+CREATE FUNCTION SERVERPROPERTY(p varchar(128)) RETURNS varchar(128) DETERMINISTIC
+  RETURN IF(p = 'edition', CONCAT('MariaDB ', VERSION()), NULL) //
+DELIMITER ;

@@ -1,0 +1,126 @@
+#!/bin/bash
+# Sets up what the program and the tests need on this machine: MariaDB (the SQL Server / Access stand-in)
+# from the checkout's own data folder, the ODBC DSNs, the registry values and INI files, and the install layout.
+# Source it: `. scripts/env.sh`. Safe to run again; `COMPASS_DB_RESET=1 . scripts/env.sh` reloads the databases from db/.
+ROOT="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
+export COMPASS_ROOT="$ROOT"
+DATA="$ROOT/.data"
+SOCK="$DATA/mysqld.sock"
+export MONO_IOMAP=all
+export ODBCSYSINI="$DATA/odbc"
+export ODBCINI="$ODBCSYSINI/odbc.ini"
+mkdir -p "$DATA" "$ODBCSYSINI"
+
+# MariaDB on 127.0.0.1 only, square-bracket names, case-insensitive table names.
+if ! mariadb-admin --socket="$SOCK" -uroot ping >/dev/null 2>&1; then
+  if [ ! -d "$DATA/mysql/mysql" ]; then
+    mariadb-install-db --no-defaults --datadir="$DATA/mysql" --user=root --auth-root-authentication-method=normal >"$DATA/install-db.log" 2>&1
+  fi
+  mariadbd --no-defaults --datadir="$DATA/mysql" --socket="$SOCK" --bind-address=127.0.0.1 --port=3306 \
+    --user=root --sql-mode=MSSQL --lower-case-table-names=1 --log-error="$DATA/mysqld.err" \
+    --pid-file="$DATA/mysqld.pid" --skip-log-bin >/dev/null 2>&1 &
+  for i in $(seq 1 60); do mariadb-admin --socket="$SOCK" -uroot ping >/dev/null 2>&1 && break; sleep 0.5; done
+fi
+export COMPASS_SQL="mariadb --socket=$SOCK -uroot"
+
+# ODBC driver and DSNs: each DSN name that the code uses points at a MariaDB database.
+# The SQL Server driver names that 008 ODBCUtil.ReadConnectionString builds DRIVER= strings with point at it too.
+for drv in "MariaDB" "SQL Server" "ODBC Driver 11 for SQL Server" "ODBC Driver 13 for SQL Server"; do
+  printf '[%s]\nDriver=%s\nThreading=0\n\n' "$drv" "$(ls /usr/lib/*/odbc/libmaodbc.so 2>/dev/null | head -1)"
+done >"$ODBCSYSINI/odbcinst.ini"
+: >"$ODBCINI"
+for pair in SQLCompass:compass Download:compass Main:compass History:compass Fixed2k:fixed2k E20001:e20001; do
+  dsn=${pair%%:*}; db=${pair#*:}
+  printf '[%s]\nDriver=MariaDB\nSERVER=127.0.0.1\nPORT=3306\nDATABASE=%s\nUSER=sa\nPASSWORD=\nOPTION=3\n\n' "$dsn" "$db" >>"$ODBCINI"
+done
+
+# Schema and seed (db/*.sql), loaded when the databases are missing or COMPASS_DB_RESET=1 (one loader at a time).
+(
+  flock 9
+  if [ "${COMPASS_DB_RESET:-0}" = 1 ] || [ ! -f "$DATA/db.loaded" ] || ! $COMPASS_SQL -e "USE compass" 2>/dev/null; then
+    rm -f "$DATA/db.loaded"
+    $COMPASS_SQL -e "DROP DATABASE IF EXISTS compass; DROP DATABASE IF EXISTS fixed2k; DROP DATABASE IF EXISTS e20001;
+      DROP DATABASE IF EXISTS dbo; DROP VIEW IF EXISTS sys.objects;
+      DROP USER IF EXISTS ''@'localhost'; DROP USER IF EXISTS ''@'$(hostname)';
+      CREATE USER IF NOT EXISTS 'sa'@'127.0.0.1' IDENTIFIED BY ''; CREATE USER IF NOT EXISTS 'sa'@'localhost' IDENTIFIED BY '';
+      GRANT ALL ON *.* TO 'sa'@'127.0.0.1' WITH GRANT OPTION; GRANT ALL ON *.* TO 'sa'@'localhost' WITH GRANT OPTION;
+      CREATE DATABASE fixed2k; CREATE DATABASE compass; CREATE DATABASE e20001; CREATE DATABASE dbo"
+    ok=1
+    for f in fixed2k compass e20001 compass_views fixed2k_seed compass_seed; do
+      db=${f%%_*}
+      case $f in *_*) cat "$ROOT/db/$f.sql";; *) cat "$ROOT/db/routines.sql" "$ROOT/db/$f.sql";; esac |
+        $COMPASS_SQL $db || { ok=0; echo "env.sh: db/$f.sql failed" >&2; }
+    done
+    [ $ok = 1 ] && touch "$DATA/db.loaded"
+  fi
+) 9>"$DATA/db.lock"
+
+# Install layout: out/exe is the exe folder (the build output); Storage, LanguageFiles (from 028's build), bitmaps,
+# help, ... sit beside it. Files under install/ are copied there when missing or older than install/ (@INSTALL@ in
+# text files becomes the install folder).
+INST="$ROOT/out"
+export COMPASS_INSTALL="$INST"
+mkdir -p "$INST"/{exe,Storage,LanguageFiles,bitmaps,help,Database,cache,Log,Dll32,Windows,Compass20/Database,Compass20/Log,Compass20/BackUp}
+(cd "$ROOT/install" && find . -type f) | while IFS= read -r f; do
+  src="$ROOT/install/$f"; dst="$INST/$f"
+  if [ ! -f "$dst" ] || [ "$src" -nt "$dst" ]; then
+    case "$f" in *.ini|*.txt|*.xml) sed "s|@INSTALL@|$INST|g" "$src" >"$dst";; *) cp "$src" "$dst";; esac
+  fi
+done
+# Upper-case folder names that paths in the code use (IOMAP folds backslashes, not case): ..\DLL, <InstalledPath>\EXE, \DLL32.
+for l in EXE:exe DLL:exe DLL32:Dll32; do [ -e "$INST/${l%%:*}" ] || ln -s "${l#*:}" "$INST/${l%%:*}"; done
+export windir="$INST/Windows"
+case ":$PATH:" in *":$INST/exe:"*) ;; *) export PATH="$INST/exe:$PATH";; esac
+export CHILD_PROGRAM_LOG="$DATA/ChildProgram.log"
+export PRINT_TO_FILE="$DATA/printout"
+
+# Registry (HKLM) values the code reads: Mono keeps them as files under $MONO_REGISTRY_PATH (one folder per key,
+# lower-cased path, values.xml). Value names are case-sensitive there, so both spellings the code uses are written.
+export MONO_REGISTRY_PATH="$DATA/registry"
+regkey() { # regkey 'KEY\PATH' name value [name value ...]
+  local dir="$MONO_REGISTRY_PATH/LocalMachine/$(printf '%s' "$1" | tr '\\' '/' | tr 'A-Z' 'a-z')"; shift
+  mkdir -p "$dir"
+  { echo "<values>"
+    while [ $# -ge 2 ]; do printf '<value name="%s"\ntype="string">%s</value>\n' "$1" "$2"; shift 2; done
+    echo "</values>"; } >"$dir/values.xml"
+}
+CN_MAIN="DSN=SQLCompass;UID=sa;PWD=;"
+CN_FIXED="DSN=Fixed2k;UID=sa;PWD=;"
+regkey 'SOFTWARE\Honeywell\Installation_Compass' Path "$INST/" InstallationType Server
+regkey 'SOFTWARE\Honeywell\COMPASS' Hybrid 0
+regkey 'SOFTWARE\Honeywell\COMPASS\Shell' DBProvider 1 DownloadMDBPath "$INST/Database/" FixedMDBPath "$INST/exe/" \
+  FIxedMDBPath "$INST/exe/" LogoutOption 1 ImportSourcePath "$INST/Storage/" BitmapPath "$INST/bitmaps/"
+for k in COMPASS COMPASSBackup; do
+  regkey "SOFTWARE\\Honeywell\\$k\\ConnectionString" FixedOS "$CN_FIXED" PanelSuppOS "$CN_FIXED" DownloadOS "$CN_MAIN" \
+    DOWNLOADOS "$CN_MAIN" HistoryOS "$CN_MAIN" HISTORYOS "$CN_MAIN" E20001OS "$CN_MAIN"
+  regkey "SOFTWARE\\Honeywell\\$k\\Log" LogPath "$INST/Log"
+  regkey "SOFTWARE\\Honeywell\\$k\\Traces" ShowWindow 0
+done
+regkey 'SOFTWARE\Honeywell\COMPASS\ConnectionStringForScript' FixedOS "$CN_FIXED" DownloadOS "$CN_MAIN"
+regkey 'SOFTWARE\Honeywell\COMPASS\Internationalization' LanguageID 9
+for pair in SQLCompass:compass Download:compass Main:compass History:compass Fixed2k:fixed2k E20001:e20001; do
+  regkey "SOFTWARE\\ODBC\\ODBC.INI\\${pair%%:*}" Server 127.0.0.1 Database "${pair#*:}"
+done
+regkey 'SOFTWARE\Microsoft\Shared Tools\MSINFO' PATH "$INST/exe/msinfo32.exe"
+regkey 'HARDWARE\DESCRIPTION\System\CentralProcessor\0' Identifier "Intel64 Family 6 Model 85 Stepping 7"
+regkey 'SYSTEM\CurrentControlSet\Control\Session Manager\Environment' PROCESSOR_ARCHITECTURE AMD64
+
+# odbc.txt (the encrypted ODBC connection string that 008 ODBCUtil reads from <Path>Compass20\Database), written
+# through the built ODBCUtil/EncryptDecrypt when it is missing; needs the build and Mono's csharp.
+ODBC_TXT="$INST/Compass20/Database/odbc.txt"
+if [ ! -s "$ODBC_TXT" ] && [ -f "$INST/exe/EncryptDecrypt.dll" ] && command -v csharp >/dev/null; then
+  if [ -f "$INST/exe/ODBCUtil.dll" ]; then
+    code="new ODBCUtil.ODBCUtil().WriteConnection(\"$INST/Compass20/Database\", \"$CN_MAIN\");"
+    refs="-r:$INST/exe/ODBCUtil.dll -r:$INST/exe/EncryptDecrypt.dll"
+  else
+    code="System.IO.File.WriteAllText(\"$ODBC_TXT\", EncryptDecrypt.EncryptDecryptEngine.Encrypt(\"$CN_MAIN\", true));"
+    refs="-r:$INST/exe/EncryptDecrypt.dll"
+  fi
+  (cd "$INST/exe" && csharp $refs -e "$code" >"$DATA/odbctxt.log" 2>&1) || echo "env.sh: writing odbc.txt failed, see $DATA/odbctxt.log" >&2
+fi
+
+# Child-program stand-ins under the names the code starts (stubs/ChildProgram/install.sh), after the build.
+if [ -f "$INST/exe/ChildProgram.exe" ] && { [ ! -f "$DATA/childprogram.done" ] ||
+   [ -n "$(find "$INST/exe/ChildProgram.exe" "$ROOT"/db/*.sql -newer "$DATA/childprogram.done" 2>/dev/null)" ]; }; then
+  sh "$ROOT/stubs/ChildProgram/install.sh" && touch "$DATA/childprogram.done"
+fi

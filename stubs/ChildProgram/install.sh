@@ -1,0 +1,36 @@
+#!/bin/sh
+# Places the ChildProgram stand-in (built to out/exe/ChildProgram.exe) in the install layout under each name
+# that the code starts and the tree does not build; a program of that name (any case) that the tree builds
+# keeps its place. Also places the names that per-panel product rows give (the .exe names in db/*.sql) and
+# the programs other parts start by name from PATH. Run after the build: sh stubs/ChildProgram/install.sh
+ROOT=$(cd "$(dirname "$0")/../.." && pwd)
+OUT="$ROOT/out"
+STUB="$OUT/exe/ChildProgram.exe"
+[ -f "$STUB" ] || { echo "install.sh: build stubs/ChildProgram first" >&2; exit 1; }
+
+place() { # place FOLDER NAME...
+  dir="$OUT/$1"; shift
+  mkdir -p "$dir"
+  for name in "$@"; do
+    built=""
+    for have in $(ls "$dir" | grep -ixF "$name"); do
+      if grep -qa ChildProgram "$dir/$have"; then rm -f "$dir/$have"; else built=1; fi
+    done
+    [ -n "$built" ] || cp "$STUB" "$dir/$name"
+  done
+}
+
+# The exe folder ([Programs] exepath): 012 frmMDI.10/.12/.7, frmPassword, global_Renamed.4, Frmmdi.11,
+# Subscribers, frmcustomer.frm/.9, Frmcustomer.7, frmTemplates.3, FrmCustomerSL; 016 frmCustomer.4; 007 and
+# 012 ODBC20; 004 msinfo32; from PATH: 025 regsvr32/regtlib, 001 explorer. INI entries [EventViewer]
+# exepath/LogViewerExe/ComServerExe, [SchedulerUI] AppFilePath, [Viewer] exepath, [PanelSupported]
+# FBII16BitApp/NORVIBEX16BitApp name some of these programs.
+place exe modemsetup.exe ExportPanelUsage.exe CompassDiagnostics.exe FUtility.exe KillCompassApps.exe \
+  convert.exe View.exe Schedule.exe CLIENT.exe Client_16.exe comm_16.exe comsrvr.exe HoldDB.exe \
+  CommServer.exe EventViewer.exe LogViewer.exe SchedulerUI.exe AppLauncher.exe PanelEeEditor.exe \
+  F200.exe ODBC20.exe msinfo32.exe regsvr32.exe regtlib.exe explorer.exe
+# <InstalledPath>\Dll32: 012 frmMDI.14.
+place Dll32 SMSBroadcast.exe EvdarioJobReader.exe
+# Per-panel programs and schedulers named in the product rows.
+names=$(cat "$ROOT"/db/*.sql 2>/dev/null | grep -oiE "'[A-Za-z0-9_~.-]+\.exe'" | tr -d "'" | sort -uf)
+[ -n "$names" ] && place exe $names

@@ -1,0 +1,42 @@
+Imports Xunit
+
+' Operators as 019's frmOperators handles them, with the seeded master ADMIN / ADMIN as the session operator.
+Public Class OperatorTests
+
+    <Fact> Public Sub Validate_ChecksNameAndPassword()
+        Dim op As New CompassStationServer.clsOperator
+        Assert.True(op.Validate("admin", "Admin"))
+        Assert.False(op.Validate("ADMIN", "WRONG"))
+        Assert.False(op.Validate("NOSUCHOPERATOR", "ADMIN"))
+    End Sub
+
+    <Fact> Public Sub AddEditExportImport_RoundTrip()
+        Dim mgr As New SessionServer.clsSessionManager
+        Dim sess = mgr.Login(SessionManagerTests.Request(mgr, "ADMIN", "ADMIN"))
+        Dim name = "OP" & (DateTime.Now.Ticks Mod 100000000).ToString()
+
+        Dim op As New CompassStationServer.clsOperator
+        op.AddNew(sess.Operator_Renamed)
+        op.Name = name
+        op.password = "PW1"
+        op.user_Type = "1"
+        op.ApplyEdit()
+        Assert.True(op.IsEditValid)
+        Assert.True(op.Validate(name, "PW1"))
+
+        op.BeginEdit(sess.Operator_Renamed)
+        op.password = "PW2"
+        op.ApplyEdit()
+        Assert.True(op.Validate(name, "PW2"))
+
+        Dim record = op.ExportFile(op.id)
+        Assert.NotNull(record)
+        op.BeginEdit(sess.Operator_Renamed)
+        op.Delete()
+        Assert.False(op.Validate(name, "PW2"))
+
+        Dim newId = New CompassStationServer.clsOperator().ImportFile(sess, record)
+        Assert.True(newId > 0)
+        Assert.True(op.Validate(name, "PW2"))
+    End Sub
+End Class

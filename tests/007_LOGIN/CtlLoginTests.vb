@@ -1,0 +1,52 @@
+Imports Xunit
+
+' ctlLogin as 012's frmpassword drives it: the dialog, the silent login and the login history row.
+Public Class CtlLoginTests
+
+    Private Shared Function HistoryRows() As Integer
+        Using cn As New System.Data.Odbc.OdbcConnection("DSN=SQLCompass;UID=sa;PWD=;")
+            cn.Open()
+            Return CInt(New System.Data.Odbc.OdbcCommand("SELECT COUNT(*) FROM User_Login_Info WHERE User_ID = 1", cn).ExecuteScalar())
+        End Using
+    End Function
+
+    <Fact> Public Sub Dialog_GoodLoginGivesTheSessionAndWritesHistory()
+        Dim before = HistoryRows()
+        Dim ctl As New LOGIN.ctlLogin
+        ctl.Commandline = ""
+        Using driver As New DialogDriver(New String() {"ADMIN", "ADMIN"})
+            Dim sess = ctl.newSession(Nothing)
+            Assert.NotNull(sess)
+            Assert.Equal("ADMIN", sess.OperatorName)
+        End Using
+        Assert.Equal(before + 1, HistoryRows())
+    End Sub
+
+    <Fact> Public Sub Dialog_ThirdWrongPasswordEndsWithTheMaximumAttemptsMessage()
+        Dim ctl As New LOGIN.ctlLogin
+        ctl.Commandline = ""
+        Using driver As New DialogDriver(New String() {"ADMIN", "X1"}, New String() {"ADMIN", "X2"}, New String() {"ADMIN", "X3"})
+            Assert.Null(ctl.newSession(Nothing))
+            Assert.Contains(driver.Messages, Function(m) m.Contains("maximum amount of signon attempts"))
+        End Using
+    End Sub
+
+    <Fact> Public Sub Dialog_EmptyNameIsRefused()
+        Dim ctl As New LOGIN.ctlLogin
+        ctl.Commandline = ""
+        Using driver As New DialogDriver(New String() {"", "ADMIN"}, New String() {})
+            Assert.Null(ctl.newSession(Nothing))
+            Assert.NotEmpty(driver.Messages)
+            Assert.Equal(1, driver.Shown)
+            Assert.NotEqual(CShort(0), ctl.OperatorCancelled)
+        End Using
+    End Sub
+
+    <Fact> Public Sub Silent_LoginFromTheCommandLine()
+        Dim ctl As New LOGIN.ctlLogin
+        ctl.Commandline = "/NoLoginScreen=1 /UserName=ADMIN /Password=ADMIN"
+        Dim sess = ctl.newSession(Nothing)
+        Assert.NotNull(sess)
+        Assert.Equal(1, sess.Operator_Renamed.id)
+    End Sub
+End Class

@@ -1,0 +1,69 @@
+Imports Xunit
+
+Public Class DBPanelServerTests
+    ' An account lookup: the seeded customer is found by receiver group and account number (leading spaces ignored).
+    <Fact> Public Sub FindAccountID_FindsTheSeededCustomer()
+        Dim subscriber As New DBPanelServerDNET.DBSubscriber()
+        Assert.Equal(1, subscriber.FindAccountID("A01001", " 1234"))
+        Assert.Equal(0, subscriber.FindAccountID("A01001", "9999"))
+    End Sub
+
+    ' The station row (Station_ID 1) through a disconnected recordset.
+    <Fact> Public Sub StationDetail_ReadsStationOne()
+        Dim rs As ADODB.Recordset = New DBPanelServerDNET.DBStation().Detail
+        Assert.Equal("User Field 1", CStr(rs.Fields("User_field1_caption").Value))
+    End Sub
+
+    ' A receiver group added, renamed and deleted; the first call on a new object opens the database by itself.
+    <Fact> Public Sub ReceiverGroup_IsAddedRenamedAndDeleted()
+        Dim station As New DBPanelServerDNET.DBStation()
+        station.AddNewReceiverGroup("T01001", "5551111")
+        Dim id As Integer = FindId(station.ReceiverGroups, "Receiver Group", "T01001")
+        Assert.NotEqual(0, id)
+        station.UpdateReceiverGroup(id, "T01002", "5552222")
+        Assert.Equal(id, FindId(station.ReceiverGroups, "Receiver Group", "T01002"))
+        station.DeleteReceiverGroup(id)
+        Assert.Equal(0, FindId(station.ReceiverGroups, "Receiver Group", "T01002"))
+    End Sub
+
+    ' A computer/IP pair added, renamed (globally, by device name) and deleted.
+    <Fact> Public Sub ComputerIP_IsAddedRenamedAndDeleted()
+        Dim station As New DBPanelServerDNET.DBStation()
+        station.AddNewCompterIP("TESTPC1", "10.1.2.3")
+        Dim id As Integer = FindId(station.CompterIPList, "Device", "TESTPC1")
+        Assert.NotEqual(0, id)
+        station.GloballyRenameComputerIP("TESTPC1", "TESTPC2")
+        Assert.Equal(id, FindId(station.CompterIPList, "Device", "TESTPC2"))
+        station.DeleteCompterIP(id)
+        Assert.Equal(0, FindId(station.CompterIPList, "Device", "TESTPC2"))
+    End Sub
+
+    ' One page of the customer grid (stored procedure through System.Data.Odbc): the customers of one receiver group.
+    <Fact> Public Sub CustomerGridPage_ListsTheReceiverGroupsCustomers()
+        Dim ds As System.Data.DataSet = New DBPanelServerDNET.DBStation().AllSubscribers_Paging(0, "A01001", "", New Integer() {10}, 1, 1, "", Nothing, Nothing)
+        Assert.NotEmpty(ds.Tables(0).Select("account_number = '1234'"))
+    End Sub
+
+    ' The panel row written from a caller's recordset: values given are stored, unset (Null) ones become NULL.
+    <Fact> Public Sub PanelData_WritesThePanelRow()
+        Dim subscriber As New DBPanelServerDNET.DBSubscriber()
+        Dim rs As New ADODB.Recordset
+        rs.Fields.Append("panel_id", ADODB.DataTypeEnum.adInteger)
+        rs.Fields.Append("panel_phone", ADODB.DataTypeEnum.adVarChar, 20)
+        rs.Fields.Append("last_download", ADODB.DataTypeEnum.adDBTimeStamp)
+        rs.Open()
+        rs.AddNew(New Object() {"panel_id", "panel_phone"}, New Object() {1, "5559876"})
+        subscriber.PanelData(1) = rs
+        Assert.Equal("5559876", CStr(subscriber.PanelData(1).Fields("panel_phone").Value))
+        rs.Fields("panel_phone").Value = "5551234"
+        subscriber.PanelData(1) = rs
+    End Sub
+
+    Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
+        Do While rs IsNot Nothing AndAlso Not rs.EOF
+            If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
+            rs.MoveNext()
+        Loop
+        Return 0
+    End Function
+End Class

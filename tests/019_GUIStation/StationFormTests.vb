@@ -1,0 +1,106 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' File > Station Data: clsGUIStation.ShowDetailForm opens frmStation on the seeded station rows and classes.
+Public Class StationFormTests
+
+    Private Shared Sub WithStationForm(ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing)
+        Dim sess = AdminSession()
+        Dim shown = ModalForm.Run("frmStation", Sub() Call New GUIStation.clsGUIStation().ShowDetailForm(sess), stepAction)
+        If messages IsNot Nothing Then messages.AddRange(shown)
+    End Sub
+
+    Private Shared Function ClassCount(ByVal name As String) As Integer
+        Return CInt(Sql("SELECT COUNT(*) FROM Class WHERE Class_text = '" & name & "'"))
+    End Function
+
+    <Fact> Public Sub Ok_SavesTheStationDetail()
+        Dim old = CStr(Sql("SELECT User_field1_caption FROM station WHERE Station_ID = 1"))
+        Try
+            WithStationForm(Sub(f)
+                                Assert.Equal(CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 1")), f.txtcsid.Text)
+                                f.txtcsid.Text = "1234ABCD"
+                                f.txtfield1.Text = "Building"
+                                f.cmdok.PerformClick()
+                            End Sub)
+            Assert.Equal("1234ABCD", CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 1")))
+            Assert.Equal("Building", CStr(Sql("SELECT User_field1_caption FROM station WHERE Station_ID = 1")))
+            ' The CSID of station 1 is copied to every station row.
+            Assert.Equal("1234ABCD", CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 2")))
+        Finally
+            Sql("UPDATE station SET CSID = '00000000', User_field1_caption = '" & old & "'")
+        End Try
+    End Sub
+
+    <Fact> Public Sub Ok_RefusesACsidThatIsNotEightCharacters()
+        Dim messages As New List(Of String)
+        WithStationForm(Sub(f)
+                            f.txtcsid.Text = "123"
+                            f.cmdok.PerformClick()
+                            Assert.True(f.Visible)
+                        End Sub, messages)
+        Assert.Equal(1, messages.Count)
+        Assert.Equal("00000000", CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 1")))
+    End Sub
+
+    <Fact> Public Sub AddClass_WritesTheClass()
+        Dim name = "GOLD"
+        Sql("DELETE FROM Class WHERE Class_text = 'GOLD'")
+        WithStationForm(Sub(f)
+                            f.cmdAddClass.PerformClick()
+                            Assert.False(f.cmdAddClass.Visible)
+                            f.txtclass.Text = name
+                            f.cmdEditClass.PerformClick()
+                            Assert.NotEqual(-1, CType(f.lstclass, ListBox).FindStringExact(name))
+                        End Sub)
+        Assert.Equal(1, ClassCount(name))
+        Sql("DELETE FROM Class WHERE Class_text = '" & name & "'")
+    End Sub
+
+    <Fact> Public Sub AddClass_RefusesADuplicateAndNone()
+        Dim messages As New List(Of String)
+        Sql("DELETE FROM Class WHERE Class_text = 'SILVER'")
+        WithStationForm(Sub(f)
+                            For Each name In {"None", "SILVER"}
+                                f.cmdAddClass.PerformClick()
+                                f.txtclass.Text = name
+                                f.cmdEditClass.PerformClick()
+                            Next
+                            f.cmdAddClass.PerformClick()
+                            f.txtclass.Text = "silver"
+                            f.cmdEditClass.PerformClick()
+                        End Sub, messages)
+        Assert.Equal(2, messages.Count)
+        Assert.Contains("None", messages(0))
+        Assert.Contains("already in use", messages(1))
+        Assert.Equal(1, ClassCount("SILVER"))
+        Sql("DELETE FROM Class WHERE Class_text = 'SILVER'")
+    End Sub
+
+    <Fact> Public Sub EditClass_RenamesTheSelectedClass()
+        Sql("DELETE FROM Class WHERE Class_text IN ('BRONZE', 'COPPER')")
+        Sql("INSERT INTO Class (Class_text) VALUES ('BRONZE')")
+        WithStationForm(Sub(f)
+                            f.lstclass.SelectedIndex = f.lstclass.FindStringExact("BRONZE")
+                            f.cmdEditClass.PerformClick()
+                            Assert.Equal("BRONZE", f.txtclass.Text)
+                            f.txtclass.Text = "COPPER"
+                            f.cmdEditClass.PerformClick()
+                        End Sub)
+        Assert.Equal(0, ClassCount("BRONZE"))
+        Assert.Equal(1, ClassCount("COPPER"))
+        Sql("DELETE FROM Class WHERE Class_text = 'COPPER'")
+    End Sub
+
+    <Fact> Public Sub DeleteClass_RemovesTheSelectedClassAfterConfirming()
+        Sql("DELETE FROM Class WHERE Class_text = 'TIN'")
+        Sql("INSERT INTO Class (Class_text) VALUES ('TIN')")
+        Dim messages As New List(Of String)
+        WithStationForm(Sub(f)
+                            f.lstclass.SelectedIndex = f.lstclass.FindStringExact("TIN")
+                            f.cmdDeleteClass.PerformClick()
+                        End Sub, messages)
+        Assert.Contains("TIN", messages(0))
+        Assert.Equal(0, ClassCount("TIN"))
+    End Sub
+End Class
