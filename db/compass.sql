@@ -39,7 +39,9 @@ CREATE TABLE Class (Class_ID int AUTO_INCREMENT PRIMARY KEY, Class_text varchar(
 CREATE TABLE Import_sources (Import_Source_ID int AUTO_INCREMENT PRIMARY KEY, Description varchar(50),
   Default_file_extension varchar(10), File_type smallint DEFAULT 0, Delimiters varchar(10), CR_between_records smallint DEFAULT 1,
   Default_receiver_group varchar(11), Allow_Override_receiver_group smallint DEFAULT 0);
-CREATE TABLE Import_sources_Fields (Import_source_ID int, Field_ID int, Field_length int, Field_order int);
+-- Column order as 015 FillRecToDat reads it by ordinal (Fields(1), (2), (4)).
+CREATE TABLE Import_sources_Fields (Import_source_ID int, Field_ID int, Field_order int,
+  Import_sources_Fields_ID int AUTO_INCREMENT PRIMARY KEY, Field_length int);
 CREATE TABLE users (User_ID int AUTO_INCREMENT PRIMARY KEY, name varchar(50), password varchar(50), group_id int,
   User_type_id int);
 CREATE TABLE user_security_options (User_ID int NOT NULL, Global_Option_Id int NOT NULL, Value varchar(10),

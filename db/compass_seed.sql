@@ -1,5 +1,5 @@
 -- One operator ADMIN/ADMIN (plain passwords: secattrib.uinfo = 0) with every security option granted (-1 = true),
--- this station and the corporate one, and one customer with its panel so that the jobs have something to work on.
+-- this station and the corporate one, and one customer with its panel and jobs, so that the jobs have something to work on.
 INSERT INTO users (User_ID, name, password, group_id, User_type_id) VALUES (1, 'ADMIN', 'ADMIN', NULL, 1);
 INSERT INTO user_security_options (User_ID, Global_Option_Id, Value) SELECT 1, Global_Options_Id, '-1' FROM fixed2k.Global_Security_Options;
 INSERT INTO secattrib VALUES (0);
@@ -14,9 +14,28 @@ INSERT INTO Global_Feature VALUES ('1', '0'), ('2', '0'), ('3', '0'), ('4', '0')
 INSERT INTO Receiver_CS_Phones (Receiver_Group, CS_Phone) VALUES ('A01001', '5550000');
 INSERT INTO Import_sources (Import_Source_ID, Description, Default_file_extension, File_type, Delimiters, CR_between_records,
   Default_receiver_group, Allow_Override_receiver_group) VALUES (1, 'Comma delimited', 'csv', 0, ',', 1, 'A01001', 0);
-INSERT INTO Import_sources_Fields VALUES (1, 1, 6, 1), (1, 2, 10, 2), (1, 3, 30, 3);
+INSERT INTO Import_sources_Fields (Import_source_ID, Field_ID, Field_length, Field_order) VALUES (1, 1, 6, 1), (1, 2, 10, 2), (1, 3, 30, 3);
 INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload) VALUES (1, 10, 'e20001.mdb', '5551234', 0);
 INSERT INTO panel_e2 (panel_id) VALUES (1);
 INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
   first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
   VALUES (1, 1, 'A01001', '1234', 1, '', 'Smith', 'John', '12345', 1, '2026-01-01', '2026-01-01', 0, 0);
+-- A second customer on the PA32 revision 20 (company 2).
+INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload) VALUES (2, 20, 'e20001.mdb', '5555678', 0);
+INSERT INTO panel_e2 (panel_id) VALUES (2);
+INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
+  first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
+  VALUES (2, 2, 'A01001', '5678', 1, '', 'Jones', 'Mary', '12345', 1, '2026-01-01', '2026-01-01', 0, 0);
+-- Two unattended jobs of account 1 (one pending in the viewer's default date window, one finished) and a pending one of
+-- account 2, the commands of the first two,
+-- and one unsolicited upload of its panel.
+INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number,
+  Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, Last_Attempt_DateTime, state, mode) VALUES
+  (1, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, NULL, 0, 0),
+  (2, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 20 HOUR, 1, NOW() - INTERVAL 22 HOUR, 3, 0),
+  (3, 2, 1, 1, 0, '5555678', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, NULL, 0, 0);
+INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, command_text, [partition], string_parameter,
+  results_status, results_text_message, results_success, results_DateTime) VALUES
+  (1, 1, 'UPLOAD', 'Upload', 1, NULL, 0, NULL, 0, NULL),
+  (2, 1, 'UPLOAD', 'Upload', 1, NULL, 0, 'Upload complete', 1, NOW() - INTERVAL 22 HOUR);
+INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) VALUES (1, NOW() - INTERVAL 2 HOUR, 1);

@@ -33,6 +33,17 @@ Module ChildApp
 	Public Const CHILD_APP16 As Short = 1
 	Public Const CHILD_APP_WAIT As Short = 2
 	Public Const CHILD_APP_ATTENDED As Short = 4
+	Public Const CHILD_APP_VIEWER As Short = 3
+	Public Const CHILD_APP_EVENTVIEWER As Short = 8
+	Public Enum AppModes
+		CommSchedulerMode = 7
+		PA16In32Mode = 12
+	End Enum
+	''' <summary>Start options of clschildApp: wait for the child, or keep its handles for StillActive.</summary>
+	Public Enum CHILDAPP_OPTIONS
+		asl_SYNCHRONOUS = CHILD_APP_WAIT
+		asl_NO_HANDLE_CLEANUP = CHILD_APP_ATTENDED
+	End Enum
 
 	Private Const BUFSIZE As Integer = 80
 
@@ -124,11 +135,75 @@ Module ChildApp
 	Private Const ERROR_SUCCESS As Integer = 0
 	
 	
-	Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As Integer, ByVal dwMilliseconds As Integer) As Integer
 	Declare Function WaitForMultipleObjects Lib "kernel32" (ByVal nCount As Integer, ByRef lpHandles As Integer, ByVal bWaitAll As Integer, ByVal dwMilliseconds As Integer) As Integer
-    Private Declare Function CreateProcessA Lib "kernel32" (ByVal lpApplicationName As String, ByVal lpCommandLine As String, ByVal lpProcessAttributes As Integer, ByVal lpThreadAttributes As Integer, ByVal bInheritHandles As Integer, ByVal dwCreationFlags As Integer, ByVal lpEnvironment As Integer, ByVal lpCurrentDirectory As String, ByRef lpStartupInfo As STARTUPINFO, ByRef lpProcessInformation As PROCESS_INFORMATION) As Integer
-	Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
-	Private Declare Function GetExitCodeProcess Lib "kernel32" (ByVal hProcess As Integer, ByRef lpExitCode As Integer) As Integer
+	' kernel32 is not there under Mono: the handles of the processes, mutexes and events that this
+	' program opens are numbers standing for the .NET objects (Process, Mutex, EventWaitHandle).
+	Private mHandles As New System.Collections.Generic.Dictionary(Of Integer, Object)
+	Private mLastHandle As Integer
+	Public Function NewHandle(ByVal obj As Object) As Integer
+		mLastHandle = mLastHandle + 1
+		mHandles(mLastHandle) = obj
+		Return mLastHandle
+	End Function
+	Public Function HandleObject(ByVal hHandle As Integer) As Object
+		If mHandles.ContainsKey(hHandle) Then Return mHandles(hHandle)
+		Return Nothing
+	End Function
+	Function WaitForSingleObject(ByVal hHandle As Integer, ByVal dwMilliseconds As Integer) As Integer
+		Dim obj As Object = HandleObject(hHandle)
+		If TypeOf obj Is Process Then Return IIf(CType(obj, Process).WaitForExit(dwMilliseconds), 0, &H102)
+		If TypeOf obj Is System.Threading.WaitHandle Then Return IIf(CType(obj, System.Threading.WaitHandle).WaitOne(dwMilliseconds), 0, &H102)
+		Return -1
+	End Function
+	Private Function CreateProcessA(ByVal lpApplicationName As String, ByVal lpCommandLine As String, ByVal lpProcessAttributes As Integer, ByVal lpThreadAttributes As Integer, ByVal bInheritHandles As Integer, ByVal dwCreationFlags As Integer, ByVal lpEnvironment As Integer, ByVal lpCurrentDirectory As String, ByRef lpStartupInfo As STARTUPINFO, ByRef lpProcessInformation As PROCESS_INFORMATION) As Integer
+		Dim strExe As String = Trim(lpCommandLine)
+		Dim strArgs As String = ""
+		Dim n As Integer
+		If strExe.StartsWith("""") Then
+			n = strExe.IndexOf("""", 1)
+			strArgs = strExe.Substring(n + 1)
+			strExe = strExe.Substring(1, n - 1)
+		Else
+			n = strExe.ToLower().IndexOf(".exe")
+			If n >= 0 Then n = n + 4 Else n = strExe.IndexOf(" ")
+			If n > 0 And n < strExe.Length Then
+				strArgs = strExe.Substring(n)
+				strExe = strExe.Substring(0, n)
+			End If
+		End If
+		Try
+			Dim objProc As New Process
+			objProc.StartInfo = New ProcessStartInfo(strExe.Replace("\", "/"), Trim(strArgs))
+			objProc.StartInfo.UseShellExecute = False
+			objProc.Start()
+			lpProcessInformation.hProcess = NewHandle(objProc)
+			lpProcessInformation.hThread = 0
+			lpProcessInformation.dwProcessId = objProc.Id
+			Return 1
+		Catch
+			Return 0
+		End Try
+	End Function
+	Function CloseHandle(ByVal hObject As Integer) As Integer
+		Dim obj As Object = HandleObject(hObject)
+		If obj Is Nothing Then Return 0
+		mHandles.Remove(hObject)
+		' A mutex this thread still owns is released first (Mono waits on one disposed while owned).
+		If TypeOf obj Is System.Threading.Mutex Then
+			Try
+				CType(obj, System.Threading.Mutex).ReleaseMutex()
+			Catch
+			End Try
+		End If
+		If TypeOf obj Is IDisposable Then CType(obj, IDisposable).Dispose()
+		Return 1
+	End Function
+	Private Function GetExitCodeProcess(ByVal hProcess As Integer, ByRef lpExitCode As Integer) As Integer
+		Dim objProc As Process = TryCast(HandleObject(hProcess), Process)
+		If objProc Is Nothing Then Return 0
+		lpExitCode = If(objProc.HasExited, objProc.ExitCode, STILL_ACTIVE)
+		Return 1
+	End Function
 	Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 	Private Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
 	Private Declare Function SFocus Lib "user32"  Alias "SetFocus"(ByVal hwnd As Integer) As Integer
@@ -432,7 +507,7 @@ ErrHnd:
 
     'This is for those child app being called in SHELL MODE
 
-    Public Sub StartChildAppSynchronous(ByRef cmdline As String, ByVal Options As Short, Optional ByVal HiddenMode As Boolean = False)
+    Public Function StartChildAppSynchronous(ByRef cmdline As String, ByVal Options As Short, Optional ByVal HiddenMode As Boolean = False) As Integer
 
         ' For options that do not wait (3, 4, 7, 9, 12), ExecCmdSynchronous returns right after
         ' launch, so the open flag is cleared while the child may still be running.
@@ -453,7 +528,8 @@ ErrHnd:
             Case 12
                 bInAppLauncher = False
         End Select
-    End Sub
+        Return rc
+    End Function
 
     Public Function ExecCmdSynchronous111(ByRef cmdline As String) As Object
         Dim rc As Integer

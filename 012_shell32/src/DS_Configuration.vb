@@ -251,7 +251,7 @@ Public Class DS_Configuration
 
         ipAddressMapForm = New FrmIPAddressMap()
         ' The dialog's State tells it whether to insert a new mapping or change an existing one.
-        ipAddressMapForm.State = FrmIPAddressMap.FormStateEnum.Adding
+        ipAddressMapForm.State = FrmIPAddressMap.STATE_ADD_NEW
         ipAddressMapForm.Iccd_Identifier.Text = ""
         ipAddressMapForm.edTransIPAddr.Text = "0.0.0.0"
         ipAddressMapForm.ShowDialog()
@@ -274,7 +274,7 @@ Public Class DS_Configuration
 
         ipAddressMapForm = New FrmIPAddressMap()
 
-        ipAddressMapForm.State = FrmIPAddressMap.FormStateEnum.Editing
+        ipAddressMapForm.State = FrmIPAddressMap.STATE_UPDATE
         ipAddressMapForm.IPIndex = CInt(IPAddr_Index)
         ipAddressMapForm.Iccd_Identifier.Text = Iccd_identifier
         ' Passes the dotted form produced by FormatIPAddress.

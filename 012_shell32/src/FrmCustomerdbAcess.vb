@@ -64,7 +64,7 @@ Partial Friend Class Frmcustomer
     '* Description : Proc to migrate customer
     '*
     '************************************************************************************************
-    Private Sub cmdMigrate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdMigrate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdMigrate.Click
         On Error GoTo ErrorHandler
         Dim objSubscriber As New DBPanelServerDNET.DBSubscriber
         Dim sSql As String
@@ -100,18 +100,18 @@ ErrorHandler:
         GoTo CleanUp
     End Sub
 
-    Private Sub tg_group_MouseDoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
+    Private Sub tg_group_MouseDoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles tg_group.MouseDoubleClick
         ' Double-clicking the group grid does the same as pressing Modify.
         cmdmodify.PerformClick()
     End Sub
 
-    Private Sub tg_customer_MouseLeave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tg_customer_MouseLeave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tg_customer.MouseLeave
         If (g_bDevelop) And tg_customer.RowCount > 1 Then
             tg_customer.ShowCellToolTips = True
         End If
     End Sub
 
-    Private Sub tg_customer_RowEnter(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub tg_customer_RowEnter(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DataGridViewCellEventArgs) Handles tg_customer.RowEnter
         Dim lngAccountId As Integer
         Dim objsubscriber As PanelServer.clsSubscriber
         Dim recSubscriberDetails As ADODB.Recordset

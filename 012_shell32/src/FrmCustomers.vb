@@ -113,17 +113,17 @@ LogError:
         cmbsort.Items.Clear()
     End Sub
 
-    Private Sub frmDeleteOptions_Cancel()
+    Private Sub frmDeleteOptions_Cancel() Handles frmDeleteOptions.Cancel
         ' -1 tells BtnDelete_Click the options dialog was cancelled.
         mCancel = -1
     End Sub
 
-    Private Sub frmDeleteOptions_ChoseOption(ByRef optionNum As Short)
+    Private Sub frmDeleteOptions_ChoseOption(ByRef optionNum As Short) Handles frmDeleteOptions.ChoseOption
         ' 0 deletes only the selected customer. Any other value deletes all displayed records.
         mDeleteOptions = optionNum
     End Sub
 
-    Private Sub BtnDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub BtnDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btndelete.Click
         Dim strjobName As String
         On Error GoTo LogError
         ' Leaves without acting when the button is disabled, even if this handler is reached some
@@ -235,12 +235,12 @@ LogError:
                     objRst = account_sub.Detail
                     If objRst Is Nothing = False Then
                         If objRst.EOF Then
-                            GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.get_Description(725)
+                            GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(725)
                             MsgBox(CStr(id) & Chr(13) & GLOBAL_Renamed.strResInfo, MsgBoxStyle.Critical, GLOBAL_Renamed.DOWNLOAD_CAPTION)
                             GoTo LogError
                         End If
                     Else
-                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.get_Description(1001)
+                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(1001)
                         MsgBox(GLOBAL_Renamed.strResInfo, MsgBoxStyle.Critical, GLOBAL_Renamed.DOWNLOAD_CAPTION)
                         GoTo LogError
                     End If
@@ -304,7 +304,7 @@ LogError:
                         strInUseMsg = "Receiver Group " & RTrim(receiver) & " Account number " & RTrim(account_number) & Chr(13) & I18N(127, "is currently in use/locked by ") & strInUseMsg
 
 
-                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.get_Description(726)
+                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(726)
                         ' DefaultButton2 makes Cancel the default, so pressing Enter on the lock
                         ' warning aborts the delete.
                         chabortPressed = MsgBox(strInUseMsg & Chr(13) & Chr(13) & GLOBAL_Renamed.strResInfo, MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.DefaultButton2, GLOBAL_Renamed.NETWORK_WARNING)
@@ -322,7 +322,7 @@ LogError:
                         ' Appending "" turns a null field into an empty string, so the message can
                         ' still be built.
                         business = objRst.Fields("Business").Value & ""
-                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.get_Description(727)
+                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(727)
                         msg = GLOBAL_Renamed.strResInfo & (Chr(13) & Chr(13))
                         msg = msg & "Account:  " & receiver & "-" & account_number & Chr(13)
 
@@ -359,12 +359,12 @@ LogError:
                     objRst = accountSite.Detail
                     If objRst Is Nothing = False Then
                         If objRst.EOF Then
-                            GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.get_Description(725)
+                            GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(725)
                             MsgBox(CStr(account_id) & Chr(13) & GLOBAL_Renamed.strResInfo, MsgBoxStyle.Critical, GLOBAL_Renamed.DOWNLOAD_CAPTION)
                             GoTo LogError
                         End If
                     Else
-                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.get_Description(1001)
+                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(1001)
                         MsgBox(GLOBAL_Renamed.strResInfo, MsgBoxStyle.Critical, GLOBAL_Renamed.DOWNLOAD_CAPTION)
                         GoTo LogError
                     End If
@@ -407,7 +407,7 @@ LogError:
                     'confirmation question (added to build 287)
                     If (Not i And addToMsg) <> 0 Then
                         first_name = objRst.Fields("contact_name").Value & ""
-                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.get_Description(727)
+                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(727)
                         msg = GLOBAL_Renamed.strResInfo & (Chr(13) & Chr(13))
                         msg = msg & "Account:  " & receiver & "-" & account_number & Chr(13)
                         msg = msg & "Name:  " & Trim(first_name)
@@ -443,7 +443,7 @@ ErrHandler:
         Resume LogError
     End Sub
 
-    Private Sub cmdAddSubscriber_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdAddSubscriber_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAddSubscriber.Click
 
         On Error GoTo LogError
 

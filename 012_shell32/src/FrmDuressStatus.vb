@@ -863,7 +863,7 @@ TheError:
                         ' Byte 1 of the feature data is turned into two hex digits and parsed back
                         ' as base 16. For example, byte 0xFF becomes "FF", which parses to 255.
                         ' Fewer than two bytes throws, and the Catch leaves the result False.
-                        gfidval = Convert.ToInt32(BitConverter.ToString(varByteArray, 1, 1), 16)
+                        gfidval = System.Convert.ToInt32(BitConverter.ToString(varByteArray, 1, 1), 16)
 
                     Else
                         GetduressState = False

@@ -48,13 +48,13 @@ Partial Friend Class FrmMDL
 			cmdCustomSearch.Enabled = False
 			If Frmcustomer.optView_0.Checked = True Then
 				cmdFind.Enabled = True
-				cmdFind.Default = True
+				Me.AcceptButton = cmdFind
 			Else
 				cmdFind.Enabled = False
 			End If
 			cmdFind.Enabled = SUB_ADD_CUSTOMER
 			If cmdFind.Enabled = True Then
-				cmdFind.Default = True
+				Me.AcceptButton = cmdFind
 			End If
 			
 			

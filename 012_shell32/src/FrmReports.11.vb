@@ -527,78 +527,25 @@ Catch_Err:
 
     Public Sub ExportDatasetToExcel(ByVal ds As DataSet, ByVal strExcelFile As String)
 
-        ' HDR=YES makes the first sheet row hold the column names. The Jet 4.0 provider runs only
-        ' in a 32-bit process.
-        Dim connection As OleDbConnection = New OleDbConnection(String.Format("provider=Microsoft.Jet.OLEDB.4.0; Data Source='{0}';Extended Properties='Excel 8.0;HDR=YES;'", strExcelFile))
-        connection.Open()
-
-        Dim columns As String
-        Dim create(ds.Tables.Count) As String
+        ' The workbook is written through the spreadsheet program: row 1 of its first sheet holds
+        ' the column names, and every value goes in as text. Callers pass one table at a time.
+        Dim xl As New Microsoft.Office.Interop.Excel.Application
+        Dim wb As Microsoft.Office.Interop.Excel.Workbook = xl.Workbooks.Add()
+        Dim ws As Microsoft.Office.Interop.Excel.Worksheet = wb.Worksheets(1)
         Dim i, j As Integer
-        i = 0
-        Dim cmd As OleDbCommand = New OleDbCommand
 
-        cmd.Connection = connection
-
-        For i = 0 To ds.Tables.Count - 1
-
-            ' Every table is created as [Sheet1], so a second table in one call would collide.
-            ' Callers pass one table at a time.
-            create(i) = "CREATE TABLE [Sheet1]("
-
-            For j = 0 To ds.Tables.Item(i).Columns.Count - 1
-                'create string that will be used
-                'later to crate our excel file
-                Dim col As DataColumn = ds.Tables.Item(i).Columns.Item(j)
-                ' Every column is created as text, whatever its DataTable type.
-                create(i) &= " [" & col.ColumnName & "] varchar(255) , "
-            Next
-            ' This strips the trailing ", " (two characters) left by the loop.
-            create(i) = create(i).Substring(0, create(i).Length - 2)
-            create(i) &= ")"
-
-            cmd.CommandText = create(i)
-            cmd.ExecuteNonQuery()
-
+        For j = 0 To ds.Tables.Item(0).Columns.Count - 1
+            ws.Cells(1, j + 1).Value = ds.Tables.Item(0).Columns.Item(j).ColumnName
         Next
-
-
-        columns = "Insert Into [Sheet1] ("
-        Dim ind As Integer
-
-        For ind = 0 To ds.Tables.Item(0).Columns.Count - 1
-
-            columns &= "[" & ds.Tables.Item(0).Columns.Item(ind).ColumnName & "],"
-
-        Next
-
-        columns = columns.Substring(0, columns.Length - 1)
-        columns &= ") Values ("
-
-        Dim str As String
-        Dim iTables As Integer
-        For iTables = 0 To ds.Tables.Count - 1
-            For i = 0 To ds.Tables.Item(0).Rows.Count - 1
-
-                str = columns
-                cmd.Parameters.Clear()
-                For j = 0 To ds.Tables.Item(iTables).Columns.Count - 1
-                    str &= "?,"
-                    ' OLE DB parameters are bound by position, so they must be added in column
-                    ' order, and the "@p" names play no part. DBNull.ToString gives an empty
-                    ' string, so null cells export as empty text.
-                    cmd.Parameters.AddWithValue("@p" & j, ds.Tables.Item(iTables).Rows.Item(i).Item(j).ToString)
-                Next
-                str = str.Substring(0, str.Length - 1)
-                str &= ")"
-
-                cmd.CommandText = str
-                cmd.ExecuteNonQuery()
-
+        For i = 0 To ds.Tables.Item(0).Rows.Count - 1
+            For j = 0 To ds.Tables.Item(0).Columns.Count - 1
+                ' DBNull.ToString gives an empty string, so null cells export as empty text.
+                ws.Cells(i + 2, j + 1).Value = ds.Tables.Item(0).Rows.Item(i).Item(j).ToString
             Next
         Next
-        connection.Close()
-        connection.Dispose()
+        wb.SaveAs(strExcelFile)
+        wb.Close()
+        xl.Quit()
     End Sub
 
     ''' <summary>

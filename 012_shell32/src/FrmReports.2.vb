@@ -68,7 +68,7 @@ Error_Renamed:
 
         Internationalization.LoadInitStrings(Me)
 
-        Call HelpViewer.GenerateHelpIds(Me)
+        Call HelpViewer.GenerateHelpIds(Me, 0)
         Call HelpViewer.SubClassingControlsKeyDown(Me)
 
         txtDuressCode.Text = ""
@@ -101,7 +101,7 @@ Error_Renamed:
 
         cboReportType.Items.Clear()
         ' The same right gates both "CSID Report" and "Accounts Information report".
-        doesAllowCSID = (gObjCurrentOperator.SecurityOption(PTDBServerDNET.OperatorFlag.FLAG_CLIENT_SID_REPORT))
+        doesAllowCSID = (gObjCurrentOperator.SecurityOption(VIEW_CSID_IN_PANELS))
 
         If (cboReportType.Items.Count = 0) Then
             ' The order of the Add calls is the order the operator sees. Apart from "Panel

@@ -213,6 +213,107 @@ ErrHand:
 
 
     ''' <summary>
+    ''' Writes one row per active account and panel feature value. nReport: 0 Users (user codes and
+    ''' names), 1 Installer Code (user code 1), 2 Zones (zone type, alpha words, description),
+    ''' 4 Focus zones, 5 Focus communication (phone numbers), 6 Lack of usage option, 7 CSID,
+    ''' 8-10 RF jamming of Lynx / Vista residential / Vista commercial panels.
+    ''' </summary>
+    Private Sub SaveUserReportDetails(ByVal nReport As Integer)
+        On Error GoTo ErrHand
+        Dim objIni As New SystemUtilityDNET.clsIniFile
+        Dim rs As ADODB.Recordset
+        Dim objStream As StreamWriter
+        Dim strTitle, sVal, sName As String
+        Dim i, nRep, rowCnt As Integer
+        Dim titles() As String = {"Users", "Installer Code", "Zones", "", "Focus Zones", "Focus Communication", "Lack of Usage Option", "CSID", "RF Jamming - Lynx Panels", "RF Jamming - Vista Residential Panels", "RF Jamming - Vista Commercial Panels"}
+
+        strTitle = titles(nReport)
+        cmnSaveSave.Filter = I18N(63, "Excel Documents(*.Xls)|*.Xls")
+        cmnSaveSave.FileName = objIni.ini_get("InstallationInfo", "InstalledPath", "c:\compass") & "\Log\" & Replace(strTitle, " ", "")
+        If cmnSaveSave.ShowDialog() = DialogResult.Cancel Then Exit Sub
+        Call Enable_Disable_Control(2)
+        objStream = New StreamWriter(cmnSaveSave.FileName, False, System.Text.Encoding.Unicode)
+        objStream.WriteLine(vbTab & vbTab & "           ===========" & strTitle & " Report===========")
+        objStream.WriteLine("Report Date: " & vbTab & DateTime.Now.ToString("F") & vbTab & "User: " & vbTab & UCase(gObjCurrentOperator.Name) & vbTab & "Database Name: " & vbTab & g_DbName)
+        objStream.WriteLine("Sl. No." & vbTab & "Rcvr-Acct #" & vbTab & "Panel Name" & vbTab & "No." & vbTab & strTitle & vbTab & "Name / Description")
+
+        rs = GetDownloadRecords("SELECT receiver_group, account_number, panel_type_rev_id, panel_ID FROM CompiranhaView WHERE subscriber_status = 1 ORDER BY receiver_group, account_number", True)
+        If grecAllProducts Is Nothing Then getAllProducts()
+        rev_List.Clear() : rev_List_with_Parent.Clear() : aDictionaryCollection.Clear() : PanelNameCollection.Clear()
+        Do While Not rs.EOF
+            If Not rev_List.Contains(CStr(rs.Fields("panel_type_rev_id").Value)) Then rev_List.Add(CStr(rs.Fields("panel_type_rev_id").Value))
+            rs.MoveNext()
+        Loop
+        rev_List_with_Parent.AddRange(rev_List)
+        If rev_List.Count > 0 Then Fill_E2_Length()
+        objDecode = New DECODEUTILLib.Decode
+        objDecode2 = objDecode
+        objDecode1 = New DECODEUTILLib.E2FileManipulate
+        If nReport = 2 Then Fill_Alpha_Words(47)
+        If rs.RecordCount > 0 Then rs.MoveFirst()
+        Do While Not rs.EOF
+            Panel_type_rev_id = CStr(rs.Fields("panel_type_rev_id").Value)
+            compressedE2 = e2_read_data_Focus(CLng(rs.Fields("panel_ID").Value))
+            If Not compressedE2 Is Nothing And aDictionaryCollection.ContainsKey(Panel_type_rev_id) Then
+                E2_Length1 = CInt(aDictionaryCollection(Panel_type_rev_id))
+                If CheckE2Data() Then
+                    sName = rs.Fields("receiver_group").Value & "-" & rs.Fields("account_number").Value & vbTab & PanelNameCollection(Panel_type_rev_id)
+                    Select Case nReport
+                        Case 0, 1, 2, 4 : GLF_ID = IIf(nReport < 2, GLF_ID_USERCODE, 131)
+                        Case 5 : GLF_ID = GFID_DOWNLOAD_PHONE
+                        Case 7 : GLF_ID = 401
+                        Case 8, 9, 10 : GLF_ID = 2064
+                        Case Else : GLF_ID = 0
+                    End Select
+                    nRep = IIf(nReport = 1 Or GLF_ID = 0, 1, GetRepeatcount(CInt(Panel_type_rev_id), GLF_ID))
+                    If nReport = 2 Then Fill_Response_Type(CInt(Panel_type_rev_id))
+                    For i = 1 To nRep
+                        sVal = ""
+                        If GLF_ID <> 0 AndAlso Get_Gfid_Value(i, 1) AndAlso Not varByteArray Is Nothing Then
+                            sVal = Trim(System.Text.Encoding.Default.GetString(varByteArray).Replace(Chr(0), ""))
+                            If nReport = 2 And varByteArray.Length > 0 Then
+                                sVal = varByteArray(0) : If Response_Type.ContainsKey(sVal) Then sVal = Response_Type(sVal)
+                                If Get_Gfid_Value_Zones(i, 1) Then
+                                    For Each b As Byte() In New Byte()() {varByteArray1, varByteArray2, varByteArray3}
+                                        If Not b Is Nothing AndAlso b.Length > 0 AndAlso Alpha_Words.ContainsKey(CStr(b(0))) Then sVal = sVal & vbTab & Alpha_Words(CStr(b(0)))
+                                    Next
+                                End If
+                                sVal = sVal & vbTab & Get_Zone_Desc(CLng(rs.Fields("panel_ID").Value), i)
+                            ElseIf nReport >= 8 Or nReport = 4 Then
+                                sVal = BitConverter.ToString(varByteArray)
+                            End If
+                        End If
+                        If nReport = 0 And sVal <> "" Then
+                            GLF_ID = GLF_ID_USERNAME1
+                            If Get_Gfid_Value(i, 1) AndAlso Not varByteArray Is Nothing Then sVal = sVal & vbTab & Trim(System.Text.Encoding.Default.GetString(varByteArray))
+                            GLF_ID = GLF_ID_USERCODE
+                        End If
+                        If sVal <> "" Or GLF_ID = 0 Then
+                            rowCnt = rowCnt + 1
+                            objStream.WriteLine(rowCnt & vbTab & sName & vbTab & i & vbTab & sVal)
+                        End If
+                    Next
+                End If
+            End If
+            rs.MoveNext()
+        Loop
+        objStream.Close()
+        If rowCnt >= 1 Then
+            MsgBox(strTitle & " Details has been Successfully Exported...             " & vbCr & "File Name: " & cmnSaveSave.FileName, MsgBoxStyle.Information, strTitle & " - Report")
+        Else
+            MsgBox(I18N(41, "There are no active Customer data available in Compass..."), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
+        End If
+ExitHand:
+        Call Enable_Disable_Control(1)
+        Exit Sub
+ErrHand:
+        Call LogTraceError(0, "****ERROR***Download32.exe -> FrmReports->SaveUserReportDetails", Err.Description, Err.Number)
+        If Not objStream Is Nothing Then objStream.Close()
+        If Err.Number = 70 Then MsgBox(I18N(42, "Please Close the ") & vbCr & cmnSaveSave.FileName & vbCr & I18N(43, "Then, try it once again..."), MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
+        Resume ExitHand
+    End Sub
+
+    ''' <summary>
     ''' Returns Nothing when either the fixed-database setting or the query is empty, or when an
     ''' error occurs before the result is assigned.
     ''' </summary>

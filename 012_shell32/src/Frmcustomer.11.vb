@@ -287,7 +287,7 @@ Partial Friend Class Frmcustomer
 
     End Sub
 
-    Private Sub tg_customer_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs)
+    Private Sub tg_customer_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles tg_customer.CellFormatting
         'called during display/formating section of the
         'grid functions
         Dim strValue As String = ""
@@ -310,13 +310,15 @@ Partial Friend Class Frmcustomer
 
     End Sub
 
-    Private Sub tg_customer_RowStateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowStateChangedEventArgs)
+    Private Sub tg_customer_RowStateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowStateChangedEventArgs) Handles tg_customer.RowStateChanged
         Try
             ' RowStateChanged fires for several state changes, and only a row becoming selected is
             ' handled.
             If e.Row.Selected = True Then
                 LogTraceInfo(0, "Download32.exe -> frmcustomer.frm-> tg_customer_RowStateChanged", "Selected Row " & CStr(e.Row.Index))
-                tg_customer.CurrentCell = tg_customer.Rows(e.Row.Index).Cells(0)
+                ' Mono selects the row again when the current cell moves, which raises this event
+                ' again; the cell is moved only when it is on another row.
+                If tg_customer.CurrentCell Is Nothing OrElse tg_customer.CurrentCell.RowIndex <> e.Row.Index Then tg_customer.CurrentCell = tg_customer.Rows(e.Row.Index).Cells(0)
                 ' If a column is missing, the method stops early. The IDs read before that point
                 ' are still kept.
                 If tg_customer.Columns.Contains("panel_type_rev_id") = True Then
@@ -355,7 +357,7 @@ Partial Friend Class Frmcustomer
         End Try
     End Sub
 
-    Private Sub tg_customer_DoubleClick(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tg_customer_DoubleClick(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles tg_customer.DoubleClick
         On Error GoTo L1
         Dim hti As DataGridView.HitTestInfo
 
@@ -395,7 +397,7 @@ L1:
 
     End Sub
 
-    Private Sub tg_customer_GotFocus(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs)
+    Private Sub tg_customer_GotFocus(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles tg_customer.GotFocus
 
         Call UserDefinedCaptions(muser_field1, muser_field2)
 
@@ -405,7 +407,7 @@ L1:
         tg_customer.Columns(8).HeaderText = muser_field2
     End Sub
 
-    Private Sub tg_customer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub tg_customer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tg_customer.KeyDown
         blnHeader = False
         ' Until data is loaded, no keys are handled, including the shortcuts below.
         If mRecSubscriberList_pri Is Nothing Then Exit Sub
@@ -463,13 +465,13 @@ L1:
 
     End Sub
 
-    Private Sub tg_customer_MouseMove(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
+    Private Sub tg_customer_MouseMove(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles tg_customer.MouseMove
         ' The last pointer position is kept for DoubleClick and for placing the context menu.
         x1 = eventArgs.X
         y1 = eventArgs.Y
     End Sub
 
-    Private Sub tg_customer_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub tg_customer_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tg_customer.MouseUp
         On Error GoTo L1
         Dim varRow As Int32
         Dim mIsSchdl As Boolean

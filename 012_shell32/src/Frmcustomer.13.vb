@@ -407,7 +407,7 @@ RefreshSubscribers_Err:
         Resume
     End Sub
 	
-	Private Sub txtPageNumber_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+	Private Sub txtPageNumber_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPageNumber.KeyPress
 
         Dim txtBox As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
         Dim nwValue As Char = e.KeyChar
@@ -441,7 +441,7 @@ RefreshSubscribers_Err:
 		End If
 	End Sub
 	
-	Private Sub txtPageNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+	Private Sub txtPageNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPageNumber.KeyDown
 
 		Dim I As Short
 		Dim nKeyCode As Short
@@ -501,7 +501,7 @@ txtPageNumber_KeyDown_Err:
 
     End Sub
 	
-	Private Sub txtPageNumber_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+	Private Sub txtPageNumber_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtPageNumber.MouseDown
 
 		Dim vbrButtonMask As Short = e.Button \ &H100000
         Dim nShiftCtrlAlt As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000

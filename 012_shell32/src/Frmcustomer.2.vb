@@ -42,6 +42,19 @@ ErrHandler:
         Call LogTraceError(0, cstrCurProcNav, Err.Description, Err.Number)
         Resume ExitProc
     End Sub
+    Sub MakeQuery(ByRef sqlgroup As String, ByRef sqlcount As String)
+        sqlgroup = "select Groupname.group_id,Groupname.Groupname,Groupname.status FROM Groupname where status = 1"
+        If (mflag = 1 Or mflag = 0) And txtgroup.Text <> "" Then
+            sqlgroup = sqlgroup & " AND Groupname.Groupname like '" & Replace(Trim(txtgroup.Text), "'", "''") & "%'"
+            mflag = 0
+        End If
+        sqlgroup = sqlgroup & " ORDER BY Groupname.groupname  "
+        sqlcount = "select Count(*) as abc " & Mid(sqlgroup, InStr(sqlgroup, " FROM "), InStr(sqlgroup, " ORDER BY ") - InStr(sqlgroup, " FROM ") + 1)
+    End Sub
+
+    Public Sub tg_group_setupcol()
+    End Sub
+
     Public Sub displaygroupgrid()
 
         Dim rs As ADODB.Recordset

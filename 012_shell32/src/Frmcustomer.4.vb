@@ -21,7 +21,7 @@ Partial Friend Class Frmcustomer
 	''' support. The first failing check shows its message and exits before the detail editor
 	''' opens.
 	''' </summary>
-	Private Sub cmdSubscriberDetail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub cmdSubscriberDetail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSubscriberDetail.Click
 
 
 		Dim subscriber As clsSubscriber

@@ -251,7 +251,7 @@ Partial Friend Class Frmcustomer
                     End If
                     ' Str puts a leading space before a non-negative number, so Trim is needed.
                     ' Str(42) is " 42", and the argument becomes "/u=42".
-                    LaunchStr = LaunchStr & " /odbc=1" & " /u=" & Trim(Str(gSignonId))
+                    LaunchStr = LaunchStr & "\View.exe" & " /odbc=1" & " /u=" & Trim(Str(gSignonId))
                     blnViewerOpen = True
                     cmdUnattendedViewer.Enabled = False
                     ' Slot 3 is the same gProcess entry tested above when deciding whether the

@@ -141,7 +141,7 @@ DBError:
         pa_type = Products.IsPA32(lPtrId)
         Select Case g_PA_Launched
             Case QS_PAINT
-                RetStat = ChildApp.ProcessStillActive(gProcess(GLOBAL_Renamed.PROCESS._QS_PAINT))
+                RetStat = ChildApp.ProcessStillActive(gProcess(7))
 
                 If RetStat = False Then
                     If IsPanelApplExist() = True Then
@@ -151,7 +151,7 @@ DBError:
             ' A running "AppLauncher" process also counts as active, so the locks are held until
             ' every instance has closed, not just the topology process.
             Case 24
-                RetStat = ChildApp.ProcessStillActive(gProcess(GLOBAL_Renamed.PROCESS._TOPOLOGY))
+                RetStat = ChildApp.ProcessStillActive(gProcess(12))
 
                 If RetStat = False Then 'Frmsubscriber was not able to update g_PA_launched to 8. So we will check if process is running
                     object_process_id = "AppLauncher"

@@ -539,7 +539,7 @@ Partial Module GLOBAL_Renamed
     Private Const SW_SHOWMINIMIZED As Short = 2
     Public Const SW_SHOWMAXIMIZED As Short = 3
     Private Const SW_SHOWNORMAL As Short = 1
-    Private Const SW_SHOW As Short = 5
+    Public Const SW_SHOW As Short = 5
     ''' <summary>
     ''' SW_RESTORE brings a minimized window back to its previous size, while SW_SHOW leaves it
     ''' minimized. IsIconic tells which one is needed.
@@ -576,18 +576,29 @@ Partial Module GLOBAL_Renamed
 
     ' Win'32' API declarations -------------
     '--------------------------------------
-    Private Declare Function OpenMutex Lib "kernel32" Alias "OpenMutexA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-    Private Declare Function OpenEvent Lib "kernel32" Alias "OpenEventA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
+    Public Function OpenMutex(ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
+        Try
+            Return NewHandle(System.Threading.Mutex.OpenExisting(lpName))
+        Catch
+            Return 0
+        End Try
+    End Function
+    Public Function OpenEvent(ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
+        Try
+            Return NewHandle(System.Threading.EventWaitHandle.OpenExisting(lpName))
+        Catch
+            Return 0
+        End Try
+    End Function
     Public Function GetDesktopWindow() As Integer ' the desktop: user32 is not there under Mono
         Return 0
     End Function
     ' Windows API declared for Windows 7 to locate where to place Message Box owned by a perform.
     Private Declare Function IsUserAnAdmin Lib "shell32" Alias "#680" () As Integer
-    ''' <summary>
-    ''' Declare loads the DLL on the first call, not at startup. A missing file at this relative
-    ''' path therefore fails only when GETDSNDetails is first used.
-    ''' </summary>
-    Private Declare Function GETDSNDetails Lib "..\DLL\InstallationUtil.dll" (ByVal strDSN As String, ByVal strKey As String) As String
+    ''' <summary>The DSN's value of strKey, read through 008 ODBCUtil.</summary>
+    Private Function GETDSNDetails(ByVal strDSN As String, ByVal strKey As String) As String
+        Return ODBCUtil.InstallationUtil.GETDSNDetails(strDSN, strKey)
+    End Function
 
     Public Declare Function CallWindowProc Lib "user32" Alias "CallWindowProcA" (ByVal lpPrevWndFunc As Integer, ByVal hwnd As Integer, ByVal msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Public Declare Function CreateDirectory Lib "kernel32" Alias "CreateDirectoryA" (ByVal lpPathName As String, ByRef lpSecurityAttributes As SECURITY_ATTRIBUTES) As Integer
@@ -628,19 +639,27 @@ Partial Module GLOBAL_Renamed
     ''' message.
     ''' </summary>
     Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Short, ByVal lParam As String) As Integer
-    Public Declare Function SetEvent Lib "kernel32" (ByVal hEvent As Integer) As Integer
-    Public Declare Function CreateEvent Lib "kernel32" Alias "CreateEventA" (ByRef lpEventAttributes As SECURITY_ATTRIBUTES, ByVal bManualReset As Integer, ByVal bInitialState As Integer, ByVal lpName As String) As Integer
+    Public Function SetEvent(ByVal hEvent As Integer) As Integer
+        Dim objEvent As System.Threading.EventWaitHandle = TryCast(HandleObject(hEvent), System.Threading.EventWaitHandle)
+        If objEvent Is Nothing Then Return 0
+        Return -CInt(objEvent.Set())
+    End Function
+    Public Function CreateEvent(ByRef lpEventAttributes As SECURITY_ATTRIBUTES, ByVal bManualReset As Integer, ByVal bInitialState As Integer, ByVal lpName As String) As Integer
+        Return NewHandle(New System.Threading.EventWaitHandle(bInitialState <> 0, IIf(bManualReset <> 0, System.Threading.EventResetMode.ManualReset, System.Threading.EventResetMode.AutoReset), lpName))
+    End Function
     ''' <summary>
     ''' Passing -1 means wait forever. A finite wait returns a timeout code that has to be told
     ''' apart from the signalled result.
     ''' </summary>
-    Public Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As Integer, ByVal dwMilliseconds As Integer) As Integer
     ''' <summary>
     ''' Each handle from CreateEvent, OpenEvent, CreateMutex, OpenMutex or CreateFile needs exactly
     ''' one CloseHandle. A handle left open keeps the named object alive across instances.
     ''' </summary>
-    Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
-    Public Declare Function ResetEvent Lib "kernel32" (ByVal hEvent As Integer) As Integer
+    Public Function ResetEvent(ByVal hEvent As Integer) As Integer
+        Dim objEvent As System.Threading.EventWaitHandle = TryCast(HandleObject(hEvent), System.Threading.EventWaitHandle)
+        If objEvent Is Nothing Then Return 0
+        Return -CInt(objEvent.Reset())
+    End Function
     ''' <summary>
     ''' The high bit of the result, which makes the Short negative, is set while the key is down.
     ''' </summary>
@@ -649,11 +668,18 @@ Partial Module GLOBAL_Renamed
     ''' lpClassName must be a buffer already filled to nMaxCount characters. The return value is the
     ''' number of characters copied, and the rest of the buffer is padding to cut off.
     ''' </summary>
-    Public Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As Integer, ByVal lpClassName As String, ByVal nMaxCount As Integer) As Integer
+    Public Function GetClassName(ByVal hwnd As Integer, ByRef lpClassName As String, ByVal nMaxCount As Integer) As Integer
+        Dim ctl As Control = Control.FromHandle(New IntPtr(hwnd))
+        If ctl Is Nothing Then Return 0
+        lpClassName = Left(If(TypeOf ctl Is MdiClient, "MDIClient", ctl.GetType().Name), nMaxCount - 1)
+        Return Len(lpClassName)
+    End Function
     Public Declare Function GetFocus Lib "user32" () As Integer
     Public Declare Function SendMessagebyNum Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Short, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Public Declare Function GetParent Lib "user32" (ByVal hwnd As Integer) As Integer
-    Public Declare Function CreateMutex Lib "kernel32" Alias "CreateMutexA" (ByVal lpMutexAttributes As Integer, ByVal bInitialOwner As Integer, ByVal lpName As String) As Integer
+    Public Function CreateMutex(ByVal lpMutexAttributes As Integer, ByVal bInitialOwner As Integer, ByVal lpName As String) As Integer
+        Return NewHandle(New System.Threading.Mutex(bInitialOwner <> 0, lpName))
+    End Function
     ' NEW compression technique used till Linux(5.x)
     Public Declare Function EtCompress32 Lib "COMPPL32.DLL" Alias "EtCompress" (ByVal SrcPtr As Integer, ByVal SrcLen As Integer, ByVal DestPtr As Integer, ByVal DestLen As Integer, ByVal CompSpeed As Short) As Integer
     Public Declare Function EtUnCompress32 Lib "COMPPL32.DLL" Alias "EtUnCompress" (ByVal SrcPtr As Integer, ByVal SrcLen As Integer, ByVal DestPtr As Integer, ByVal DestLen As Integer) As Integer
@@ -667,7 +693,16 @@ Partial Module GLOBAL_Renamed
     Public Declare Function SFocus Lib "user" Alias "SetFocus" (ByVal handle As Short) As Short
 
     ' LCD changes
-    Public Declare Function GetWindow Lib "user32" (ByVal hwnd As Integer, ByVal wCmd As Short) As Integer
+    Public Function GetWindow(ByVal hwnd As Integer, ByVal wCmd As Short) As Integer
+        ' user32 is not there under Mono: the windows of this program are walked as controls
+        ' (0 first sibling, 2 next sibling, 5 first child).
+        Dim ctl As Control = Control.FromHandle(New IntPtr(hwnd))
+        If ctl Is Nothing Then Return 0
+        If wCmd = 5 Then Return If(ctl.Controls.Count > 0, ctl.Controls(0).Handle.ToInt32, 0)
+        If ctl.Parent Is Nothing Then Return 0
+        Dim i As Integer = If(wCmd = 0, 0, ctl.Parent.Controls.IndexOf(ctl) + 1)
+        Return If(i < ctl.Parent.Controls.Count, ctl.Parent.Controls(i).Handle.ToInt32, 0)
+    End Function
     ''' <summary>
     ''' lpString must be pre-sized to at least cch characters. Text beyond cch - 1 characters is
     ''' truncated.
@@ -690,5 +725,29 @@ Partial Module GLOBAL_Renamed
     ''' process is currently allowed to set the foreground.
     ''' </summary>
     Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Integer) As Integer
+
+    ' Values that the shell's code names and no file declared.
+    Public Const FALSE_Renamed As Short = 0
+    Public Const TRUE_Renamed As Short = -1
+    Public Const HWND_BROADCAST As Integer = &HFFFF
+    Public m_lCustomMessage As Integer
+    Public Const IDX_MODEM As Short = CHILD_APP16
+    Public g_bTraceFunctionEntry As Integer
+    Public g_bTraceDetailedMsgs As Integer
+    Public blnSecurityResetter As Boolean
+    Public strSecurityLevel As String
+    Public sSecurityB As String
+    Public Enum eStatus
+        LOGOFF = 2
+    End Enum
+    Public Enum ODBCENUM
+        Access_Renamed = 0
+        SQLServer = 1
+    End Enum
+    Public giTesterVerNo As Short
+    Public g_IsADT As Boolean
+    Public Structure Sub_office_group_structure
+        Dim group_id As Integer
+    End Structure
 
 End Module

@@ -67,7 +67,7 @@ Module Module12
         If (d <> 0) Then
             ts.year_Renamed = Year(CDate(d))
             ts.Month_Renamed = Month(CDate(d))
-            ts.Day_Renamed = Day(CDate(d))
+            ts.Day_Renamed = Microsoft.VisualBasic.Day(CDate(d))
             ts.hour_Renamed = Hour(CDate(d))
             ts.minute_Renamed = Minute(CDate(d))
             ts.second_Renamed = Second(CDate(d))
@@ -661,4 +661,27 @@ Err_Cksl:
         Dest.second_Renamed = Source.second_Renamed
         Dest.fraction = Source.fraction
     End Sub
+    ' ODBC API (odbc32) used above.
+    Declare Function SQLAllocHandle Lib "odbc32.dll" (ByVal HandleType As Short, ByVal InputHandle As Integer, ByRef OutputHandlePtr As Integer) As Short
+    Declare Function SQLExecDirect Lib "odbc32.dll" (ByVal StatementHandle As Integer, ByVal StatementText As String, ByVal TextLength As Short) As Short
+    Declare Function SQLFetch Lib "odbc32.dll" (ByVal StatementHandle As Integer) As Short
+    Declare Function SQLFreeHandle Lib "odbc32.dll" (ByVal HandleType As Short, ByVal hdbc As Integer) As Short
+    Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Short) As Short
+    Declare Function SQLGetDiagRec Lib "odbc32.dll" (ByVal HandleType As Short, ByVal handle As Integer, ByVal RecNumber As Short, ByVal Sqlstate As String, ByRef NativeErrorPtr As Short, ByVal MessageText As String, ByVal BufferLength As Short, ByRef TextLengthPtr As Short) As Short
+    Declare Function SQLMoreResults Lib "odbc32.dll" (ByVal hstmt As Integer) As Short
+    Declare Function SQLRowCount Lib "odbc32.dll" (ByVal hstmt As Integer, ByRef pcrow As Integer) As Short
+    Declare Function SQLSetStmtAttr Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal fOption As Short, ByVal vParam As Integer, ByVal StringLength As Integer) As Short
+    Public Const SQL_SUCCESS As Short = 0
+    Public Const SQL_SUCCESS_WITH_INFO As Short = 1
+    Public Const SQL_STILL_EXECUTING As Short = 2
+    Public Const SQL_NO_DATA_FOUND As Short = &H64
+    Public Const SQL_NULL_DATA As Short = (-1)
+    Public Const SQL_HANDLE_ENV As Short = 1
+    Public Const SQL_HANDLE_DBC As Short = 2
+    Public Const SQL_HANDLE_STMT As Short = 3
+    Public Const SQL_C_CHAR As Short = 1
+    Public Const SQL_C_TIMESTAMP As Short = 11
+    Public Const SQL_ATTR_ASYNC_ENABLE As Short = 4
+    Public Const SQL_ASYNC_ENABLE_OFF As Short = 0
+    Public Const SQL_ASYNC_ENABLE_ON As Short = 1
 End Module

@@ -25,7 +25,7 @@ Module SECURITY
 	Public Const MIGRATE_PANELS As Short = 15
 	Public Const RESTORE_DELETE As Short = 16
 	Public Const PRINT_DATA As Short = 17
-	Public Const CONVERT As Short = 18
+	Public Const CONVERT_Renamed As Short = 18
     Public Const VIEW_CSID_IN_PANELS As Short = 19
     Public Const CHANGE_CSID_IN_PANELS As Short = 20
     Public Const EDIT_IMPORT_SUBSCRIBER As Short = 21
@@ -36,4 +36,22 @@ Module SECURITY
     Public Const MIGRATE_ACCOUNT As Short = 27
     Public Const READ_ONLY As Short = 26
     Public Const USER_TYPE As Short = 28
+    ' The same option ids under the names the customer and template forms use.
+    Public Enum eUIFId
+        UIFID_ADD_SUBSCRIBER = ADD_SUBSCRIBER
+        UIFID_EDIT_SUBSCRIBER = EDIT_SUBSCRIBER
+        UIFID_DELETE_SUBSCRIBER = DELETE_SUBSCRIBER
+        UIFID_ACCESS_PANELS = ACCESS_PANELS
+        UIFID_PRINT = PRINT_DATA
+    End Enum
+    Public Enum euiFieldSecurity
+        SUB_MASTER = MASTER
+        SUB_TEMPLATE_SCREEN = DEFAULT_SCREEN_ENABLED
+        SUB_MIGRATE_PANELS = MIGRATE_PANELS
+        SUB_COMMUNICATIONS = COMMUNICATIONS
+    End Enum
+    Public Enum SecuritySettings
+        DELETE_TEMPLATES = DELETE_SUBSCRIBER
+        ACCESS_TEMPLATES = ACCESS_PANELS
+    End Enum
 End Module

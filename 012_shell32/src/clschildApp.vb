@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Friend Class clschildApp
-    Private mProc As Compass.ChildApp.PROCESS_INFORMATION
+    Private mProc As ChildApp.PROCESS_INFORMATION
     Private Const WAIT_OBJECT_0 As Integer = 0
 
     Private Const WAIT_TIMEOUT As Integer = &H102
@@ -13,23 +13,23 @@ Friend Class clschildApp
     Public Function Start(ByVal cmdline As String, ByVal Options As Short, Optional ByVal bUseSharedVDM As Boolean = False) As Integer
 
 
-        If (Options And Compass.ChildApp.CHILDAPP_OPTIONS.asl_SYNCHRONOUS) <> 0 Then
+        If (Options And ChildApp.CHILDAPP_OPTIONS.asl_SYNCHRONOUS) <> 0 Then
             Dim rc As Integer 'Return code from child app
-            rc = Compass.ChildApp.StartChildAppSynchronous(cmdline, Options, False)
+            rc = ChildApp.StartChildAppSynchronous(cmdline, Options, False)
             'StartChildAppSynchronous returns an error code that doesn't fit
             'with the rest of the array, so at some point we'll have to clean
             'it up.
         Else
-            mProc = Compass.ChildApp.StartChildAppASynchronous(cmdline, Options, bUseSharedVDM)
+            mProc = ChildApp.StartChildAppASynchronous(cmdline, Options, bUseSharedVDM)
             gProcess(9) = mProc
         End If
 
         If mProc.hProcess <> 0 Then
             Start = -1
-            If Options And Compass.ChildApp.CHILDAPP_OPTIONS.asl_NO_HANDLE_CLEANUP Then
+            If Options And ChildApp.CHILDAPP_OPTIONS.asl_NO_HANDLE_CLEANUP Then
                 Exit Function
             End If
-            Compass.ChildApp.CloseChildAppHandles(mProc)
+            ChildApp.CloseChildAppHandles(mProc)
         Else
             Start = 0
             Exit Function
@@ -55,7 +55,7 @@ Friend Class clschildApp
 
         Do Until bDone = False
 
-            WaitCode = Compass.ChildApp.WaitForSingleObject(mProc.hProcess, 10)
+            WaitCode = ChildApp.WaitForSingleObject(mProc.hProcess, 10)
 
             ' Pumps window messages so the UI keeps responding while callers poll.
             System.Windows.Forms.Application.DoEvents()
@@ -69,7 +69,7 @@ Friend Class clschildApp
         Loop
         If WaitCode = WAIT_OBJECT_0 Then
             StillActive = 0
-            Compass.ChildApp.CloseChildAppHandles(mProc)
+            ChildApp.CloseChildAppHandles(mProc)
             Exit Function
         Else
             StillActive = -1

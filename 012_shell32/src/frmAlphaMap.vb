@@ -99,6 +99,7 @@ Err_Handler:
         Dim strFilter As String
         Dim nRetValue As Integer
         Dim nZoneID1 As Integer
+        Dim nMapID1 As Integer
         Dim bUpdate As Boolean
         bUpdate = False
 
@@ -109,8 +110,10 @@ Err_Handler:
 
             ' ValidateWord returns True when the description is already taken. Only a new
             ' description goes on to add or update.
-            If Not ValidateWord(strFocus) Then
-                If nState = STATE_ADD_NEW Then
+            If Not ValidateWord(strFocus) Or (nState = STATE_UPDATE And strFocus = Trim(Me.strFocus)) Then
+                    ' Edit passes the mapping id in nAlphaNo; both modes write the chosen word's alpha
+                    ' number. An unchanged description may be kept on edit.
+                    nMapID1 = nAlphaNo
                     nAlphaNo = 0
                     m_ObjRecSet.MoveFirst()
                     strFilter = "word = '" & Replace(strAlpha, "'", "''") & "'"
@@ -142,7 +145,20 @@ Err_Handler:
                         ' loaded row.
                         m_ObjRecSet.Filter = ""
 
-                        If nGrpId = 2 Then
+                        If nState = STATE_UPDATE And nGrpId = 2 Then
+                            ' The shown group 53 row takes the group 53 number, its group 47 twin (nMapID2)
+                            ' the group 47 number.
+                            strSql = "update Zone_Alpha_Mapping set alpha_word = '" & Replace(strAlpha, "'", "''") & "' , zone_alpha_num = " & nZoneID1 & _
+                            ", [focus_point_desc] = '" & Replace(strFocus, "'", "''") & "'" & _
+                            " where [mapping_id] IN (" & nMapID1 & ")"
+                            strSql2 = "update Zone_Alpha_Mapping set alpha_word = '" & Replace(strAlpha, "'", "''") & "' , zone_alpha_num = " & nAlphaNo & _
+                            ", [focus_point_desc] = '" & Replace(strFocus, "'", "''") & "'" & _
+                            " where [mapping_id] IN (" & nMapID2 & ")"
+                        ElseIf nState = STATE_UPDATE Then
+                            strSql = "update Zone_Alpha_Mapping set alpha_word = '" & Replace(strAlpha, "'", "''") & "' , zone_alpha_num = " & nAlphaNo & _
+                            ", [focus_point_desc] = '" & Replace(strFocus, "'", "''") & "'" & _
+                            " where [mapping_id] IN (" & nMapID1 & ")"
+                        ElseIf nGrpId = 2 Then
                             ' Group 2 adds two mapping rows, one for group 47 and one for group
                             ' 53, with the same description and word.
                             strSql = "Insert into Zone_Alpha_Mapping VALUES (47, '" & Replace(strFocus, "'", "''") & "' , '" & Replace(strAlpha, "'", "''") & "', " & nAlphaNo & ")"
@@ -152,18 +168,6 @@ Err_Handler:
                         End If
 
                     End If
-                Else
-                    bUpdate = True
-                    If nGrpId = 2 Then
-                        strSql = "update Zone_Alpha_Mapping set alpha_word = '" & Replace(strAlpha, "'", "''") & "' , zone_alpha_num = " & nAlphaNo & _
-                        ", [focus_point_desc] = '" & Replace(strFocus, "'", "''") & "'" & _
-                        " where [mapping_id] IN (" & nAlphaNo & "," & nMapID2 & ")"
-                    Else
-                        strSql = "update Zone_Alpha_Mapping set alpha_word = '" & Replace(strAlpha, "'", "''") & "' , zone_alpha_num = " & nAlphaNo & _
-                        ", [focus_point_desc] = '" & Replace(strFocus, "'", "''") & "'" & _
-                        " where [mapping_id] IN (" & nAlphaNo & ")"
-                    End If
-                End If
             Else
                 Dim msg As String = I18N("AddError", "Word already exists! Cannot add new mapping.")
                 MessageBox.Show(msg, CAPTION, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -173,7 +177,7 @@ Err_Handler:
                 nRetValue = frmZoneAlphaMapping.ExecuteSQLQueries(strSql)
                 ' Only the result of the last query run decides below whether the grid is
                 ' refreshed.
-                If nGrpId = 2 And nState = STATE_ADD_NEW Then
+                If nGrpId = 2 Then
                     nRetValue = frmZoneAlphaMapping.ExecuteSQLQueries(strSql2)
                 End If
                 ' A nonzero result leaves the dialog open without refreshing the parent grid.

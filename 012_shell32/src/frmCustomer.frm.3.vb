@@ -74,7 +74,7 @@ Error_Renamed:
 
     End Sub
     'Sorting for multi page grid 
-Private Sub tg_customer_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) 
+Private Sub tg_customer_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles tg_customer.ColumnHeaderMouseClick
 	' Only left clicks change the remembered sort column.
 	If e.Button = MouseButtons.Left Then
 		'for downlaod only
@@ -306,7 +306,7 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
         End If
 
     End Sub
-    Private Sub cmdDbRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdDbRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDbRefresh.Click
         Dim dbindex As Integer
         Dim ProcessFlag As Short
         Dim ErrorMessage As String

@@ -6,6 +6,9 @@ Friend Class frmDevIPAddr
 	Inherits System.Windows.Forms.Form
     Dim ControlType As Short
     Dim Controlname As String
+    ' Kinds of hosted control that SetControl records: none, or the device/IP map.
+    Const CTL_NONE As Short = 0
+    Const CTL_DEVICEMAP As Short = 1
     Dim xmlDoc As New XmlDocument
 
     Public Sub SetControl(ByVal ctlname As String)
@@ -26,7 +29,7 @@ ErrHandler:
         Call DisplayErrorMsg(Err.Number, Err.Description, "SetControl")
     End Sub
 
-    Private Sub DeviceIPMapControl_closecontrol(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DeviceIPMapControl.closecontrol
+    Private Sub DeviceIPMapControl_closecontrol(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CtlCompIPAddress1.closecontrol
         Close()
     End Sub
     ''' <summary>

@@ -795,7 +795,7 @@ Err_Renamed:
                                     ' default, so a value with no entry in the section comes back
                                     ' unchanged. y is the count of characters copied without the
                                     ' terminating null, which is why only Left(szStr, y) is kept.
-                                    y = GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
+                                    y = HelpViewer.GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
                                     tmpstr = Strings.Left(szStr, y)
                                 End If
                             Else
@@ -821,7 +821,7 @@ Err_Renamed:
                                 tmpstr = arrayPart1ByteArray(0)
                                 tmpstr = Trim(tmpstr)
                                 If (strTmpstr <> "NONE") Then
-                                    y = GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
+                                    y = HelpViewer.GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
                                     tmpstr = Strings.Left(szStr, y)
                                 End If
                             End If
@@ -935,7 +935,7 @@ EndLoop1:
                             ' The "-1" marker also goes through the INI map, so a section can
                             ' translate it like any other value.
                             If strTmpstr <> "NONE" Then
-                                y = GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
+                                y = HelpViewer.GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
                                 tmpstr = Strings.Left(szStr, y)
                             End If
                             'GFID KeyPad Supervisor Changes
@@ -948,7 +948,7 @@ EndLoop1:
                             strReadfromCompass = System.Text.Encoding.Unicode.GetString(arrayPart1)
                             tmpstr = Trim(stattmp) + Trim(strReadfromCompass)
                             If (strTmpstr <> "NONE") Then
-                                y = GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
+                                y = HelpViewer.GetPrivateProfileString(strTmpstr, tmpstr, tmpstr, szStr, lenarray1, IniFilePath)
                                 tmpstr = Strings.Left(szStr, y)
                             End If
                         Case 7
@@ -995,7 +995,7 @@ EndLoop1:
                                         CustomData1Offset = " "
                                     Else
                                         If strTmpstr <> "NONE" Then
-                                            y = GetPrivateProfileString(strTmpstr, customwrd1, customwrd1, szStr, lenarray1, IniFilePath)
+                                            y = HelpViewer.GetPrivateProfileString(strTmpstr, customwrd1, customwrd1, szStr, lenarray1, IniFilePath)
                                             CustomData1Offset = Strings.Left(szStr, y)
                                         End If
                                     End If
@@ -1025,7 +1025,7 @@ EndLoop1:
                                         CustomData2Offset = " "
                                     Else
                                         If strTmpstr <> "NONE" Then
-                                            y = GetPrivateProfileString(strTmpstr, customwrd2, customwrd2, szStr, lenarray1, IniFilePath)
+                                            y = HelpViewer.GetPrivateProfileString(strTmpstr, customwrd2, customwrd2, szStr, lenarray1, IniFilePath)
                                             CustomData2Offset = Strings.Left(szStr, y)
                                         End If
                                     End If
@@ -1054,7 +1054,7 @@ EndLoop1:
                                         CustomData3Offset = " "
                                     Else
                                         If strTmpstr <> "NONE" Then
-                                            y = GetPrivateProfileString(strTmpstr, customwrd3, customwrd3, szStr, lenarray1, IniFilePath)
+                                            y = HelpViewer.GetPrivateProfileString(strTmpstr, customwrd3, customwrd3, szStr, lenarray1, IniFilePath)
                                             CustomData3Offset = Strings.Left(szStr, y)
                                         End If
                                     End If
@@ -1133,7 +1133,7 @@ EndLoop1:
                                                 CustomData1Offset = " "
                                             Else
                                                 If strTmpstr <> "NONE" Then
-                                                    y = GetPrivateProfileString(strTmpstr, customwrd1, customwrd1, szStr, lenarray1, IniFilePath)
+                                                    y = HelpViewer.GetPrivateProfileString(strTmpstr, customwrd1, customwrd1, szStr, lenarray1, IniFilePath)
                                                     CustomData1Offset = Strings.Left(szStr, y)
                                                 End If
                                             End If
@@ -1158,7 +1158,7 @@ EndLoop1:
                                                 CustomData2Offset = " "
                                             Else
                                                 If strTmpstr <> "NONE" Then
-                                                    y = GetPrivateProfileString(strTmpstr, customwrd2, customwrd2, szStr, lenarray1, IniFilePath)
+                                                    y = HelpViewer.GetPrivateProfileString(strTmpstr, customwrd2, customwrd2, szStr, lenarray1, IniFilePath)
                                                     CustomData2Offset = Strings.Left(szStr, y)
                                                 End If
                                             End If
@@ -1187,7 +1187,7 @@ EndLoop1:
                                                 CustomData3Offset = " "
                                             Else
                                                 If strTmpstr <> "NONE" Then
-                                                    y = GetPrivateProfileString(strTmpstr, customwrd3, customwrd3, szStr, lenarray1, IniFilePath)
+                                                    y = HelpViewer.GetPrivateProfileString(strTmpstr, customwrd3, customwrd3, szStr, lenarray1, IniFilePath)
                                                     CustomData3Offset = Strings.Left(szStr, y)
                                                 End If
                                             End If

@@ -295,7 +295,7 @@ Partial Friend Class frmMDI
             'if file not exist, system will change to normal setup.
             If Dir(strImageSplash) <> "" Then
                 Me.BackgroundImageLayout = ImageLayout.Stretch
-                Me.BackgroundImage = Image.FromFile(strImageSplash)
+                Me.BackgroundImage = Image.FromStream(IO.File.OpenRead(strImageSplash)) ' libgdiplus opens no backslash path
             End If
 			' The operator is captured here because the title, the status labels and the sign-on
 			' globals below all read it.

@@ -388,9 +388,9 @@ ErrorHandler:
         BtnReports.BackColor = System.Drawing.Color.FromArgb(CType(22, Integer), CType(101, Integer), CType(163, Integer))
         polling_server.BackColor = System.Drawing.Color.FromArgb(CType(22, Integer), CType(101, Integer), CType(163, Integer))
 
-        frmDevIPAddr.SetControl("DeviceMap")
-        frmDevIPAddr.Show()
-        frmDevIPAddr.BringToFront()
+        FrmDevIPAddrNew.MdiParent = Me
+        FrmDevIPAddrNew.Show()
+        FrmDevIPAddrNew.BringToFront()
     End Sub
     Public Sub mnuFileParser_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuFileParser.Click
         Dim objChildApp As clschildApp

@@ -331,7 +331,7 @@ ErrorHandler:
     End Sub
 
     'To generate the panel usage report from the database.
-    Private Sub mnuOptPanelUsage_Click()
+    Private Sub mnuOptPanelUsage_Click() Handles mnuPanelDetails.Click
 
         On Error GoTo ErrorHandler
 
@@ -453,7 +453,7 @@ ErrorHandler:
         TemplateProcedure()
     End Sub
     Public Sub mnuFileExit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuFileExit.Click
-        ExitProcedure()
+        BeginInvoke(New MethodInvoker(AddressOf ExitProcedure))
     End Sub
 
     Public Sub mnuFilePurgeHistory_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuFilePurgeHistory.Click
@@ -599,7 +599,8 @@ ErrorHandler:
         FrmLanguageSelect.ShowDialog()
     End Sub
     Public Sub mnulogout_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuLogout.Click
-        LogoutProcedure()
+        ' Run once the menu has closed: a form closed from inside a menu click stays open under Mono.
+        BeginInvoke(New MethodInvoker(AddressOf LogoutProcedure))
     End Sub
 
     Public Sub mnuLogoutOptionsAction_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _mnuLogoutOptionsAction_0.Click, _mnuLogoutOptionsAction_1.Click, _mnuLogoutOptionsAction_2.Click

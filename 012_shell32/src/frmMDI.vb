@@ -83,7 +83,6 @@ Partial Friend Class frmMDI
 	''' The A aliases marshal strings as ANSI. OpenMutex and OpenEvent return 0 when no object with
 	''' that name exists. A non-zero handle stays open until it is passed to CloseHandle.
 	''' </summary>
-	Private Declare Function OpenMutex Lib "kernel32" Alias "OpenMutexA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
 	Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Long) As Long
 	Private Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
 	''' <summary>
@@ -124,9 +123,6 @@ Partial Friend Class frmMDI
 	''' </summary>
 	Private Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef lpMsg As msg, ByVal hwnd As Integer, ByVal wMsgFilterMin As Integer, ByVal wMsgFilterMax As Integer, ByVal wRemoveMsg As Integer) As Integer
 	Private Declare Function DispatchMessage Lib "user32" Alias "DispatchMessageA" (ByRef lpMsg As msg) As Integer
-	Private Declare Function OpenEvent Lib "kernel32" Alias "OpenEventA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-	Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
-	Private Declare Function SetEvent Lib "kernel32" (ByVal hEvent As Integer) As Integer
 
 	'Object to hold the class member of the IniFile
 	Private m_objSysUtil As SystemUtilityDNET.clsIniFile

@@ -106,6 +106,12 @@ Partial Public Class FrmReports
     Private objDecode As DECODEUTILLib.Decode
     Private objDecode2 As DECODEUTILLib.Decode
     Private objDecode1 As DECODEUTILLib.E2FileManipulate
+    ' Language-file keys of the report screen's captions (I18N prefixes them with I18N_).
+    Private Const STR_ID_REPORT_RPTTYPE_LBL As String = "STR_ID_REPORT_RPTTYPE_LBL"
+    Private Const STR_ID_REPORT_GENERATE As String = "STR_ID_REPORT_GENERATE"
+    Private Const STR_ID_REPORT_EXIT As String = "STR_ID_REPORT_EXIT"
+    Private Const STR_ID_REPORT_PANELDETAILS As String = "STR_ID_REPORT_PANELDETAILS"
+    Private Const STR_ID_COMPASSREPORT As String = "STR_ID_COMPASSREPORT"
     Private objDbSub As DBSubscriber
 
     <MarshalAs(UnmanagedType.SafeArray)> Dim compressedE2() As Byte = Nothing

@@ -383,6 +383,29 @@ nextStep:
 timerOpen_err: 
 		GoTo nextStep
 	End Sub
+    Private Sub ApplyHelpID(ByVal parentFormNode As System.Xml.XmlNode, ByVal ctrl As System.Windows.Forms.Control)
+        Dim i As Integer
+        Dim helpNode As System.Xml.XmlNode
+        Dim helpTopicId As String
+
+        For i = 0 To ctrl.Controls.Count - 1
+            If ctrl.Controls(i).Controls.Count > 0 Then
+                ApplyHelpID(parentFormNode, ctrl.Controls(i))
+            Else
+                helpNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls(i).Name & "']")
+                If Not helpNode Is Nothing Then
+                    helpTopicId = Nothing
+                    If Not helpNode.Attributes("HelpTopicID") Is Nothing Then
+                        helpTopicId = helpNode.Attributes("HelpTopicID").Value
+                    End If
+                    If Not helpTopicId Is Nothing Then
+                        HelpProvider1.SetHelpKeyword(ctrl.Controls(i), helpTopicId)
+                        HelpProvider1.SetHelpNavigator(ctrl.Controls(i), System.Windows.Forms.HelpNavigator.TopicId)
+                    End If
+                End If
+            End If
+        Next
+    End Sub
 	Public ReadOnly Property SelectedAccountId() As Integer
 		Get
 			

@@ -363,6 +363,26 @@ UserErrHandler:
 
     Private Sub tg_templates_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tg_templates.MouseUp
     End Sub
+
+    Private Sub tg_templates_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tg_templates.CurrentCellChanged
+        ' Mouse or key selection moves the current template row and its "Record n of m" label.
+        If tg_templates.CurrentRow Is Nothing Then Exit Sub
+        Currentrow_tmp = tg_templates.CurrentRow.Index
+        lblrecodpos.Text = I18N(115, "Record ") & tg_templates.CurrentRow.Index + LowerBoundary & I18N(113, " of ") & UpperBoundary
+    End Sub
+
+    Private Sub txtPageNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPageNumber.KeyDown
+        ' Ctrl+V pastes only when the clipboard holds nothing but digits.
+        If e.KeyCode = Keys.V And e.Modifiers = Keys.Control Then
+            e.SuppressKeyPress = (My.Computer.Clipboard.GetText Like "*[!0-9]*")
+        End If
+    End Sub
+
+    Private Sub txtPageNumber_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtPageNumber.MouseDown
+        ' As on the customer screen, a click in the box empties the clipboard, so no mouse paste
+        ' brings text in.
+        My.Computer.Clipboard.Clear()
+    End Sub
     Private Sub filltgTemplates_dtgBrowse(ByVal dtsTableData As System.Data.DataSet)
         Try
             Me.Cursor = Cursors.WaitCursor

@@ -93,7 +93,7 @@ err_btnAllWords_Click:
         dgZoneAlphaMap.Font = New Font("Calibri", 9)
 
         Call LoadInitStrings(Me)
-        Call GenerateHelpIds(Me)
+        Call GenerateHelpIds(Me, 0)
         Call SubClassingControlsKeyDown(Me)
         ' Pager controls stay hidden until Fill_Data_dgZoneAlphaMap finds more than one page.
         _cmdPrevPage_0.Visible = False

@@ -437,6 +437,22 @@ TB:
         cmdCopySubscriber_Click(CmdCopySubscriber, New System.EventArgs())
     End Sub
 
+    Public ReadOnly Property SelectedAccountId() As Integer
+        Get
+            SelectedAccountId = mSelectedAccountId
+        End Get
+    End Property
+
+    Public ReadOnly Property IsPiranha() As Boolean
+        Get
+            IsPiranha = bIsPiranha
+        End Get
+    End Property
+
+    Public Function GetProducts() As ADODB.Recordset
+        GetProducts = grecAllProducts
+    End Function
+
     Public Sub RefreshCustomersGrid()
 
         On Error GoTo EH

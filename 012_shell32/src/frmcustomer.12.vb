@@ -420,20 +420,29 @@ ErrHandler:
 
     Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
 
-        Dim adapter As System.Data.OleDb.OleDbDataAdapter
         Dim ds As DataSet
+        Dim i As Integer
 
-        adapter = New System.Data.OleDb.OleDbDataAdapter
         ds = New DataSet
-        ' The filled table is named "Mass_download", but filltgCustomers_dtgBrowse reads
-        ' Tables(0), so it depends on this being the first table.
-        adapter.Fill(ds, rst, "Mass_download")
+        ' The recordset is copied field by field from its current row (OleDb is not there under
+        ' Mono) into a table named "Mass_download"; filltgCustomers_dtgBrowse reads Tables(0).
+        ds.Tables.Add("Mass_download")
+        For i = 0 To rst.Fields.Count - 1
+            ds.Tables(0).Columns.Add(rst.Fields(i).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(i).Value), GetType(String), rst.Fields(i).Value.GetType()))
+        Next
+        Do While Not rst.EOF
+            ds.Tables(0).Rows.Add(ds.Tables(0).NewRow())
+            For i = 0 To rst.Fields.Count - 1
+                ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 1)(i) = rst.Fields(i).Value
+            Next
+            rst.MoveNext()
+        Loop
 
         Return (ds)
 
     End Function
 
-    Private Sub tg_group_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tg_group_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tg_group.CurrentCellChanged
         ' The index is reset first so an early exit still leaves row 0. The label changes only
         ' when a row is selected, otherwise it keeps its previous text. Example: current row index
         ' 4 of 20 rows shows "Record 5 of 20".
@@ -579,7 +588,7 @@ ErrHandler:
         End Try
     End Sub
 
-    Private Sub cmdPrevPage_4_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrevPage_4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPrevPage_4.Click
         Try
             NavClicked = NavButton.Go.ToString
             If txtPageNumber.Text = "" Then

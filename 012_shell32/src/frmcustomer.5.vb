@@ -10,7 +10,7 @@ Partial Friend Class Frmcustomer
 
     Private Sub cmdCopySubscriber_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCopySubscriber.Click
         Dim strPanelType As String
-        Dim objSubTool As clsSubscriberTools
+        Dim objSubTool As GUISubscriberTools.clsSubscriberTools
         Dim strResult As String
 
         On Error GoTo Err_cmdCopySubscriber_Click
@@ -48,7 +48,7 @@ Partial Friend Class Frmcustomer
             MsgBox(strResult, MsgBoxStyle.Information, DOWNLOAD_CAPTION)
             Exit Sub
         End If
-        objSubTool = New clsSubscriberTools
+        objSubTool = New GUISubscriberTools.clsSubscriberTools
         objSubTool.SetOptionValues = g_strCmdLineHybrid
         objSubTool.IsPac = g_IsPAC
         ''''added the Panel Type so that the copy functionality
@@ -76,7 +76,7 @@ Err_cmdCopySubscriber_Click:
 
     Private Sub cmdTemplateSubscriber_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTemplateSubscriber.Click
         Dim strPanelType As String
-        Dim objSubTool As clsSubscriberTools
+        Dim objSubTool As GUISubscriberTools.clsSubscriberTools
         Dim strResult As String
 
         On Error GoTo Err_cmdTemplateSubscriber_Click
@@ -107,7 +107,7 @@ Err_cmdCopySubscriber_Click:
             MsgBox(strResult, MsgBoxStyle.Information, DOWNLOAD_CAPTION)
             Exit Sub
         End If
-        objSubTool = New clsSubscriberTools
+        objSubTool = New GUISubscriberTools.clsSubscriberTools
         objSubTool.SetOptionValues = g_strCmdLineHybrid
         ''''added the Panel Type so that the template will find
         ''''the need fields that are specific to the panel

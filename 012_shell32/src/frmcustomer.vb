@@ -30,11 +30,10 @@ Imports DownloadNG.Model
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
 		Me.ResumeLayout()
-		' ShowDialog blocks, so the constructor does not return until the frmMDI dialog is closed.
+		' The form opens as a child of the main window (frmMDI's default instance, already shown).
 		' When the flag is set, no MDI parent is assigned here.
 		If Not GLOBAL_Renamed.blnPriroza Then
-			MdiParent = New frmMDI()
-			MdiParent.ShowDialog()
+			MdiParent = My.Forms.frmMDI
 		End If
 	End Sub
 	'Form overrides dispose to clean up the component list.

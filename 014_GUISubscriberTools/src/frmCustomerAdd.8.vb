@@ -31,13 +31,13 @@ Partial Friend Class frmCustomerAdd
 		mPanel_Id = MrecSiteDetailsDetail.Fields("Panel_Family").Value
 
         ' Appending "" turns a null field into an empty string before RTrim.
-        txtReceiver.Text = RTrim(MrecSubscriberDetail.Fields("Site_Name").Value & "")
-        txtAccount.Text = RTrim(MrecSubscriberDetail.Fields("account_number").Value)
+        txtReceiver.Text = RTrim(MrecSiteDetailsDetail.Fields("Site_Name").Value & "")
+        txtAccount.Text = RTrim(MrecSiteDetailsDetail.Fields("account_number").Value)
         mAccountNum = txtAccount.Text
 
         txtLastName.Text = ""
 
-        strfirstName = RTrim(MrecSubscriberDetail.Fields("Contact_Name").Value & "")
+        strfirstName = RTrim(MrecSiteDetailsDetail.Fields("Contact_Name").Value & "")
         txtfirstName.Text = strfirstName
 
 
@@ -46,25 +46,25 @@ Partial Friend Class frmCustomerAdd
 
         ' The site Class picks the cmbclass entry by its item data below.
         nMasterFlag = MrecSiteDetailsDetail.Fields("Class").Value
-		txtVoicePhone.Text = RTrim(MrecSubscriberDetail.Fields("Tel_Number").Value & "")
+		txtVoicePhone.Text = RTrim(MrecSiteDetailsDetail.Fields("Tel_Number").Value & "")
 
-        txtpanelphone.Text = RTrim(MrecSubscriberDetail.Fields("Remote_Tel_Number").Value & "")
+        txtpanelphone.Text = RTrim(MrecSiteDetailsDetail.Fields("Remote_Tel_Number").Value & "")
 
         txtFax.Text = ""
 
-        txtAddr1.Text = RTrim(MrecSubscriberDetail.Fields("Address").Value & "")
-        txtAddr2.Text = RTrim(MrecSubscriberDetail.Fields("Area").Value & "")
-        txtCity.Text = RTrim(MrecSubscriberDetail.Fields("Town").Value & "")
+        txtAddr1.Text = RTrim(MrecSiteDetailsDetail.Fields("Address").Value & "")
+        txtAddr2.Text = RTrim(MrecSiteDetailsDetail.Fields("Area").Value & "")
+        txtCity.Text = RTrim(MrecSiteDetailsDetail.Fields("Town").Value & "")
 
         txtState.Text = ""
-        txtZip.Text = RTrim(MrecSubscriberDetail.Fields("Post_Code").Value & "")
+        txtZip.Text = RTrim(MrecSiteDetailsDetail.Fields("Post_Code").Value & "")
         txtZip_Ext.Text = ""
 
-        txtUDF1.Text = RTrim(MrecSubscriberDetail.Fields("User_Field_1").Value & "")
-        txtUDF2.Text = RTrim(MrecSubscriberDetail.Fields("User_Field_2").Value & "")
+        txtUDF1.Text = RTrim(MrecSiteDetailsDetail.Fields("User_Field_1").Value & "")
+        txtUDF2.Text = RTrim(MrecSiteDetailsDetail.Fields("User_Field_2").Value & "")
 
-        txtNotes.Text = RTrim(MrecSubscriberDetail.Fields("Site_Information").Value & "")
-        txtPortNumber.Text = RTrim(MrecSubscriberDetail.Fields("Remote_Port_Number").Value & "")
+        txtNotes.Text = RTrim(MrecSiteDetailsDetail.Fields("Site_Information").Value & "")
+        txtPortNumber.Text = RTrim(MrecSiteDetailsDetail.Fields("Remote_Port_Number").Value & "")
 
         'Community to Class 20020710
         cmbclass.SelectedIndex = mobjGUI.find_itemdata(cmbclass, nMasterFlag)

@@ -15,6 +15,7 @@ Friend Class FrmAddEdit
 
 	Public Sub New()
 		MyBase.New()
+		Name = "FrmAddEdit"
 		FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
 		MaximizeBox = False
 		MinimizeBox = False

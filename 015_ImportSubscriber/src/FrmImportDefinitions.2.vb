@@ -319,5 +319,9 @@ ErrHandler:
         Resume ExitProcedure
         Resume
     End Sub
+
+    Private Sub mnuHelpInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuHelpInfo.Click
+        Call New ShowAboutBox.clsAboutBox().Show()
+    End Sub
 #End If
 End Class

@@ -67,6 +67,7 @@ Partial Friend Class FrmImportDefinitions
 
             'Copy the Listbox items to dummy listbox
             For i = 0 To LstSelectedFields.Items.Count - 1
+                Temp_List.Items.Add("") ' the entry that SetItemString fills
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemString(Temp_List, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemString(LstSelectedFields, i))
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemData(Temp_List, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemData(LstSelectedFields, i))
             Next i
@@ -78,6 +79,7 @@ Partial Friend Class FrmImportDefinitions
 
             'Copy the Dummy Listbox Items into Original Listbox
             For i = 0 To Temp_List.Items.Count - 1
+                LstSelectedFields.Items.Add("") ' the entry that SetItemString fills
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemString(LstSelectedFields, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemString(Temp_List, i))
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemData(LstSelectedFields, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemData(Temp_List, i))
             Next i
@@ -159,6 +161,7 @@ MyErrorHandler:
 
             'Copy the Listbox items to dummy listbox
             For i As Integer = 0 To LstSelectedFields.Items.Count - 1
+                Temp_List.Items.Add("") ' the entry that SetItemString fills
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemString(Temp_List, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemString(LstSelectedFields, i))
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemData(Temp_List, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemData(LstSelectedFields, i))
             Next i
@@ -168,6 +171,7 @@ MyErrorHandler:
 
             'Copy the Dummy Listbox Items into Original Listbox
             For i As Integer = 0 To Temp_List.Items.Count - 1
+                LstSelectedFields.Items.Add("") ' the entry that SetItemString fills
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemString(LstSelectedFields, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemString(Temp_List, i))
                 Microsoft.VisualBasic.Compatibility.VB6.SetItemData(LstSelectedFields, i, Microsoft.VisualBasic.Compatibility.VB6.GetItemData(Temp_List, i))
             Next i

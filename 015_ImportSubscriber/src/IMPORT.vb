@@ -174,16 +174,16 @@ err_Renamed:
 				drive = ""
 			End If
 			found = False
-			' Searching from the end keeps everything up to the last backslash, so
-			' "C:\DATA\IN.TXT" gives "C:\DATA\".
+			' Searching from the end keeps everything up to the last backslash (or slash), so
+			' "C:\DATA\IN.TXT" gives "C:\DATA\" and "/data/in.txt" gives "/DATA/".
 			For i = Len(s) To 1 Step -1
-				If Mid(s, i, 1) = "\" Then
+				If Mid(s, i, 1) = "\" Or Mid(s, i, 1) = "/" Then
 					found = True
 					Exit For
 				End If
 			Next i
 			If found Then
-				FilePath = drive & ":" & Left(s, i)
+				FilePath = IIf(drive = "", "", drive & ":") & Left(s, i)
 			Else
 				' With no folder part the current directory of that drive is used, e.g. "C:IN.TXT"
 				' gives the current directory on C: plus "\".

@@ -44,6 +44,7 @@ Partial Friend Class FrmImportDefinitions
 		Dim fldName As String
 		Dim strValue As String
 		Dim lFmtLength As Integer
+		Dim lFmtLengths As New List(Of Integer) ' the length of each column written
 		Dim lColUsed As Integer
 		Dim bWriteLastName As Boolean
 		Dim lPanelNamePos As Short
@@ -264,6 +265,7 @@ Partial Friend Class FrmImportDefinitions
 						End If
 					End If
 					'fill the appropriate white spaces for file
+					lFmtLengths.Add(lFmtLength)
 					fldName = FixedLengthString(fldName, lFmtLength)
 					' In fixed-length format the header for field 20 is written as
 					' IPCommDeviceMacAddr, padded to the field length.
@@ -434,7 +436,7 @@ Partial Friend Class FrmImportDefinitions
 							strValue = strValue & m_strDelimiter
 						End If
 					Else
-						strFldName = FixedLengthString(strFldName, lFmtLength)
+						strFldName = FixedLengthString(strFldName, lFmtLengths(llJ))
 						strValue = strValue & strFldName
 					End If
 				End If

@@ -978,4 +978,22 @@ ErrorHandler:
 
     End Sub
 
+	''' <summary>The recordset's rows as a table of text columns (013 SupportFunctions holds a copy no other part can reach).</summary>
+	Public Function RecordSettoDataTable(ByVal rs As ADODB.Recordset) As DataTable
+		Dim dt As New DataTable
+		For Each fld As ADODB.Field In rs.Fields
+			dt.Columns.Add(fld.Name, GetType(String))
+		Next
+		If rs.RecordCount > 0 Then rs.MoveFirst()
+		Do While Not rs.EOF
+			Dim row As DataRow = dt.NewRow()
+			For Each fld As ADODB.Field In rs.Fields
+				row(fld.Name) = fld.Value
+			Next
+			dt.Rows.Add(row)
+			rs.MoveNext()
+		Loop
+		Return dt
+	End Function
+
 End Module

@@ -69,7 +69,7 @@ ErrHandler:
     Private Sub _CSDate_1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub tg_customer_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs)
+    Private Sub tg_customer_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles tg_customer.CellFormatting
         Try
             Dim strtempValue As String = ""
             ' If panel retired then display in red
@@ -157,31 +157,31 @@ ErrHandler:
             Return ""
         End Try
     End Function
-    Private Sub _cmdPrevPage_0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub _cmdPrevPage_0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _cmdPrevPage_0.Click
         txtPageNumber.Text = ""
         NavClicked = NavButton.FirstRec.ToString
         do_sql(cmbsort.SelectedIndex, txtrcvr.Text, txtbegin.Text, ctlSingleList1.panel_type_rev_id, chkAllRevisions.CheckState, -1)
     End Sub
-    Private Sub _cmdPrevPage_1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub _cmdPrevPage_1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _cmdPrevPage_1.Click
         txtPageNumber.Text = ""
         ' NavClicked holds the pressed button while do_sql runs and is cleared afterwards.
         NavClicked = NavButton.PreviousRec.ToString
         do_sql(cmbsort.SelectedIndex, txtrcvr.Text, txtbegin.Text, ctlSingleList1.panel_type_rev_id, chkAllRevisions.CheckState, -1)
         NavClicked = ""
     End Sub
-    Private Sub _cmdPrevPage_2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub _cmdPrevPage_2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _cmdPrevPage_2.Click
         txtPageNumber.Text = ""
         NavClicked = NavButton.NextRec.ToString
         do_sql(cmbsort.SelectedIndex, txtrcvr.Text, txtbegin.Text, ctlSingleList1.panel_type_rev_id, chkAllRevisions.CheckState, -1)
         NavClicked = ""
     End Sub
-    Private Sub _cmdPrevPage_3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub _cmdPrevPage_3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _cmdPrevPage_3.Click
         txtPageNumber.Text = ""
         NavClicked = NavButton.LastRec.ToString
         do_sql(cmbsort.SelectedIndex, txtrcvr.Text, txtbegin.Text, ctlSingleList1.panel_type_rev_id, chkAllRevisions.CheckState, -1)
         NavClicked = ""
     End Sub
-    Private Sub _cmdPrevPage_4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub _cmdPrevPage_4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _cmdPrevPage_4.Click
         NavClicked = NavButton.Go.ToString
         ' Input of 10 or more characters, such as "1234567890", is rejected before do_sql is
         ' called.

@@ -5,7 +5,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Public Class FrmCustomer
 	Inherits System.Windows.Forms.Form
 
-    Private Sub BtnGenRpt_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub BtnGenRpt_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BtnGenRpt.Click
 
         Dim global_Status As String
         Dim watchRcvr As String

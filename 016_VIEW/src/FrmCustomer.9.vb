@@ -130,11 +130,11 @@ Partial Public Class FrmCustomer
         End Try
     End Function
 
-    Private Sub tg_customer_RowStateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowStateChangedEventArgs)
+    Private Sub tg_customer_RowStateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowStateChangedEventArgs) Handles tg_customer.RowStateChanged
         If (e.Row.Selected) Then
             ' Making the selected row current comes first, because unattended_status_msg and the
             ' lookups below read CurrentRow.
-            Me.tg_customer.CurrentCell = Me.tg_customer.Rows(e.Row.Index).Cells(0)
+            If Me.tg_customer.CurrentCell Is Nothing OrElse Me.tg_customer.CurrentCell.RowIndex <> e.Row.Index Then Me.tg_customer.CurrentCell = Me.tg_customer.Rows(e.Row.Index).Cells(0)
             unattended_status_msg()
 
             If gADT Then

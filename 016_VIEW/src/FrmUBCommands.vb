@@ -226,11 +226,6 @@ cmdPrintLog_Click_Error:
                 k_EndDate = DateAdd(Microsoft.VisualBasic.DateInterval.Minute, 59, k_EndDate)
                 k_EndDate = DateAdd(Microsoft.VisualBasic.DateInterval.Second, 59, k_EndDate)
             End If
-            ' A statement handle is only allocated on ODBC. It is freed at return_from_error when
-            ' it is nonzero.
-            If gODBC Then
-                lResult = mySQLAllocStmt(hdbc, lViewhStmt)
-            End If
             ' The company is resolved only while it is still 0 and gSubscriberPanel has more than
             ' one slot. A panel_type_rev_id past the end of Panel_type_Rev_Text leaves it at 0.
             If Company_ID = 0 And UBound(gSubscriberPanel) > 0 Then

@@ -18,7 +18,7 @@ Imports ShowAboutBox
 Partial Public Class FrmCustomer
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmbsort_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbsort_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbsort.SelectedIndexChanged
         Dim index As Short
         Dim Sort As String
         index = cmbsort.SelectedIndex
@@ -138,10 +138,16 @@ cmbsort_change_error:
 
         Resume cmbsort_change_exit
     End Sub
-    Private Sub cmbsort_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    ''' <summary>
+    ''' Choosing a sort in the list closes it up, which re-runs the search in that order.
+    ''' </summary>
+    Private Sub cmbsort_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbsort.SelectionChangeCommitted
+        cmbsort_closeup(-1)
+    End Sub
+    Private Sub cmbsort_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbsort.Enter
         old_index = cmbsort.SelectedIndex
     End Sub
-    Private Sub cmbsort_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+    Private Sub cmbsort_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cmbsort.KeyDown
         Dim KeyCode As Integer = eventArgs.KeyCode
         ' KeyData divided by &H10000 leaves the modifier bits: Shift is 1, Ctrl is 2 and Alt is 4.
         Dim Shift As Integer = eventArgs.KeyData \ &H10000
@@ -153,7 +159,7 @@ cmbsort_change_error:
     End Sub
 
 
-    Private Sub cmbsort_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub cmbsort_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles cmbsort.KeyPress
         Dim KeyAscii As Integer = Asc(eventArgs.KeyChar)
 
         Select Case KeyAscii
@@ -180,7 +186,7 @@ cmbsort_change_error:
 
     End Sub
 
-    Private Sub CmdCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub CmdCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCopy.Click
 
         If tg_customer.CurrentRow Is Nothing Then
         Else
@@ -219,11 +225,11 @@ cmdDateDefaults_error:
 
     End Sub
 
-    Private Sub cmdDateDefaults_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdDateDefaults_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDateDefaults.Click
         SetDefaultDate()
     End Sub
 
-    Private Sub cmdExit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdExit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExit.Click
         On Error GoTo cmdExit_Click_Error
         Me.Close()
         frmMDI.Close()
@@ -235,7 +241,7 @@ cmdExit_Click_Error:
     End Sub
 
 
-    Private Sub cmdrefresh_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdrefresh_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _cmdrefresh_0.Click, _cmdrefresh_1.Click
         Dim i As Short
         Dim objButton As Button
         On Error GoTo cmdrefresh_Click_Error

@@ -547,7 +547,16 @@ Module GLOBAL_Renamed
     ''' <summary>
     ''' Holds the scheduler started by ShowSch32UI, and is empty when none is tracked.
     ''' </summary>
-    Private procSch32 As PROCESS_INFORMATION
+    Private procSch32 As Process
+
+    ''' <summary>
+    ''' Starts a command line as CreateProcess does: the program is the text up to ".exe", the rest
+    ''' its arguments.
+    ''' </summary>
+    Private Function StartCommandLine(ByVal cmdline As String) As Process
+        Dim nEnd As Integer = InStr(1, cmdline, ".exe", CompareMethod.Text) + 3
+        StartCommandLine = Process.Start(Left(cmdline, nEnd), Trim(Mid(cmdline, nEnd + 1)))
+    End Function
 
     ' Generic viewer mutex for all UI components, for single instance
     Const VIEWER_MUTEX As String = "VIEWERUI_5B439621-73F3-4ca6-879D-D903D460BF0E"
@@ -1376,56 +1385,24 @@ ErrorHandler:
         Dim strSql As String
 RetryPrepare:
         If Module3.gODBC Then
-            ' The prepared statement lives in the static hStmt across calls. It is closed, not
-            ' dropped, at the end of each call (free option 0), so later calls only rebind and
-            ' execute. It is freed with option 1 when the ODBC database name differs from the one
-            ' it was prepared on.
-            If Len(strDatabase) > 0 And hStmt <> 0 Then
-                If strDatabase <> Module12.gODBC_Database Then
-                    nResult = Module4.mysqlFreeStmt(hStmt, 1)
-                End If
-            End If
-            If hStmt = 0 Then
-                nResult = Module4.mySQLAllocStmt(Module12.hdbc, hStmt)
-                strSql = "SELECT value FROM user_preferences"
-                strSql &= " WHERE user_id = ?"
-                strSql &= " AND preference_id = ?"
-                nResult = Module6.SQLPrepare(hStmt, strSql, Len(strSql))
-                If nResult <> 0 Then
-                    lResult = Module12.odbc_showError(hStmt, "Prepare SELECT user_preferences")
-                    GoTo CleanUp
-                End If
-                strDatabase = Module12.gODBC_Database
-            End If
-            nResult = Module6.SQLBindParameter(hStmt, 1, 1, -16, 4, 10, 0, user_id, 4, 4)
-            ' -2 is the ODBC invalid-handle result. The statement is prepared again once, and
-            ' nRetried keeps this from looping.
-            If nResult = -2 Then
-                If Not nRetried Then
-                    nRetried = -1
-                    hStmt = 0
-                    GoTo RetryPrepare
-                End If
-            End If
-            nResult = Module6.SQLBindParameter(hStmt, 2, 1, -16, 4, 10, 0, preference_id, 4, 4)
-            nResult = Module6.SQLExecute(hStmt)
-            If nResult <> 0 Then
-                lResult = Module12.odbc_showError(hStmt, "Execute SELECT user_preferences")
+            ' The query runs through System.Data.Odbc on the connection odbc_Connect opened, with
+            ' user_id and preference_id bound to the two markers.
+            strSql = "SELECT value FROM user_preferences"
+            strSql &= " WHERE user_id = ?"
+            strSql &= " AND preference_id = ?"
+            Dim cmdPreference As New System.Data.Odbc.OdbcCommand(strSql, Module12.gOdbcConn)
+            cmdPreference.Parameters.AddWithValue("user_id", user_id)
+            cmdPreference.Parameters.AddWithValue("preference_id", preference_id)
+            Dim objValue As Object = cmdPreference.ExecuteScalar()
+            ' No row is the no-data result. Only this path returns USER_PREFERENCE_NOT_FOUND; the
+            ' ADO path leaves the value empty when no row exists.
+            If objValue Is Nothing Then
                 nFound = 0
+                strValue = USER_PREFERENCE_NOT_FOUND
             Else
-                nResult = Module6.SQLFetch(hStmt)
-                ' 100 is the ODBC no-data result. Only this path returns
-                ' USER_PREFERENCE_NOT_FOUND; the ADO path leaves the value empty when no row
-                ' exists.
-                If nResult = 100 Then
-                    nFound = 0
-                    strValue = USER_PREFERENCE_NOT_FOUND
-                Else
-                    nFound = -1
-                    nResult = Module12.ODBC_GetData(hStmt, 1, strValue, nIndicator)
-                End If
+                nFound = -1
+                strValue = "" & objValue
             End If
-            nResult = Module4.mysqlFreeStmt(hStmt, 0)
         Else
             strSql = "SELECT Value,User,Preference from User_Preferences WHERE "
             strSql = strSql & " User = " & user_id & " AND "
@@ -1502,7 +1479,6 @@ ErrorHandler:
             ' The negative id asks only whether the user has a stored row; without the minus sign
             ' a missing row would come back as the default value.
             strCurrent = get_user_preference(-1 * Math.Abs(preference_id), user_id)
-            nResult = Module4.mySQLAllocStmt(Module12.hdbc, hStmt)
             ' A row is kept only for a value that differs from the default. With no stored row, an
             ' INSERT is made only when Value differs from preference_default, or when the default
             ' is Null and Value is not empty.
@@ -1512,14 +1488,7 @@ ErrorHandler:
                 ElseIf Module3.tbl_Preferences.Fields("preference_default").Value <> Value Or (IsDBNull(Module3.tbl_Preferences.Fields("preference_default").Value) And Value <> "") Then
                     strOdbcSql = "INSERT INTO user_preferences (user_id, preference_id, value)"
                     strOdbcSql = strOdbcSql & " VALUES (" & user_id & ", " & preference_id & "," & Module12.FormatString4Sql(Value) & ")"
-                    nResult = Module6.SQLExecDirect(hStmt, strOdbcSql, Len(strOdbcSql))
-                    If nResult <> 0 Then
-                        lResult = Module12.odbc_showError(hStmt, "INSERT INTO user_preferences")
-                    Else
-                        nResult = Module6.SQLRowCount(hStmt, lRowCount)
-                        nResult = Module4.mysqlFreeStmt(hStmt, 3)
-                        nResult = Module4.mysqlFreeStmt(hStmt, 0)
-                    End If
+                    nResult = Module12.ODBC_Execute(Module12.hdbc, strOdbcSql, "INSERT INTO user_preferences", lRowCount)
                 End If
             Else
                 Module3.tbl_Preferences.Find("preference_id=" & preference_id)
@@ -1536,14 +1505,7 @@ ErrorHandler:
                         strOdbcSql = "UPDATE user_preferences SET value = " & Module12.FormatString4Sql(Value)
                         strOdbcSql = strOdbcSql & " WHERE user_id = " & user_id
                         strOdbcSql = strOdbcSql & " AND preference_id = " & preference_id
-                        nResult = Module6.SQLExecDirect(hStmt, strOdbcSql, -3)
-                        If nResult <> 0 Then
-                            lResult = Module12.odbc_showError(hStmt, "UPDATE user_preferences SET value")
-                        Else
-                            nResult = Module6.SQLRowCount(hStmt, lRowCount)
-                            nResult = Module4.mysqlFreeStmt(hStmt, 3)
-                            nResult = Module4.mysqlFreeStmt(hStmt, 0)
-                        End If
+                        nResult = Module12.ODBC_Execute(Module12.hdbc, strOdbcSql, "UPDATE user_preferences SET value", lRowCount)
                     End If
                 End If
             End If
@@ -1772,70 +1734,54 @@ ErrorHandler:
     End Function
 
     Public Function ShowSch32UI(ByRef cmdline As String) As Short
-        Dim procInfo As PROCESS_INFORMATION
-        Dim startInfo As STARTUPINFO
-        Dim emptyProcInfo As PROCESS_INFORMATION
+        Dim procInfo As Process
         On Error GoTo ErrorHandler
         Dim lResult As Integer
         ShowSch32UI = 0
-        ' CreateProcess requires cb to hold the size of the structure.
-        startInfo.cb = Len(startInfo)
         ' When the scheduler started here is still running, the command line goes to a new process
-        ' and the wait lasts at most 500 ms. The result is the CreateProcess return value, and
-        ' that process is not tracked.
+        ' and the wait lasts at most 500 ms. The result is -1 once it started, and that process is
+        ' not tracked.
         If IsSch32UIActive() Then
-            lResult = CreateProcessA(vbNullString, cmdline, 0, 0, 1, NORMAL_PRIORITY_CLASS, 0, vbNullString, startInfo, procInfo)
+            procInfo = StartCommandLine(cmdline)
             Application.DoEvents()
-            If procInfo.hProcess <= 0 Then
+            If procInfo Is Nothing Then
                 Exit Function
             End If
-            WaitForSingleObject(procInfo.hProcess, 500)
-            ShowSch32UI = lResult
+            procInfo.WaitForExit(500)
+            ShowSch32UI = -1
             Exit Function
         End If
-        lResult = CreateProcessA(vbNullString, cmdline, 0, 0, 1, NORMAL_PRIORITY_CLASS, 0, vbNullString, startInfo, procInfo)
+        procInfo = StartCommandLine(cmdline)
         Application.DoEvents()
-        If procInfo.hProcess <= 0 Then
+        If procInfo Is Nothing Then
             Exit Function
         End If
-        ' The handles are kept in procSch32 so IsSch32UIActive can see the running scheduler.
+        ' The process is kept in procSch32 so IsSch32UIActive can see the running scheduler.
         procSch32 = procInfo
         Application.DoEvents()
-        lResult = WaitForSingleObject(procSch32.hProcess, 100)
-        ' WaitForSingleObject returns 0 once the process ends and 258 after each 100 ms timeout.
-        ' DoEvents between waits keeps the viewer responsive. A negative result means the wait
-        ' failed, and 0 is returned.
-        Do While lResult <> 0
-            If lResult < 0 Then
-                ShowSch32UI = 0
-                Exit Function
-            End If
+        ' DoEvents between the 100 ms waits keeps the viewer responsive until the scheduler ends.
+        Do While Not procSch32.WaitForExit(100)
             Application.DoEvents()
-            lResult = WaitForSingleObject(procSch32.hProcess, 100)
         Loop
         ' The scheduler's exit code becomes the return value. procSch32 is then emptied, so a
         ' later IsSch32UIActive reports 0.
-        GetExitCodeProcess(procSch32.hProcess, lResult)
-        Module11.CloseHandle(procSch32.hThread)
-        Module11.CloseHandle(procSch32.hProcess)
+        lResult = procSch32.ExitCode
+        procSch32.Dispose()
         ShowSch32UI = lResult
-        procSch32 = emptyProcInfo
+        procSch32 = Nothing
         Exit Function
 ErrorHandler:
         MsgBox(Internationalization.I18N(189, "Failed to launch Scheduler"), MsgBoxStyle.Exclamation, My.Application.Info.Title)
     End Function
 
     Public Function IsSch32UIActive() As Short
-        Dim lExitCode As Integer
         On Error GoTo ErrorHandler
         IsSch32UIActive = 0
-        If procSch32.hProcess <= 0 Then
+        If procSch32 Is Nothing Then
             Exit Function
         End If
-        GetExitCodeProcess(procSch32.hProcess, lExitCode)
-        ' 259 is the exit code Windows reports while a process runs, so a process that exits with
-        ' code 259 also reads as running. Errors return 0.
-        If lExitCode = STILL_ACTIVE Then
+        ' Errors return 0.
+        If Not procSch32.HasExited Then
             IsSch32UIActive = -1
             Exit Function
         End If

@@ -15,6 +15,7 @@ Module Module12
     ''' </summary>
     Public mHenv As Integer
     Public hdbc As Integer
+    Public gOdbcConn As System.Data.Odbc.OdbcConnection
 
     Dim mODBCConnected As Short
 
@@ -129,7 +130,8 @@ odbc_dateToVB_Err:
         On Error GoTo odbc_ODBC_Form_Query_Unload_Err
         '
         If mODBCConnected Then
-            rc = SQLDisconnect(hdbc)
+            gOdbcConn.Close()
+            rc = SQL_SUCCESS
             If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
                 MsgBox(I18N(3, "Error Disconnecting from ODBC connection ") & vbCrLf & I18N(4, "SQLDisconnect returned ") & rc, MsgBoxStyle.Critical, "Form Query Unload")
                 x = odbc_showError(0, "SQLDisconnect")
@@ -247,71 +249,15 @@ ODBC_ODBC_ExecDirect_Err:
         '
         '
         sql = ChkStrLen(sql)
-        If hdbc = 0 Then
+        If gOdbcConn Is Nothing Then
             Call pseudoMsgBox(I18N(9, "handle to odbc connection not set!"), 16, "ODBC_Execute", 0)
             GoTo ODBC_Execute_End
         End If
 
-RESTART_EXECUTE:
-        '
-        rc = mySQLAllocStmt(hdbc, hstmt)
-        If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
-            err_rc = odbc_showError(0, "mysqlAllocStmt " & message)
-            GoTo ODBC_Execute_End
-        End If
-        '
-        rc = SQLExecDirect(hstmt, sql, Len(sql))
-        '
-        If rc = -2 Then
-            If execute_only_RowCount_retried = False Then
-                execute_only_RowCount_retried = True
-                hstmt = 0
-                GoTo RESTART_EXECUTE
-            End If
-        End If
-
-        ' For UPDATE, DELETE or INSERT text, SQL_NO_DATA_FOUND means no rows matched and is not an
-        ' error. The keyword test looks for the word anywhere in the upper-cased text, so a name
-        ' that contains one of these words also matches.
-        If (InStr(1, UCase(sql), "UPDATE") > 0 Or InStr(1, UCase(sql), "DELETE") > 0 Or InStr(1, UCase(sql), "INSERT") > 0) And rc = SQL_NO_DATA_FOUND Then
-        ElseIf rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
-            err_rc = odbc_showError(hstmt, "SQLExecDirect " & message)
-            ' Returns the native error number of the last diagnostic record, or -1 when that
-            ' number is 0. A return of 0 therefore means success.
-            qid = err_rc
-            If qid <> 0 Then
-                ODBC_Execute = qid
-            Else
-                ODBC_Execute = -1
-            End If
-            GoTo ODBC_Execute_End
-        End If
-
-        ' get row count. From spec for SQLRowCount
-        '    The row count is only available after a searched update or delete statement, an insert statement or
-        '    a call to SQLSetPos.
-        '
-        rc = SQLRowCount(hstmt, row_count)
-        If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
-            err_rc = odbc_showError(hstmt, "SQLRowCount " & message)
-            qid = CShort(err_rc)
-            If qid <> 0 Then
-                ODBC_Execute = qid
-            Else
-                ODBC_Execute = -1
-            End If
-            GoTo ODBC_Execute_End
-        End If
-        '
-        ' free the statement
-        '
-        DoNotCloseHandle = SQL_DROP
-        rc = mysqlFreeStmt(hstmt, DoNotCloseHandle)
-        If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
-            err_rc = odbc_showError(hstmt, "mysqlFreeStmt " & message)
-            qid = CShort(err_rc)
-        End If
-
+        ' The statement runs through System.Data.Odbc on the connection odbc_Connect opened. A
+        ' failure goes to the handler and returns -1; row_count gets the rows the statement touched.
+        ODBC_Execute = -1
+        row_count = New System.Data.Odbc.OdbcCommand(sql, gOdbcConn).ExecuteNonQuery()
         ODBC_Execute = 0
 ODBC_Execute_End:
         If hstmt <> 0 Then
@@ -554,47 +500,13 @@ ShowError_Err:
     '##############################################################################
 
     Function odbc_Connect() As Short
-        ' Purpose: if already allocated, disconnect from the datasource to do a new one.
-        '          allocate the environment handle if not previously allocated
-        '          allocate the connection handle if not previously allocated
-        '          connect to the data source as defined in the sosutilities.ini dsn defined
-        ' Result:  Shows a dialog to find the ODBC Data Sources
+        ' Purpose: connect to the data source as defined in the sosutilities.ini dsn defined
         Dim strDSN As String
         Dim rc, x As Short
         Dim odbc_rc As Integer
         Dim tokens() As String
         Dim str As String
         On Error GoTo odbc_Connect_Err
-        '
-        ' allocate the environment handle if not already allocated
-        '
-        If mHenv = 0 Then
-100:
-            ' The label 100 on this call lets the handler tell, through Erl, a missing ODBC DLL at
-            ' this point from other errors.
-            rc = SQLAllocHandle(SQL_HANDLE_ENV, SQL_NULL_HANDLE, mHenv)
-101:
-            If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
-                MsgBox(I18N(16, "Unable to allocate an Environment for ODBC") & vbCr & I18N(17, "SQLAllocEnv returned ") & rc, MsgBoxStyle.OkOnly)
-                End
-            End If
-
-            ' ODBC requires the environment version attribute to be set before any connection
-            ' handle is allocated on it. That is why it is set right after the environment is
-            ' allocated.
-            rc = SQLSetEnvAttr(mHenv, SQL_ATTR_ODBC_VERSION, SQL_OV_ODBC2, -6)
-        End If
-        '
-        ' allocate the connection handle if not already allocated
-        '
-        If hdbc = 0 Then
-            rc = SQLAllocHandle(SQL_HANDLE_DBC, mHenv, hdbc)
-            If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
-                MsgBox(I18N(18, "Unable to allocate a Connection for ODBC") & vbCr & I18N(19, "SQLAllocConnect returned ") & rc, MsgBoxStyle.OkOnly)
-                End
-            End If
-        End If
-
         Dim connString As String
 
         Dim reg As CRegistry = New CRegistry
@@ -610,9 +522,15 @@ ShowError_Err:
 
         'connect to the data source
         '
-        '0100: connect to datasource with dialog
+        '0100: connect to datasource through System.Data.Odbc, whose connection stands for the
+        '      environment and connection handles; the string it connected with is the one returned
         '
-        rc = SQLDriverConnect(hdbc, Application.OpenForms(0).Handle.ToInt32, connString, Len(connString), connString2, Len(connString2), x, SQL_DRIVER_PROMPT)
+        rc = SQL_ERROR
+        gOdbcConn = New System.Data.Odbc.OdbcConnection(connString)
+        gOdbcConn.Open()
+        connString2 = connString
+        x = Len(connString)
+        rc = SQL_SUCCESS
         If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
             MsgBox(I18N(20, "Unable to Connect to ODBC data source ") & UCase(strDSN) & vbCr & I18N(21, "SQLConnect returned ") & rc, MsgBoxStyle.OkOnly)
             ' odbc_disconnect frees both handles on failure, so the next call allocates new ones.

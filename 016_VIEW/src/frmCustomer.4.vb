@@ -7,7 +7,7 @@ Partial Public Class FrmCustomer
     Inherits System.Windows.Forms.Form
     Private n As String
 
-    Private Sub btndefaultTG_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub btndefaultTG_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btndefaultTG.Click
         Dim defaultTG_LayoutViewIndex As Short
         Dim nBatchStatus As Short
 
@@ -60,7 +60,7 @@ ERROR_TRAP:
         Resume
     End Sub
 
-    Private Sub BtnDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub BtnDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btndelete.Click
         Dim tries As Short
         Dim answer As Short
         Dim RM_ID As Short
@@ -195,7 +195,7 @@ ERROR_TRAP:
         Resume
     End Sub
 
-    Private Sub btndetail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub btndetail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btndetail.Click
         Dim nStatus As Short
 
         ' Any error ends the handler silently.
@@ -230,7 +230,7 @@ LEAVE_NOW:
     End Sub
 
 
-    Private Sub btnSchedule_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub btnSchedule_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnSchedule.Click
         Dim nCurUnattended_state As Short
         On Error GoTo ERROR_TRAP
 
@@ -457,7 +457,7 @@ FINAL_EXIT:
         Exit Function
 ERROR_TRAP:
     End Function
-    Private Sub cmbBatchStatus_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbBatchStatus_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbBatchStatus.TextChanged
         On Error GoTo ERROR_TRAP
         UpdateColumns(CShort(VB6.GetItemData(cmbBatchStatus, cmbBatchStatus.SelectedIndex)))
         vseUnattended.Refresh()
@@ -466,7 +466,7 @@ ERROR_TRAP:
 ERROR_TRAP:
 
     End Sub
-    Private Sub cmbBatchStatus_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbBatchStatus_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbBatchStatus.SelectedIndexChanged
         Dim bEnable As Short
         ' The date range pickers are enabled only for a batch status whose item data is 0 or more.
         bEnable = CBool(VB6.GetItemData(cmbBatchStatus, cmbBatchStatus.SelectedIndex) >= 0)
@@ -476,7 +476,7 @@ ERROR_TRAP:
         ' Falls back to the first sort entry when none is selected.
         If cmbsort.SelectedIndex = -1 Then cmbsort.SelectedIndex = 0
     End Sub
-    Private Sub ctlSingleList1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ctlSingleList1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ctlSingleList1.Enter
         On Error GoTo ERROR_TRAP
 
         ' While the list has focus, Enter presses the refresh button.

@@ -293,14 +293,14 @@ Partial Public Class FrmCustomer
 		If muser_field1 <> vbNullString Then
 			' Six items are added before this, at indexes 0 to 5, so the user-field captions go at
 			' 6 and 7. Without a caption from the station table, the generic label is used.
-			Microsoft.VisualBasic.Compatibility.VB6.SetItemString(cmbsort, 6, "7 - " & muser_field1)
+			cmbsort.Items.Add("7 - " & muser_field1)
 		Else
-			Microsoft.VisualBasic.Compatibility.VB6.SetItemString(cmbsort, 6, "7 - user field 1")
+			cmbsort.Items.Add("7 - user field 1")
 		End If
 		If muser_field2 <> vbNullString Then
-			Microsoft.VisualBasic.Compatibility.VB6.SetItemString(cmbsort, 7, "8 - " & muser_field2)
+			cmbsort.Items.Add("8 - " & muser_field2)
 		Else
-			Microsoft.VisualBasic.Compatibility.VB6.SetItemString(cmbsort, 7, "8 - user field 2")
+			cmbsort.Items.Add("8 - user field 2")
 		End If
 		
 		If g_isPAC Then

@@ -244,7 +244,8 @@ ErrorHandler:
         If import_Array Is Nothing OrElse StartPos < LBound(import_Array) OrElse StartPos + LEN_INT_DATA_TYPE - 1 > UBound(import_Array) Then
             Err.Raise(9)
         End If
-        Return DxBACvi(import_Array(StartPos))
+        ' The 2-byte little-endian length, read in managed code (Stamin32's DxBACvi is not there under Mono).
+        Return BitConverter.ToInt16(import_Array, StartPos)
     End Function
     ' ---------------------------------------------------------------------------------
     '   FUNCTION NAME: ImportReceiverGroup

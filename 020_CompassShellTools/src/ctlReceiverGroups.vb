@@ -594,7 +594,8 @@ ErrHandler:
                ' Marks the file as open so CleanUp closes it. If FileOpen fails, the flag is
                ' still 0 and no close is attempted.
                blnContinue = -1
-               ReDim filebuffer(intFileLen)
+               ' Exactly the file's bytes: FileGet raises under Mono when the array runs past the end.
+               ReDim filebuffer(intFileLen - 1)
                FileGet(CInt(cFileNum), filebuffer)
                ' Error 32000 is raised here and handled below with message 1003.
                If UBound(filebuffer) <= 0 Then

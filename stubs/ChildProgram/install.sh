@@ -1,8 +1,9 @@
 #!/bin/sh
 # Places the ChildProgram stand-in (built to out/exe/ChildProgram.exe) in the install layout under each name
-# that the code starts and the tree does not build; a program of that name (any case) that the tree builds
-# keeps its place. Also places the names that per-panel product rows give (the .exe names in db/*.sql) and
-# the programs other parts start by name from PATH. Run after the build: sh stubs/ChildProgram/install.sh
+# (in the letter case the code writes it) that the code starts and the tree does not build; a program of that
+# name that the tree builds keeps its place. Also places the names that per-panel product rows give (the .exe
+# names in db/*.sql) and the programs other parts start by name from PATH.
+# Run after the build: sh stubs/ChildProgram/install.sh
 ROOT=$(cd "$(dirname "$0")/../.." && pwd)
 OUT="$ROOT/out"
 STUB="$OUT/exe/ChildProgram.exe"
@@ -12,11 +13,8 @@ place() { # place FOLDER NAME...
   dir="$OUT/$1"; shift
   mkdir -p "$dir"
   for name in "$@"; do
-    built=""
-    for have in $(ls "$dir" | grep -ixF "$name"); do
-      if grep -qa ChildProgram "$dir/$have"; then rm -f "$dir/$have"; else built=1; fi
-    done
-    [ -n "$built" ] || cp "$STUB" "$dir/$name"
+    if [ -e "$dir/$name" ] && ! grep -qa ChildProgram "$dir/$name"; then continue; fi
+    cp "$STUB" "$dir/$name" && chmod +x "$dir/$name"
   done
 }
 
@@ -26,11 +24,11 @@ place() { # place FOLDER NAME...
 # exepath/LogViewerExe/ComServerExe, [SchedulerUI] AppFilePath, [Viewer] exepath, [PanelSupported]
 # FBII16BitApp/NORVIBEX16BitApp name some of these programs.
 place exe modemsetup.exe ExportPanelUsage.exe CompassDiagnostics.exe FUtility.exe KillCompassApps.exe \
-  convert.exe View.exe Schedule.exe CLIENT.exe Client_16.exe comm_16.exe comsrvr.exe HoldDB.exe \
-  CommServer.exe EventViewer.exe LogViewer.exe SchedulerUI.exe AppLauncher.exe PanelEeEditor.exe \
+  convert.exe View.exe Schedule.exe SCHEDULE.exe CLIENT.exe Client_16.exe comm_16.exe comsrvr.exe \
+  HoldDB.exe CommServer.exe EventViewer.exe LogViewer.exe SchedulerUI.exe AppLauncher.exe PanelEeEditor.exe \
   F200.exe ODBC20.exe msinfo32.exe regsvr32.exe regtlib.exe explorer.exe
 # <InstalledPath>\Dll32: 012 frmMDI.14.
 place Dll32 SMSBroadcast.exe EvdarioJobReader.exe
 # Per-panel programs and schedulers named in the product rows.
-names=$(cat "$ROOT"/db/*.sql 2>/dev/null | grep -oiE "'[A-Za-z0-9_~.-]+\.exe'" | tr -d "'" | sort -uf)
+names=$(cat "$ROOT"/db/*.sql 2>/dev/null | grep -oiE "'[A-Za-z0-9_~.-]+\.exe'" | tr -d "'" | sort -u)
 [ -n "$names" ] && place exe $names

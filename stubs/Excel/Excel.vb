@@ -1,10 +1,12 @@
 ' Stands in for Microsoft.Office.Interop.Excel (Excel's automation library, ProgId "Excel.Application"):
-' opens a workbook and reads the used range of a sheet. Workbooks (.xls, .xlsx) are read through NPOI; a
-' file that is not one, such as the tab-separated text saved under an .xls name, is read as Excel reads it:
-' one row a line, cells split at tabs.
+' opens a workbook and reads the used range of a sheet, or adds a workbook, sets cells and saves it.
+' Workbooks (.xls, .xlsx) are read and written through NPOI; a file that is not one, such as the
+' tab-separated text saved under an .xls name, is read as Excel reads it: one row a line, cells split at tabs.
 Imports System.IO
 Imports System.Runtime.InteropServices
+Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
+Imports NPOI.XSSF.UserModel
 
 <ProgId("Excel.Application")>
 Public Class Application
@@ -24,10 +26,19 @@ Public Class Workbooks
     Public Function Open(ByVal Filename As String) As Workbook
         Return New Workbook(Filename)
     End Function
+
+    ' A new workbook with one empty sheet.
+    Public Function Add() As Workbook
+        Return New Workbook()
+    End Function
 End Class
 
 Public Class Workbook
     Private ReadOnly mSheets As New List(Of Worksheet)
+
+    Friend Sub New()
+        mSheets.Add(New Worksheet(New List(Of Object())))
+    End Sub
 
     Friend Sub New(ByVal fileName As String)
         Dim head(3) As Byte
@@ -85,16 +96,41 @@ Public Class Workbook
         End Get
     End Property
 
+    ' Writes the sheets' cells as text, as .xlsx where the name says so and as .xls otherwise.
+    Public Sub SaveAs(ByVal Filename As String)
+        Dim book As IWorkbook = New HSSFWorkbook()
+        If Filename.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then book = New XSSFWorkbook()
+        For Each ws As Worksheet In mSheets
+            Dim sheet As ISheet = book.CreateSheet("Sheet" & (book.NumberOfSheets + 1))
+            For r As Integer = 0 To ws.mCells.Count - 1
+                Dim row As IRow = sheet.CreateRow(r)
+                For c As Integer = 0 To ws.mCells(r).Length - 1
+                    If ws.mCells(r)(c) IsNot Nothing Then row.CreateCell(c).SetCellValue(CStr(ws.mCells(r)(c)))
+                Next
+            Next
+        Next
+        Using f As FileStream = File.Create(Filename)
+            book.Write(f)
+        End Using
+    End Sub
+
     Public Sub Close()
     End Sub
 End Class
 
 Public Class Worksheet
-    Private ReadOnly mCells As List(Of Object())
+    Friend ReadOnly mCells As List(Of Object())
 
     Friend Sub New(ByVal cells As List(Of Object()))
         mCells = cells
     End Sub
+
+    ' The cell at a 1-based row and column of the sheet.
+    Public ReadOnly Property Cells(ByVal RowIndex As Integer, ByVal ColumnIndex As Integer) As Range
+        Get
+            Return New Range(mCells, RowIndex - 1, ColumnIndex - 1, 1, 1)
+        End Get
+    End Property
 
     ' The rectangle from the first to the last row and column that hold a value.
     Public ReadOnly Property UsedRange() As Range
@@ -151,11 +187,19 @@ Public Class Range
         End Get
     End Property
 
-    Public ReadOnly Property Value() As Object
+    Public Property Value() As Object
         Get
             If mTop >= mCells.Count OrElse mLeft >= mCells(mTop).Length Then Return Nothing
             Return mCells(mTop)(mLeft)
         End Get
+        Set(ByVal v As Object)
+            While mCells.Count <= mTop
+                mCells.Add(New Object() {})
+            End While
+            Dim row() As Object = mCells(mTop)
+            If row.Length <= mLeft Then ReDim Preserve row(mLeft) : mCells(mTop) = row
+            row(mLeft) = v
+        End Set
     End Property
 
     Public Shared Narrowing Operator CType(ByVal r As Range) As String

@@ -5,8 +5,8 @@ Imports Xunit
 Public Class SubscriberToolsTests
 
     ' A receiver group of its own for each run, so account 1234 is free in it.
-    Private Shared Function Rcvr() As String
-        Return "T" & (DateTime.Now.Ticks Mod 100000).ToString("D5")
+    Friend Shared Function Rcvr(ByVal prefix As String) As String
+        Return prefix & (DateTime.Now.Ticks Mod 100000).ToString("D5")
     End Function
 
     ' Raises Activated as a window manager does when the dialog comes up (Xvfb runs none, so Mono never raises it).
@@ -14,31 +14,31 @@ Public Class SubscriberToolsTests
         GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
     End Sub
 
-    ' Opens Customer Detail for the account (0 = add), runs the step on it and returns the tool and the messages shown.
+    ' Opens Customer Detail for the account (0 = add), runs the step on it and returns the tool.
     Friend Shared Function Detail(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing) As GUISubscriberTools.clsSubscriberTools
         Dim sess = AdminSession()
         Dim tools As New GUISubscriberTools.clsSubscriberTools
-        Dim shown = ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(sess, id, New PanelServer.clsSubscriber), Sub(f)
-                                                                                                           Activate(f)
-                                                                                                           stepAction(f)
-                                                                                                       End Sub)
-        If messages IsNot Nothing Then messages.AddRange(shown)
+        Press.Answered(messages, ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(sess, id, New PanelServer.clsSubscriber),
+                      Sub(f)
+                          Activate(f)
+                          stepAction(f)
+                      End Sub))
         Return tools
     End Function
 
-    ' Adds account 1234 of panel type 10 in a new receiver group and returns its account id.
+    ' Adds account 1234 of panel type 10 in the receiver group and returns its account id (0 when refused).
     Friend Shared Function AddAccount(ByVal r As String, Optional ByVal messages As List(Of String) = Nothing) As Integer
         Return Detail(0, Sub(f)
                              f.ctlPanelsList1.panel_type_rev_id = 10
                              f.txtReceiver.Text = r
                              f.txtAccount.Text = "1234"
                              f.txtLastName.Text = "ADDED"
-                             f.btnmodifyok.PerformClick()
+                             Press.Answered(messages, Press.Click(f.btnmodifyok))
                          End Sub, messages).New_AccontID
     End Function
 
     <Fact> Public Sub Add_WritesTheSubscriber()
-        Dim r = Rcvr()
+        Dim r = Rcvr("T")
         Dim id = AddAccount(r)
         Assert.True(id > 0)
         Assert.Equal("ADDED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
@@ -46,34 +46,34 @@ Public Class SubscriberToolsTests
     End Sub
 
     <Fact> Public Sub Add_RefusesAnAccountThatExists()
-        Dim r = Rcvr()
+        Dim r = Rcvr("T")
         AddAccount(r)
         Dim messages As New List(Of String)
-        Assert.Equal(0, AddAccount(r, messages))
+        AddAccount(r, messages)
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
-        Assert.Single(messages)
+        Assert.Contains("already in use", Assert.Single(messages))
     End Sub
 
     <Fact> Public Sub Add_RefusesAnAccountOfTheWrongLength()
         Dim messages As New List(Of String)
-        Dim r = Rcvr()
+        Dim r = Rcvr("T")
         Detail(0, Sub(f)
                       f.ctlPanelsList1.panel_type_rev_id = 10
                       f.txtReceiver.Text = r
                       f.txtAccount.Text = "12345"
-                      f.btnmodifyok.PerformClick()
+                      Press.Answered(messages, Press.Click(f.btnmodifyok))
                   End Sub, messages)
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
-        Assert.Contains("digit", messages(0))
+        Assert.Contains("digit", Assert.Single(messages))
     End Sub
 
     <Fact> Public Sub Modify_UpdatesTheSubscriber()
-        Dim id = AddAccount(Rcvr())
+        Dim id = AddAccount(Rcvr("T"))
         Detail(id, Sub(f)
                        Assert.Equal("ADDED", f.txtLastName.Text)
                        Assert.True(f.btnmodifyok.Visible)
                        f.txtLastName.Text = "CHANGED"
-                       f.btnmodifyok.PerformClick()
+                       Press.Click(f.btnmodifyok)
                    End Sub)
         Assert.Equal("CHANGED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
     End Sub

@@ -6,44 +6,43 @@ Public Class TemplateTests
 
     Private Shared Sub TemplateForm(ByVal tools As GUISubscriberTools.clsSubscriberTools, ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing)
         Dim sess = AdminSession()
-        Dim shown = ModalForm.Run("frmTemplateAdd", Sub() tools.ShowTemplateDetailForm(sess, id, New PanelServer.clsSubscriber), stepAction)
-        If messages IsNot Nothing Then messages.AddRange(shown)
+        Press.Answered(messages, ModalForm.Run("frmTemplateAdd", Sub() tools.ShowTemplateDetailForm(sess, id, New PanelServer.clsSubscriber), stepAction))
     End Sub
 
     Private Shared Function AddTemplate(ByVal name As String, Optional ByVal messages As List(Of String) = Nothing) As Integer
         TemplateForm(New GUISubscriberTools.clsSubscriberTools, 0, Sub(f)
                                                                       f.ctlPanelsList1.panel_type_rev_id = 10
                                                                       f.TxtPanelDescrpt.Text = name
-                                                                      f.cmdok.PerformClick()
+                                                                      Press.Answered(messages, Press.Click(f.cmdok))
                                                                   End Sub, messages)
         Return CInt(If(Sql("SELECT MAX(account_id) FROM subscriber WHERE business = '" & name & "' AND subscriber_status = 2"), 0))
     End Function
 
     <Fact> Public Sub Add_WritesTheTemplate()
-        Dim name = "TPL" & (DateTime.Now.Ticks Mod 100000000).ToString()
+        Dim name = SubscriberToolsTests.Rcvr("TPL")
         Dim id = AddTemplate(name)
         Assert.True(id > 0)
         Assert.Equal(10, CInt(Sql("SELECT p.panel_type_rev_id FROM subscriber s JOIN panel p ON p.panel_id = s.panel_id WHERE s.account_id = " & id)))
     End Sub
 
     <Fact> Public Sub Add_RefusesANameInUse()
-        Dim name = "TPL" & (DateTime.Now.Ticks Mod 100000000).ToString()
+        Dim name = SubscriberToolsTests.Rcvr("TPL")
         AddTemplate(name)
         Dim messages As New List(Of String)
         AddTemplate(name, messages)
-        Assert.Contains("already in use", messages(0))
+        Assert.Contains("already in use", Assert.Single(messages))
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE business = '" & name & "'")))
     End Sub
 
     <Fact> Public Sub Edit_RenamesTheTemplateAndKeepsItATemplate()
-        Dim name = "TPL" & (DateTime.Now.Ticks Mod 100000000).ToString()
+        Dim name = SubscriberToolsTests.Rcvr("TPL")
         Dim id = AddTemplate(name)
         Dim tools As New GUISubscriberTools.clsSubscriberTools With {.EditedTextValue = name}
         TemplateForm(tools, id, Sub(f)
                                     SubscriberToolsTests.Activate(f)
                                     Assert.Equal(name, f.TxtPanelDescrpt.Text)
                                     f.TxtPanelDescrpt.Text = name & "X"
-                                    f.cmdok.PerformClick()
+                                    Press.Click(f.cmdok)
                                 End Sub)
         Assert.Equal(name & "X", CStr(Sql("SELECT business FROM subscriber WHERE account_id = " & id)))
         Assert.Equal(2, CInt(Sql("SELECT subscriber_status FROM subscriber WHERE account_id = " & id)))

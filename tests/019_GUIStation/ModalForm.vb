@@ -3,13 +3,15 @@ Imports System.Windows.Forms
 
 ' Runs a step on the UI thread once the named form is shown by `show` (a modal entry point of the part), then closes
 ' the form if the step left it open. Message boxes opened meanwhile are answered Yes/OK (No/Cancel when `answerNo`)
-' and their texts kept in Messages. After 30 s every open form is closed, so a test never hangs.
+' and their texts kept in Messages; a file dialog is given `filePath` (cancelled without one). After 30 s every open
+' form is closed, so a test never hangs.
 Friend Class ModalForm
     Public ReadOnly Messages As New List(Of String)
     Public AnswerNo As Boolean
+    Public FilePath As String
 
-    Friend Shared Function Run(ByVal formName As String, ByVal show As Action, ByVal stepAction As Action(Of Object), Optional ByVal answerNo As Boolean = False) As List(Of String)
-        Dim m As New ModalForm With {.AnswerNo = answerNo}
+    Friend Shared Function Run(ByVal formName As String, ByVal show As Action, ByVal stepAction As Action(Of Object), Optional ByVal answerNo As Boolean = False, Optional ByVal filePath As String = Nothing) As List(Of String)
+        Dim m As New ModalForm With {.AnswerNo = answerNo, .FilePath = filePath}
         m.RunIt(formName, show, stepAction)
         Return m.Messages
     End Function
@@ -25,12 +27,16 @@ Friend Class ModalForm
                     Dim f = If(formName Is Nothing, Nothing, Application.OpenForms(formName))
                     If Not done AndAlso f IsNot Nothing AndAlso f.Visible Then
                         done = True
-                        Try
-                            stepAction(f)
-                        Catch ex As Exception
-                            failure = ex
-                        End Try
-                        If Not f.IsDisposed Then f.Close()
+                        ' Run after this tick returns: Mono's timer does not tick again while a tick handler runs.
+                        f.BeginInvoke(New Action(
+                            Sub()
+                                Try
+                                    stepAction(f)
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                                If Not f.IsDisposed Then f.Close()
+                            End Sub))
                     ElseIf (Date.Now - started).TotalSeconds > 30 Then
                         For Each o In Application.OpenForms.Cast(Of Form).ToList() : o.Close() : Next
                     End If
@@ -44,11 +50,24 @@ Friend Class ModalForm
     Private Function AnswerBox() As Boolean
         For Each f As Form In Application.OpenForms
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                Dim answers = If(AnswerNo, {DialogResult.No, DialogResult.Cancel}, {DialogResult.Yes, DialogResult.OK})
-                Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) answers.Contains(x.DialogResult))
-                ' Setting the result ends the modal box; Close would turn it into Cancel under Mono.
-                If b IsNot Nothing Then f.DialogResult = b.DialogResult Else f.Close()
+                Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+                Messages.Add(CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
+                ' Mono's box buttons carry no DialogResult; their click handlers set it and close the box.
+                Dim buttons = CType(f.GetType().GetField("msgbox_buttons", flags).GetValue(f), MessageBoxButtons)
+                Dim yesNo = buttons = MessageBoxButtons.YesNo OrElse buttons = MessageBoxButtons.YesNoCancel
+                Dim handler = If(yesNo, If(AnswerNo, "NoClick", "YesClick"), If(AnswerNo AndAlso buttons <> MessageBoxButtons.OK, "CancelClick", "OkClick"))
+                f.GetType().GetMethod(handler, flags).Invoke(f, {Nothing, EventArgs.Empty})
+                Return True
+            ElseIf f.GetType().Name = "DialogForm" AndAlso f.Visible Then
+                ' Mono's file dialog: type the name into its file name box and press its Open/Save button.
+                Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+                Dim dlg = f.GetType().GetField("owner", flags).GetValue(f)
+                If TypeOf dlg Is FileDialog AndAlso FilePath IsNot Nothing Then
+                    CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = FilePath
+                    GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(dlg, {Nothing, EventArgs.Empty})
+                Else
+                    f.Close()
+                End If
                 Return True
             End If
         Next

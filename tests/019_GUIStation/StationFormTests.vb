@@ -15,7 +15,9 @@ Public Class StationFormTests
     End Function
 
     <Fact> Public Sub Ok_SavesTheStationDetail()
-        Dim old = CStr(Sql("SELECT User_field1_caption FROM station WHERE Station_ID = 1"))
+        Dim old1 = CStr(Sql("SELECT User_field1_caption FROM station WHERE Station_ID = 1"))
+        Dim old2 = CStr(Sql("SELECT User_field1_caption FROM station WHERE Station_ID = 2"))
+        Dim oldCsid2 = CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 2"))
         Try
             WithStationForm(Sub(f)
                                 Assert.Equal(CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 1")), f.txtcsid.Text)
@@ -28,7 +30,8 @@ Public Class StationFormTests
             ' The CSID of station 1 is copied to every station row.
             Assert.Equal("1234ABCD", CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 2")))
         Finally
-            Sql("UPDATE station SET CSID = '00000000', User_field1_caption = '" & old & "'")
+            Sql("UPDATE station SET CSID = '00000000', User_field1_caption = '" & old1 & "' WHERE Station_ID = 1")
+            Sql("UPDATE station SET CSID = '" & oldCsid2 & "', User_field1_caption = '" & old2 & "' WHERE Station_ID = 2")
         End Try
     End Sub
 
@@ -58,21 +61,20 @@ Public Class StationFormTests
     End Sub
 
     <Fact> Public Sub AddClass_RefusesADuplicateAndNone()
-        Dim messages As New List(Of String)
         Sql("DELETE FROM Class WHERE Class_text = 'SILVER'")
+        Sql("INSERT INTO Class (Class_text) VALUES ('SILVER')")
+        Dim messages As New List(Of String)
         WithStationForm(Sub(f)
-                            For Each name In {"None", "SILVER"}
+                            For Each name In {"silver", "None"}
                                 f.cmdAddClass.PerformClick()
                                 f.txtclass.Text = name
                                 f.cmdEditClass.PerformClick()
+                                f.cmdDeleteClass.PerformClick()
                             Next
-                            f.cmdAddClass.PerformClick()
-                            f.txtclass.Text = "silver"
-                            f.cmdEditClass.PerformClick()
                         End Sub, messages)
         Assert.Equal(2, messages.Count)
-        Assert.Contains("None", messages(0))
-        Assert.Contains("already in use", messages(1))
+        Assert.Contains("already in use", messages(0))
+        Assert.Contains("None", messages(1))
         Assert.Equal(1, ClassCount("SILVER"))
         Sql("DELETE FROM Class WHERE Class_text = 'SILVER'")
     End Sub

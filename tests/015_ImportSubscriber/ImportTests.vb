@@ -1,0 +1,80 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' Tools > Define Import Sources through clsImportSubscriber.ShowSubscriber (012 frmMDI.9.vb:136): import a file.
+Public Class ImportTests
+
+    ' An import source of its own: receiver group, account, panel name, last name; type 0 delimited, 1 fixed length.
+    Friend Shared Function NewSource(ByVal fileType As Integer, ByVal delimiter As String) As String
+        Dim name = "IMP" & (DateTime.Now.Ticks Mod 100000000).ToString()
+        Sql("INSERT INTO Import_sources (Description, Default_file_extension, File_type, Delimiters, CR_between_records, Default_receiver_group, Allow_Override_receiver_group) VALUES ('" & name & "', 'txt', " & fileType & ", '" & delimiter & "', 1, '', 1)")
+        Dim id = CInt(Sql("SELECT MAX(Import_Source_ID) FROM Import_sources"))
+        Dim order = 1
+        For Each fld In {"15, 6", "16, 4", "18, 16", "2, 10"}
+            Sql("INSERT INTO Import_sources_Fields (Import_source_ID, Field_ID, Field_length, Field_order) VALUES (" & id & ", " & fld & ", " & order & ")")
+            order += 1
+        Next
+        Return name
+    End Function
+
+    ' Opens the definitions screen, selects the source and presses Import; `importStep` runs on the import form.
+    Friend Shared Function Import(ByVal source As String, ByVal file As String, Optional ByVal importStep As Action(Of Object) = Nothing) As List(Of String)
+        Dim messages As New List(Of String)
+        Dim sess = AdminSession()
+        Dim steps As New Dictionary(Of String, Action(Of Object)) From {
+            {"FrmImportSubscribers", Sub(f)
+                                         If importStep IsNot Nothing Then importStep(f)
+                                         f.chkIgnoreFirst.Checked = False
+                                         Press.ClickUntilFileChosen(f.BtnImport)
+                                         f.Close()
+                                     End Sub}}
+        Press.Answered(messages, ModalForm.Run("FrmImportDefinitions", Sub() Call New ImportSubscriber.clsImportSubscriber().ShowSubscriber(sess),
+                                               Sub(f)
+                                                   f.lstImpSources.SelectedIndex = f.lstImpSources.FindStringExact(source)
+                                                   Press.Answered(messages, Press.Click(f.BtnImport, steps:=steps, file:=file))
+                                               End Sub))
+        Return messages
+    End Function
+
+    Private Shared Function TempFile(ByVal ParamArray lines As String()) As String
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "imp" & DateTime.Now.Ticks & ".txt")
+        IO.File.WriteAllLines(path, lines)
+        Return path
+    End Function
+
+    <Fact> Public Sub Import_DelimitedAddsTheSubscribers()
+        Dim r = SubscriberToolsTests.Rcvr("I")
+        Dim messages = Import(NewSource(0, ","), TempFile(r & ",1234,Panel One Rev 1,SMITH", r & ",1235,Panel One Rev 1,JONES"))
+        Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
+        Assert.Equal("JONES", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
+    End Sub
+
+    <Fact> Public Sub Import_FixedLengthAddsTheSubscriber()
+        Dim r = SubscriberToolsTests.Rcvr("F")
+        Import(NewSource(1, ","), TempFile(r & "1234" & "Panel One Rev 1".PadRight(16) & "FIXED".PadRight(10)))
+        Assert.Equal("FIXED", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1234'")))
+    End Sub
+
+    <Fact> Public Sub Import_AgainUpdatesTheSubscriber()
+        Dim r = SubscriberToolsTests.Rcvr("U")
+        Dim source = NewSource(0, ";")
+        Import(source, TempFile(r & ";1234;Panel One Rev 1;FIRST"))
+        Import(source, TempFile(r & ";1234;Panel One Rev 1;SECOND"))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
+        Assert.Equal("SECOND", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
+    End Sub
+
+    <Fact> Public Sub Import_SkipsARecordWithoutAnAccount()
+        Dim r = SubscriberToolsTests.Rcvr("S")
+        Dim messages = Import(NewSource(0, ","), TempFile(r & ",,Panel One Rev 1,NOACCT", r & ",1234,Panel One Rev 1,GOOD"))
+        Assert.Contains(messages, Function(m) m.Contains("Record 1 is ignored") OrElse m.Contains("null Receiver group"))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
+    End Sub
+
+    <Fact> Public Sub Import_SpreadsheetAddsTheSubscriber()
+        Dim r = SubscriberToolsTests.Rcvr("W")
+        ' A spreadsheet source (type 101) reads the tab-separated sheet that the export writes.
+        Import(NewSource(101, vbTab), TempFile(String.Join(vbTab, r, "1234", "Panel One Rev 1", "SHEET")))
+        Assert.Equal("SHEET", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
+    End Sub
+End Class

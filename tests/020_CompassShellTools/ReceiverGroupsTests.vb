@@ -1,0 +1,99 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' The receiver-group control (Receiver_CS_Phones: group, primary and secondary phone) hosted as the shell hosts it.
+Public Class ReceiverGroupsTests
+
+    Private Shared Function WithReceiverGroups(ByVal stepAction As Action(Of Object), Optional ByVal filePath As String = Nothing) As List(Of String)
+        Return ShellToolsTests.Hosted(Function() New CompassShellTools.ctlReceiverGroups, stepAction, filePath)
+    End Function
+
+    Private Shared Function Part(ByVal c As Control, ByVal name As String) As Object
+        Return ShellToolsTests.Part(c, name)
+    End Function
+
+    Private Shared Function Groups(ByVal name As String) As Integer
+        Return CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones WHERE Receiver_Group = '" & name & "'"))
+    End Function
+
+    Private Shared Sub Seed(ByVal name As String, ByVal phone As String)
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = '" & name & "' OR CS_Phone = '" & phone & "'")
+        Sql("INSERT INTO Receiver_CS_Phones (Receiver_Group, CS_Phone, Secondary_phone) VALUES ('" & name & "', '" & phone & "', '" & phone & "9')")
+    End Sub
+
+    ' Types a value into a grid cell through the cell editor, as the user does.
+    Private Shared Sub TypeCell(ByVal grid As DataGridView, ByVal col As Integer, ByVal row As Integer, ByVal value As String)
+        grid.CurrentCell = grid(col, row)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = value
+        grid.EndEdit()
+    End Sub
+
+    Private Shared Function RowOf(ByVal grid As DataGridView, ByVal name As String) As Integer
+        For Each r As DataGridViewRow In grid.Rows
+            If CStr(r.Cells(1).Value) = name Then Return r.Index
+        Next
+        Return -1
+    End Function
+
+    <Fact> Public Sub List_ShowsTheGroups()
+        Seed("RG0001", "5551001")
+        WithReceiverGroups(Sub(c)
+                               Assert.NotEqual(-1, RowOf(Part(c, "tg_Receiver"), "RG0001"))
+                               Assert.Equal("Total Records: " & CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones")), Part(c, "Label3").Text)
+                           End Sub)
+    End Sub
+
+    <Fact> Public Sub Edit_SavesTheChangedPhone()
+        Seed("RG0003", "5551004")
+        WithReceiverGroups(Sub(c)
+                               Dim g As DataGridView = Part(c, "tg_Receiver")
+                               g.CurrentCell = g(1, RowOf(g, "RG0003"))
+                               Part(c, "cmdEdit").PerformClick()
+                               TypeCell(g, 2, RowOf(g, "RG0003"), "5551005")
+                               Part(c, "cmdAdd").PerformClick()
+                           End Sub)
+        Assert.Equal("5551005", CStr(Sql("SELECT CS_Phone FROM Receiver_CS_Phones WHERE Receiver_Group = 'RG0003'")))
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RG0003'")
+    End Sub
+
+    <Fact> Public Sub Delete_RemovesTheCurrentRowAfterConfirming()
+        Seed("RG0006", "5551008")
+        WithReceiverGroups(Sub(c)
+                               Dim g As DataGridView = Part(c, "tg_Receiver")
+                               g.CurrentCell = g(1, RowOf(g, "RG0006"))
+                               Part(c, "cmdDelete").PerformClick()
+                           End Sub)
+        Assert.Equal(0, Groups("RG0006"))
+    End Sub
+
+    <Fact> Public Sub SearchAndAll_FilterTheGridByPrefix()
+        Seed("RGS001", "5551011")
+        Seed("RGS002", "5551012")
+        WithReceiverGroups(Sub(c)
+                               Part(c, "txtReceiverSearch").Text = "RGS"
+                               Part(c, "btnSearch").PerformClick()
+                               Assert.Equal("Total Records: 2", Part(c, "Label3").Text)
+                               Part(c, "btnAllAccounts").PerformClick()
+                               Assert.Equal("Total Records: " & CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones")), Part(c, "Label3").Text)
+                           End Sub)
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGS%'")
+    End Sub
+
+    <Fact> Public Sub ExportThenImport_BringsTheGroupBack()
+        Seed("RGX001", "5551021")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "RGX001.WDL")
+        IO.File.Delete(file)
+        WithReceiverGroups(Sub(c)
+                               Dim g As DataGridView = Part(c, "tg_Receiver")
+                               g.CurrentCell = g(1, RowOf(g, "RGX001"))
+                               Part(c, "cmdExport").PerformClick()
+                           End Sub, file)
+        Assert.True(IO.File.Exists(file))
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGX001'")
+        Dim messages = WithReceiverGroups(Sub(c) Part(c, "cmdImport").PerformClick(), file)
+        Assert.Contains("Successfully imported", messages(0))
+        Assert.Equal("55510219", CStr(Sql("SELECT Secondary_phone FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGX001' AND CS_Phone = '5551021'")))
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGX001'")
+    End Sub
+End Class
