@@ -34,6 +34,13 @@ INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Commun
   (1, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, NULL, 0, 0),
   (2, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 20 HOUR, 1, NOW() - INTERVAL 22 HOUR, 3, 0),
   (3, 2, 1, 1, 0, '5555678', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, NULL, 0, 0);
+-- A pending mass-download job JOB1 holding one batch of account 1.
+INSERT INTO Groupname (group_id, Groupname, status) VALUES (1, 'JOB1', 1);
+INSERT INTO Unattended_Groups (Unattended_GroupID, Group_ID, state, PC_Initiated, Submit_DateTime, Start_DateTime, End_DateTime,
+  Retry_Count, User_ID) VALUES (1, 1, 0, 0, NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 1);
+INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number,
+  Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES
+  (4, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1);
 INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, command_text, [partition], string_parameter,
   results_status, results_text_message, results_success, results_DateTime) VALUES
   (1, 1, 'UPLOAD', 'Upload', 1, NULL, 0, NULL, 0, NULL),

@@ -1,4 +1,3 @@
-Imports ADODB
 
 ''' <summary>
 ''' The panel rules for a panel type that has no class of its own: nothing is adjusted or added, every

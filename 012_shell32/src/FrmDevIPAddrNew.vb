@@ -231,6 +231,8 @@ Public Class FrmDevIPAddrNew
         End If
 
         Dim pageData As DataTable = TryCast(dgIPAddressMap.DataSource, DataTable)
+        ' With no mapping at all the station returns no recordset: page and count an empty table.
+        If pageData Is Nothing Then pageData = New DataTable
         DeterminePageBoundaries(pageData)
 
         ' The paging controls, hidden at load, are only shown when the data spans more than one

@@ -178,7 +178,7 @@ Err_Handler:
 		Dim strGeneralPath As String = GetInstallPath()
 		
 		strGeneralPath = strGeneralPath & LANGFILE_PATH & "General.txt"
-		Dim SupportedLng As Short = Internationalization.GetPrivateProfileString("LanguageSupported", "Language_ID", "9", lpReturnedString, cLngStr, strGeneralPath)
+		Dim SupportedLng As Short = HelpViewer.GetPrivateProfileString("LanguageSupported", "Language_ID", "9", lpReturnedString, cLngStr, strGeneralPath)
 		Dim LangArr() As String = Split(lpReturnedString, ",")
 		Dim ld As String = New String(vbNullChar, 255)
 		Dim Leng As Integer = Len(ld)
@@ -187,7 +187,7 @@ Err_Handler:
 		' Clearing first keeps a repeated load from adding duplicate items.
 		ListLanguage.Items.Clear()
 		For LngCount = LBound(LangArr) To UBound(LangArr)
-			j = Internationalization.GetPrivateProfileString("LanguageNames", LangArr(LngCount), "Error_No_Language", ld, Leng, strGeneralPath)
+			j = HelpViewer.GetPrivateProfileString("LanguageNames", LangArr(LngCount), "Error_No_Language", ld, Leng, strGeneralPath)
 			ListLanguage.Items.Add(New VB6.ListBoxItem(ld, LangArr(LngCount)))
 		Next LngCount
 	End Sub

@@ -120,7 +120,8 @@ ClearError:
 
 
         Me.Close()
-        Me.Dispose()
+        ' Not disposed here: a modal form disposed inside its own modal loop keeps that loop
+        ' (frmpassword.Login) from returning under Mono, so the program would not end.
         System.Windows.Forms.Application.DoEvents()
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub

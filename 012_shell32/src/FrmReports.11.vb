@@ -264,7 +264,7 @@ Partial Public Class FrmReports
 
 
             ' Chunks of 65535 rows keep each .xls sheet within Excel 8.0's 65536-row limit, since
-            ' HDR=YES spends one row on the header. For example, 150000 rows give three tables of
+            ' row 1 holds the header. For example, 150000 rows give three tables of
             ' 65535, 65535 and 18930 rows.
             Dim dtList As List(Of DataTable) = CloneTable(ds.Tables(0), 65535)
 

@@ -254,6 +254,8 @@ ErrHand:
         Do While Not rs.EOF
             Panel_type_rev_id = CStr(rs.Fields("panel_type_rev_id").Value)
             compressedE2 = e2_read_data_Focus(CLng(rs.Fields("panel_ID").Value))
+            ' RF jamming sub-types list only their own panel family (the name-id lists of the RF jamming screen).
+            If nReport >= 8 AndAlso Array.IndexOf(Split(Choose(nReport - 7, frmRFJamming.strLynxNameList, frmRFJamming.strVistaNameList, frmRFJamming.strVistaCommercialNameList), ","), CStr(GetPanelName(CInt(Panel_type_rev_id)))) < 0 Then compressedE2 = Nothing
             If Not compressedE2 Is Nothing And aDictionaryCollection.ContainsKey(Panel_type_rev_id) Then
                 E2_Length1 = CInt(aDictionaryCollection(Panel_type_rev_id))
                 If CheckE2Data() Then
@@ -262,10 +264,11 @@ ErrHand:
                         Case 0, 1, 2, 4 : GLF_ID = IIf(nReport < 2, GLF_ID_USERCODE, 131)
                         Case 5 : GLF_ID = GFID_DOWNLOAD_PHONE
                         Case 7 : GLF_ID = 401
-                        Case 8, 9, 10 : GLF_ID = 2064
+                        Case 8, 9 : GLF_ID = 2064
+                        Case 10 : GLF_ID = 131
                         Case Else : GLF_ID = 0
                     End Select
-                    nRep = IIf(nReport = 1 Or GLF_ID = 0, 1, GetRepeatcount(CInt(Panel_type_rev_id), GLF_ID))
+                    nRep = IIf(nReport = 1 Or nReport >= 8 Or GLF_ID = 0, 1, GetRepeatcount(CInt(Panel_type_rev_id), GLF_ID))
                     If nReport = 2 Then Fill_Response_Type(CInt(Panel_type_rev_id))
                     For i = 1 To nRep
                         sVal = ""
@@ -279,7 +282,10 @@ ErrHand:
                                     Next
                                 End If
                                 sVal = sVal & vbTab & Get_Zone_Desc(CLng(rs.Fields("panel_ID").Value), i)
-                            ElseIf nReport >= 8 Or nReport = 4 Then
+                            ElseIf nReport >= 8 And varByteArray.Length > 0 Then
+                                ' A first byte of 0 is RF jamming disabled; the check box keeps only those.
+                                sVal = IIf(varByteArray(0) = 0, "Disabled", IIf(chkRFJam.Checked, "", "Enabled"))
+                            ElseIf nReport = 4 Then
                                 sVal = BitConverter.ToString(varByteArray)
                             End If
                         End If

@@ -284,7 +284,8 @@ err_frmZoneAlphaMapping_Load:
             .DataPropertyName = "mapping_id"
             .HeaderText = "mapping_id"
             .Name = "mapping_id"
-            .Width = 1
+            ' Mono refuses a width under MinimumWidth, which .NET raises to it.
+            .Width = .MinimumWidth
         End With
         dgZoneAlphaMap.Columns.Add(column)
     End Sub

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' The Decode32.dll routines, in managed code. A feature (panel_feature_structure, from Panel_Features)

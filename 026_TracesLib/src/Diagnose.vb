@@ -1,6 +1,5 @@
 ' Stands in for the larger program's trace server (TracesLib.Diagnose): each call appends one line
 ' to Traces.log in the program's log folder.
-Imports System.IO
 
 Public Class Diagnose
     Private Const REGPATH_LOG As String = "SOFTWARE\Honeywell\COMPASS\Log"

@@ -1,6 +1,5 @@
 ' Stands in for the larger program's error logger (ERRORHANDLERLib.ErrorLogger): each LogError call
 ' appends one line to ErrorLog.txt in the program's log folder.
-Imports System.IO
 
 Public Enum ERROR_LEVEL
     ''' <summary>The callers' panel history entries: "panel,user,global id,old,new,feature".</summary>

@@ -1,6 +1,5 @@
 ' The larger program's localizer (INTERNATIONALIZATIONLib): the program's strings in the current
 ' language, read from the language files that ship in <InstalledPath>\LanguageFiles\.
-Imports System.IO
 
 Public Interface ILocalizer
     Function GetLocalString(ByVal strId As String, ByVal strModule As String, ByVal strSection As String) As String

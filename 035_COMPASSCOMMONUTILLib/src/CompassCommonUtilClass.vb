@@ -1,5 +1,4 @@
 ' The larger program's COMPASSCOMMONUTILLib: the print-setup dialog and the system default printer.
-Imports System.Drawing.Printing
 
 Public Class CompassCommonUtilClass
     ''' <summary>

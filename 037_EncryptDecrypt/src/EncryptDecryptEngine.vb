@@ -1,7 +1,5 @@
 ' The larger program's EncryptDecrypt library: the reversible cipher of the odbc.txt connection file
 ' (008 ODBCUtil) and of stored operator passwords (005 clsOperator). Triple DES, Base64 text.
-Imports System.Security.Cryptography
-Imports System.Text
 
 Public NotInheritable Class EncryptDecryptEngine
     Private Const KEY_TEXT As String = "EncryptDecryptEngine.Key"

@@ -1,7 +1,5 @@
 ' The panel memory image (E2) compressor of the larger program, shared by PanelServer (024) and
 ' DECODEUTILLib (033). The data is packed with Deflate (System.IO.Compression).
-Imports System.IO
-Imports System.IO.Compression
 
 Public Interface _Comppl32
     Sub CompressData(ByRef Source() As Byte, ByRef Destination() As Byte)

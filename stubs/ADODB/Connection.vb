@@ -1,8 +1,5 @@
 ' Stands in for ADODB (Microsoft ActiveX Data Objects): Connection, Command, Parameter(s) and Error, handing on to
 ' System.Data.Odbc. OLE DB and Jet connection strings are mapped to the ODBC DSN that stands for their database.
-Imports System.Data.Odbc
-Imports System.IO
-Imports System.Text.RegularExpressions
 
 Public Class Connection
     Private mCn As OdbcConnection

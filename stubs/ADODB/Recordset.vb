@@ -1,9 +1,6 @@
 ' Stands in for ADODB (Microsoft ActiveX Data Objects): Recordset, Fields and Field. A Recordset keeps its rows in a
 ' DataTable with a current position; it is filled through System.Data.Odbc, and AddNew/Update on a connected, optimistic
 ' or pessimistic recordset write back to the table its SELECT names.
-Imports System.Data.Odbc
-Imports System.IO
-Imports System.Text.RegularExpressions
 
 Public Interface _Recordset
     ReadOnly Property RecordCount As Integer

@@ -3,7 +3,6 @@
 ' each of their names. It appends one line to the log file that the environment variable CHILD_PROGRAM_LOG
 ' names (by default ChildProgram.log in the temp folder): the time, the name it was started as and the
 ' arguments it was given, tab-separated; then it exits with 0.
-Imports System.IO
 
 Module ChildProgram
     Function Main(ByVal args() As String) As Integer

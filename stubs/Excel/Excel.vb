@@ -2,11 +2,6 @@
 ' opens a workbook and reads the used range of a sheet, or adds a workbook, sets cells and saves it.
 ' Workbooks (.xls, .xlsx) are read and written through NPOI; a file that is not one, such as the
 ' tab-separated text saved under an .xls name, is read as Excel reads it: one row a line, cells split at tabs.
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports NPOI.HSSF.UserModel
-Imports NPOI.SS.UserModel
-Imports NPOI.XSSF.UserModel
 
 <ProgId("Excel.Application")>
 Public Class Application

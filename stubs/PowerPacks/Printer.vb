@@ -4,10 +4,6 @@
 ' make their own Printer add to one document. EndDoc sends the pages to the printer named by DeviceName or,
 ' where no printer is installed, writes each page as a PNG file to the folder that the environment variable
 ' PRINT_TO_FILE names (by default the "printout" folder in the temp folder).
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Printing
-Imports System.Drawing.Text
-Imports System.IO
 
 Namespace Printing.Compatibility.VB6
 

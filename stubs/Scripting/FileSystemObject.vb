@@ -1,6 +1,5 @@
 ' Stands in for Scripting.FileSystemObject (the Microsoft Scripting Runtime, scrrun.dll), which the code makes
 ' with CreateObject("Scripting.FileSystemObject") to ask whether a file exists.
-Imports System.Runtime.InteropServices
 
 <ProgId("Scripting.FileSystemObject")>
 Public Class FileSystemObject

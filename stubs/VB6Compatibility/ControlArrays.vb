@@ -1,8 +1,6 @@
 ' Stands in for the control arrays of Microsoft.VisualBasic.Compatibility.VB6 (BaseControlArray and the
 ' typed arrays the designers build): members are added with SetIndex, found with GetIndex and Item, and each
 ' event that an array declares is raised by the array, with the member as sender, whenever a member raises it.
-Imports System.ComponentModel
-Imports System.Reflection
 
 Namespace VB6
 

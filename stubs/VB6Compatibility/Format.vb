@@ -1,7 +1,5 @@
 ' Stands in for Microsoft.VisualBasic.Compatibility.VB6.Support.Format: the VB6 Format function, whose date,
 ' number and string patterns differ from those of Microsoft.VisualBasic.Strings.Format (m is month, n minute).
-Imports System.Globalization
-Imports System.Text
 
 Namespace VB6
 

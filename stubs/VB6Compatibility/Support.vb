@@ -1,10 +1,5 @@
 ' Stands in for Microsoft.VisualBasic.Compatibility.VB6.Support (Microsoft.VisualBasic.Compatibility.dll):
 ' the VB6 support functions that the upgraded code calls.
-Imports System.ComponentModel
-Imports System.Globalization
-Imports System.Reflection
-Imports System.Resources
-Imports System.Text
 
 Namespace VB6
 

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class CompassDiagnosticsTests
     ' The tool runs in its own domain (ClsZip finds the zip library in the entry assembly), zips its working folder

@@ -1,5 +1,3 @@
-Imports Xunit
-Imports Microsoft.VisualBasic.Compatibility
 
 Public Class GUIUtilsTests
     ' A form centred from its Load handler, as the callers do, sits in the middle of the screen.

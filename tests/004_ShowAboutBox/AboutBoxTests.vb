@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class AboutBoxTests
     Private Shared Function OpenForm(ByVal name As String) As Form

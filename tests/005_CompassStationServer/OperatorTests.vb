@@ -1,4 +1,3 @@
-Imports Xunit
 
 ' Operators as 019's frmOperators handles them, with the seeded master ADMIN / ADMIN as the session operator.
 Public Class OperatorTests

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class SystemUtilityTests
     ' ini_write adds the key to Download32.ini, ini_get reads it back, and writing Nothing removes it.

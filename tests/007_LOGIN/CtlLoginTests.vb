@@ -1,4 +1,3 @@
-Imports Xunit
 
 ' ctlLogin as 012's frmpassword drives it: the dialog, the silent login and the login history row.
 Public Class CtlLoginTests

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class ODBCUtilTests
     ' odbc.txt holds the connection encrypted; reading it back gives the string that was written.

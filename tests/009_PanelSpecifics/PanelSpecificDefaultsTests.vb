@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class PanelSpecificDefaultsTests
     ' With no panel class, a value the general checks passed is accepted (-1), differences go to history,

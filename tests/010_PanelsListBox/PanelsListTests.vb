@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class PanelsListTests
     ' On a form, the single list holds the supported panel types from the product list and selects by id.

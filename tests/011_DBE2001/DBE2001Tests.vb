@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class DBE2001Tests
     ' A Panel_E2 row added for a panel and read back, both on the E2 connection strings 011 sets itself.

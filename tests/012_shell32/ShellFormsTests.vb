@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports Xunit
 
 ' Jobs of 012's forms that write data or files, run through the forms' own code. The shell's classes are Friend in
 ' Download32.exe, so they are made by reflection and driven late bound and through their controls.
@@ -70,6 +67,11 @@ Public Class ShellFormsTests
             ModalForm.Run("FrmReports", Sub() f.ShowDialog(), Sub(x) CallPrivate(x, "SaveUserReportDetails", 1), filePath:=file)
         Finally
             Sql("UPDATE panel_e2 SET e2_new_longbinary = NULL WHERE panel_id = 1")
+            Using cn As New System.Data.Odbc.OdbcConnection("DSN=Fixed2k;UID=sa;PWD=;")
+                cn.Open()
+                Dim cmd As New System.Data.Odbc.OdbcCommand("DELETE FROM Panel_Features WHERE panel_type_rev_id = 10 AND global_feature_id = 2", cn)
+                cmd.ExecuteNonQuery()
+            End Using
         End Try
         Dim text = IO.File.ReadAllText(file)
         Assert.Contains("Installer Code Report", text)
@@ -88,5 +90,17 @@ Public Class ShellFormsTests
         Assert.Equal("ReceiverAccountId", CStr(ws.Cells(1, 2).Value))
         Assert.Equal("00:11:22:33:44:55", CStr(ws.Cells(2, 1).Value))
         Assert.Equal("1234", CStr(ws.Cells(2, 2).Value))
+    End Sub
+    ' File > Device or Computer IP Name > Add: the dialog writes the device name with its address.
+    <Fact> Public Sub DeviceIPMapAdd_WritesTheMapping()
+        Sql("DELETE FROM Device_IPAddress WHERE IPAddress = '10.1.2.3' OR Device = 'TESTDEV'")
+        Dim f As Object = NewForm("FrmDevIPMap")
+        f.State = 1
+        ModalForm.Run("FrmDevIPMap", Sub() f.ShowDialog(), Sub(x)
+                                                             Ctl(x, "Device").Text = "TESTDEV"
+                                                             Ctl(x, "edTransIPAddr").Text = "10.1.2.3"
+                                                             CType(Ctl(x, "btn_Ok"), Button).PerformClick()
+                                                         End Sub)
+        Assert.Equal("10.1.2.3", CStr(Sql("SELECT IPAddress FROM Device_IPAddress WHERE Device = 'TESTDEV'")))
     End Sub
 End Class

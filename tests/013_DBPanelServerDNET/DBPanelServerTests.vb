@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class DBPanelServerTests
     ' An account lookup: the seeded customer is found by receiver group and account number (leading spaces ignored).

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' Customers > Copy through clsSubscriberTools.ShowCopyForm (012 frmcustomer.5.vb:57): account to existing or new account.
 Public Class CopyTests

@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
 
 ' Presses a button of a shown dialog from a test step. A watcher thread answers what the click opens, each once,
 ' through BeginInvoke on the UI thread (the step runs inside a timer tick that Mono does not repeat meanwhile):

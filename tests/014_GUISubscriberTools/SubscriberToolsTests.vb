@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' Customer Detail through clsSubscriberTools as 012 calls it (Frmcustomer.4.vb, FrmCustomers.vb).
 Public Class SubscriberToolsTests

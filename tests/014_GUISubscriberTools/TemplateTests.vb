@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' Templates > Add / Edit through clsSubscriberTools.ShowTemplateDetailForm (012 frmTemplates.2.vb:305, frmTemplates.4.vb:177).
 Public Class TemplateTests

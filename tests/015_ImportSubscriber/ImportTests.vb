@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' Tools > Define Import Sources through clsImportSubscriber.ShowSubscriber (012 frmMDI.9.vb:136): import a file.
 Public Class ImportTests

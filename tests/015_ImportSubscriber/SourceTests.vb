@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' Tools > Define Import Sources: add a source through the name dialog, delete one.
 Public Class SourceTests

@@ -1,5 +1,3 @@
-Imports Xunit
-Imports E2Utility
 
 Public Class E2Tests
     ' Panel type 10's features, as the program reads them from the fixed database.

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class PTServerTests
     ' The product list: every revision (panel_rev > 0, not NoPanel) of the active companies' panel names, with the exe name.

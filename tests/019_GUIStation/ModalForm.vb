@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
 
 ' Runs a step on the UI thread once the named form is shown by `show` (a modal entry point of the part), then closes
 ' the form if the step left it open. Message boxes opened meanwhile are answered Yes/OK (No/Cancel when `answerNo`)

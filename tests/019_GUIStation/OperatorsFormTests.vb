@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' File > Operators: clsGUIStation.ShowOperatorsForm opens frmOperators on the seeded operators (Users), signed on as ADMIN.
 Public Class OperatorsFormTests

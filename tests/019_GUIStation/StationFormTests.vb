@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' File > Station Data: clsGUIStation.ShowDetailForm opens frmStation on the seeded station rows and classes.
 Public Class StationFormTests

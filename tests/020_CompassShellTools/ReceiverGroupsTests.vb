@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' The receiver-group control (Receiver_CS_Phones: group, primary and secondary phone) hosted as the shell hosts it.
 Public Class ReceiverGroupsTests

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
 
 ' The Tools menu's controls as the shell hosts them: each on a form of its own, with the session set.
 Public Class ShellToolsTests

@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
 
 ' Answers the modal login dialog and message boxes from a UI-thread timer while ctlLogin waits on them.
 ' Each step fills the dialog and presses OK ({name, password}) or presses Exit ({}, also once the steps run out);

@@ -1,4 +1,3 @@
-Imports Xunit
 
 ' Logins through the session manager against the seeded operator ADMIN / ADMIN.
 Public Class SessionManagerTests

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class AppErrorTests
     ' The text for a code comes from the CompassErrors section of the Shell32 language file, without its markup.

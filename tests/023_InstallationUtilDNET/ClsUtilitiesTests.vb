@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class ClsUtilitiesTests
     ' The script runs line by line on the fixed database; a failing line and a line that touches no row are logged, the rest are not.

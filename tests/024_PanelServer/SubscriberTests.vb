@@ -1,4 +1,3 @@
-Imports Xunit
 
 ' One account through clsSubscriber as 012/014 use it: added, loaded, edited, exported to a .WDL file and imported back over a later edit.
 Public Class SubscriberTests

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class RegisterTests
     Private Shared ReadOnly Compass20 As String = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Honeywell\Installation_Compass").GetValue("Path")) & "Compass20/"

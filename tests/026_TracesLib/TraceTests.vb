@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class TraceTests
     ' A traced server call appends its lines to Traces.log in the install's log folder (registry LogPath).

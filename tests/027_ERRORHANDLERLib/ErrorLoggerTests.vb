@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class ErrorLoggerTests
     ' The Viewer's panel history (VIEW GLOBAL_Renamed.LogHistory, called when jobs, logs or accounts are

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class LocalizerTests
     ' A form's captions come from its section of the module's language file in the install's

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Public Class FixedCacheTests
     ' The company lists come from the Companies rows of the fixed database: active ones only (5 is inactive).

@@ -1,4 +1,3 @@
-Imports Xunit
 
 Namespace stubs_ADODB
 

@@ -1,4 +1,3 @@
-Imports Xunit
 
 ' A job that starts another program not in the tree: the stand-in copy under that program's name logs the
 ' command line it was given.

@@ -1,5 +1,3 @@
-Imports Xunit
-Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 
 ' A print job of the viewer (016) laid out by its print routines and sent through the PowerPacks Printer
 ' stand-in, which writes the pages as images where no printer is installed.

@@ -1,5 +1,3 @@
-Imports Xunit
-Imports NPOI.HSSF.UserModel
 
 ' The import preview (015) reads a spreadsheet through the Excel.Application stand-in.
 Public Class SpreadsheetTests

@@ -1,0 +1,32 @@
+
+' Reports that write files, run through FrmReports' own code (helpers and session set-up from ShellFormsTests).
+Public Class ReportsTests
+    Private Shared Function Report(ByVal routine As String, Optional ByVal prepare As Action(Of Object) = Nothing) As String
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), routine & Guid.NewGuid().ToString("N") & ".xls")
+        Dim f As Object = ShellFormsTests.NewForm("FrmReports")
+        ModalForm.Run("FrmReports", Sub() f.ShowDialog(), Sub(x)
+                                                              If prepare IsNot Nothing Then prepare(x)
+                                                              ShellFormsTests.CallPrivate(x, routine)
+                                                          End Sub, filePath:=file)
+        Return IO.File.ReadAllText(file)
+    End Function
+
+    ' Reports > Panel Details: one row per panel type in use, with its count of active accounts.
+    <Fact> Public Sub PanelDetailsReport_CountsTheAccountsOfEachPanelType()
+        Dim active = CInt(Sql("SELECT COUNT(*) FROM CompiranhaView WHERE subscriber_status = 1 AND panel_type_rev_id = 10"))
+        Dim text = Report("SavePanelDetails")
+        Assert.Contains("Panels / Accounts Report", text)
+        Assert.Matches("1\tPanel One Rev 1\t10\t" & active & "\t", text)
+    End Sub
+
+    ' Reports > Unattended Job Reports (failure details): the report is written for the chosen date range.
+    <Fact> Public Sub UnattendedJobReport_WritesTheFailureSections()
+        Dim text = Report("SaveUnattendedReportDetails", Sub(x)
+                                                                 Dim c = CType(ShellFormsTests.Ctl(x, "cboUnattended"), ComboBox)
+                                                                 c.Items.Add("Focus Unatteded Job Failure Details") : c.SelectedIndex = 0
+                                                                 CType(ShellFormsTests.Ctl(x, "CSDate1"), DateTimePicker).Value = Now.AddDays(-2)
+                                                             End Sub)
+        Assert.Contains("Unattended Scheduled Job Details", text)
+        Assert.Contains("Total Number of failed jobs", text)
+    End Sub
+End Class
