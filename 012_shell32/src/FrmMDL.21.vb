@@ -601,23 +601,8 @@ Partial Friend Class FrmMDL
 
 
     Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
-        Dim ds As New System.Data.DataSet
-        Dim i As Integer
-
-        ' The recordset rows are copied field by field (OleDb is not there under Mono) into a
-        ' DataSet table named "Mass_download_Jobs", which binding code can look up by that name.
-        ds.Tables.Add("Mass_download_Jobs")
-        For i = 0 To rst.Fields.Count - 1
-            ds.Tables(0).Columns.Add(rst.Fields(i).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(i).Value), GetType(String), rst.Fields(i).Value.GetType()))
-        Next
-        Do While Not rst.EOF
-            ds.Tables(0).Rows.Add(ds.Tables(0).NewRow())
-            For i = 0 To rst.Fields.Count - 1
-                ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 1)(i) = rst.Fields(i).Value
-            Next
-            rst.MoveNext()
-        Loop
-        ConvertRecordsetToDataset = ds
+        ' A DataSet table named "Mass_download_Jobs", which binding code can look up by that name.
+        ConvertRecordsetToDataset = RecordsetToDataSet(rst, "Mass_download_Jobs")
     End Function
 
 

@@ -419,27 +419,8 @@ ErrHandler:
     End Function
 
     Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
-
-        Dim ds As DataSet
-        Dim i As Integer
-
-        ds = New DataSet
-        ' The recordset is copied field by field from its current row (OleDb is not there under
-        ' Mono) into a table named "Mass_download"; filltgCustomers_dtgBrowse reads Tables(0).
-        ds.Tables.Add("Mass_download")
-        For i = 0 To rst.Fields.Count - 1
-            ds.Tables(0).Columns.Add(rst.Fields(i).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(i).Value), GetType(String), rst.Fields(i).Value.GetType()))
-        Next
-        Do While Not rst.EOF
-            ds.Tables(0).Rows.Add(ds.Tables(0).NewRow())
-            For i = 0 To rst.Fields.Count - 1
-                ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 1)(i) = rst.Fields(i).Value
-            Next
-            rst.MoveNext()
-        Loop
-
-        Return (ds)
-
+        ' A table named "Mass_download"; filltgCustomers_dtgBrowse reads Tables(0).
+        Return RecordsetToDataSet(rst, "Mass_download")
     End Function
 
     Private Sub tg_group_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tg_group.CurrentCellChanged
