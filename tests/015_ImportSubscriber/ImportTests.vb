@@ -19,23 +19,25 @@ Public Class ImportTests
     Friend Shared Function Import(ByVal source As String, ByVal file As String, Optional ByVal importStep As Action(Of Object) = Nothing) As List(Of String)
         Dim messages As New List(Of String)
         Dim sess = AdminSession()
+        ' The form saves the folder upper-cased, as Windows takes it; here the dialog would open on a folder that isn't there.
+        Call New SystemUtilityDNET.clsIniFile().ini_write("Import Subscribers", "Source Directory", IO.Path.GetDirectoryName(file))
         Dim steps As New Dictionary(Of String, Action(Of Object)) From {
             {"FrmImportSubscribers", Sub(f)
                                          If importStep IsNot Nothing Then importStep(f)
                                          f.chkIgnoreFirst.Checked = False
-                                         Press.ClickUntilFileChosen(f.BtnImport)
-                                         f.Close()
+                                         f.BtnImport.PerformClick()
                                      End Sub}}
-        Press.Answered(messages, ModalForm.Run("FrmImportDefinitions", Sub() Call New ImportSubscriber.clsImportSubscriber().ShowSubscriber(sess),
-                                               Sub(f)
-                                                   f.lstImpSources.SelectedIndex = f.lstImpSources.FindStringExact(source)
-                                                   Press.Answered(messages, Press.Click(f.BtnImport, steps:=steps, file:=file))
-                                               End Sub))
+        messages.AddRange(ModalForm.Run("FrmImportDefinitions", Sub() Call New ImportSubscriber.clsImportSubscriber().ShowSubscriber(sess),
+                                        Sub(f)
+                                            f.lstImpSources.SelectedIndex = f.lstImpSources.FindStringExact(source)
+                                            f.BtnImport.PerformClick()
+                                        End Sub, filePath:=file, steps:=steps))
         Return messages
     End Function
 
     Private Shared Function TempFile(ByVal ParamArray lines As String()) As String
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "imp" & DateTime.Now.Ticks & ".txt")
+        ' In a folder of its own: the file dialog lists the folder, and a crowded one fails to draw under Xvfb.
+        Dim path = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "imp" & DateTime.Now.Ticks)).FullName, "imp.txt")
         IO.File.WriteAllLines(path, lines)
         Return path
     End Function

@@ -2,14 +2,16 @@
 ' Runs a step on the UI thread once the named form is shown by `show` (a modal entry point of the part), then closes
 ' the form if the step left it open. Message boxes opened meanwhile are answered Yes/OK (No/Cancel when `answerNo`)
 ' and their texts kept in Messages; a file dialog is given `filePath` (cancelled without one). After 30 s every open
-' form is closed, so a test never hangs.
+' form is closed, so a test never hangs. A form named in `steps`, opened from the step, gets its own step, once.
 Friend Class ModalForm
     Public ReadOnly Messages As New List(Of String)
     Public AnswerNo As Boolean
     Public FilePath As String
+    Public Steps As New Dictionary(Of String, Action(Of Object))
 
-    Friend Shared Function Run(ByVal formName As String, ByVal show As Action, ByVal stepAction As Action(Of Object), Optional ByVal answerNo As Boolean = False, Optional ByVal filePath As String = Nothing) As List(Of String)
+    Friend Shared Function Run(ByVal formName As String, ByVal show As Action, ByVal stepAction As Action(Of Object), Optional ByVal answerNo As Boolean = False, Optional ByVal filePath As String = Nothing, Optional ByVal steps As Dictionary(Of String, Action(Of Object)) = Nothing) As List(Of String)
         Dim m As New ModalForm With {.AnswerNo = answerNo, .FilePath = filePath}
+        If steps IsNot Nothing Then m.Steps = steps
         m.RunIt(formName, show, stepAction)
         Return m.Messages
     End Function
@@ -22,6 +24,17 @@ Friend Class ModalForm
             AddHandler t.Tick,
                 Sub()
                     If AnswerBox() Then Exit Sub
+                    For Each name In Steps.Keys.ToList()
+                        Dim g = Application.OpenForms(name)
+                        If g IsNot Nothing AndAlso g.Visible Then
+                            Dim nested = Steps(name)
+                            Steps.Remove(name)
+                            g.BeginInvoke(New Action(Sub()
+                                                         nested(g)
+                                                         If Not g.IsDisposed Then g.Close()
+                                                     End Sub))
+                        End If
+                    Next
                     Dim f = If(formName Is Nothing, Nothing, Application.OpenForms(formName))
                     If Not done AndAlso f IsNot Nothing AndAlso f.Visible Then
                         done = True
