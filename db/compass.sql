@@ -47,7 +47,7 @@ CREATE TABLE users (User_ID int AUTO_INCREMENT PRIMARY KEY, name varchar(50), pa
 CREATE TABLE user_security_options (User_ID int NOT NULL, Global_Option_Id int NOT NULL, Value varchar(10),
   PRIMARY KEY (User_ID, Global_Option_Id));
 CREATE TABLE user_preferences (user_id int, preference_id int, [user] int, preference int, value varchar(255),
-  tg_layout text);
+  tg_layout longblob);
 -- 013 DBOperator.LogOperatorHistory writes the times as 'm/d/yyyy h:n:s AM/PM' text, which SQL Server reads as a date,
 -- and finds the row again by 'yyyy-mm-dd hh:nn:ss': the triggers below keep them in that second form.
 CREATE TABLE User_Login_Info (Login_used_id int AUTO_INCREMENT PRIMARY KEY, User_ID int, Login_DateTime varchar(30),
@@ -66,6 +66,12 @@ CREATE TABLE Site_Details (AM_Site_ID int AUTO_INCREMENT PRIMARY KEY, account_nu
   Account_Created datetime, Downloader_Version varchar(50), date_entered datetime, date_modify datetime);
 CREATE TABLE Site_User_Fields (AM_Site_ID int NOT NULL PRIMARY KEY, User_Field_1 varchar(50), User_Field_2 varchar(50));
 CREATE TABLE ComPiranha_Site (AM_Site_ID int NOT NULL PRIMARY KEY, Account_Number varchar(10), panel_type_rev_id int);
+-- No code writes ComPiranha_Site and the site reads join it: a new site gets its row here, with the revision that
+-- 013 PanelDBMain.LoadPanelFamilyRevId gives its family, model and version.
+CREATE TRIGGER Site_Details_ComPiranha_Site AFTER INSERT ON Site_Details FOR EACH ROW
+  INSERT INTO ComPiranha_Site VALUES (NEW.AM_Site_ID, NEW.account_number, CASE WHEN NEW.Panel_Family = 14 AND
+  NEW.Panel_Model = 96 AND NEW.Panel_Version = 110 THEN 768 WHEN NEW.Panel_Family = 14 AND NEW.Panel_Model = 96 AND
+  NEW.Panel_Version = 100 THEN 905 END);
 CREATE TABLE Unattended_Groups (Unattended_GroupID int AUTO_INCREMENT PRIMARY KEY, Group_ID int, state tinyint DEFAULT 0,
   PC_Initiated bit NOT NULL DEFAULT 0, Submit_DateTime datetime, Start_DateTime datetime, End_DateTime datetime,
   Retry_Count tinyint DEFAULT 0, User_ID int);

@@ -19,13 +19,13 @@ INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload
 INSERT INTO panel_e2 (panel_id) VALUES (1);
 INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
   first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
-  VALUES (1, 1, 'A01001', '1234', 1, '', 'Smith', 'John', '12345', 1, '2026-01-01', '2026-01-01', 0, 0);
+  VALUES (1, 1, 'A01001', '1234', 1, '', 'Smith', 'John', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0);
 -- A second customer on the PA32 revision 20 (company 2).
 INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload) VALUES (2, 20, 'e20001.mdb', '5555678', 0);
 INSERT INTO panel_e2 (panel_id) VALUES (2);
 INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
   first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
-  VALUES (2, 2, 'A01001', '5678', 1, '', 'Jones', 'Mary', '12345', 1, '2026-01-01', '2026-01-01', 0, 0);
+  VALUES (2, 2, 'A01001', '5678', 1, '', 'Jones', 'Mary', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0);
 -- Two unattended jobs of account 1 (one pending in the viewer's default date window, one finished) and a pending one of
 -- account 2, the commands of the first two,
 -- and one unsolicited upload of its panel.

@@ -1,6 +1,11 @@
 -- The plainest product rows: two active companies (one the child of the other) and an inactive one, two panel
 -- names with three revisions, their features, choices and words, CID codes, a release and the security options.
 INSERT INTO Companies VALUES (1, 'Company One', NULL, -1, 0), (2, 'Company Two', 1, -1, 0), (5, 'Company Five', NULL, 0, 0);
+-- The Piranha product, as 012 frmcustomer.12.vb:62 (company 1002) and 014 SubscriberDetail.vb:2225 (revision 905) take it.
+INSERT INTO Companies VALUES (1002, 'Piranha', NULL, -1, 0);
+INSERT INTO panel_names VALUES (1002, 'Piranha', 1002, 1002, 'Piranha.exe', 512, NULL, 256);
+INSERT INTO Panel_type_revision VALUES (905, 1002, NULL, 1, 0, 'Piranha 100', 1, NULL, NULL, 0);
+INSERT INTO UI_Features VALUES (31, 905, 10);
 INSERT INTO Releases VALUES ('2.0', '2026-01-01', '1', 'Generic');
 INSERT INTO panel_names VALUES (1, 'Panel One', 1, 1, 'Panel1.exe', 512, NULL, 256),
   (2, 'Panel Two', 2, 2, 'Panel2.exe', 1024, NULL, 256);

@@ -7,7 +7,7 @@ Public Class clsIniFile
     ''' kernel32's profile routines, in managed code. A file name without a folder is looked for in the
     ''' Windows directory; names and sections match without regard to case.
     ''' </summary>
-    Private Function WritePrivateProfileString(ByVal lpApplicationName As String, _
+    Public Shared Function WritePrivateProfileString(ByVal lpApplicationName As String, _
     ByVal lpKeyName As String, ByVal lpString As String, _
     ByVal lpName As String) As Integer
         Dim lines As New List(Of String)
@@ -36,7 +36,7 @@ Public Class clsIniFile
         WritePrivateProfileString = 1
     End Function
 
-    Private Function GetPrivateProfileString(ByVal lpApplicationName As String, _
+    Public Shared Function GetPrivateProfileString(ByVal lpApplicationName As String, _
     ByVal lpKeyName As String, ByVal lpDefault As String, _
     ByRef lpReturnedString As String, ByVal nSize As Integer, _
     ByVal lpFileName As String) As Integer
@@ -47,7 +47,7 @@ Public Class clsIniFile
                 line = line.Trim()
                 If line.StartsWith("[") Then
                     inSection = String.Compare(line.Trim("["c, "]"c), lpApplicationName, True) = 0
-                ElseIf inSection And line.Contains("=") AndAlso String.Compare(line.Split("="c)(0).Trim(), lpKeyName, True) = 0 Then
+                ElseIf inSection And line.Contains("=") AndAlso String.Compare(line.Split("="c)(0).Trim(), lpKeyName.Trim(), True) = 0 Then
                     lpDefault = line.Substring(line.IndexOf("=") + 1).Trim()
                     Exit For
                 End If
@@ -57,7 +57,7 @@ Public Class clsIniFile
         GetPrivateProfileString = Len(lpReturnedString)
     End Function
 
-    Private Function ProfilePath(ByVal lpFileName As String) As String
+    Private Shared Function ProfilePath(ByVal lpFileName As String) As String
         If InStr(lpFileName, "\") = 0 And InStr(lpFileName, "/") = 0 Then lpFileName = Environ("windir") & "\" & lpFileName
         ProfilePath = lpFileName.Replace("\"c, IO.Path.DirectorySeparatorChar)
     End Function

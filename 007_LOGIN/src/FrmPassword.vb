@@ -430,7 +430,7 @@ ErrHandler:
 
                     Dim strKey As String = ""
                     strKey = "Database"
-                    SetDSNDetails(dsn, strKey, NewDatabase)
+                    ODBCUtil.InstallationUtil.SetDSNDetails(dsn, strKey, NewDatabase)
                 End If
                 gODBC_Database = NewDatabase
 
@@ -525,8 +525,8 @@ ErrHandler:
         bln_mChangeDataSourceButtonClicked = True
         LogTraceInfo(0, "Login.ocx->frmPassword->cmdDatabase_click", "bln_mChangeDataSourceButtonClicked = True ")
         LogTraceInfo(0, "Login.ocx->frmPassword->cmdDatabase_click", "gODBC =  " & gODBC)
-        Dim hEnv As Integer
-        Dim hDbc As Integer
+        Dim hEnv As IntPtr
+        Dim hDbc As IntPtr
         Dim ConnectOut As String
         Dim ConnectIn As String
         Dim ConnectOutLen As Short
@@ -547,15 +547,15 @@ ErrHandler:
         cmbDatabase.Visible = True
 
         ConnectIn = String.Empty
-        ' SQLDriverConnect writes into this fixed 1050-character buffer. The unused tail stays as
-        ' null characters, which are stripped before the string is saved.
+        ' The chosen connection string replaces this buffer; null characters are stripped before the
+        ' string is saved.
         ConnectOut = New String(ControlChars.NullChar, 1050)
 
         'Get the window handel of the form
         lpBuffer = System.Windows.Forms.Application.OpenForms(0).Handle.ToInt32
 
         'Allocate Environment
-        listvalue = SQLAllocHandle(SQL_HANDLE_ENV, SQL_NULL_HANDLE, hEnv)
+        listvalue = SQLAllocHandlePtr(SQL_HANDLE_ENV, IntPtr.Zero, hEnv)
 
         If Not (listvalue = SQL_SUCCESS) And Not (listvalue = SQL_SUCCESS_WITH_INFO) Then
             MsgBox("Unable to allocate an Environment for ODBC")
@@ -563,20 +563,20 @@ ErrHandler:
         End If
 
         'Let the driver manager know the ODBC version
-        listvalue = SQLSetEnvAttr(hEnv, SQL_ATTR_ODBC_VERSION, 2, -6)
+        listvalue = SQLSetEnvAttrPtr(hEnv, SQL_ATTR_ODBC_VERSION, New IntPtr(2), -6)
         If Not (listvalue = SQL_SUCCESS) And Not (listvalue = SQL_SUCCESS_WITH_INFO) Then
             MsgBox("Unable to allocate an Environment for ODBC")
 
         End If
 
-        listvalue = SQLAllocHandle(SQL_HANDLE_DBC, hEnv, hDbc)
+        listvalue = SQLAllocHandlePtr(SQL_HANDLE_DBC, hEnv, hDbc)
         If Not (listvalue = SQL_SUCCESS) And Not (listvalue = SQL_SUCCESS_WITH_INFO) Then
             MsgBox("Unable to allocate a Connection for ODBC")
         End If
 
-        ' The final 1 is SQL_DRIVER_COMPLETE. With an empty ConnectIn, the driver manager shows
-        ' the data source selection dialog, owned by the window handle above.
-        listvalue = SQLDriverConnect(hDbc, lpBuffer, ConnectIn, Len(ConnectIn), ConnectOut, Len(ConnectOut), ConnectOutLen, 1)
+        ' With an empty ConnectIn, the data source selection dialog is shown, owned by the window
+        ' handle above.
+        listvalue = ODBCUtil.InstallationUtil.SelectDataSource(New IntPtr(lpBuffer), ConnectOut)
 
         ' test listvalue
         If listvalue = SQL_NO_DATA And cmbDatabase.Text.Length = 0 Then
@@ -1333,7 +1333,7 @@ ErrHandler:
 
         ' A bare file name makes WritePrivateProfileString use the Windows directory. gODBC is
         ' written as its numeric text.
-        Return WritePrivateProfileString("database", "ODBC", gODBC, "download.ini")
+        Return SystemUtilityDNET.clsIniFile.WritePrivateProfileString("database", "ODBC", gODBC, "download.ini")
 
 Err_Handler_Exit:
 		Exit Function

@@ -142,22 +142,20 @@ Module Global_Renamed
     End Structure
 
 
-    Declare Function GetDesktopWindow Lib "user32.dll" () As Integer
+    ''' <summary>The owner window handed to GetSqlPath: 0, the desktop (user32 is not there under Mono).</summary>
+    Function GetDesktopWindow() As Integer
+        Return 0
+    End Function
 
     ''' <summary>
     ''' Returns the value strKey (any case) of the ODBC data source strDSN, or "" when absent.
     ''' </summary>
     Function GETDSNDetails(ByVal strDSN As String, ByVal strKey As String) As String
-        GETDSNDetails = ""
-        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\ODBC\ODBC.INI\" & strDSN)
-        If key Is Nothing Then Exit Function
-        For Each strName As String In key.GetValueNames()
-            If StrComp(strName, strKey, CompareMethod.Text) = 0 Then GETDSNDetails = CStr(key.GetValue(strName))
-        Next
+        Return ODBCUtil.InstallationUtil.GETDSNDetails(strDSN, strKey)
     End Function
 
-    Private Declare Function SQLAllocHandlePtr Lib "odbc32.dll" Alias "SQLAllocHandle" (ByVal HandleType As Short, ByVal InputHandle As IntPtr, ByRef OutputHandle As IntPtr) As Short
-    Private Declare Function SQLSetEnvAttrPtr Lib "odbc32.dll" Alias "SQLSetEnvAttr" (ByVal EnvironmentHandle As IntPtr, ByVal Attri As Integer, ByVal ValuePtr As IntPtr, ByVal StringLength As Integer) As Short
+    Friend Declare Function SQLAllocHandlePtr Lib "odbc32.dll" Alias "SQLAllocHandle" (ByVal HandleType As Short, ByVal InputHandle As IntPtr, ByRef OutputHandle As IntPtr) As Short
+    Friend Declare Function SQLSetEnvAttrPtr Lib "odbc32.dll" Alias "SQLSetEnvAttr" (ByVal EnvironmentHandle As IntPtr, ByVal Attri As Integer, ByVal ValuePtr As IntPtr, ByVal StringLength As Integer) As Short
     Private Declare Ansi Function SQLDriverConnectPtr Lib "odbc32.dll" Alias "SQLDriverConnect" (ByVal hdbc As IntPtr, ByVal hwnd As IntPtr, ByVal InConnectionString As String, ByVal StringLength1 As Short, ByVal OutConnectionString As System.Text.StringBuilder, ByVal BufferLength As Short, ByRef StringLength2Ptr As Short, ByVal DriverCompletion As Short) As Short
     Private Declare Ansi Function SQLTables Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal CatalogName As String, ByVal NameLength1 As Short, ByVal SchemaName As String, ByVal NameLength2 As Short, ByVal TableName As String, ByVal NameLength3 As Short, ByVal TableType As String, ByVal NameLength4 As Short) As Short
     Private Declare Function SQLFetchPtr Lib "odbc32.dll" Alias "SQLFetch" (ByVal hstmt As IntPtr) As Short

@@ -74,12 +74,9 @@ namespace ODBCUtil {
 				if (returnVal != SQL_SUCCESS & returnVal != SQL_SUCCESS_WITH_INFO) {
 					WriteLog("ReadConnection:" + folderPath + ":" + formHandle + ":Unable to allocate a Connection for ODBC Error No:" + returnVal);
 				}
-				// The 1050-character buffer receives the completed connection string; its length
-				// is passed as BufferLength, so a longer result gets truncated.
 				string strPrompt = new string('\0', 1050);
-				// strIn is empty, so SQL_DRIVER_COMPLETE makes the driver prompt the user,
-				// parented to formHandle.
-				returnVal = SQLDriverConnect(nativestrOut, (IntPtr)formHandle, ref strIn, checked((short)Strings.Len(strIn)), ref strPrompt, checked((short)Strings.Len(strPrompt)), ref strOut, SQL_DRIVER_COMPLETE);
+				// strIn is empty, so the user picks the data source, in a dialog parented to formHandle.
+				returnVal = InstallationUtil.SelectDataSource((IntPtr)formHandle, ref strPrompt);
 				if (returnVal != SQL_SUCCESS & returnVal != SQL_SUCCESS_WITH_INFO) {
 					WriteLog("ReadConnection:" + folderPath + ":" + formHandle + ":Unable to Connect to ODBC data source Error No:" + returnVal);
 					if (returnVal == SQL_ERROR) {

@@ -108,7 +108,7 @@ Friend Class FrmLanguageSelect
 		Dim pszFileName As String = "Frontshell.ini"
 		' Without a path, WritePrivateProfileString uses the Windows directory for
 		' Frontshell.ini.
-		Dim retValue As Integer = WritePrivateProfileString(pszSection, pszName, pszString, pszFileName) 'Save the language in Frontshell.ini
+		Dim retValue As Integer = SystemUtilityDNET.clsIniFile.WritePrivateProfileString(pszSection, pszName, pszString, pszFileName) 'Save the language in Frontshell.ini
 		Dim cINI As New SystemUtilityDNET.clsIniFile
 		cINI.ini_write_16("Language", "Language", ChosenLanguage)
 		MsgBox(I18N(547, "Language has been changed , Please restart Compass ."), MsgBoxStyle.Information, I18N(548, "Compass Windows Downloader"))

@@ -157,10 +157,10 @@ Partial Friend Class FrmMDL
 			
 		ElseIf gTemplateExeOpen = - 1 Then 
 			MyRetVal = MsgBox(I18N(293, "A template is already in use.  In order to load a customer's panel, please close the template already running.  Template in use may be minimized or in the background,  use ALT-TAB keys to switch between the shell and the customer's panel"), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
-			Me.Hide()
+			Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 		ElseIf gPanelExeOpen = - 1 Then 
 			MyRetVal = MsgBox(I18N(294, "A customer's panel is already in use.  In order to load a different account please close the one already running.  Panel in use may be minimized or in the background,  use ALT-TAB keys to switch between the shell and the customer's panel"), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
-			Me.Hide()
+			Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 		Else
 			lPanelTypeRevID = mtpanel2(intPanelTypeRow).panel_type_rev_id
             UIFeatureData = New FIXEDDBCACHELib.UIFeatureData

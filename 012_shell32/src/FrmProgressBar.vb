@@ -13,6 +13,7 @@ Friend Class FrmProgressBar
         ProgressBar1.Style = System.Windows.Forms.ProgressBarStyle.Marquee
         ProgressBar1.SetBounds(15, 15, 300, 22)
         Me.Controls.Add(ProgressBar1)
+        Me.Name = "FrmProgressBar"
         Me.Text = "Loading..."
         Me.ClientSize = New System.Drawing.Size(330, 52)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog

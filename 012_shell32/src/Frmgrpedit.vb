@@ -25,6 +25,7 @@ Friend Class Frmgrpedit
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Name = "Frmgrpedit"
         Me.Text = "Edit Mass Download Job"
     End Sub
 

@@ -663,7 +663,10 @@ Partial Module GLOBAL_Renamed
     ''' <summary>
     ''' The high bit of the result, which makes the Short negative, is set while the key is down.
     ''' </summary>
-    Public Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Short) As Short
+    Public Function GetAsyncKeyState(ByVal vKey As Short) As Short
+        ' user32 is not to be had under Mono, which keeps no global key state: every key reads as up.
+        Return 0
+    End Function
     ''' <summary>
     ''' lpClassName must be a buffer already filled to nMaxCount characters. The return value is the
     ''' number of characters copied, and the rest of the buffer is padding to cut off.

@@ -402,7 +402,7 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
                     Dim DSNReturnValue As Integer
                     ' The DSN is pointed at the new database before the login and procedure
                     ' checks, so every rejection path below must point it back to g_DbName.
-                    DSNReturnValue = SetDSNDatabase(strDSNValue, CmbSwitchDB.SelectedItem.ToString)
+                    DSNReturnValue = ODBCUtil.InstallationUtil.SetDSNDatabase(strDSNValue, CmbSwitchDB.SelectedItem.ToString)
                 End If
 
 
@@ -427,7 +427,7 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
                             Dim DSNReturnValue1 As Integer
                             ' The operator is not in the target database, so the DSN is put back
                             ' on the current database before the selection is restored.
-                            DSNReturnValue1 = SetDSNDatabase(strDSNValue, g_DbName)
+                            DSNReturnValue1 = ODBCUtil.InstallationUtil.SetDSNDatabase(strDSNValue, g_DbName)
 
                             MessageBox.Show("Your Username and Password does not match for the " & CmbSwitchDB.SelectedItem.ToString & " database.Please relogin or select a valid database.", "SWITCH DATABASE", MessageBoxButtons.OK)
                             For dbindex = 0 To CmbSwitchDB.Items.Count - 1 'to assign the previous index after cancel
@@ -458,7 +458,7 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
 
                     Dim DSNReturnValue1 As Integer
                     ' This rejection also has to undo the DSN change made above.
-                    DSNReturnValue1 = SetDSNDatabase(strDSNValue, g_DbName)
+                    DSNReturnValue1 = ODBCUtil.InstallationUtil.SetDSNDatabase(strDSNValue, g_DbName)
 
                     Exit Sub
 

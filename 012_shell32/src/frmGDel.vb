@@ -25,6 +25,7 @@ Friend Class frmGDel
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Name = "frmGDel"
         Me.Text = "Restore/Purge Mass Download Jobs"
     End Sub
 

@@ -84,13 +84,17 @@ Partial Friend Class frmMDI
 	''' that name exists. A non-zero handle stays open until it is passed to CloseHandle.
 	''' </summary>
 	Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Long) As Long
-	Private Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
+	Private Function OpenProcess(ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
+		Return ChildApp.NewHandle(Process.GetProcessById(dwProcessId))
+	End Function
 	''' <summary>
 	''' Returns WAIT_OBJECT_0 when the handle is signalled, and WAIT_OBJECT_0 + nCount when input
 	''' matching the wake mask arrives. pHandles is passed by reference, so either a single handle
 	''' or the first element of an array can be given.
 	''' </summary>
-	Private Declare Function MsgWaitForMultipleObjects Lib "user32" (ByVal nCount As Integer, ByRef pHandles As Integer, ByVal fWaitAll As Integer, ByVal dwMilliseconds As Integer, ByVal dwWakeMask As Integer) As Integer
+	Private Function MsgWaitForMultipleObjects(ByVal nCount As Integer, ByRef pHandles As Integer, ByVal fWaitAll As Integer, ByVal dwMilliseconds As Integer, ByVal dwWakeMask As Integer) As Integer
+		Return IIf(ChildApp.WaitForSingleObject(pHandles, 50) = 0, 0, nCount)
+	End Function
 
 	Private Const WM_QUIT As Integer = &H12
 	Private Const WM_PAINT As Integer = &HF
@@ -121,7 +125,10 @@ Partial Friend Class frmMDI
 	''' With PM_REMOVE the message is taken off the queue. Each one fetched must then be handed to
 	''' DispatchMessage or it is never processed.
 	''' </summary>
-	Private Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef lpMsg As msg, ByVal hwnd As Integer, ByVal wMsgFilterMin As Integer, ByVal wMsgFilterMax As Integer, ByVal wRemoveMsg As Integer) As Integer
+	Private Function PeekMessage(ByRef lpMsg As msg, ByVal hwnd As Integer, ByVal wMsgFilterMin As Integer, ByVal wMsgFilterMax As Integer, ByVal wRemoveMsg As Integer) As Integer
+		Application.DoEvents()
+		Return 0
+	End Function
 	Private Declare Function DispatchMessage Lib "user32" Alias "DispatchMessageA" (ByRef lpMsg As msg) As Integer
 
 	'Object to hold the class member of the IniFile

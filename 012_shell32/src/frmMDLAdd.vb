@@ -164,7 +164,8 @@ Friend Class frmMDLAdd
                     frmMDI.mnuSchedule.Enabled = False
                     frmCustomer.cmdmod.Enabled = False
 				End If
-				Me.Hide()
+				' Ends the modal dialog as Hide does on .NET; after Hide, Mono leaves the other windows disabled.
+				Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 			End If
 		End If
 MDLAdd_Exit: 

@@ -24,6 +24,7 @@ Friend Class frmMassChangeFeatureValue
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Name = "frmMassChangeFeatureValue"
         Me.Text = "Feature Value"
     End Sub
 

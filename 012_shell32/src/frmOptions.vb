@@ -22,6 +22,7 @@ Friend Class frmOptions
         Me.Controls.AddRange(New System.Windows.Forms.Control() {optDel_0, optDel_1, btnOk, btnCancel})
         Me.AcceptButton = btnOk
         Me.CancelButton = btnCancel
+        Me.Name = "frmOptions"
         Me.ClientSize = New System.Drawing.Size(366, 120)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False

@@ -13,6 +13,7 @@ Friend Class frmRcvrGrp
         ReceiverGroupsControl.SetSession(gobjSession)
         Me.ClientSize = ReceiverGroupsControl.Size
         Me.Controls.Add(ReceiverGroupsControl)
+        Me.Name = "frmRcvrGrp"
         Me.Text = "Receiver Groups/ CS Phone Numbers"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
     End Sub

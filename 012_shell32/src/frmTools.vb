@@ -29,6 +29,7 @@ Friend Class frmTools
                 RenameReceiverGrpControl.SetSession(gobjSession)
                 ctl = RenameReceiverGrpControl
         End Select
+        Me.Name = "frmTools"
         Me.Controls.Clear()
         If Not ctl Is Nothing Then
             ctl.Location = New System.Drawing.Point(0, 0)

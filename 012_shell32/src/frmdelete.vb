@@ -34,6 +34,7 @@ Friend Class frmdelete
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Name = "frmdelete"
         Me.Text = "Restore/Purge Customer"
     End Sub
 

@@ -25,6 +25,7 @@ Friend Class frmstatusdelete
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Name = "frmstatusdelete"
         Me.Text = DOWNLOAD_CAPTION
     End Sub
 

@@ -63,6 +63,7 @@ Partial Friend Class frmCustomerAdd
                 mCustomerAction = 0
             End If
         End If
+        SubscriberDetail.LoadUIValues()
 
         If Not currentsession Is Nothing Then
             mCurrentSession = currentsession

@@ -331,9 +331,9 @@ Partial Friend Class frmCustomerAdd
             If CStr(rsTemp.Fields("groupname").Value) <> "" Then
                 cmbgroup.Items.Add(CStr(rsTemp.Fields("groupname").Value))
                 VB6.SetItemData(cmbgroup, cmbgroup.Items.Count - 1, CInt(rsTemp.Fields("group_id").Value))
-                ' A saved group is matched only in edit mode. A DBNull group_id leaves None
+                ' A saved group is matched only for a subscriber in edit mode (a site has none). A DBNull group_id leaves None
                 ' selected, and if several rows match, the last one wins.
-                If mCustomerAction = 0 Then
+                If mCustomerAction = 0 And Not bPiranha Then
                     If IsDBNull(MrecSubscriberDetail.Fields("group_id").Value) = False Then
                         If rsTemp.Fields("group_id").Value = MrecSubscriberDetail.Fields("group_id").Value Then
                             Index = cmbgroup.Items.Count - 1

@@ -45,7 +45,7 @@ Partial Friend Class frmCustomerAdd
 
 
         ' The site Class picks the cmbclass entry by its item data below.
-        nMasterFlag = MrecSiteDetailsDetail.Fields("Class").Value
+        nMasterFlag = Val(MrecSiteDetailsDetail.Fields("Class").Value & "")
 		txtVoicePhone.Text = RTrim(MrecSiteDetailsDetail.Fields("Tel_Number").Value & "")
 
         txtpanelphone.Text = RTrim(MrecSiteDetailsDetail.Fields("Remote_Tel_Number").Value & "")
@@ -221,6 +221,8 @@ UpdateControlsForPiranha_Err:
             txtEthernetIPAddress.Enabled = True
             txtEthernetIPAddress.Visible = True
             txtEthernetIPAddress.Text = strCompleteIP
+            ' A new site has no record, and so no address, yet.
+            If MrecSiteDetailsDetail Is Nothing Then Exit Sub
             'For mantis issue No: 3447 & 3527  on 03-Jan-2005
             ReDim strIP(3)
 
@@ -232,15 +234,16 @@ UpdateControlsForPiranha_Err:
             strIP(3) = MrecSiteDetailsDetail.Fields("Remote_IP_Address4").Value
 
             For iCount = 0 To 3
-                ' Each octet is padded to three characters to match the masked field layout. For
-                ' example "10","0","0","1" gives "10 .0  .0  .1  ." (16 characters).
-                strIP(iCount) = strIP(iCount).PadRight(3)
+                ' Each octet is padded with zeros to the three digits the mask 000.000.000.000 takes.
+                ' For example "10","0","0","1" gives "010.000.000.001." (16 characters).
+                strIP(iCount) = strIP(iCount).PadLeft(3, "0"c)
                 strCompleteIP = strCompleteIP & strIP(iCount) & "."
             Next iCount
 
             ' Keeping the first 15 characters drops the trailing dot. This only holds while no
             ' octet is longer than three characters.
             strCompleteIP = strCompleteIP.Remove(15)
+            txtEthernetIPAddress.Text = strCompleteIP
         Else
             txtEthernetIPAddress.Enabled = False
             txtEthernetIPAddress.Visible = False

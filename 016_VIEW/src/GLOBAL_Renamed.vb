@@ -1418,11 +1418,10 @@ RetryPrepare:
                 End If
             End If
         End If
-        ' For a positive id with no stored value, the default comes from tbl_Preferences. ADO Find
-        ' searches forward from the current row, and the other Find calls in this module move that
-        ' position too.
+        ' For a positive id with no stored value, the default comes from tbl_Preferences, searched
+        ' from its first row.
         If Not nFound And Not nNegative Then
-            Module3.tbl_Preferences.Find("preference_id=" & preference_id)
+            Module3.tbl_Preferences.MoveFirst() : Module3.tbl_Preferences.Find("preference_id=" & preference_id)
             If Module3.tbl_Preferences.EOF Then
                 Cursor.Current = Cursors.Default
                 MsgBox(Internationalization.I18N(182, "Internal error - Option ") & Str(preference_id) & Internationalization.I18N(183, " not found."), MsgBoxStyle.OkOnly)
@@ -1483,7 +1482,7 @@ ErrorHandler:
             ' INSERT is made only when Value differs from preference_default, or when the default
             ' is Null and Value is not empty.
             If strCurrent = USER_PREFERENCE_NOT_FOUND Then
-                Module3.tbl_Preferences.Find("preference_id=" & preference_id)
+                Module3.tbl_Preferences.MoveFirst() : Module3.tbl_Preferences.Find("preference_id=" & preference_id)
                 If Module3.tbl_Preferences.EOF Then
                 ElseIf Module3.tbl_Preferences.Fields("preference_default").Value <> Value Or (IsDBNull(Module3.tbl_Preferences.Fields("preference_default").Value) And Value <> "") Then
                     strOdbcSql = "INSERT INTO user_preferences (user_id, preference_id, value)"
@@ -1491,7 +1490,7 @@ ErrorHandler:
                     nResult = Module12.ODBC_Execute(Module12.hdbc, strOdbcSql, "INSERT INTO user_preferences", lRowCount)
                 End If
             Else
-                Module3.tbl_Preferences.Find("preference_id=" & preference_id)
+                Module3.tbl_Preferences.MoveFirst() : Module3.tbl_Preferences.Find("preference_id=" & preference_id)
                 If Not Module3.tbl_Preferences.EOF Then
                     ' Saving a value equal to the default deletes the user's row, so the default
                     ' applies from then on. Otherwise the row is updated only if the value
@@ -1514,7 +1513,7 @@ ErrorHandler:
             ' set here stays on it after the call.
             rstUserPreference.Filter = "User=" & user_id & " AND Preference=" & preference_id
             If rstUserPreference.RecordCount <= 0 Then
-                Module3.tbl_Preferences.Find("preference_id=" & preference_id)
+                Module3.tbl_Preferences.MoveFirst() : Module3.tbl_Preferences.Find("preference_id=" & preference_id)
                 If Module3.tbl_Preferences.EOF Then
                 ElseIf Module3.tbl_Preferences.Fields("preference_default").Value <> Value Or (IsDBNull(Module3.tbl_Preferences.Fields("preference_default").Value) And Not (IsDBNull(Value) Or Value = "")) Then
                     ' On this path the key is inserted first and Value is set by a second
@@ -1533,7 +1532,7 @@ ErrorHandler:
             Else
                 ' The ADO path follows the same rule: a value equal to the default deletes the
                 ' row. A preference missing from tbl_Preferences is simply updated.
-                Module3.tbl_Preferences.Find("preference_id=" & preference_id)
+                Module3.tbl_Preferences.MoveFirst() : Module3.tbl_Preferences.Find("preference_id=" & preference_id)
                 If Not Module3.tbl_Preferences.EOF Then
                     If Module3.tbl_Preferences.Fields("preference_default").Value = Value Or (IsDBNull(Module3.tbl_Preferences.Fields("preference_default").Value) And Value = "") Then
                         strSql = "DELETE FROM user_preferences  WHERE  User= " & user_id & " AND preference=" & preference_id

@@ -14,10 +14,12 @@ Partial Module HelpViewer
     End Function
 
     ''' <summary>
-    ''' ANSI entry point. It returns the count of characters copied into lpReturnedString, excluding
-    ''' the terminating null, and copies lpDefault when the key is missing.
+    ''' It returns the count of characters copied into lpReturnedString and copies lpDefault when the
+    ''' key is missing (006's managed reader: kernel32 is not there under Mono).
     ''' </summary>
-    Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByRef lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+        Return SystemUtilityDNET.clsIniFile.GetPrivateProfileString(lpApplicationName, lpKeyName, lpDefault, lpReturnedString, nSize, lpFileName)
+    End Function
 
     Enum tagHELPTYPE
         HELP_INDEX = 101

@@ -146,7 +146,8 @@ Partial Class ctlPurgeEventLogs
         Me.cmdPurgeEventLogs.Location = New System.Drawing.Point(57, 274)
         Me.cmdPurgeEventLogs.Name = "cmdPurgeEventLogs"
         Me.cmdPurgeEventLogs.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.cmdPurgeEventLogs.Size = New System.Drawing.Size(146, 21)
+        ' 22 pixels high: Mono draws no caption on a 21-pixel button in this font.
+        Me.cmdPurgeEventLogs.Size = New System.Drawing.Size(146, 22)
         Me.cmdPurgeEventLogs.TabIndex = 8
         Me.cmdPurgeEventLogs.Text = "&PurgeEventLogs"
         Me.cmdPurgeEventLogs.UseVisualStyleBackColor = False
@@ -163,7 +164,8 @@ Partial Class ctlPurgeEventLogs
         Me.cmdClose.Location = New System.Drawing.Point(184, 253)
         Me.cmdClose.Name = "cmdClose"
         Me.cmdClose.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.cmdClose.Size = New System.Drawing.Size(74, 21)
+        ' 22 pixels high: Mono draws no caption on a 21-pixel button in this font.
+        Me.cmdClose.Size = New System.Drawing.Size(74, 22)
         Me.cmdClose.TabIndex = 9
         Me.cmdClose.Text = "&Close"
         Me.cmdClose.UseVisualStyleBackColor = False

@@ -160,7 +160,8 @@ Partial Class ctlPurgeHistory
         Me.cmdClose.Location = New System.Drawing.Point(219, 281)
         Me.cmdClose.Name = "cmdClose"
         Me.cmdClose.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.cmdClose.Size = New System.Drawing.Size(74, 21)
+        ' 22 pixels high: Mono draws no caption on a 21-pixel button in this font.
+        Me.cmdClose.Size = New System.Drawing.Size(74, 22)
         Me.cmdClose.TabIndex = 9
         Me.cmdClose.Text = "&Close"
         Me.cmdClose.UseVisualStyleBackColor = False
@@ -177,7 +178,8 @@ Partial Class ctlPurgeHistory
         Me.cmdPurgeHistory.Location = New System.Drawing.Point(10, 257)
         Me.cmdPurgeHistory.Name = "cmdPurgeHistory"
         Me.cmdPurgeHistory.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.cmdPurgeHistory.Size = New System.Drawing.Size(146, 21)
+        ' 22 pixels high: Mono draws no caption on a 21-pixel button in this font.
+        Me.cmdPurgeHistory.Size = New System.Drawing.Size(146, 22)
         Me.cmdPurgeHistory.TabIndex = 8
         Me.cmdPurgeHistory.Text = "&Purge History"
         Me.cmdPurgeHistory.UseVisualStyleBackColor = False

@@ -132,6 +132,8 @@ Partial Class ctlReceiverGroups
         '
         'tg_Receiver
         '
+        ' No new row of the grid's own: Add puts an ordinary blank row in (Mono's DataGridView fails on its new row).
+        Me.tg_Receiver.AllowUserToAddRows = False
         Me.tg_Receiver.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Window

@@ -197,9 +197,9 @@ ErrHandler:
        ''' <summary>
        ''' Copies the ADO recordset, field by field (OleDb is not there under Mono), into a table
        ''' named CS_Receiver. Callers reach it as Tables(0), and its column names come from the
-       ''' recordset fields.
+       ''' recordset fields. frmReceiverGroups uses it too.
        ''' </summary>
-       Public Overloads Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
+       Public Overloads Shared Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
            Dim dst As DataSet = New DataSet
            Dim i As Integer
 
@@ -280,7 +280,6 @@ ErrHandler:
                    Else
                        ProcessAdd()
                    End If
-                   tg_Receiver.AllowUserToAddRows = True
                Else
                    ' Clears any "Cancel" tag so this Ok save is not treated as a cancel.
                    cmdEdit.Tag = Nothing
@@ -753,12 +752,14 @@ ErrHandler:
                Case ADD_MODE
                    ' cmdEdit_Click also calls InitSetup(ADD_MODE), but with intMode = EDIT_MODE;
                    ' this check keeps the new-row line hidden in that case.
+                   ' The blank row is an ordinary row (through the binding when the grid is bound), not the
+                   ' grid's own new row: typing into that one fails in Mono's DataGridView.
                    If intMode = ADD_MODE Then
-                       tg_Receiver.AllowUserToAddRows = True
+                       If tg_Receiver.DataSource Is Nothing Then tg_Receiver.CurrentCell = tg_Receiver(1, tg_Receiver.Rows.Add()) Else tg_Receiver.BindingContext(tg_Receiver.DataSource).AddNew()
                    End If
                    tg_Receiver.Refresh()
-                   ' NewRowIndex is -1 while AllowUserToAddRows is off, so in edit mode
-                   ' mSelectedRow becomes -1.
+                   ' NewRowIndex is -1 while AllowUserToAddRows is off (it always is), so mSelectedRow
+                   ' becomes -1.
                    mSelectedRow = tg_Receiver.NewRowIndex
                    tg_Receiver.Focus()
                Case EDIT_MODE

@@ -26,7 +26,7 @@ Friend Class frmReceiverGroups
 
         ' If the station returns Nothing, the grid keeps its previous data.
         If Not mrecReceiverGroups Is Nothing Then
-            tg_Receiver.DataSource = ConvertRecordsetToDataset(mrecReceiverGroups).Tables(0)
+            tg_Receiver.DataSource = ctlReceiverGroups.ConvertRecordsetToDataset(mrecReceiverGroups).Tables(0)
             SetGridColumnWidth()
             tg_Receiver.Refresh()
 
@@ -34,29 +34,7 @@ Friend Class frmReceiverGroups
 		
 	End Sub
 	
-    Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As System.Data.DataSet
-        Dim ds As DataSet
-        Dim I As Integer
 
-        ds = New DataSet
-        ' The rows are copied into a DataSet table named CS_Receiver, field by field (OleDb is not
-        ' there under Mono). The grid columns take the recordset field names, "Receiver Group" and
-        ' "Primary Phone Number", which later code indexes.
-        ds.Tables.Add("CS_Receiver")
-        For I = 0 To rst.Fields.Count - 1
-            ds.Tables(0).Columns.Add(rst.Fields(I).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(I).Value), GetType(String), rst.Fields(I).Value.GetType()))
-        Next I
-        Do While Not rst.EOF
-            ds.Tables(0).Rows.Add(ds.Tables(0).NewRow())
-            For I = 0 To rst.Fields.Count - 1
-                ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 1)(I) = rst.Fields(I).Value
-            Next I
-            rst.MoveNext()
-        Loop
-
-        ConvertRecordsetToDataset = ds
-    End Function
-	
 	Private Sub SetGridColumnWidth()
 		
 		Dim I As Integer
@@ -293,7 +271,8 @@ LocalError:
                 Else
                     ' Only MODE_ADD reaches this point, because browse, edit and cancel are all
                     ' handled elsewhere.
-                    tg_Receiver.AllowUserToAddRows = True
+                    ' The blank row comes through the binding: Mono's DataGridView fails on typing into its own new row.
+                    tg_Receiver.BindingContext(tg_Receiver.DataSource).AddNew()
                 End If
                 If EditMode = MODE_EDIT Then
                     EditedMode.Receiver_CS_Phone_ID = mCurrentReceiverPhone.Receiver_CS_Phone_ID

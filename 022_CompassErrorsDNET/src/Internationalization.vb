@@ -28,8 +28,8 @@ Public Module Internationalization
    ''' Bag of the current section's entries, replaced on each forced InitLocalData.
    ''' </summary>
    Private m_objCmnData As CM3000UTILITYCOMPONENTSLib.CommonData
-   Private m_strSpecificSection As String
-   Private m_strModuleName As String
+   Friend m_strSpecificSection As String
+   Friend m_strModuleName As String
    Private m_objCompassUtil As CompassUtil.Common
 
    ''' <summary>
@@ -66,7 +66,9 @@ Public Module Internationalization
    '**********************************************************************************
    'external DLL used in GetLanguageString
    '**********************************************************************************
-   Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+   Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByRef lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+      Return SystemUtilityDNET.clsIniFile.GetPrivateProfileString(lpApplicationName, lpKeyName, lpDefault, lpReturnedString, nSize, lpFileName)
+   End Function
 
 
    '**********************************************************************************
@@ -900,8 +902,8 @@ ErrHnd:
 
       'Get the language ID from the Localizer.
       nLanguageID = m_objLocalizer.GetLanguage()
-      ' Str puts a leading space before non-negative numbers, so id 7 becomes " 7", and that is
-      ' the key looked up.
+      ' Str puts a leading space before non-negative numbers, so id 7 becomes " 7"; the profile
+      ' reader ignores spaces around a key name.
       strLanguageID = Str(nLanguageID)
 
       'Retrieve the language name from the common file.

@@ -81,13 +81,17 @@ Public Class clsAppError
     End Enum
 
     ''' <summary>
-    ''' The code is passed to the localizer with the "_R" suffix, so a description is found only for
-    ''' codes the loaded module knows.
+    ''' The code is passed to the localizer with the "_R" suffix and looked up in this class's own module
+    ''' and section (Shell32, CompassErrors); the module setting that other parts share is put back after.
     ''' </summary>
     Public ReadOnly Property Description(ByVal Errorcode As Integer) As String
 
         Get
+            Dim strModule As String = Internationalization.m_strModuleName
+            Dim strSection As String = Internationalization.m_strSpecificSection
+            Internationalization.SetI8NModule("Shell32", "CompassErrors")
             Description = Internationalization.I18N(Errorcode, "_R")
+            Internationalization.SetI8NModule(strModule, strSection)
         End Get
     End Property
     Public ReadOnly Property Message() As String

@@ -63,7 +63,17 @@ Module StaminaModule
 
 
 	'------------------------------------------------------------------------------------------------------
-	Declare Function DxStrToArray Lib "Stamin32" (ByVal Lin As String, ByRef Ary() As Byte) As Integer
+	''' <summary>
+	''' Stamin32's DxStrToArray, in managed code: the string's characters go into the byte array from element 0, as
+	''' many as it holds; returns the count copied.
+	''' </summary>
+	Function DxStrToArray(ByVal Lin As String, ByRef Ary() As Byte) As Integer
+		Dim i As Integer
+		For i = 0 To Math.Min(Len(Lin), Ary.Length) - 1
+			Ary(i) = AscW(Lin.Chars(i)) And &HFF
+		Next
+		DxStrToArray = i
+	End Function
 
     ''' <summary>
     ''' Only the one element at index is written, so IntegerVar must lie in 0 to 255. Any other

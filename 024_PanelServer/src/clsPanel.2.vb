@@ -3245,7 +3245,6 @@ Saving_data:
                 GoTo Bye1
             End If
             SaveCode = New DATASERVICESLib.MigrateAccount()
-            Utility_id = VarPtr(mE2_current.e2_data(1))
 
             SaveCode.UpdateE2(panel_id, mE2_current.e2_data(0), mE2_current.length)
 

@@ -363,11 +363,10 @@ check_for_e2_changes_err:
             End If
 
             ReDim tempbuffer(estimated_length)
-            SrcPtr = VarPtr(sCompressed(0))
             upper_bound = UBound(sCompressed) + 1
 
-            DestPtr = VarPtr(tempbuffer(0))
-            decompress_res2 = EtUnCompress32(SrcPtr, upper_bound, DestPtr, estimated_length + 1)
+            ' COMPPL32's EtUnCompress, through the managed decompressor of PanelMain.
+            decompress_res2 = PanelMain.decompress(sCompressed, tempbuffer, expected_length)
 
             decompress = decompress_res2
 

@@ -48,4 +48,29 @@ Public Class CtlLoginTests
         Assert.NotNull(sess)
         Assert.Equal(1, sess.Operator_Renamed.id)
     End Sub
+
+    ' The Database button: the data source picked in the Select Data Source dialog is saved with its server,
+    ' and its databases are listed.
+    <Fact> Public Sub DatabaseButton_SavesTheChosenDataSource()
+        Dim folder = New SystemUtilityDNET.clsIniFile().ini_get("database", "mdbpath")
+        Dim ctl As New LOGIN.ctlLogin
+        ctl.Commandline = ""
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("SelectDataSource") = Sub(f)
+                                        CType(CType(f, Form).Controls(0), ListBox).SelectedItem = "Main"
+                                        CType(f, Form).AcceptButton.PerformClick()
+                                    End Sub
+        Dim listed As String = Nothing
+        Try
+            ModalForm.Run("FrmPassword", Sub() Assert.Null(ctl.newSession(Nothing)),
+                          Sub(f)
+                              f.cmdDatabase.PerformClick()
+                              listed = f.cmbDatabase.Text
+                          End Sub, steps:=steps)
+            Assert.Equal("compass", listed)
+            Assert.Equal("DSN=Main;UID=sa;PWD=;DATABASE=compass;SERVER=127.0.0.1", New ODBCUtil.ODBCUtil().ReadConnection(folder, 0))
+        Finally
+            IO.File.Delete(IO.Path.Combine(folder, "odbc.txt"))
+        End Try
+    End Sub
 End Class

@@ -34,4 +34,35 @@ Public Class ODBCUtilTests
             c.Open()
         End Using
     End Sub
+
+    ' With no odbc.txt the data source is chosen in the Select Data Source dialog, and the choice is saved.
+    <Fact> Public Sub ReadConnection_AsksForTheDataSourceWhenNoneIsSaved()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "t008dsn")
+        IO.Directory.CreateDirectory(dir)
+        IO.File.Delete(IO.Path.Combine(dir, "odbc.txt"))
+        Dim conn As String = Nothing
+        ModalForm.Run("SelectDataSource", Sub() conn = New ODBCUtil.ODBCUtil().ReadConnection(dir, 0),
+                      Sub(f)
+                          CType(CType(f, Form).Controls(0), ListBox).SelectedItem = "Fixed2k"
+                          CType(f, Form).AcceptButton.PerformClick()
+                      End Sub)
+        Assert.Equal("DSN=Fixed2k;UID=sa;PWD=;DATABASE=fixed2k", conn)
+        Assert.Equal(conn, New ODBCUtil.ODBCUtil().ReadConnection(dir, 0))
+    End Sub
+
+    ' SetDSNDatabase points a DSN at another database in the ODBC ini file, where GETDSNDetails (and the driver) read it.
+    <Fact> Public Sub SetDSNDatabase_ChangesTheDatabaseOfTheDSN()
+        Dim ini = Environment.GetEnvironmentVariable("ODBCINI")
+        Dim copy = IO.Path.Combine(IO.Path.GetTempPath(), "t008odbc.ini")
+        IO.File.Copy(ini, copy, True)
+        Environment.SetEnvironmentVariable("ODBCINI", copy)
+        Try
+            Assert.Equal("127.0.0.1", ODBCUtil.InstallationUtil.GETDSNDetails("SQLCompass", "Server"))
+            Assert.Equal(1, ODBCUtil.InstallationUtil.SetDSNDatabase("SQLCompass", "e20001"))
+            Assert.Equal("e20001", ODBCUtil.InstallationUtil.GETDSNDetails("SQLCompass", "Database"))
+            Assert.Equal("fixed2k", ODBCUtil.InstallationUtil.GETDSNDetails("Fixed2k", "Database"))
+        Finally
+            Environment.SetEnvironmentVariable("ODBCINI", ini)
+        End Try
+    End Sub
 End Class

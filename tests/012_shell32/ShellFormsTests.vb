@@ -103,4 +103,163 @@ Public Class ShellFormsTests
                                                          End Sub)
         Assert.Equal("10.1.2.3", CStr(Sql("SELECT IPAddress FROM Device_IPAddress WHERE Device = 'TESTDEV'")))
     End Sub
+    ' A customer of its own (panel revision 10, no mass-download job) in the given status; returns its account id.
+    Friend Shared Function NewAccount(ByVal receiver As String, ByVal status As Integer) As Integer
+        Using cn As New System.Data.Odbc.OdbcConnection("DSN=SQLCompass;UID=sa;PWD=;")
+            cn.Open()
+            Dim cmd As New System.Data.Odbc.OdbcCommand("DELETE FROM subscriber WHERE receiver_group = ?", cn)
+            cmd.Parameters.AddWithValue("r", receiver)
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = "INSERT INTO panel (panel_type_rev_id, e2_file, new_upload) VALUES (10, 'e20001.mdb', 0)"
+            cmd.Parameters.Clear()
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = "INSERT INTO panel_e2 (panel_id) VALUES (LAST_INSERT_ID())"
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = "INSERT INTO subscriber (panel_id, receiver_group, account_number, subscriber_status, last_name, class_id, date_entered, date_modify) VALUES (LAST_INSERT_ID(), ?, '0001', ?, 'TEST', 1, NOW(), NOW())"
+            cmd.Parameters.AddWithValue("r", receiver)
+            cmd.Parameters.AddWithValue("s", status)
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = "SELECT LAST_INSERT_ID()"
+            Return CInt(cmd.ExecuteScalar())
+        End Using
+    End Function
+
+    ' Tools > Restore/Purge Customer > Restore: the deleted customer comes back (status 1).
+    <Fact> Public Sub RestoreCustomer_BringsTheAccountBack()
+        Dim id = NewAccount("A00013", 0)
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                ' Runs once the dialog (which has no Name to find it by) pumps messages.
+                                m.BeginInvoke(New Action(Sub()
+                                                             Dim x As Object = Application.OpenForms.Cast(Of Form).First(Function(f) f.GetType().Name = "frmdelete")
+                                                             Dim g As DataGridView = x.tg_deleted
+                                                             g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_ID").Value) = id).Cells(0)
+                                                             x.cmdRestore.PerformClick()
+                                                             x.Close()
+                                                         End Sub))
+                                m.mnurestore_Click(Nothing, EventArgs.Empty)
+                            End Sub)
+            Assert.Equal(1, CInt(Sql("SELECT subscriber_status FROM subscriber WHERE account_id = " & id)))
+        Finally
+            Sql("DELETE FROM subscriber WHERE account_id = " & id)
+        End Try
+    End Sub
+    ' Tools > Update DST to Download32.ini: the months and weeks chosen are written to the ini section.
+    <Fact> Public Sub DstUpdate_WritesTheChosenDefaults()
+        Dim ini As New SystemUtilityDNET.clsIniFile
+        Dim before = ini.ini_get("New Daylight Saving Time Defaults", "Start Month", "3")
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("Frmdst") = Sub(x)
+                              CType(Ctl(x, "_Cmbdstmonth_0"), ComboBox).SelectedIndex = 4
+                              CType(Ctl(x, "btnupdate"), Button).PerformClick()
+                          End Sub
+        Try
+            MdiTests.RunMdi(Sub(m) MdiTests.Click(m, "mnuDSTUpdateDownloadIni"), steps)
+            Assert.Equal("4", ini.ini_get("New Daylight Saving Time Defaults", "Start Month", ""))
+        Finally
+            ini.ini_write("New Daylight Saving Time Defaults", "Start Month", before)
+        End Try
+    End Sub
+    ' Options > Language > OK: the chosen language is written to Frontshell.ini and download.ini (the Windows folder).
+    <Fact> Public Sub LanguageSelect_WritesTheChosenLanguage()
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmLanguageSelect") = Sub(x)
+                                         CType(Ctl(x, "ListLanguage"), ListBox).SelectedIndex = 0
+                                         CType(Ctl(x, "btnOk"), Button).PerformClick()
+                                     End Sub
+        SystemUtilityDNET.clsIniFile.WritePrivateProfileString("Language", "Language", "none", "download.ini")
+        SystemUtilityDNET.clsIniFile.WritePrivateProfileString("SETTINGS", "Chosen-Language", "none", "Frontshell.ini")
+        MdiTests.RunMdi(Sub(m) MdiTests.Click(m, "mnuLang"), steps)
+        Dim lang As String = "", chosen As String = ""
+        SystemUtilityDNET.clsIniFile.GetPrivateProfileString("Language", "Language", "", lang, 255, "download.ini")
+        SystemUtilityDNET.clsIniFile.GetPrivateProfileString("SETTINGS", "Chosen-Language", "", chosen, 255, "Frontshell.ini")
+        Assert.Equal("English", lang)
+        Assert.Equal("English", chosen)
+    End Sub
+    ' Mass Download Jobs > Add: the name typed in the dialog becomes a new job.
+    <Fact> Public Sub MdlJobAdd_CreatesTheJob()
+        Sql("DELETE FROM Groupname WHERE Groupname = 'T12ADD'")
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmMDLAdd") = Sub(x)
+                                 x.txtCreate.Text = "T12ADD"
+                                 x.btnOK.PerformClick()
+                             End Sub
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                MdiTests.Click(m, "ToolBarScheduledJobs")
+                                MdiTests.DefaultForm("Frmcustomer").btnMDLAdd.PerformClick()
+                            End Sub, steps)
+            Assert.Equal(1, CInt(Sql("SELECT status FROM Groupname WHERE Groupname = 'T12ADD'")))
+        Finally
+            Sql("DELETE FROM Groupname WHERE Groupname = 'T12ADD'")
+        End Try
+    End Sub
+
+    ' Mass Download Jobs > Delete: the job picked in the list is marked deleted (status 0).
+    <Fact> Public Sub MdlJobDelete_MarksTheSelectedJobDeleted()
+        Sql("DELETE FROM Groupname WHERE Groupname = 'T12DEL'")
+        Sql("INSERT INTO Groupname (Groupname, status) VALUES ('T12DEL', 1)")
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                MdiTests.Click(m, "ToolBarScheduledJobs")
+                                Dim c = MdiTests.DefaultForm("Frmcustomer")
+                                Dim g = CType(Ctl(c, "tg_group"), DataGridView)
+                                g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value).Trim() = "T12DEL").Cells(0)
+                                c.btndelete1.PerformClick()
+                            End Sub)
+            Assert.Equal(0, CInt(Sql("SELECT status FROM Groupname WHERE Groupname = 'T12DEL'")))
+        Finally
+            Sql("DELETE FROM Groupname WHERE Groupname = 'T12DEL'")
+        End Try
+    End Sub
+End Class
+
+' The customer form's own jobs, in a process of their own: the mass-download tests above leave the shared customer
+' form in the jobs view.
+Public Class CustomerFormTests
+    ' Customers > Delete (selected customer): the row picked in the grid is the one deleted (status 0).
+    <Fact> Public Sub DeleteCustomer_DeletesTheSelectedRow()
+        Dim id = ShellFormsTests.NewAccount("A00012", 1)
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmOptions") = Sub(x) x.btnOk.PerformClick()
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                m.toolbarCustomer.PerformClick()
+                                Dim c = MdiTests.DefaultForm("Frmcustomer")
+                                Dim g = CType(ShellFormsTests.Ctl(c, "tg_customer"), DataGridView)
+                                g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
+                                c.calldelete()
+                            End Sub, steps)
+            Assert.Equal(0, CInt(Sql("SELECT subscriber_status FROM subscriber WHERE account_id = " & id)))
+        Finally
+            Sql("DELETE FROM subscriber WHERE account_id = " & id)
+        End Try
+    End Sub
+
+End Class
+
+' The grid layout on a customer form of its own process (a form that a test before closed keeps no columns).
+Public Class CustomerLayoutTests
+    ' Customers, Options > Save checked: closing the form saves the grid's column widths for the operator, and the
+    ' next opening lays the grid out with them.
+    <Fact> Public Sub GridLayout_IsSavedOnCloseAndUsedOnOpen()
+        Dim op = AdminSession().Operator_Renamed
+        Dim before = op.PreferenceSubscriberGridLayout
+        Dim width As Integer
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                m.mnuOptionSave.Checked = True
+                                m.toolbarCustomer.PerformClick()
+                                Dim c As Form = MdiTests.DefaultForm("Frmcustomer")
+                                CType(ShellFormsTests.Ctl(c, "tg_customer"), DataGridView).Columns(1).Width = 137
+                                c.Close()
+                                m.toolbarCustomer.PerformClick()
+                                width = CType(ShellFormsTests.Ctl(MdiTests.DefaultForm("Frmcustomer"), "tg_customer"), DataGridView).Columns(1).Width
+                            End Sub)
+            Assert.Contains(",137" & vbCrLf, op.PreferenceSubscriberGridLayout)
+            Assert.Equal(137, width)
+        Finally
+            op.PreferenceSubscriberGridLayout = before
+        End Try
+    End Sub
 End Class

@@ -75,4 +75,60 @@ Public Class SubscriberToolsTests
                    End Sub)
         Assert.Equal("CHANGED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
     End Sub
+
+    <Fact> Public Sub Print_DrawsTheCustomerPage()
+        Dim id = AddAccount(Rcvr("P"))
+        Dim messages As New List(Of String)
+        Dim page As New Bitmap(850, 1100)
+        Dim tools As New GUISubscriberTools.clsSubscriberTools With {.PrintDataValue = 1}
+        Press.Answered(messages, ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(AdminSession(), id, New PanelServer.clsSubscriber),
+                      Sub(f)
+                          Activate(f)
+                          ' Mono prints only to an installed printer and this machine has none, so the page that
+                          ' btnPrint's PrintDocument1 would send is drawn here onto a bitmap.
+                          Dim doc = f.GetType().GetProperty("PrintDocument1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                          Dim area As New Rectangle(0, 0, 850, 1100)
+                          GetType(Printing.PrintDocument).GetMethod("OnPrintPage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(doc, {New Printing.PrintPageEventArgs(Graphics.FromImage(page), area, area, New Printing.PageSettings())})
+                      End Sub))
+        Assert.Empty(messages)
+        ' The grey title bar and the black frame of the customer box.
+        Assert.Equal(Color.LightGray.ToArgb(), page.GetPixel(10, 10).ToArgb())
+        Assert.Equal(Color.Black.ToArgb(), page.GetPixel(100, 30).ToArgb())
+    End Sub
+
+    ' Opens Customer Detail of a Piranha site (0 = add) as 012 Frmcustomer.4.vb:74 does and runs the step on it.
+    Private Shared Sub SiteDetail(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing)
+        Dim sess = AdminSession()
+        Press.Answered(messages, ModalForm.Run("frmCustomerAdd", Sub() Call New GUISubscriberTools.clsSubscriberTools().ShowDetailFormPiranha(sess, id, New PanelServer.clsSiteDetails),
+                                               Sub(f)
+                                                   Activate(f)
+                                                   stepAction(f)
+                                               End Sub))
+    End Sub
+
+    <Fact> Public Sub AddAndModifySite_WritesTheSite()
+        Dim r = Rcvr("S")
+        Dim messages As New List(Of String)
+        SiteDetail(0, Sub(f)
+                          f.ctlPanelsList1.panel_type_rev_id = 905
+                          f.txtReceiver.Text = r
+                          f.txtAccount.Text = "1234"
+                          f.txtfirstName.Text = "CONTACT"
+                          Press.Answered(messages, Press.Click(f.btnmodifyok))
+                      End Sub, messages)
+        Assert.Empty(messages)
+        Dim id = CInt(Sql("SELECT AM_Site_ID FROM site_details WHERE site_name = '" & r & "'"))
+        Assert.Equal("CONTACT", CStr(Sql("SELECT contact_name FROM site_details WHERE AM_Site_ID = " & id)))
+        SiteDetail(id, Sub(f)
+                           Assert.Equal("CONTACT", f.txtfirstName.Text)
+                           f.txtfirstName.Text = "CHANGED"
+                           Dim ip = CType(f, Form).Controls.Find("txtEthernetIPAddress", True)(0)
+                           Assert.Equal("000.000.000.000", ip.Text)
+                           ip.Text = "010.000.000.001"
+                           Press.Answered(messages, Press.Click(f.btnmodifyok))
+                       End Sub, messages)
+        Assert.Empty(messages)
+        Assert.Equal("CHANGED", CStr(Sql("SELECT contact_name FROM site_details WHERE AM_Site_ID = " & id)))
+        Assert.Equal("10.0.0.1", CStr(Sql("SELECT CONCAT_WS('.', Remote_IP_Address1, Remote_IP_Address2, Remote_IP_Address3, Remote_IP_Address4) FROM site_details WHERE AM_Site_ID = " & id)))
+    End Sub
 End Class

@@ -77,4 +77,24 @@ Public Class ImportTests
         Import(NewSource(101, vbTab), TempFile(String.Join(vbTab, r, "1234", "Panel One Rev 1", "SHEET")))
         Assert.Equal("SHEET", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
     End Sub
+
+    <Fact> Public Sub Import_UpdateOnlyLeavesOutNewAccounts()
+        Dim r = SubscriberToolsTests.Rcvr("O")
+        Dim source = NewSource(0, ",")
+        Import(source, TempFile(r & ",1234,Panel One Rev 1,FIRST"))
+        ' Action > Update Only (the file holds no action column, so the menu's choice applies).
+        Import(source, TempFile(r & ",1234,Panel One Rev 1,SECOND", r & ",1235,Panel One Rev 1,NEW"), Sub(f) f._mnuImportAction_2.PerformClick())
+        Assert.Equal("SECOND", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1234'")))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
+    End Sub
+
+    <Fact> Public Sub Import_AddOnlyLeavesExistingAccounts()
+        Dim r = SubscriberToolsTests.Rcvr("A")
+        Dim source = NewSource(0, ",")
+        Import(source, TempFile(r & ",1234,Panel One Rev 1,FIRST"))
+        Dim messages = Import(source, TempFile(r & ",1234,Panel One Rev 1,SECOND", r & ",1235,Panel One Rev 1,NEW"), Sub(f) f._mnuImportAction_1.PerformClick())
+        Assert.Equal("FIRST", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1234'")))
+        Assert.Equal("NEW", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
+        Assert.Contains(messages, Function(m) m.Contains("Already existing Accounts have been ignored"))
+    End Sub
 End Class

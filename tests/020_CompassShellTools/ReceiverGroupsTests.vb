@@ -40,6 +40,43 @@ Public Class ReceiverGroupsTests
                                Assert.NotEqual(-1, RowOf(Part(c, "tg_Receiver"), "RG0001"))
                                Assert.Equal("Total Records: " & CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones")), Part(c, "Label3").Text)
                            End Sub)
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RG0001'")
+    End Sub
+
+    <Fact> Public Sub Add_WritesTheGroupTypedIntoTheBlankRow()
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGA001' OR CS_Phone = '5551041'")
+        WithReceiverGroups(Sub(c)
+                               Dim g As DataGridView = Part(c, "tg_Receiver")
+                               Part(c, "cmdAdd").PerformClick()
+                               Dim row = g.CurrentRow.Index
+                               TypeCell(g, 1, row, "RGA001")
+                               TypeCell(g, 2, row, "5551041")
+                               TypeCell(g, 3, row, "5551042")
+                               Part(c, "cmdAdd").PerformClick()
+                           End Sub)
+        Assert.Equal("5551042", CStr(Sql("SELECT Secondary_phone FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGA001' AND CS_Phone = '5551041'")))
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGA001'")
+    End Sub
+
+    ' With no group at all the grid is unbound; the first group is typed into the row Add puts in.
+    <Fact> Public Sub Add_WritesTheFirstGroupIntoAnEmptyList()
+        Sql("CREATE TABLE rg_kept AS SELECT * FROM Receiver_CS_Phones")
+        Try
+            Sql("DELETE FROM Receiver_CS_Phones")
+            WithReceiverGroups(Sub(c)
+                                   Dim g As DataGridView = Part(c, "tg_Receiver")
+                                   Part(c, "cmdAdd").PerformClick()
+                                   TypeCell(g, 1, 0, "RGE001")
+                                   TypeCell(g, 2, 0, "5551051")
+                                   TypeCell(g, 3, 0, "5551052")
+                                   Part(c, "cmdAdd").PerformClick()
+                               End Sub)
+            Assert.Equal("5551051", CStr(Sql("SELECT CS_Phone FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGE001'")))
+        Finally
+            Sql("DELETE FROM Receiver_CS_Phones")
+            Sql("INSERT INTO Receiver_CS_Phones SELECT * FROM rg_kept")
+            Sql("DROP TABLE rg_kept")
+        End Try
     End Sub
 
     <Fact> Public Sub Edit_SavesTheChangedPhone()

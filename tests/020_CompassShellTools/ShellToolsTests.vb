@@ -67,10 +67,12 @@ Public Class ShellToolsTests
         Assert.Equal(0, Count("Log_Header", "panel_id = 9901 AND Last_Modified_Date < NOW() - INTERVAL 1 YEAR"))
     End Sub
 
-    <Fact> Public Sub SubscriberCount_ShowsTheActiveSubscribers()
+    ' The count is the active subscribers plus the sites not deleted (005 clsStation.CountSubscribers).
+    <Fact> Public Sub SubscriberCount_ShowsTheActiveSubscribersAndSites()
         Dim text As String = Nothing
         Hosted(Function() New CompassShellTools.ctlSubscriberCount, Sub(c) text = Part(c, "lblSubscrberCount").Text)
-        Assert.Contains(" " & Count("subscriber", "subscriber_status = 1") & " ", text)
+        Dim sites = CInt(Sql("SELECT COUNT(*) FROM Site_Details d JOIN Site_User_Fields u ON u.AM_Site_ID = d.AM_Site_ID JOIN ComPiranha_Site p ON p.AM_Site_ID = d.AM_Site_ID WHERE Record_Deleted = 0 AND NOT Is_Rollback = 1"))
+        Assert.Contains(" " & (Count("subscriber", "subscriber_status = 1") + sites) & " ", text)
     End Sub
 
     <Fact> Public Sub RenameReceiverGroup_RenamesItOnEveryAccount()
@@ -120,6 +122,26 @@ Public Class ShellToolsFormTests
                                     End Sub)
         Assert.Equal(1, messages.Count)
         Assert.Contains("ZZ9999-0000", messages(0))
+    End Sub
+
+    <Fact> Public Sub ReceiverGroupsForm_AddsTheGroupTypedIntoTheBlankRow()
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGF002' OR CS_Phone = '5551032'")
+        Dim before = CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones"))
+        WithToolForm("frmReceiverGroups", Sub(t) t.ReceiverGroups(0),
+                     Sub(f)
+                         Dim g As DataGridView = ShellToolsTests.Part(f, "tg_Receiver")
+                         ShellToolsTests.Part(f, "cmdAdd").PerformClick()
+                         For Each cell In {"Receiver Group", "Primary Phone Number"}
+                             g.CurrentCell = g(cell, g.CurrentRow.Index)
+                             g.BeginEdit(True)
+                             g.EditingControl.Text = If(cell = "Receiver Group", "RGF002", "5551032")
+                             g.EndEdit()
+                         Next
+                         ShellToolsTests.Part(f, "cmdAdd").PerformClick()
+                     End Sub)
+        Assert.Equal("5551032", CStr(Sql("SELECT CS_Phone FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGF002'")))
+        Assert.Equal(before + 1, CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones")))
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGF002'")
     End Sub
 
     <Fact> Public Sub ReceiverGroupsForm_DeletesTheSelectedGroup()

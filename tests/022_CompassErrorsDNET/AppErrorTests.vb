@@ -5,5 +5,13 @@ Public Class AppErrorTests
         Dim err As New CompassErrorsDNET.clsAppError
         Assert.Equal("Invalid operator name.", err.Description(CompassErrorsDNET.clsAppError.COMPASS_ERROR_CODES.RET_INVALID_OPERATOR_NAME))
         Assert.Equal("Could not connect to the database.", err.Description(516))
+        ' Another part's module setting (005's clsStation sets its own) does not change where the text is read.
+        CompassErrorsDNET.Internationalization.SetI8NModule("Shell32", "CompassStationServer")
+        Assert.Equal("Are you sure you want to delete this class?", err.Description(633))
+    End Sub
+
+    ' The language name comes from General.txt in the installed path that Download32.ini names.
+    <Fact> Public Sub GetLanguageString_NamesTheCurrentLanguage()
+        Assert.Equal("English", CompassErrorsDNET.Internationalization.GetLanguageString())
     End Sub
 End Class

@@ -37,4 +37,15 @@ Public Class SubscriberTests
         Assert.Equal(10, CInt(imported.PanelTypeRevID))
         Assert.Equal("SMITH", CStr(imported.Detail().Fields("last_name").Value))
     End Sub
+
+    ' A panel's stored E2 image (as get_e2Data reads it) comes back from its compressed form at the panel type's length.
+    <Fact> Public Sub StoredE2_IsDecompressedToItsLength()
+        Dim image(299) As Byte
+        For i = 0 To 299 : image(i) = CByte(i Mod 7) : Next
+        Dim packed() As Byte = Nothing
+        Call New CompressUtil32.Comppl32().CompressData(image, packed)
+        Dim e2(300) As Byte
+        Assert.Equal(301, New PanelServer.clsPanel().decompress(packed, e2, 300))
+        Assert.Equal(image, e2.Take(300).ToArray())
+    End Sub
 End Class

@@ -1,0 +1,66 @@
+' Jobs of the main window (frmMDI) run through its own menu and toolbar handlers: the window is shown modal as the
+' login shows it (default instance, seeded operator ADMIN) and a step clicks the command.
+Public Class MdiTests
+    Friend Shared ReadOnly Shell As Assembly = Assembly.Load("Download32")
+
+    ' The program's default instance of a form (My.Forms).
+    Friend Shared Function DefaultForm(ByVal name As String) As Object
+        Dim forms = Shell.GetType("shell32.My.MyProject", True).GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Return forms.GetType().GetProperty(name).GetValue(forms)
+    End Function
+
+    ' Shows frmMDI, runs the step on it (forms it opens get the `steps`) and closes it without ending the process.
+    Friend Shared Function RunMdi(ByVal stepAction As Action(Of Object), Optional ByVal steps As Dictionary(Of String, Action(Of Object)) = Nothing, Optional ByVal answerNo As Boolean = False, Optional ByVal filePath As String = Nothing) As List(Of String)
+        Dim g = Shell.GetType("shell32.GLOBAL_Renamed", True)
+        Dim sess = AdminSession()
+        g.GetMethod("GetOdbcValue").Invoke(Nothing, Nothing)
+        g.GetField("gobjSession").SetValue(Nothing, sess)
+        g.GetField("gObjCurrentOperator").SetValue(Nothing, sess.Operator_Renamed)
+        g.GetField("gLoggedIn").SetValue(Nothing, CShort(-1))
+        Dim mdi As Form = CType(DefaultForm("frmMDI"), Form)
+        Return ModalForm.Run("frmMDI", Sub() mdi.ShowDialog(), Sub(m)
+                                                                  Try
+                                                                      stepAction(m)
+                                                                  Finally
+                                                                      m.GetType().GetField("mExit", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(m, True)
+                                                                  End Try
+                                                              End Sub, answerNo, filePath, steps)
+    End Function
+
+    Friend Shared Function Click(ByVal o As Object, ByVal name As String) As Object
+        Dim c = o.GetType().GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim ctl As Object = If(c IsNot Nothing, c.GetValue(o), CallByName(o, name, CallType.Get))
+        ctl.PerformClick()
+        Return ctl
+    End Function
+
+    ' Tools > Restore/Purge Customer: the deleted account chosen in the list is active again.
+    <Fact> Public Sub RestoreCustomer_MakesTheAccountActive()
+        Sql("UPDATE Subscriber SET Subscriber_status = 0 WHERE Account_id = 2")
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmdelete") = Sub(d)
+                                 For Each r As DataGridViewRow In d.tg_deleted.Rows
+                                     If CInt(r.Cells("Account_ID").Value) = 2 Then d.tg_deleted.CurrentCell = r.Cells(0)
+                                 Next
+                                 d.cmdRestore.PerformClick()
+                             End Sub
+        Try
+            RunMdi(Sub(m) Click(m, "mnuRestore"), steps)
+            Assert.Equal(1, CInt(Sql("SELECT Subscriber_status FROM Subscriber WHERE Account_id = 2")))
+        Finally
+            Sql("UPDATE Subscriber SET Subscriber_status = 1 WHERE Account_id = 2")
+        End Try
+    End Sub
+
+    ' Customer grid's context menu > View log: the event viewer is started for the selected account and waited for.
+    <Fact> Public Sub ViewLog_StartsTheEventViewer()
+        Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
+        Dim before = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
+        Dim msgs = RunMdi(Sub(m)
+                              Click(m, "toolbarCustomer")
+                              Click(m, "mnuViewlog_0")
+                          End Sub)
+        Assert.Empty(msgs)
+        Assert.Matches("EventViewer.exe\t/invoker=2 /accountid=\d+ /userid=1 /logtype=5", IO.File.ReadAllText(log).Substring(before))
+    End Sub
+End Class
