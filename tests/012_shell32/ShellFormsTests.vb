@@ -245,10 +245,11 @@ Public Class CustomerLayoutTests
     <Fact> Public Sub GridLayout_IsSavedOnCloseAndUsedOnOpen()
         Dim op = AdminSession().Operator_Renamed
         Dim before = op.PreferenceSubscriberGridLayout
+        Dim saveBefore = op.PreferenceSave
         Dim width As Integer
         Try
             MdiTests.RunMdi(Sub(m)
-                                m.mnuOptionSave.Checked = True
+                                If Not m.mnuOptionSave.Checked Then m.mnuOptionSave.PerformClick()
                                 m.toolbarCustomer.PerformClick()
                                 Dim c As Form = MdiTests.DefaultForm("Frmcustomer")
                                 CType(ShellFormsTests.Ctl(c, "tg_customer"), DataGridView).Columns(1).Width = 137
@@ -260,6 +261,7 @@ Public Class CustomerLayoutTests
             Assert.Equal(137, width)
         Finally
             op.PreferenceSubscriberGridLayout = before
+            op.PreferenceSave = saveBefore
         End Try
     End Sub
 End Class

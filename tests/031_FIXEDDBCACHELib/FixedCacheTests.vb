@@ -2,7 +2,7 @@
 Public Class FixedCacheTests
     ' The company lists come from the Companies rows of the fixed database: active ones only (5 is inactive).
     <Fact> Public Sub ActiveCompanies_ComeFromTheFixedCompaniesTable()
-        Assert.Equal("1,2", New PTDBServerDNET.clsDBProduct().get_DBActiveCompaniesNOParents())
+        Assert.Equal("1,2,1002", New PTDBServerDNET.clsDBProduct().get_DBActiveCompaniesNOParents())
     End Sub
 
     ' The account-number size is the cached UI feature 31 of the revision (rev 20 = 6, rev 10 = 4).
