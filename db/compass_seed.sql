@@ -26,6 +26,12 @@ INSERT INTO panel_e2 (panel_id) VALUES (2);
 INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
   first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
   VALUES (2, 2, 'A01001', '5678', 1, '', 'Jones', 'Mary', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0);
+-- A third customer on the Lynx revision 228, its image stored with RF jamming off.
+INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload) VALUES (3, 228, 'e20001.mdb', '5559012', 0);
+INSERT INTO panel_e2 (panel_id, E2_New) VALUES (3, REPEAT(X'00', 16));
+INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
+  first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
+  VALUES (3, 3, 'A01001', '9012', 1, '', 'Brown', 'Anne', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0);
 -- Two unattended jobs of account 1 (one pending in the viewer's default date window, one finished) and a pending one of
 -- account 2, the commands of the first two,
 -- and one unsolicited upload of its panel.

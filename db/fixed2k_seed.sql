@@ -1,5 +1,5 @@
--- The plainest product rows: two active companies (one the child of the other) and an inactive one, two panel
--- names with three revisions, their features, choices and words, CID codes, a release and the security options.
+-- The plainest product rows: two active companies (one the child of the other) and an inactive one, panel names with
+-- their revisions, their features, choices and words, CID codes, a release and the security options.
 INSERT INTO Companies VALUES (1, 'Company One', NULL, -1, 0), (2, 'Company Two', 1, -1, 0), (5, 'Company Five', NULL, 0, 0);
 -- The Piranha product, as 012 frmcustomer.12.vb:62 (company 1002) and 014 SubscriberDetail.vb:2225 (revision 905) take it.
 INSERT INTO Companies VALUES (1002, 'Piranha', NULL, -1, 0);
@@ -7,6 +7,17 @@ INSERT INTO panel_names VALUES (1002, 'Piranha', 1002, 1002, 'Piranha.exe', 512,
 INSERT INTO Panel_type_revision VALUES (905, 1002, NULL, 1, 0, 'Piranha 100', 1, NULL, NULL, 0);
 INSERT INTO UI_Features VALUES (31, 905, 10);
 INSERT INTO Releases VALUES ('2.0', '2026-01-01', '1', 'Generic');
+-- A Lynx panel (name 76, revision 228, as 012 frmRFJamming.vb:20,27 lists them) with its RF jamming setting (global
+-- feature 2064): the first byte of its 16-byte image.
+INSERT INTO panel_names VALUES (76, 'Lynx', 1, 76, 'Lynx.exe', 16, NULL, 256);
+INSERT INTO Panel_type_revision VALUES (228, 76, NULL, 1, 0, 'Lynx Rev 1', 1, NULL, NULL, 0);
+INSERT INTO [Global] (Global_Feature_ID, Description, English, Global_group_ID, hide_history) VALUES
+  (2064, 'RF Jamming', 'RF Jamming', 3, 0);
+INSERT INTO Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, Display_index, Global_group_ID, vb_start,
+  vb_type_length, vb_structure, e2_byte_start, e2_nibble_length, e2_nibble_mask, e2_nibble_reverse, e2_nibble_binary,
+  e2_nibble_upper, e2_bit_start, e2_bit_length, value_min, value_max, value_invalid, conversion_space, repeat_count,
+  nibble_offset, bit_offset, default_value, decode_routine_id) VALUES
+  (228, 2064, 1, 1, 3, 0, -2, 0, 1, 2, 15, 0, 1, 1, 0, 0, 0, 255, 256, 0, 1, 0, 0, '0', 1);
 INSERT INTO panel_names VALUES (1, 'Panel One', 1, 1, 'Panel1.exe', 512, NULL, 256),
   (2, 'Panel Two', 2, 2, 'Panel2.exe', 1024, NULL, 256);
 INSERT INTO Panel_type_revision VALUES (10, 1, NULL, 1, 0, 'Panel One Rev 1', 1, NULL, NULL, 0),

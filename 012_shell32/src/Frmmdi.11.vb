@@ -152,7 +152,7 @@ Err_Renamed:
 
         'Trace Function Start
         Call LogTraceInfo(g_bTraceDetailedMsgs, "Download32.exe - > frmMDI ->toolbarlogout_Click", "Function Entry")
-        LogoutProcedure()
+        BeginInvoke(New MethodInvoker(AddressOf LogoutProcedure))
         'Trace Function success
         Call LogTraceInfo(g_bTraceDetailedMsgs, "Download32.exe - > frmMDI ->toolbarlogout_Click", "Function EXIT")
         'Trace Function Start

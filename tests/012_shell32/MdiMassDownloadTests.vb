@@ -1,5 +1,5 @@
 ' The mass-download job window (FrmMDL), reached as the operator reaches it: MassDownload Jobs toolbar button, the
-' seeded job JOB1 (group 1) chosen in the job list, Modify.
+' seeded job JOB1 (group 1) chosen in the job list, Mass Download.
 Public Class MdiMassDownloadTests
     Private Shared Function ChildLog() As String
         Dim f = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
@@ -16,19 +16,42 @@ Public Class MdiMassDownloadTests
                               x.cmdschedule.PerformClick()
                           End Sub
         Try
-            MdiTests.RunMdi(Sub(m)
-                                       MdiTests.Click(m, "ToolBarScheduledJobs")
-                                       Dim c As Object = MdiTests.DefaultForm("Frmcustomer")
-                                       Dim jobs = CType(c.Controls.Find("tg_group", True)(0), DataGridView)
-                                       For Each r As DataGridViewRow In jobs.Rows
-                                           If CInt(r.Cells("group_id").Value) = 1 Then r.Selected = True : jobs.CurrentCell = r.Cells(0)
-                                       Next
-                                       c.cmdmodify.PerformClick()
-                                   End Sub, steps)
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
         Finally
             Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id = 1")
         End Try
         Dim log = ChildLog().Substring(before)
         Assert.Matches("Schedule.exe\t/accountid=\d+ /Group_id=1 /Panel_Type_Rev_ID=10 ", log)
+    End Sub
+
+    ' Status tab > Delete: the chosen job's pending batch and the job's schedule are deleted.
+    <Fact> Public Sub StatusDelete_DeletesTheJobsSchedule()
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              x.MdlTab.SelectedIndex = 2
+                              x.cmdDelStatus.PerformClick()
+                          End Sub
+        steps("frmstatusdelete") = Sub(d) d.btnOK.PerformClick()
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")))
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Unattended_Groups WHERE Unattended_GroupID = 1")))
+        Finally
+            Sql("DELETE FROM Unattended_Groups WHERE Unattended_GroupID = 1")
+            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")
+            Sql("INSERT INTO Unattended_Groups (Unattended_GroupID, Group_ID, state, PC_Initiated, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, User_ID) VALUES (1, 1, 0, 0, NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 1)")
+            Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES (4, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1)")
+        End Try
+    End Sub
+
+    ' MassDownload Jobs toolbar, job JOB1 chosen in the job list, Mass Download.
+    Private Shared Sub OpenJob(ByVal m As Object)
+        MdiTests.Click(m, "ToolBarScheduledJobs")
+        Dim c As Object = MdiTests.DefaultForm("Frmcustomer")
+        Dim jobs = CType(c.Controls.Find("tg_group", True)(0), DataGridView)
+        For Each r As DataGridViewRow In jobs.Rows
+            If CInt(r.Cells("group_id").Value) = 1 Then r.Selected = True : jobs.CurrentCell = r.Cells(0)
+        Next
+        c.cmdmodify.PerformClick()
     End Sub
 End Class

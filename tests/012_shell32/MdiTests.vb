@@ -63,4 +63,16 @@ Public Class MdiTests
         Assert.Empty(msgs)
         Assert.Matches("EventViewer.exe\t/invoker=2 /accountid=\d+ /userid=1 /logtype=5", IO.File.ReadAllText(log).Substring(before))
     End Sub
+
+    ' Tools > Reports > Panels Details (a menu the window keeps hidden), after Customers: panels counted per panel type into the file chosen.
+    <Fact> Public Sub PanelDetails_WritesThePanelCounts()
+        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "paneldetails" & Guid.NewGuid().ToString("N"))).FullName
+        Dim file = IO.Path.Combine(dir, "usage.xls")
+        Dim msgs = RunMdi(Sub(m)
+                              Click(m, "toolbarCustomer")
+                              Click(m, "mnuPanelDetails")
+                          End Sub, filePath:=file)
+        Assert.Empty(msgs)
+        Assert.Contains(String.Join(vbTab, "Panel One", 10, 1, Sql("SELECT COUNT(*) FROM panel WHERE panel_type_rev_id = 10"), ""), IO.File.ReadAllText(file))
+    End Sub
 End Class

@@ -1,22 +1,22 @@
 
 ' Reports that write files, run through FrmReports' own code (helpers and session set-up from ShellFormsTests).
 Public Class ReportsTests
-    Private Shared Function Report(ByVal routine As String, Optional ByVal prepare As Action(Of Object) = Nothing) As String
+    Private Shared Function Report(ByVal routine As String, Optional ByVal prepare As Action(Of Object) = Nothing, Optional ByVal args() As Object = Nothing) As String
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), routine & Guid.NewGuid().ToString("N") & ".xls")
         Dim f As Object = ShellFormsTests.NewForm("FrmReports")
         ModalForm.Run("FrmReports", Sub() f.ShowDialog(), Sub(x)
                                                               If prepare IsNot Nothing Then prepare(x)
-                                                              ShellFormsTests.CallPrivate(x, routine)
+                                                              ShellFormsTests.CallPrivate(x, routine, If(args, New Object() {}))
                                                           End Sub, filePath:=file)
         Return IO.File.ReadAllText(file)
     End Function
 
-    ' Reports > Panel Details: one row per panel type in use, with its count of active accounts.
+    ' Reports > Panel Details: one row per panel type in use (by name: Lynx, then Panel One), with its count of active accounts.
     <Fact> Public Sub PanelDetailsReport_CountsTheAccountsOfEachPanelType()
         Dim active = CInt(Sql("SELECT COUNT(*) FROM CompiranhaView WHERE subscriber_status = 1 AND panel_type_rev_id = 10"))
         Dim text = Report("SavePanelDetails")
         Assert.Contains("Panels / Accounts Report", text)
-        Assert.Matches("1\tPanel One Rev 1\t10\t" & active & "\t", text)
+        Assert.Matches("2\tPanel One Rev 1\t10\t" & active & "\t", text)
     End Sub
 
     ' Reports > Unattended Job Reports (failure details): the report is written for the chosen date range.
@@ -28,5 +28,23 @@ Public Class ReportsTests
                                                              End Sub)
         Assert.Contains("Unattended Scheduled Job Details", text)
         Assert.Contains("Total Number of failed jobs", text)
+    End Sub
+
+    ' Reports > RF Jamming Report > Lynx Panels (report 8): one row per Lynx account with its jamming state.
+    <Fact> Public Sub RFJammingReport_ListsTheLynxAccountsState()
+        Dim text = Report("SaveUserReportDetails", args:=New Object() {8})
+        Assert.Contains("RF Jamming - Lynx Panels Report", text)
+        Assert.Matches("1\tA01001-9012\tLynx[^\t]*\t1\tDisabled", text)
+    End Sub
+
+    ' The edition comes from the fixed Releases table at start-up (GLOBAL_Renamed Initialize_Company_Build): the seeded
+    ' 'Generic' release adds the RF jamming and accounts information reports to every edition's two.
+    <Fact> Public Sub GenericRelease_OffersTheRFJammingReport()
+        Dim globals = Assembly.Load("Download32").GetType("shell32.GLOBAL_Renamed", True)
+        globals.GetMethod("Initialize_Company_Build", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        Dim items As New List(Of String)
+        ModalForm.Run("FrmReports", Sub() ShellFormsTests.NewForm("FrmReports").ShowDialog(),
+                      Sub(x) items.AddRange(CType(ShellFormsTests.Ctl(x, "cboReportType"), ComboBox).Items.Cast(Of String)()))
+        Assert.Equal(New String() {"Panel Details", "RF Jamming Report", "Accounts Information report", "CS Phone Number Report"}, items.ToArray())
     End Sub
 End Class

@@ -177,6 +177,32 @@ Public Class ShellFormsTests
         Assert.Equal("English", chosen)
     End Sub
     ' Mass Download Jobs > Add: the name typed in the dialog becomes a new job.
+    ' Tools > RF Jamming: a Lynx search lists the seeded Lynx account 3 (its image's jamming feature 2064 is 0); checked
+    ' and configured, its image gets the setting, so the next search lists it no more.
+    <Fact> Public Sub RFJammingConfigure_EnablesJammingOnTheLynxAccount()
+        Sql("UPDATE panel_e2 SET E2_New = REPEAT(X'00', 16) WHERE panel_id = 3")
+        Dim before, after As Integer
+        Dim messages As List(Of String)
+        Try
+            messages = ModalForm.Run("frmRFJamming", Sub() NewForm("frmRFJamming").ShowDialog(),
+                          Sub(x)
+                              Dim grid = CType(Ctl(x, "DgRFJamming"), DataGridView)
+                              CType(Ctl(x, "chkLynx"), CheckBox).Checked = True
+                              CType(Ctl(x, "btnsearch"), Button).PerformClick()
+                              before = grid.Rows.Count
+                              grid.Rows(0).Cells(2).Value = True
+                              CType(Ctl(x, "btnConfigure"), Button).PerformClick()
+                              CType(Ctl(x, "btnsearch"), Button).PerformClick()
+                              after = grid.Rows.Count
+                          End Sub)
+        Finally
+            Sql("UPDATE panel_e2 SET E2_New = REPEAT(X'00', 16) WHERE panel_id = 3")
+        End Try
+        Assert.Equal(1, before)
+        Assert.Contains(messages, Function(m) m.StartsWith("RF Jamming Configuration has been updated"))
+        Assert.Equal(0, after)
+    End Sub
+
     <Fact> Public Sub MdlJobAdd_CreatesTheJob()
         Sql("DELETE FROM Groupname WHERE Groupname = 'T12ADD'")
         Dim steps As New Dictionary(Of String, Action(Of Object))
