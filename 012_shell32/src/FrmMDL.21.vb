@@ -602,7 +602,7 @@ Partial Friend Class FrmMDL
 
     Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
         ' A DataSet table named "Mass_download_Jobs", which binding code can look up by that name.
-        ConvertRecordsetToDataset = RecordsetToDataSet(rst, "Mass_download_Jobs")
+        ConvertRecordsetToDataset = CompassShellTools.ctlReceiverGroups.ConvertRecordsetToDataset(rst, "Mass_download_Jobs")
     End Function
 
 

@@ -420,7 +420,7 @@ ErrHandler:
 
     Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
         ' A table named "Mass_download"; filltgCustomers_dtgBrowse reads Tables(0).
-        Return RecordsetToDataSet(rst, "Mass_download")
+        Return CompassShellTools.ctlReceiverGroups.ConvertRecordsetToDataset(rst, "Mass_download")
     End Function
 
     Private Sub tg_group_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tg_group.CurrentCellChanged

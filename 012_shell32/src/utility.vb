@@ -682,24 +682,4 @@ ErrHandler:
         gWaitForEventToComplete = 0
         Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
-
-    ' Copies an ADO recordset from its current row, field by field (OleDb is not there under Mono), into a DataSet
-    ' holding one table of the given name, with the recordset's field names as columns.
-    Public Function RecordsetToDataSet(ByVal rst As ADODB.Recordset, ByVal tableName As String) As DataSet
-        Dim ds As New DataSet
-        Dim i As Integer
-
-        ds.Tables.Add(tableName)
-        For i = 0 To rst.Fields.Count - 1
-            ds.Tables(0).Columns.Add(rst.Fields(i).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(i).Value), GetType(String), rst.Fields(i).Value.GetType()))
-        Next
-        Do While Not rst.EOF
-            ds.Tables(0).Rows.Add(ds.Tables(0).NewRow())
-            For i = 0 To rst.Fields.Count - 1
-                ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 1)(i) = rst.Fields(i).Value
-            Next
-            rst.MoveNext()
-        Loop
-        Return ds
-    End Function
 End Module

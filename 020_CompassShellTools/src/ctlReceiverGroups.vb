@@ -195,15 +195,15 @@ ErrHandler:
        End Sub
 
        ''' <summary>
-       ''' Copies the ADO recordset, field by field (OleDb is not there under Mono), into a table
-       ''' named CS_Receiver. Callers reach it as Tables(0), and its column names come from the
-       ''' recordset fields. frmReceiverGroups uses it too.
+       ''' Copies the ADO recordset from its current row, field by field (OleDb is not there under Mono),
+       ''' into a table named CS_Receiver (or tableName). Callers reach it as Tables(0), and its column
+       ''' names come from the recordset fields. frmReceiverGroups and 012's mass-download lists use it too.
        ''' </summary>
-       Public Overloads Shared Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset) As DataSet
+       Public Overloads Shared Function ConvertRecordsetToDataset(ByVal rst As ADODB.Recordset, Optional ByVal tableName As String = "CS_Receiver") As DataSet
            Dim dst As DataSet = New DataSet
            Dim i As Integer
 
-           dst.Tables.Add("CS_Receiver")
+           dst.Tables.Add(tableName)
            For i = 0 To rst.Fields.Count - 1
                dst.Tables(0).Columns.Add(rst.Fields(i).Name, If(rst.EOF OrElse IsDBNull(rst.Fields(i).Value), GetType(String), rst.Fields(i).Value.GetType()))
            Next
