@@ -5,7 +5,7 @@ Public Class CopyTests
     Private Shared Function CopyForm(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing) As Integer
         Dim sess = AdminSession()
         Dim tools As New GUISubscriberTools.clsSubscriberTools
-        Press.Answered(messages, ModalForm.Run("FrmCustomerCopy", Sub() tools.ShowCopyForm(sess, id, "Panel One Rev 1"), stepAction))
+        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("FrmCustomerCopy", Sub() tools.ShowCopyForm(sess, id, "Panel One Rev 1"), stepAction))
         Return tools.New_AccontID
     End Function
 
@@ -20,7 +20,7 @@ Public Class CopyTests
         Dim messages As New List(Of String)
         CopyForm(target, Sub(f)
                              f.TxtFROMReceiver.Text = r
-                             Press.Answered(messages, Press.Click(f.CmdOk))
+                             f.CmdOk.PerformClick()
                          End Sub, messages)
         Assert.Contains(r & "-1234", Assert.Single(messages))
         Assert.NotEqual(0, CInt(Sql("SELECT COUNT(*) FROM panel_changes_detail d JOIN panel_changes_header h ON h.change_header_id = d.change_header_id WHERE d.new_value = 'copied data' AND h.panel_id = " & PanelOf(target))))
@@ -33,7 +33,7 @@ Public Class CopyTests
                                          CType(CType(f, Form).Controls.Find("ChkNewPanel", True)(0), CheckBox).Checked = True
                                          f.TxtTOReceiver.Text = r & "N"
                                          f.TxtTOAccount.Text = "1234"
-                                         Press.Click(f.CmdOk)
+                                         f.CmdOk.PerformClick()
                                      End Sub)
         Assert.NotEqual(source, newId)
         Assert.Equal(r & "N", CStr(Sql("SELECT receiver_group FROM subscriber WHERE account_id = " & newId)))
@@ -48,7 +48,7 @@ Public Class CopyTests
         Dim messages As New List(Of String)
         CopyForm(target, Sub(f)
                              f.TxtFROMReceiver.Text = r
-                             Press.Answered(messages, Press.Click(f.CmdOk))
+                             f.CmdOk.PerformClick()
                          End Sub, messages)
         Assert.Contains("Unable to copy accounts with different panel types", Assert.Single(messages))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel_changes_detail d JOIN panel_changes_header h ON h.change_header_id = d.change_header_id WHERE d.new_value = 'copied data' AND h.panel_id = " & PanelOf(target))))

@@ -16,7 +16,7 @@ Public Class SubscriberToolsTests
     Friend Shared Function Detail(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing) As GUISubscriberTools.clsSubscriberTools
         Dim sess = AdminSession()
         Dim tools As New GUISubscriberTools.clsSubscriberTools
-        Press.Answered(messages, ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(sess, id, New PanelServer.clsSubscriber),
+        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(sess, id, New PanelServer.clsSubscriber),
                       Sub(f)
                           Activate(f)
                           stepAction(f)
@@ -31,7 +31,7 @@ Public Class SubscriberToolsTests
                              f.txtReceiver.Text = r
                              f.txtAccount.Text = "1234"
                              f.txtLastName.Text = "ADDED"
-                             Press.Answered(messages, Press.Click(f.btnmodifyok))
+                             f.btnmodifyok.PerformClick()
                          End Sub, messages).New_AccontID
     End Function
 
@@ -59,7 +59,7 @@ Public Class SubscriberToolsTests
                       f.ctlPanelsList1.panel_type_rev_id = 10
                       f.txtReceiver.Text = r
                       f.txtAccount.Text = "12345"
-                      Press.Answered(messages, Press.Click(f.btnmodifyok))
+                      f.btnmodifyok.PerformClick()
                   End Sub, messages)
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
         Assert.Contains("digit", Assert.Single(messages))
@@ -71,7 +71,7 @@ Public Class SubscriberToolsTests
                        Assert.Equal("ADDED", f.txtLastName.Text)
                        Assert.True(f.btnmodifyok.Visible)
                        f.txtLastName.Text = "CHANGED"
-                       Press.Click(f.btnmodifyok)
+                       f.btnmodifyok.PerformClick()
                    End Sub)
         Assert.Equal("CHANGED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
     End Sub
@@ -81,7 +81,7 @@ Public Class SubscriberToolsTests
         Dim messages As New List(Of String)
         Dim page As New Bitmap(850, 1100)
         Dim tools As New GUISubscriberTools.clsSubscriberTools With {.PrintDataValue = 1}
-        Press.Answered(messages, ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(AdminSession(), id, New PanelServer.clsSubscriber),
+        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(AdminSession(), id, New PanelServer.clsSubscriber),
                       Sub(f)
                           Activate(f)
                           ' Mono prints only to an installed printer and this machine has none, so the page that
@@ -99,7 +99,7 @@ Public Class SubscriberToolsTests
     ' Opens Customer Detail of a Piranha site (0 = add) as 012 Frmcustomer.4.vb:74 does and runs the step on it.
     Private Shared Sub SiteDetail(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing)
         Dim sess = AdminSession()
-        Press.Answered(messages, ModalForm.Run("frmCustomerAdd", Sub() Call New GUISubscriberTools.clsSubscriberTools().ShowDetailFormPiranha(sess, id, New PanelServer.clsSiteDetails),
+        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("frmCustomerAdd", Sub() Call New GUISubscriberTools.clsSubscriberTools().ShowDetailFormPiranha(sess, id, New PanelServer.clsSiteDetails),
                                                Sub(f)
                                                    Activate(f)
                                                    stepAction(f)
@@ -114,7 +114,7 @@ Public Class SubscriberToolsTests
                           f.txtReceiver.Text = r
                           f.txtAccount.Text = "1234"
                           f.txtfirstName.Text = "CONTACT"
-                          Press.Answered(messages, Press.Click(f.btnmodifyok))
+                          f.btnmodifyok.PerformClick()
                       End Sub, messages)
         Assert.Empty(messages)
         Dim id = CInt(Sql("SELECT AM_Site_ID FROM site_details WHERE site_name = '" & r & "'"))
@@ -125,7 +125,7 @@ Public Class SubscriberToolsTests
                            Dim ip = CType(f, Form).Controls.Find("txtEthernetIPAddress", True)(0)
                            Assert.Equal("000.000.000.000", ip.Text)
                            ip.Text = "010.000.000.001"
-                           Press.Answered(messages, Press.Click(f.btnmodifyok))
+                           f.btnmodifyok.PerformClick()
                        End Sub, messages)
         Assert.Empty(messages)
         Assert.Equal("CHANGED", CStr(Sql("SELECT contact_name FROM site_details WHERE AM_Site_ID = " & id)))

@@ -4,14 +4,14 @@ Public Class TemplateTests
 
     Private Shared Sub TemplateForm(ByVal tools As GUISubscriberTools.clsSubscriberTools, ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing)
         Dim sess = AdminSession()
-        Press.Answered(messages, ModalForm.Run("frmTemplateAdd", Sub() tools.ShowTemplateDetailForm(sess, id, New PanelServer.clsSubscriber), stepAction))
+        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("frmTemplateAdd", Sub() tools.ShowTemplateDetailForm(sess, id, New PanelServer.clsSubscriber), stepAction))
     End Sub
 
     Private Shared Function AddTemplate(ByVal name As String, Optional ByVal messages As List(Of String) = Nothing) As Integer
         TemplateForm(New GUISubscriberTools.clsSubscriberTools, 0, Sub(f)
                                                                       f.ctlPanelsList1.panel_type_rev_id = 10
                                                                       f.TxtPanelDescrpt.Text = name
-                                                                      Press.Answered(messages, Press.Click(f.cmdok))
+                                                                      f.cmdok.PerformClick()
                                                                   End Sub, messages)
         Return CInt(If(Sql("SELECT MAX(account_id) FROM subscriber WHERE business = '" & name & "' AND subscriber_status = 2"), 0))
     End Function
@@ -40,7 +40,7 @@ Public Class TemplateTests
                                     SubscriberToolsTests.Activate(f)
                                     Assert.Equal(name, f.TxtPanelDescrpt.Text)
                                     f.TxtPanelDescrpt.Text = name & "X"
-                                    Press.Click(f.cmdok)
+                                    f.cmdok.PerformClick()
                                 End Sub)
         Assert.Equal(name & "X", CStr(Sql("SELECT business FROM subscriber WHERE account_id = " & id)))
         Assert.Equal(2, CInt(Sql("SELECT subscriber_status FROM subscriber WHERE account_id = " & id)))
