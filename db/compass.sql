@@ -1,4 +1,4 @@
--- Main (download/account) database `compass`: DSNs SQLCompass, Download, Main, History.
+-- Main (download/account) database `dbo` (SQL Server's schema name, which the code's SQL qualifies tables and columns with): DSNs SQLCompass, Download, Main, History.
 -- SQL Server flavour: bit is 1/0, identity columns are AUTO_INCREMENT.
 CREATE TABLE subscriber (account_id int AUTO_INCREMENT PRIMARY KEY, panel_id int, receiver_group varchar(11),
   account_number varchar(10), subscriber_status smallint DEFAULT 1, business varchar(50), last_name varchar(50),

@@ -23,13 +23,14 @@ if ! mariadb-admin --socket="$SOCK" -uroot ping >/dev/null 2>&1; then
 fi
 export COMPASS_SQL="mariadb --socket=$SOCK -uroot"
 
-# ODBC driver and DSNs: each DSN name that the code uses points at a MariaDB database.
+# ODBC driver and DSNs: each DSN name that the code uses points at a MariaDB database. The main database is named
+# dbo, SQL Server's schema: the code's SQL names its tables dbo.X and its columns dbo.Subscriber.X.
 # The SQL Server driver names that 008 ODBCUtil.ReadConnectionString builds DRIVER= strings with point at it too.
 for drv in "MariaDB" "SQL Server" "ODBC Driver 11 for SQL Server" "ODBC Driver 13 for SQL Server"; do
   printf '[%s]\nDriver=%s\nThreading=0\n\n' "$drv" "$(ls /usr/lib/*/odbc/libmaodbc.so 2>/dev/null | head -1)"
 done >"$ODBCSYSINI/odbcinst.ini"
 : >"$ODBCINI"
-for pair in SQLCompass:compass Download:compass Main:compass History:compass Fixed2k:fixed2k E20001:e20001; do
+for pair in SQLCompass:dbo Download:dbo Main:dbo History:dbo Fixed2k:fixed2k E20001:e20001; do
   dsn=${pair%%:*}; db=${pair#*:}
   printf '[%s]\nDriver=MariaDB\nSERVER=127.0.0.1\nPORT=3306\nDATABASE=%s\nUSER=sa\nPASSWORD=\nOPTION=3\n\n' "$dsn" "$db" >>"$ODBCINI"
 done
@@ -37,17 +38,17 @@ done
 # Schema and seed (db/*.sql), loaded when the databases are missing or COMPASS_DB_RESET=1 (one loader at a time).
 (
   flock 9
-  if [ "${COMPASS_DB_RESET:-0}" = 1 ] || [ ! -f "$DATA/db.loaded" ] || ! $COMPASS_SQL -e "USE compass" 2>/dev/null; then
+  if [ "${COMPASS_DB_RESET:-0}" = 1 ] || [ ! -f "$DATA/db.loaded" ] || ! $COMPASS_SQL -e "USE dbo" 2>/dev/null; then
     rm -f "$DATA/db.loaded"
     $COMPASS_SQL -e "DROP DATABASE IF EXISTS compass; DROP DATABASE IF EXISTS fixed2k; DROP DATABASE IF EXISTS e20001;
       DROP DATABASE IF EXISTS dbo; DROP VIEW IF EXISTS sys.objects;
       DROP USER IF EXISTS ''@'localhost'; DROP USER IF EXISTS ''@'$(hostname)';
       CREATE USER IF NOT EXISTS 'sa'@'127.0.0.1' IDENTIFIED BY ''; CREATE USER IF NOT EXISTS 'sa'@'localhost' IDENTIFIED BY '';
       GRANT ALL ON *.* TO 'sa'@'127.0.0.1' WITH GRANT OPTION; GRANT ALL ON *.* TO 'sa'@'localhost' WITH GRANT OPTION;
-      CREATE DATABASE fixed2k; CREATE DATABASE compass; CREATE DATABASE e20001; CREATE DATABASE dbo"
+      CREATE DATABASE fixed2k; CREATE DATABASE e20001; CREATE DATABASE dbo"
     ok=1
     for f in fixed2k compass e20001 compass_views fixed2k_seed compass_seed; do
-      db=${f%%_*}
+      db=${f%%_*}; [ $db = compass ] && db=dbo
       case $f in *_*) cat "$ROOT/db/$f.sql";; *) cat "$ROOT/db/routines.sql" "$ROOT/db/$f.sql";; esac |
         $COMPASS_SQL $db || { ok=0; echo "env.sh: db/$f.sql failed" >&2; }
     done
@@ -98,7 +99,7 @@ for k in COMPASS COMPASSBackup; do
 done
 regkey 'SOFTWARE\Honeywell\COMPASS\ConnectionStringForScript' FixedOS "$CN_FIXED" DownloadOS "$CN_MAIN"
 regkey 'SOFTWARE\Honeywell\COMPASS\Internationalization' LanguageID 9
-for pair in SQLCompass:compass Download:compass Main:compass History:compass Fixed2k:fixed2k E20001:e20001; do
+for pair in SQLCompass:dbo Download:dbo Main:dbo History:dbo Fixed2k:fixed2k E20001:e20001; do
   regkey "SOFTWARE\\ODBC\\ODBC.INI\\${pair%%:*}" Server 127.0.0.1 Database "${pair#*:}"
 done
 regkey 'SOFTWARE\Microsoft\Shared Tools\MSINFO' PATH "$INST/exe/msinfo32.exe"

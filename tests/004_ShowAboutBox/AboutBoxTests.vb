@@ -45,7 +45,7 @@ Public Class AboutBoxTests
         timer.Stop()
         Assert.NotNull(header)
         Assert.Contains(aboutRows, Function(r) r.Contains("Database Version") And r.EndsWith("2.0"))
-        Assert.Contains(aboutRows, Function(r) r.Contains("SQL Database Name") And r.EndsWith("compass"))
+        Assert.Contains(aboutRows, Function(r) r.Contains("SQL Database Name") And r.EndsWith("dbo"))
         Assert.Contains(aboutRows, Function(r) r.Contains("SQL Server Name") And r.EndsWith("127.0.0.1"))
         Assert.Contains(aboutRows, Function(r) r.Contains("Operator Name") And r.EndsWith("ADMIN"))
         Assert.Contains(versionRows, Function(r) r.StartsWith("CompassDiagnostics.exe" & vbTab & "0.0.0.0"))

@@ -67,8 +67,8 @@ Public Class CtlLoginTests
                               f.cmdDatabase.PerformClick()
                               listed = f.cmbDatabase.Text
                           End Sub, steps:=steps)
-            Assert.Equal("compass", listed)
-            Assert.Equal("DSN=Main;UID=sa;PWD=;DATABASE=compass;SERVER=127.0.0.1", New ODBCUtil.ODBCUtil().ReadConnection(folder, 0))
+            Assert.Equal("dbo", listed)
+            Assert.Equal("DSN=Main;UID=sa;PWD=;DATABASE=dbo;SERVER=127.0.0.1", New ODBCUtil.ODBCUtil().ReadConnection(folder, 0))
         Finally
             IO.File.Delete(IO.Path.Combine(folder, "odbc.txt"))
         End Try

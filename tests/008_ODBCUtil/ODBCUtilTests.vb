@@ -29,7 +29,7 @@ Public Class ODBCUtilTests
     ' The driver connection string names the DSN's server and database and opens the database, as 024 uses it.
     <Fact> Public Sub ReadConnectionString_OpensTheDatabase()
         Dim conn = New ODBCUtil.ODBCUtil().ReadConnectionString(ODBCUtil.ODBCUtil.ENUM_DATABASE_SELECTION.CURRENT_PRODUCT)
-        Assert.Contains("Database=compass;", conn)
+        Assert.Contains("Database=dbo;", conn)
         Using c As New System.Data.Odbc.OdbcConnection(conn)
             c.Open()
         End Using
