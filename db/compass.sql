@@ -116,13 +116,21 @@ CREATE TABLE Zone_Alpha_Mapping (mapping_id int AUTO_INCREMENT PRIMARY KEY, word
 CREATE TABLE user_codeinfo (Rcvr_Grp varchar(11), acc_num varchar(10), Data varchar(255), Status int, Log_Info varchar(255),
   Created_Date datetime, Updated_Date datetime);
 
--- The customer grid view.
+-- The customer grid view: subscribers, then Piranha sites (status Record_Deleted, as 013 DBStation.AllSubscribers
+-- reads them; columns as 015's export names them: Site_Name AS Receiver_Group, Contact_Name AS first_name ...).
 CREATE VIEW CompiranhaView AS
   SELECT s.account_id AS Account_Id, s.account_number, s.receiver_group AS Receiver_Group, s.first_name, s.last_name, s.zip,
     s.business AS Business, s.user_field1 AS User_Field1, s.user_field2 AS User_Field2, s.subscriber_status, s.group_id,
     s.date_entered AS create_date, s.date_modify, s.date_modify AS Date_Order, g.Groupname, p.panel_id AS panel_ID,
-    p.panel_type_rev_id, p.panel_phone, p.NetworkDeviceMACAddr, p.last_upload, p.last_download
-  FROM subscriber s INNER JOIN panel p ON p.panel_id = s.panel_id LEFT JOIN Groupname g ON g.group_id = s.group_id;
+    p.panel_type_rev_id, p.panel_phone, p.NetworkDeviceMACAddr, p.last_upload, p.last_download, c.Class_text
+  FROM subscriber s INNER JOIN panel p ON p.panel_id = s.panel_id LEFT JOIN Groupname g ON g.group_id = s.group_id
+    LEFT JOIN Class c ON c.Class_ID = s.class_id
+  UNION ALL
+  SELECT d.AM_Site_ID, d.account_number, d.Site_Name, d.Contact_Name, NULL, d.Post_Code, NULL, u.User_Field_1,
+    u.User_Field_2, d.Record_Deleted, NULL, NULL, NULL, NULL, NULL, NULL, cs.panel_type_rev_id, d.Remote_Tel_Number,
+    NULL, NULL, NULL, NULL
+  FROM Site_Details d INNER JOIN Site_User_Fields u ON u.AM_Site_ID = d.AM_Site_ID
+    INNER JOIN ComPiranha_Site cs ON cs.AM_Site_ID = d.AM_Site_ID;
 
 DELIMITER //
 CREATE FUNCTION SQLDATE(s varchar(30)) RETURNS varchar(30) DETERMINISTIC
@@ -138,27 +146,34 @@ CREATE PROCEDURE proc_Paging_Customers(IN Page int, IN RecsPerPage int, IN p_sub
   IN BeginAccNum varchar(10), IN StartDate datetime, IN EndDate datetime, IN p_Index int, IN SortStr varchar(255),
   OUT TotalRec int)
 BEGIN
-  DECLARE w text DEFAULT ' WHERE CompiranhaView.subscriber_status = ?';
-  SET @st = p_subscriber_status, @rg = p_Receiver_Group, @pt = p_panel_type_rev_id, @ba = BeginAccNum,
+  DECLARE w text DEFAULT CONCAT(' WHERE ((CompiranhaView.subscriber_status = ? AND NOT',
+    ' CompiranhaView.panel_type_rev_id IN (905, 768)) OR (CompiranhaView.subscriber_status = ? AND',
+    ' CompiranhaView.panel_type_rev_id IN (905, 768)))');
+  -- The begin text matches the start of the column of the search index, as 013 DBStation.AllSubscribers_Pri does;
+  -- the date indexes (8-10) filter by StartDate/EndDate only.
+  DECLARE col varchar(30) DEFAULT ELT(IFNULL(p_Index, 0) + 1, 'account_number', 'last_name', 'first_name', 'zip',
+    'Business', 'panel_phone', 'User_Field1', 'User_Field2', NULL, NULL, NULL, 'Groupname', 'NetworkDeviceMACAddr');
+  SET @st = p_subscriber_status, @rd = Record_Deleted, @rg = p_Receiver_Group, @pt = p_panel_type_rev_id, @ba = BeginAccNum,
       @sd = StartDate, @ed = EndDate;
   SET w = CONCAT(w, ' AND (? IS NULL OR ? = '''' OR CompiranhaView.Receiver_Group = ?)',
     ' AND (? IS NULL OR ? = '''' OR FIND_IN_SET(CompiranhaView.panel_type_rev_id, ?) > 0)',
-    ' AND (? IS NULL OR ? = '''' OR CompiranhaView.account_number >= ?)',
+    IF(col IS NULL, ' AND (? IS NULL OR ? IS NOT NULL OR ? IS NULL)',
+      CONCAT(' AND (? IS NULL OR ? = '''' OR CompiranhaView.', col, ' LIKE CONCAT(?, ''%''))')),
     ' AND (? IS NULL OR CompiranhaView.date_modify >= ?) AND (? IS NULL OR CompiranhaView.date_modify <= ?)');
   SET @q = CONCAT('SELECT COUNT(*) INTO @total FROM CompiranhaView', w);
   PREPARE s FROM @q;
-  EXECUTE s USING @st, @rg, @rg, @rg, @pt, @pt, @pt, @ba, @ba, @ba, @sd, @sd, @ed, @ed;
+  EXECUTE s USING @st, @rd, @rg, @rg, @rg, @pt, @pt, @pt, @ba, @ba, @ba, @sd, @sd, @ed, @ed;
   DEALLOCATE PREPARE s;
   SET TotalRec = @total;
   SET @q = CONCAT('SELECT CompiranhaView.Account_Id, CompiranhaView.account_number, CompiranhaView.Receiver_Group,',
     ' CompiranhaView.first_name, CompiranhaView.zip, CompiranhaView.panel_type_rev_id, CompiranhaView.panel_phone,',
     ' CompiranhaView.User_Field1, CompiranhaView.User_Field2, CompiranhaView.last_name, CompiranhaView.Business,',
     ' CompiranhaView.create_date, CompiranhaView.date_modify, CompiranhaView.Groupname,',
-    ' CompiranhaView.NetworkDeviceMACAddr, CompiranhaView.Date_Order FROM CompiranhaView', w,
+    ' CompiranhaView.NetworkDeviceMACAddr, CompiranhaView.Date_Order, CompiranhaView.panel_ID FROM CompiranhaView', w,
     ' ORDER BY ', IFNULL(NULLIF(TRIM(SortStr), ''), 'CompiranhaView.Receiver_Group, CompiranhaView.account_number'),
     ' LIMIT ', GREATEST(IFNULL(Page, 1) - 1, 0) * IFNULL(RecsPerPage, 1024), ', ', IFNULL(RecsPerPage, 1024));
   PREPARE s FROM @q;
-  EXECUTE s USING @st, @rg, @rg, @rg, @pt, @pt, @pt, @ba, @ba, @ba, @sd, @sd, @ed, @ed;
+  EXECUTE s USING @st, @rd, @rg, @rg, @rg, @pt, @pt, @pt, @ba, @ba, @ba, @sd, @sd, @ed, @ed;
   DEALLOCATE PREPARE s;
 END //
 

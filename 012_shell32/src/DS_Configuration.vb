@@ -232,6 +232,11 @@ Public Class DS_Configuration
         End If
     End Sub
 
+    ' Mono's Form.WmClose validates every box and cancels the close on a failure; .NET validates none on a modal close.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Modal OrElse MyBase.ValidateChildren()
+    End Function
+
     Private Sub btn_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Close.Click
 
 

@@ -2,6 +2,11 @@ Option Strict Off
 Option Explicit On
 Partial Module GLOBAL_Renamed
 
+    ' Mono's ChDrive refuses what is no drive letter ("/w" of a path here); such a path has no drive, and the callers' ChDir restores it.
+    Friend Sub ChDrive(ByVal Drive As String)
+        If Drive Like "[A-Za-z]:" Then FileSystem.ChDrive(Drive)
+    End Sub
+
     Public blnCheckButtonClicked As Boolean
     Public Const PIRANHA_FEATURE As Integer = 1001
     Public g_DbName As String

@@ -1,8 +1,9 @@
 Option Strict Off
 Option Explicit On
 ''' <summary>
-''' Panel-family ids that the customer form's Piranha/migration rules name. No product row of the
-''' fixed database carries them here, so they are numbered apart from the seeded ids.
+''' Panel name ids that the customer form's Piranha/migration rules name. The tree gives none of
+''' them; they are numbered apart from the seeded ids, except ADS_SESCOMSDC4, set to a panel name
+''' that frmGenericMigrate lists as migratable in the Generic release (seeded as panel name 555).
 ''' </summary>
 Module MODULE_CONSTANTS
     Public Enum BRARANIXCompanyConstants
@@ -45,7 +46,7 @@ Module MODULE_CONSTANTS
         ADS_MACRO_INTRUDER = 9035
         ADS_MPRO = 9036
         ADS_SENTROL_DC4D = 9037
-        ADS_SESCOMSDC4 = 9038
+        ADS_SESCOMSDC4 = 555
     End Enum
     Public Enum ZenvorixCompanyConstants
         ZENVORIX_AEGISII = 9039

@@ -199,6 +199,8 @@ ErrorHandler:
         End While
 
         ''create grid columns
+        ' Mono would add a column of each field beside these (.NET binds a field to the column of its name).
+        tg_templates.AutoGenerateColumns = False
         Dim b_colum As New DataGridViewTextBoxColumn
 
         With b_colum

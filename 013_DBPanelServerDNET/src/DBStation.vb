@@ -2341,7 +2341,9 @@ errors:
             da.SelectCommand = objcmd
             da.Fill(rstCustomers)
 
-            TotalRowCount = objcmd.Parameters("@TotalRec").Value
+            ' The MariaDB ODBC driver (the SQL Server stand-in) fills the OUT parameter with its value's text bytes under
+            ' Mono; it hands the value back as the last result set too, which is read here.
+            TotalRowCount = rstCustomers.Tables(rstCustomers.Tables.Count - 1).Rows(0)("TotalRec")
 
             If rstCustomers.Tables.Count > 0 Then
                 AllSubscribers_Paging = rstCustomers

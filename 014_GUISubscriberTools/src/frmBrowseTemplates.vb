@@ -279,6 +279,8 @@ frmBrowseTemplates_Form_Load_Error:
             tgTemplates.Columns.Clear()
         End While
 
+        ' Mono would add a column of each field again once the dialog is shown.
+        tgTemplates.AutoGenerateColumns = False
         'define the column object to be a text     
         column = New DataGridViewTextBoxColumn
 

@@ -335,9 +335,16 @@ Partial Friend Class FrmImportDefinitions
 		rs_Products = rsSubscriberDet.Execute(strHdName)
 		If rs_Products Is Nothing Then GoTo L0
 
+		lv_nSubsCount = rs_Products.RecordCount
+		If lv_nSubsCount <= 0 Then
+			' With no subscriber among the ids, the Piranha sites are written alone.
+			rs_Products = rsSubscriberDet.Execute(strHdPiranhaName)
+			strHdPiranhaName = vbNullString
+			If rs_Products Is Nothing Then GoTo L0
+			lv_nSubsCount = rs_Products.RecordCount
+		End If
 		' A zero count, or the -1 that ADO returns when the count is unknown, ends here before any
 		' file is created, so the result stays 0.
-		lv_nSubsCount = rs_Products.RecordCount
 		If lv_nSubsCount <= 0 Then GoTo L0
 		lv_FileNum = FreeFile()
 		FileOpen(lv_FileNum, strFile, OpenMode.Output)
@@ -364,6 +371,7 @@ Partial Friend Class FrmImportDefinitions
 		PrintLine(lv_FileNum, sw)
 
 		' start navigating through the Rs and pick the data for the required fields an write into file ....
+WriteRows:
 		rs_Products.MoveFirst()
 		For lloop = 1 To lv_nSubsCount
 			strValue = vbNullString
@@ -448,6 +456,15 @@ Partial Friend Class FrmImportDefinitions
 				PrintLine(lv_FileNum, strValue)
 			End If
 		Next lloop
+		' The Piranha sites among the ids follow the subscribers, in the same columns.
+		If strHdPiranhaName <> vbNullString Then
+			rs_Products = rsSubscriberDet.Execute(strHdPiranhaName)
+			strHdPiranhaName = vbNullString
+			If Not rs_Products Is Nothing Then
+				lv_nSubsCount = rs_Products.RecordCount
+				If lv_nSubsCount > 0 Then GoTo WriteRows
+			End If
+		End If
 		FileClose(lv_FileNum)
 		' -1 is the Visual Basic value of True, meaning the file was written.
 		WriteToFile = -1
@@ -513,8 +530,8 @@ Failed:
 		Set(ByVal Value As ADODB.Recordset)
 			On Error GoTo Failed
 			' Nothing is ignored, so the products set earlier stay in place for the panel name
-			' lookup.
-			If Not Value Is Nothing Then m_rsProducts = Value
+			' lookup. A clone, so that closing it with the form leaves the caller's product list open.
+			If Not Value Is Nothing Then m_rsProducts = Value.Clone()
 			Exit Property
 Failed:
 		End Set
@@ -649,7 +666,8 @@ Failed:
 	End Function
 	Private Sub EnableHelp(ByRef lstSel As System.Windows.Forms.ListBox)
 		' To enable Import Action Help Button on Fields selected with import Action
-		If InStr(VB6.GetItemString(lstSel, lstSel.SelectedIndex), I18N(126, "<Import Action>")) > 0 Then
+		' The selected entry's text, empty when a removal left nothing selected.
+		If InStr(lstSel.Text, I18N(126, "<Import Action>")) > 0 Then
 			If Not btnImportActionHelp.Visible Then btnImportActionHelp.Visible = True
 			' The action list is enabled only when g_nExportMode is -1.
 			If g_nExportMode = -1 Then cmbImportAction.Enabled = True

@@ -64,6 +64,19 @@ Public Class MdiTests
         Assert.Matches("EventViewer.exe\t/invoker=2 /accountid=\d+ /userid=1 /logtype=5", IO.File.ReadAllText(log).Substring(before))
     End Sub
 
+    ' File > Set Time Zone > Mountain Time: the choice (the item's index + 1) is written to the ini file.
+    <Fact> Public Sub SetTimeZone_WritesTheChoice()
+        Dim ini As New SystemUtilityDNET.clsIniFile
+        Dim before = ini.ini_get("General", "TimeZone", "1")
+        ini.ini_write("General", "TimeZone", "1")
+        Try
+            RunMdi(Sub(m) Click(m, "_mnuTimeZoneOption_2"))
+            Assert.Equal("3", ini.ini_get("General", "TimeZone", ""))
+        Finally
+            ini.ini_write("General", "TimeZone", before)
+        End Try
+    End Sub
+
     ' Tools > Reports > Panels Details (a menu the window keeps hidden), after Customers: panels counted per panel type into the file chosen.
     <Fact> Public Sub PanelDetails_WritesThePanelCounts()
         Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "paneldetails" & Guid.NewGuid().ToString("N"))).FullName

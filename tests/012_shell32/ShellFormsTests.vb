@@ -261,7 +261,32 @@ Public Class CustomerFormTests
             Sql("DELETE FROM subscriber WHERE account_id = " & id)
         End Try
     End Sub
+End Class
 
+' The grid's context menu on a customer form of its own process (one opening of the customer list per process).
+Public Class CustomerContextMenuTests
+    ' The grid's context menu > Copy (a 32-bit panel, revision 20) to a new panel: the selected row's panel is copied to the new account.
+    <Fact> Public Sub ContextMenuCopy_AddsTheNewAccount()
+        Dim id = ShellFormsTests.NewAccount("A00011", 1)
+        Sql("UPDATE panel SET panel_type_rev_id = 20 WHERE panel_id = (SELECT panel_id FROM subscriber WHERE account_id = " & id & ")")
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmCustomerCopy") = Sub(f)
+                                       CType(ShellFormsTests.Ctl(f, "ChkNewPanel"), CheckBox).Checked = True
+                                       f.TxtTOReceiver.Text = "A00011N" : f.TxtTOAccount.Text = "0001"
+                                       f.CmdOk.PerformClick()
+                                   End Sub
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                m.toolbarCustomer.PerformClick()
+                                Dim g = CType(ShellFormsTests.Ctl(MdiTests.DefaultForm("Frmcustomer"), "tg_customer"), DataGridView)
+                                g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
+                                MdiTests.Click(m, "mnuCopy")
+                            End Sub, steps)
+            Assert.Equal(20, CInt(Sql("SELECT p.panel_type_rev_id FROM subscriber s JOIN panel p ON p.panel_id = s.panel_id WHERE s.receiver_group = 'A00011N'")))
+        Finally
+            Sql("DELETE FROM subscriber WHERE receiver_group IN ('A00011', 'A00011N')")
+        End Try
+    End Sub
 End Class
 
 ' The grid layout on a customer form of its own process (a form that a test before closed keeps no columns).
@@ -288,6 +313,30 @@ Public Class CustomerLayoutTests
         Finally
             op.PreferenceSubscriberGridLayout = before
             op.PreferenceSave = saveBefore
+        End Try
+    End Sub
+End Class
+
+' The grid's context menu > Export Account, on a customer form of its own process.
+Public Class CustomerExportTests
+    ' The selected account is written to the .WDL file chosen, and the window gives back its normal cursor.
+    <Fact> Public Sub ContextMenuExport_WritesTheAccountFile()
+        Dim id = ShellFormsTests.NewAccount("A00010", 1)
+        Dim file = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "shellexport" & Guid.NewGuid().ToString("N"))).FullName, "0001.WDL")
+        Dim cursor As Cursor = Nothing
+        Try
+            Dim msgs = MdiTests.RunMdi(Sub(m)
+                                           m.toolbarCustomer.PerformClick()
+                                           Dim g = CType(ShellFormsTests.Ctl(MdiTests.DefaultForm("Frmcustomer"), "tg_customer"), DataGridView)
+                                           g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
+                                           MdiTests.Click(m, "mnuExportAccount")
+                                           cursor = m.Cursor
+                                       End Sub, filePath:=file)
+            Assert.Empty(msgs)
+            Assert.NotEqual(0L, New IO.FileInfo(file).Length)
+            Assert.Equal(Cursors.Default, cursor)
+        Finally
+            Sql("DELETE FROM subscriber WHERE account_id = " & id)
         End Try
     End Sub
 End Class

@@ -15,6 +15,11 @@ Public Class ImportTests
         Return name
     End Function
 
+    Friend Shared Sub DropSource(ByVal name As String)
+        Sql("DELETE FROM Import_sources_Fields WHERE Import_source_ID IN (SELECT Import_Source_ID FROM Import_sources WHERE Description = '" & name & "')")
+        Sql("DELETE FROM Import_sources WHERE Description = '" & name & "'")
+    End Sub
+
     ' Opens the definitions screen, selects the source and presses Import; `importStep` runs on the import form.
     Friend Shared Function Import(ByVal source As String, ByVal file As String, Optional ByVal importStep As Action(Of Object) = Nothing) As List(Of String)
         Dim messages As New List(Of String)
