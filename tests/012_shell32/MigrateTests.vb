@@ -57,6 +57,8 @@ Public Class MigrateTests
             glob.GetField("g_IsIntl").SetValue(Nothing, False)
             glob.GetField("g_IsPAC").SetValue(Nothing, False)
             Sql("UPDATE Global_Feature SET Feature_Value = '0'")
+            ' The start-up writes the PAC captions to the station when both flags are set.
+            Sql("UPDATE station SET User_field1_caption = 'User Field 1', User_field2_caption = 'User Field 2' WHERE Station_ID = 1")
         End Try
     End Sub
 End Class

@@ -13,6 +13,13 @@ Public Class DBPanelServerTests
         Assert.Equal("User Field 1", CStr(rs.Fields("User_field1_caption").Value))
     End Sub
 
+    ' A page of the customer grid and the count of all its rows, which the grid's record and page numbers show.
+    <Fact> Public Sub AllSubscribersPaging_CountsTheRowsListed()
+        Dim station As New DBPanelServerDNET.DBStation()
+        Dim page As System.Data.DataSet = station.AllSubscribers_Paging(0, "", "", {0}, 1, 1, "", Nothing, Nothing)
+        Assert.Equal(page.Tables(0).Rows.Count, station.TotalRowCount)
+    End Sub
+
     ' A receiver group added, renamed and deleted; the first call on a new object opens the database by itself.
     <Fact> Public Sub ReceiverGroup_IsAddedRenamedAndDeleted()
         Dim station As New DBPanelServerDNET.DBStation()
