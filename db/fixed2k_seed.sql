@@ -50,6 +50,8 @@ INSERT INTO Comm_Product_Specs VALUES (10, 3, '0'), (20, 3, '1');
 INSERT INTO Preferences VALUES (1, 'Customer list order', '0'), (2, 'Customer search text', ''), (3, 'Customer grid layout', ''),
   (4, 'Customer receiver group', ''), (5, 'Save and use layout', '0'), (6, 'Unsolicited grid layout', ''), (7, 'Job grid layout', '');
 INSERT INTO UI_Features VALUES (31, 10, 4), (31, 11, 4), (31, 20, 6), (40001, 10, 0), (40001, 11, 0), (40001, 20, 1);
+-- The duress status screen lists panels with UI feature 60030 (012 FrmDuressStatus.vb:476): Panel Two Rev 1.
+INSERT INTO UI_Features VALUES (60030, 20, 1);
 -- Option ids as 005 ImportExportOperator maps them to slots: 1-11, then 13 on (12 is not used).
 INSERT INTO Global_Security_Options (Global_Options_Id, Description, [Default])
   SELECT seq, CONCAT('Security option ', seq), 0 FROM seq_1_to_29 WHERE seq <> 12;

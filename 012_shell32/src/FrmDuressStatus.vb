@@ -319,7 +319,7 @@ TheError:
             .Visible = True
             .DataPropertyName = "Rcvr - Acct #"
             .Name = "Rcvr - Acct #"
-            Width = 500
+            .Width = 500
         End With
         DgDuressRpt.Columns.Add(dctextcol)
 

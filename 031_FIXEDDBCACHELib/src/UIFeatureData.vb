@@ -9,7 +9,8 @@ Public Class UIFeatureData
     Implements IUIFeatureData
 
     ''' <summary>
-    ''' Rows for the comma-separated feature ids, e.g. "40002,50014".
+    ''' Rows for the comma-separated feature ids, e.g. "40002,50014"; the panel revision is the first column, which
+    ''' 012's focus-panel lists read as Fields(0).
     ''' </summary>
     Public Sub GetUIFeatureRSOnUIFeatureId(ByVal UIFeatureIds As String, ByRef rs As ADODB.Recordset) Implements IUIFeatureData.GetUIFeatureRSOnUIFeatureId
         Dim strFilter As String = ""
@@ -18,7 +19,7 @@ Public Class UIFeatureData
             If strFilter <> "" Then strFilter = strFilter & " OR "
             strFilter = strFilter & "UIFeatureID = " & CInt(id)
         Next id
-        rs = CachedRows("UI_Features", strFilter)
+        rs = CachedRows("SELECT PanelTypeRevId, UIFeatureID, UIValue FROM UI_Features", strFilter)
     End Sub
 
 End Class

@@ -47,4 +47,30 @@ Public Class ReportsTests
                       Sub(x) items.AddRange(CType(ShellFormsTests.Ctl(x, "cboReportType"), ComboBox).Items.Cast(Of String)()))
         Assert.Equal(New String() {"Panel Details", "RF Jamming Report", "Accounts Information report", "CS Phone Number Report"}, items.ToArray())
     End Sub
+
+    ' Reports > Duress Status (BRARANIX edition): the accounts of the panels with UI feature 60030 (seeded: Panel Two
+    ' Rev 1) with their duress state, off where the panel holds no programming.
+    <Fact> Public Sub DuressStatus_ListsTheFocusPanelsAccounts()
+        Dim glob = MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True)
+        glob.GetField("g_IsBRARANIX").SetValue(Nothing, True)
+        Dim odbc = glob.GetField("gODBC").GetValue(Nothing)
+        Dim rows As New List(Of String)
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmReports") = Sub(x)
+                                  CType(ShellFormsTests.Ctl(x, "cboReportType"), ComboBox).SelectedItem = "Duress Status"
+                                  CType(ShellFormsTests.Ctl(x, "CmdGenerate"), Button).PerformClick()
+                              End Sub
+        steps("FrmDuressStatus") = Sub(d)
+                                       For Each r As DataGridViewRow In CType(ShellFormsTests.Ctl(d, "DgDuressRpt"), DataGridView).Rows
+                                           rows.Add(r.Cells(0).Value & "|" & r.Cells(1).Value & "|" & r.Cells(2).Value)
+                                       Next
+                                   End Sub
+        Try
+            MdiTests.RunMdi(Sub(m) m.BtnReports.PerformClick(), steps)
+        Finally
+            glob.GetField("g_IsBRARANIX").SetValue(Nothing, False)
+            glob.GetField("gODBC").SetValue(Nothing, odbc)
+        End Try
+        Assert.Contains("A01001-5678|Panel Two|False", rows)
+    End Sub
 End Class

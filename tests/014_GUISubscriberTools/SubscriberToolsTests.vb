@@ -76,6 +76,37 @@ Public Class SubscriberToolsTests
         Assert.Equal("CHANGED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
     End Sub
 
+    <Fact> Public Sub AddAndModify_AssignTheMassDownloadJob()
+        Dim r = Rcvr("J")
+        Dim messages As New List(Of String)
+        Dim id = Detail(0, Sub(f)
+                               f.ctlPanelsList1.panel_type_rev_id = 10
+                               f.txtReceiver.Text = r
+                               f.txtAccount.Text = "1234"
+                               f.cmbgroup.Text = "JOB1"
+                               f.btnmodifyok.PerformClick()
+                           End Sub, messages).New_AccontID
+        Try
+            Assert.Equal(1, CInt(Sql("SELECT group_id FROM subscriber WHERE account_id = " & id)))
+            ' AddToSubs keeps one status-3 placeholder of the panel type in the job.
+            Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber s JOIN panel p ON p.panel_id = s.panel_id WHERE s.group_id = 1 AND s.subscriber_status = 3 AND p.Panel_Type_Rev_ID = 10")))
+            Detail(id, Sub(f)
+                           Assert.Equal("JOB1", f.cmbgroup.Text)
+                           f.cmbgroup.Text = "None"
+                           f.btnmodifyok.PerformClick()
+                       End Sub, messages)
+            Assert.Empty(messages)
+            Assert.IsType(Of DBNull)(Sql("SELECT group_id FROM subscriber WHERE account_id = " & id))
+        Finally
+            ' The account and job 1's placeholder (receiver *10000), with their panel rows.
+            Dim rows = " WHERE account_id = " & id & " OR receiver_group = '*10000'"
+            For Each t In {"panel_e2", "panel"}
+                Sql("DELETE FROM " & t & " WHERE panel_id IN (SELECT panel_id FROM subscriber" & rows & ")")
+            Next
+            Sql("DELETE FROM subscriber" & rows)
+        End Try
+    End Sub
+
     <Fact> Public Sub Print_DrawsTheCustomerPage()
         Dim id = AddAccount(Rcvr("P"))
         Dim messages As New List(Of String)
