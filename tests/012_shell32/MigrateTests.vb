@@ -17,9 +17,7 @@ Public Class MigrateTests
         Assert.True(CBool(glob.GetField("g_IsNorvibex").GetValue(Nothing)))
         Try
             Dim msgs = MdiTests.RunMdi(Sub(m)
-                                           m.toolbarCustomer.PerformClick()
-                                           Dim g = CType(ShellFormsTests.Ctl(MdiTests.DefaultForm("Frmcustomer"), "tg_customer"), DataGridView)
-                                           g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
+                                           ShellFormsTests.SelectCustomer(m, id)
                                            MdiTests.Click(m, "mnuMigrateAccount")
                                        End Sub, steps)
             Assert.Contains("Migration Completed!", msgs)

@@ -103,6 +103,13 @@ Public Class ShellFormsTests
                                                          End Sub)
         Assert.Equal("10.1.2.3", CStr(Sql("SELECT IPAddress FROM Device_IPAddress WHERE Device = 'TESTDEV'")))
     End Sub
+    ' Opens the customer list from the main window's toolbar and selects the account's row; returns the customer form.
+    Friend Shared Function SelectCustomer(ByVal m As Object, ByVal id As Integer) As Object
+        m.toolbarCustomer.PerformClick()
+        Dim c = MdiTests.DefaultForm("Frmcustomer")
+        CType(Ctl(c, "tg_customer"), DataGridView).Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
+        Return c
+    End Function
     ' A customer of its own (panel revision 10, no mass-download job) in the given status; returns its account id.
     Friend Shared Function NewAccount(ByVal receiver As String, ByVal status As Integer) As Integer
         Using cn As New System.Data.Odbc.OdbcConnection("DSN=SQLCompass;UID=sa;PWD=;")
@@ -250,11 +257,7 @@ Public Class CustomerFormTests
         steps("frmOptions") = Sub(x) x.btnOk.PerformClick()
         Try
             MdiTests.RunMdi(Sub(m)
-                                m.toolbarCustomer.PerformClick()
-                                Dim c = MdiTests.DefaultForm("Frmcustomer")
-                                Dim g = CType(ShellFormsTests.Ctl(c, "tg_customer"), DataGridView)
-                                g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
-                                c.calldelete()
+                                ShellFormsTests.SelectCustomer(m, id).calldelete()
                             End Sub, steps)
             Assert.Equal(0, CInt(Sql("SELECT subscriber_status FROM subscriber WHERE account_id = " & id)))
         Finally
@@ -277,9 +280,7 @@ Public Class CustomerContextMenuTests
                                    End Sub
         Try
             MdiTests.RunMdi(Sub(m)
-                                m.toolbarCustomer.PerformClick()
-                                Dim g = CType(ShellFormsTests.Ctl(MdiTests.DefaultForm("Frmcustomer"), "tg_customer"), DataGridView)
-                                g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
+                                ShellFormsTests.SelectCustomer(m, id)
                                 MdiTests.Click(m, "mnuCopy")
                             End Sub, steps)
             Assert.Equal(20, CInt(Sql("SELECT p.panel_type_rev_id FROM subscriber s JOIN panel p ON p.panel_id = s.panel_id WHERE s.receiver_group = 'A00011N'")))
@@ -326,9 +327,7 @@ Public Class CustomerExportTests
         Dim cursor As Cursor = Nothing
         Try
             Dim msgs = MdiTests.RunMdi(Sub(m)
-                                           m.toolbarCustomer.PerformClick()
-                                           Dim g = CType(ShellFormsTests.Ctl(MdiTests.DefaultForm("Frmcustomer"), "tg_customer"), DataGridView)
-                                           g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id).Selected = True
+                                           ShellFormsTests.SelectCustomer(m, id)
                                            MdiTests.Click(m, "mnuExportAccount")
                                            cursor = m.Cursor
                                        End Sub, filePath:=file)

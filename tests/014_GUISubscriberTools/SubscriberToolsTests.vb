@@ -24,13 +24,15 @@ Public Class SubscriberToolsTests
         Return tools
     End Function
 
-    ' Adds account 1234 of panel type 10 in the receiver group and returns its account id (0 when refused).
-    Friend Shared Function AddAccount(ByVal r As String, Optional ByVal messages As List(Of String) = Nothing) As Integer
+    ' Adds account 1234 of panel type 10 in the receiver group (and the mass-download job) and returns its account id
+    ' (0 when refused).
+    Friend Shared Function AddAccount(ByVal r As String, Optional ByVal messages As List(Of String) = Nothing, Optional ByVal job As String = Nothing) As Integer
         Return Detail(0, Sub(f)
                              f.ctlPanelsList1.panel_type_rev_id = 10
                              f.txtReceiver.Text = r
                              f.txtAccount.Text = "1234"
                              f.txtLastName.Text = "ADDED"
+                             If job IsNot Nothing Then f.cmbgroup.Text = job
                              f.btnmodifyok.PerformClick()
                          End Sub, messages).New_AccontID
     End Function
@@ -79,13 +81,7 @@ Public Class SubscriberToolsTests
     <Fact> Public Sub AddAndModify_AssignTheMassDownloadJob()
         Dim r = Rcvr("J")
         Dim messages As New List(Of String)
-        Dim id = Detail(0, Sub(f)
-                               f.ctlPanelsList1.panel_type_rev_id = 10
-                               f.txtReceiver.Text = r
-                               f.txtAccount.Text = "1234"
-                               f.cmbgroup.Text = "JOB1"
-                               f.btnmodifyok.PerformClick()
-                           End Sub, messages).New_AccontID
+        Dim id = AddAccount(r, messages, "JOB1")
         Try
             Assert.Equal(1, CInt(Sql("SELECT group_id FROM subscriber WHERE account_id = " & id)))
             ' AddToSubs keeps one status-3 placeholder of the panel type in the job.
