@@ -79,7 +79,7 @@ Public Class MdiTests
 
     ' Tools > Reports > Panels Details (a menu the window keeps hidden), after Customers: panels counted per panel type into the file chosen.
     <Fact> Public Sub PanelDetails_WritesThePanelCounts()
-        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "paneldetails" & Guid.NewGuid().ToString("N"))).FullName
+        Dim dir = NewFolder("paneldetails")
         Dim file = IO.Path.Combine(dir, "usage.xls")
         Dim msgs = RunMdi(Sub(m)
                               Click(m, "toolbarCustomer")

@@ -323,7 +323,7 @@ Public Class CustomerExportTests
     ' The selected account is written to the .WDL file chosen, and the window gives back its normal cursor.
     <Fact> Public Sub ContextMenuExport_WritesTheAccountFile()
         Dim id = ShellFormsTests.NewAccount("A00010", 1)
-        Dim file = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "shellexport" & Guid.NewGuid().ToString("N"))).FullName, "0001.WDL")
+        Dim file = IO.Path.Combine(NewFolder("shellexport"), "0001.WDL")
         Dim cursor As Cursor = Nothing
         Try
             Dim msgs = MdiTests.RunMdi(Sub(m)

@@ -19,14 +19,10 @@ Public Class TemplatesFormTests
                                End Sub, steps, filePath:=filePath)
     End Function
 
-    Private Shared Function NewFolder() As String
-        Return IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "templates" & Guid.NewGuid().ToString("N"))).FullName
-    End Function
-
     <Fact> Public Sub Export_WritesTheWdlFile()
         Dim name = SubscriberToolsTests.Rcvr("TPL")
         Dim id = TemplateTests.AddTemplate(name)
-        Dim file = IO.Path.Combine(NewFolder(), "t.WDL")
+        Dim file = IO.Path.Combine(NewFolder("templates"), "t.WDL")
         Try
             Assert.Empty(OnTemplate(id, Sub(t) t.CmdExport.PerformClick(), filePath:=file))
             Dim s As New PanelServer.clsSubscriber
@@ -40,7 +36,7 @@ Public Class TemplatesFormTests
     <Fact> Public Sub Import_AddsTheTemplateOfTheWdlFile()
         Dim name = SubscriberToolsTests.Rcvr("TPL")
         Dim id = TemplateTests.AddTemplate(name)
-        Dim file = IO.Path.Combine(NewFolder(), "t.WDL")
+        Dim file = IO.Path.Combine(NewFolder("templates"), "t.WDL")
         Dim s As New PanelServer.clsSubscriber
         s.Load(AdminSession(), id, "", "")
         IO.File.WriteAllBytes(file, s.ExportFile())

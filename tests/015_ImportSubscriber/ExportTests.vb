@@ -5,7 +5,7 @@ Public Class ExportTests
 
     ' Runs the export from the main window with the source `source` and returns the file's lines.
     Private Shared Function Export(ByVal source As String, Optional ByVal messages As List(Of String) = Nothing) As String()
-        Dim file = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "exp" & DateTime.Now.Ticks)).FullName, "exp.txt")
+        Dim file = IO.Path.Combine(NewFolder("exp"), "exp.txt")
         Dim steps As New Dictionary(Of String, Action(Of Object)) From {
             {"FrmImportDefinitions", Sub(f)
                                          f.lstImpSources.SelectedIndex = f.lstImpSources.FindStringExact(source)
@@ -53,7 +53,7 @@ Public Class ExportTests
 
     ' Exports the accounts `ids` through the part's entry point as 012 calls it.
     Private Shared Function ExportIds(ByVal source As String, ByVal ids As Integer(), ByVal isPAC As Boolean, ByVal prods As ADODB.Recordset) As String()
-        Dim file = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "exp" & DateTime.Now.Ticks)).FullName, "exp.txt")
+        Dim file = IO.Path.Combine(NewFolder("exp"), "exp.txt")
         Dim subs As New ADODB.Recordset
         subs.Fields.Append("account_id", ADODB.DataTypeEnum.adInteger)
         subs.Open()

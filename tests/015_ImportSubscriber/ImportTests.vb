@@ -42,7 +42,7 @@ Public Class ImportTests
 
     Private Shared Function TempFile(ByVal ParamArray lines As String()) As String
         ' In a folder of its own: the file dialog lists the folder, and a crowded one fails to draw under Xvfb.
-        Dim path = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "imp" & DateTime.Now.Ticks)).FullName, "imp.txt")
+        Dim path = IO.Path.Combine(NewFolder("imp"), "imp.txt")
         IO.File.WriteAllLines(path, lines)
         Return path
     End Function

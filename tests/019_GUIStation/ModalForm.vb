@@ -94,6 +94,12 @@ Friend Module TestData
         Return mgr.Login(SessionManagerTests.Request(mgr, "ADMIN", "ADMIN"))
     End Function
 
+    ' A new folder of its own under the temp folder, for a file that a file dialog picks (a crowded folder makes
+    ' Mono's dialog fail to draw).
+    Friend Function NewFolder(ByVal prefix As String) As String
+        Return IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), prefix & Guid.NewGuid().ToString("N"))).FullName
+    End Function
+
     Friend Function Sql(ByVal text As String) As Object
         Using cn As New System.Data.Odbc.OdbcConnection("DSN=SQLCompass;UID=sa;PWD=;")
             cn.Open()
