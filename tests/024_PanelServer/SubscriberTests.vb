@@ -3,8 +3,6 @@
 Public Class SubscriberTests
 
     <Fact> Public Sub AddLoadEditExportImport_RoundTrip()
-        ' The export writes its trace files to the Storage folder beside the program's folder (ImportExport.vb:883,1139).
-        IO.Directory.CreateDirectory(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "..", "Storage"))
         Dim mgr As New SessionServer.clsSessionManager
         Dim sess = mgr.Login(SessionManagerTests.Request(mgr, "ADMIN", "ADMIN"))
         Dim acct = (DateTime.Now.Ticks Mod 10000000000).ToString("D10")
