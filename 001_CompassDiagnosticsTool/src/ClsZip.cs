@@ -81,7 +81,8 @@ namespace CompassDiagnosticsTool
                     string strNewFilePath = strFilePath;
                     // Removes every occurrence of the tool directory path, so the remainder is
                     // relative to it and usually starts with a backslash.
-                    strNewFilePath = strNewFilePath.Replace(ClassFiles.ClsCommon.ToolMainDirPath, "");
+                    // Mono lists the part below the tool directory with its own separator, which is read as a backslash.
+                    strNewFilePath = strNewFilePath.Replace(ClassFiles.ClsCommon.ToolMainDirPath, "").Replace(Path.DirectorySeparatorChar, '\\');
                     string theDirName;
                     // A file with no backslash left sits at the archive root.
                     if (strNewFilePath.IndexOf('\\') < 0)

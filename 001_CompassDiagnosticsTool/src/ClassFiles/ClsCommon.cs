@@ -541,7 +541,7 @@ namespace CompassDiagnosticsTool.ClassFiles
         }
 
 
-        static string m_strINIFilePath = "C:\\WINDOWS";
+        static string m_strINIFilePath = System.Environment.GetEnvironmentVariable("windir");
 
         /// <summary>
         /// Returns the File Path where to look for downloads files
@@ -567,11 +567,7 @@ namespace CompassDiagnosticsTool.ClassFiles
             }
         }
 
-        /// <summary>
-        /// This is a fixed absolute path on drive C, not resolved from the Windows directory. If
-        /// Windows is installed on another drive, this folder will not be found.
-        /// </summary>
-        static string m_strInstallLogPath = "C:\\WINDOWS\\Compass";
+        static string m_strInstallLogPath = System.Environment.GetEnvironmentVariable("windir") + "\\Compass";
 
         /// <summary>
         /// Returns the folder where the installation logs are found
