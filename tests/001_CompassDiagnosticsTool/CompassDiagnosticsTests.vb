@@ -1,8 +1,9 @@
 
 Public Class CompassDiagnosticsTests
-    ' The tool runs in its own domain (ClsZip finds the zip library in the entry assembly), zips its working folder
-    ' into the password-protected archive, opens the archive's folder in the file browser (the stand-in) and quits.
-    <Fact> Public Sub Run_ZipsToolFilesIntoArchiveAndOpensFolder()
+    ' The tool runs in its own domain (ClsZip finds the zip library in the entry assembly), collects this machine's
+    ' diagnostics into its working folder, zips it into the password-protected archive, opens the archive's folder in
+    ' the file browser (the stand-in) and quits.
+    <Fact> Public Sub Run_CollectsDiagnosticsIntoArchiveAndOpensFolder()
         Dim archive = IO.Path.GetTempPath() & "COMPASS_LOG/CompassLogs.clg"
         IO.File.Delete(archive)
         Dim childLog = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
@@ -10,14 +11,26 @@ Public Class CompassDiagnosticsTests
         Dim testDir = IO.Path.GetDirectoryName(GetType(CompassDiagnosticsTests).Assembly.Location)
         Dim domain = AppDomain.CreateDomain("CompassDiagnostics", Nothing, New AppDomainSetup With {.ApplicationBase = testDir})
         domain.DoCallBack(AddressOf CloseMessageBoxes)
-        Dim run = New Threading.Thread(Sub() domain.ExecuteAssembly(IO.Path.Combine(testDir, "../exe/CompassDiagnostics.exe")))
+        Dim exe = IO.Path.Combine(testDir, "../exe/CompassDiagnostics.exe")
+        Dim run = New Threading.Thread(Sub() domain.ExecuteAssembly(exe))
         run.Start()
         Assert.True(run.Join(60000), "the tool did not exit")
         AppDomain.Unload(domain)
-        Using zip = IO.Compression.ZipFile.OpenRead(archive)
-            Assert.Contains("ToolLogs.txt", zip.Entries.Select(Function(e) e.FullName))
+        Dim password = Assembly.LoadFrom(exe).GetType("CompassDiagnosticsTool.ClassFiles.ClsCommon").GetProperty("ZipPassword").GetValue(Nothing)
+        Using zip = Ionic.Zip.ZipFile.Read(archive)
+            Dim lines = Function(name As String) New IO.StreamReader(zip(name).OpenReader(password)).ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("ToolLogs.txt", zip.EntryFileNames)
+            Assert.Contains("subscriber", lines("Files/DownloadTables.txt"), StringComparer.OrdinalIgnoreCase)
+            Assert.Contains(lines("Files/FileVersionInfo.csv"), Function(l) l.StartsWith("""" & IO.Path.GetFullPath(exe) & """,""0.0.0.0"""))
+            Assert.Equal("UserName,Domain,Machine,Administrator,OSVersion", lines("Files/UserInfo.csv")(0))
+            Assert.Equal("DisplayName,DisplayVersion,Publisher,InstallDate", lines("Files/AppInfo.csv")(0))
+            Dim honeywell = lines("Regfiles/Honeywell.txt")
+            Assert.Contains("[HKEY_LOCAL_MACHINE\software\honeywell\compass\connectionstring]", honeywell, StringComparer.OrdinalIgnoreCase)
+            Assert.Contains("""FixedOS""=""" & Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Honeywell\COMPASS\ConnectionString", "FixedOS", "") & """", honeywell)
+            Assert.Contains("[HKEY_LOCAL_MACHINE\software\odbc\odbc.ini\sqlcompass]", lines("Regfiles/SystemODBC.txt"), StringComparer.OrdinalIgnoreCase)
         End Using
         Assert.False(IO.Directory.Exists(IO.Path.GetTempPath() & "Compass/CompassDiagTool"))
+        Assert.Contains(IO.File.ReadAllLines(childLog).Skip(before), Function(l) l.Contains("msinfo32.exe" & vbTab & "/nfo ") AndAlso l.EndsWith("SInfo.NFO"))
         Assert.Contains(IO.File.ReadAllLines(childLog).Skip(before), Function(l) l.EndsWith("explorer.exe" & vbTab & IO.Path.GetTempPath() & "COMPASS_LOG/"))
     End Sub
 
