@@ -1,6 +1,6 @@
 #!/bin/bash
 # Sets up what the program and the tests need on this machine: MariaDB (the SQL Server / Access stand-in)
-# from the checkout's own data folder, the ODBC DSNs, the registry values and INI files, and the install layout.
+# from the checkout's own data folder, the ODBC DSNs, the registry values and INI files, the printer and the install layout.
 # Source it: `. scripts/env.sh`. Safe to run again; `COMPASS_DB_RESET=1 . scripts/env.sh` reloads the databases from db/.
 ROOT="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
 export COMPASS_ROOT="$ROOT"
@@ -73,7 +73,19 @@ for l in EXE:exe DLL:exe DLL32:Dll32; do [ -e "$INST/${l%%:*}" ] || ln -s "${l#*
 export windir="$INST/Windows"
 case ":$PATH:" in *":$INST/exe:"*) ;; *) export PATH="$INST/exe:$PATH";; esac
 export CHILD_PROGRAM_LOG="$DATA/ChildProgram.log"
-export PRINT_TO_FILE="$DATA/printout"
+
+# The printer: CUPS (a system service, reached through /run/cups/cups.sock) with cups-pdf's queue PDF as the default
+# printer; printed pages land as PDF files in .data/printout. cups-pdf runs as the user who printed (root here, as
+# the program and the tests run) and writes only to a folder that user may write, so the folder is made here by the
+# same user; its Out setting is machine-wide: the checkout that sourced env.sh last gets the pages.
+export PRINTOUT="$DATA/printout"
+mkdir -p "$PRINTOUT"
+if command -v cupsd >/dev/null && [ -f /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd ]; then
+  lpstat -r 2>/dev/null | grep -q 'scheduler is running' || { cupsd; sleep 1; }
+  lpstat -v PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
+  lpstat -d 2>/dev/null | grep -q ': PDF$' || lpadmin -d PDF
+  grep -qx "Out $PRINTOUT" /etc/cups/cups-pdf.conf || sed -i "s|^#\?Out .*|Out $PRINTOUT|" /etc/cups/cups-pdf.conf
+fi
 
 # Registry (HKLM) values the code reads: Mono keeps them as files under $MONO_REGISTRY_PATH (one folder per key,
 # lower-cased path, values.xml). Value names are case-sensitive there, so both spellings the code uses are written.

@@ -42,9 +42,14 @@ Partial Friend Class frmCustomerAdd
         Dim brushGrey As Brush
         Dim strPanelType As String
 
-        fontHeader = New Font("Arial", HEADER_FONT_SIZE, FontStyle.Bold)
-        fontData = New Font("Arial", DATA_FONT_SIZE)
+        fontHeader = New Font("Arial", HEADER_FONT_SIZE / 0.72F, FontStyle.Bold)
+        fontData = New Font("Arial", DATA_FONT_SIZE / 0.72F)
         g = e.Graphics
+        ' The page is laid out in hundredths of an inch: points scaled by 0.72, since Mono places text at its
+        ' coordinates read as points whatever the page unit (a value fell below the box it is clipped to). The
+        ' fonts are sized up to match.
+        g.PageUnit = GraphicsUnit.Point
+        g.ScaleTransform(0.72F, 0.72F)
         pen2Black = New Pen(Color.Black, 2)
         ' This pen is black and 1 pixel wide, and it outlines every field box.
         penWhite = New Pen(Color.Black, 1)

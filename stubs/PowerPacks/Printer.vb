@@ -1,28 +1,25 @@
 ' Stands in for Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer and Printers
 ' (Microsoft.VisualBasic.PowerPacks.Vs.dll): the VB6 Printer object, handing on to System.Drawing.Printing.
 ' Like VB6's one Printer object, every Printer made with New draws on the same job, so routines that each
-' make their own Printer add to one document. EndDoc sends the pages to the printer named by DeviceName or,
-' where no printer is installed, writes each page as a PNG file to the folder that the environment variable
-' PRINT_TO_FILE names (by default the "printout" folder in the temp folder).
+' make their own Printer add to one document. EndDoc sends the pages to the printer named by DeviceName, the
+' default printer.
 
 Namespace Printing.Compatibility.VB6
 
     Public Module PrinterGlobals
-        ' The installed printers; where there are none, the file printer.
+        ' The installed printers.
         Public ReadOnly Property Printers() As List(Of Printer)
             Get
                 Dim list As New List(Of Printer)
                 For Each name As String In PrinterSettings.InstalledPrinters
                     list.Add(New Printer(name))
                 Next
-                If list.Count = 0 Then list.Add(New Printer())
                 Return list
             End Get
         End Property
     End Module
 
     Public Class Printer
-        Public Const FileDeviceName As String = "Print to file"
         Private Const TwipsPerHundredth As Single = 14.4F
 
         ' The one job that all Printer objects share. Positions are kept in twips from the page's top left.
@@ -46,8 +43,7 @@ Namespace Printing.Compatibility.VB6
         Private ReadOnly mDeviceName As String
 
         Public Sub New()
-            Dim settings As New PrinterSettings
-            mDeviceName = If(settings.IsValid, settings.PrinterName, FileDeviceName)
+            mDeviceName = New PrinterSettings().PrinterName
         End Sub
 
         Friend Sub New(ByVal deviceName As String)
@@ -64,10 +60,8 @@ Namespace Printing.Compatibility.VB6
         Private ReadOnly Property PaperSize() As SizeF
             Get
                 Dim size As New SizeF(850, 1100)
-                If mDeviceName <> FileDeviceName Then
-                    Dim settings As New PrinterSettings With {.PrinterName = mDeviceName}
-                    If settings.IsValid Then size = New SizeF(settings.DefaultPageSettings.PaperSize.Width, settings.DefaultPageSettings.PaperSize.Height)
-                End If
+                Dim settings As New PrinterSettings With {.PrinterName = mDeviceName}
+                If settings.IsValid Then size = New SizeF(settings.DefaultPageSettings.PaperSize.Width, settings.DefaultPageSettings.PaperSize.Height)
                 If mJob.Orientation = 2 Then size = New SizeF(size.Height, size.Width)
                 Return size
             End Get
@@ -279,6 +273,8 @@ Namespace Printing.Compatibility.VB6
             Dim text As String = String.Concat(args)
             Dim f As Font = CurrentFont()
             Dim size As SizeF = MeasureText(text, f)
+            ' Drawn in points, sized up as EndDoc scales the page down.
+            f = New Font(FontName, FontSize / 0.72F, f.Style)
             Dim at As New PointF(mJob.X / TwipsPerHundredth, mJob.Y / TwipsPerHundredth)
             Dim color As Color = ColorTranslator.FromOle(ForeColor)
             Dim opaque As Boolean = Not FontTransparent
@@ -324,36 +320,14 @@ Namespace Printing.Compatibility.VB6
             mJob.X = 0 : mJob.Y = 0
         End Sub
 
-        ' Ends the job: its pages go to the printer, or to PNG files where no printer is installed.
+        ' Ends the job: its pages go to the printer.
         Public Sub EndDoc()
             If mJob.Page.Count > 0 Then mJob.Pages.Add(mJob.Page)
             Dim pages As List(Of List(Of Action(Of Graphics))) = mJob.Pages
-            Dim paper As SizeF = PaperSize
             mJob.Pages = New List(Of List(Of Action(Of Graphics)))
             mJob.Page = New List(Of Action(Of Graphics))
             mJob.X = 0 : mJob.Y = 0
             If pages.Count = 0 Then Return
-
-            If mDeviceName = FileDeviceName Then
-                Dim folder As String = Environment.GetEnvironmentVariable("PRINT_TO_FILE")
-                If String.IsNullOrEmpty(folder) Then folder = Path.Combine(Path.GetTempPath(), "printout")
-                Directory.CreateDirectory(folder)
-                Dim stamp As String = Date.Now.ToString("yyyyMMdd_HHmmss_fff")
-                For i As Integer = 0 To pages.Count - 1
-                    Using bmp As New Bitmap(CInt(paper.Width), CInt(paper.Height))
-                        bmp.SetResolution(100, 100)
-                        Using g As Graphics = Graphics.FromImage(bmp)
-                            g.Clear(Color.White)
-                            g.PageUnit = GraphicsUnit.Pixel
-                            For Each draw As Action(Of Graphics) In pages(i)
-                                draw(g)
-                            Next
-                        End Using
-                        bmp.Save(Path.Combine(folder, "print_" & stamp & "_page" & (i + 1) & ".png"), Imaging.ImageFormat.Png)
-                    End Using
-                Next
-                Return
-            End If
 
             Dim doc As New PrintDocument
             doc.PrinterSettings.PrinterName = mDeviceName
@@ -361,8 +335,10 @@ Namespace Printing.Compatibility.VB6
             doc.PrintController = New StandardPrintController
             Dim n As Integer = 0
             AddHandler doc.PrintPage, Sub(sender, e)
-                                          e.Graphics.PageUnit = GraphicsUnit.Pixel
-                                          e.Graphics.ScaleTransform(e.Graphics.DpiX / 100.0F, e.Graphics.DpiY / 100.0F)
+                                          ' Hundredths of an inch as points scaled by 0.72: Mono places text at its
+                                          ' coordinates read as points, whatever the page unit.
+                                          e.Graphics.PageUnit = GraphicsUnit.Point
+                                          e.Graphics.ScaleTransform(0.72F, 0.72F)
                                           e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY)
                                           For Each draw As Action(Of Graphics) In pages(n)
                                               draw(e.Graphics)

@@ -103,24 +103,20 @@ Public Class SubscriberToolsTests
         End Try
     End Sub
 
-    <Fact> Public Sub Print_DrawsTheCustomerPage()
-        Dim id = AddAccount(Rcvr("P"))
+    <Fact> Public Sub Print_PrintsTheCustomerPage()
+        ' The seeded account A01001-1234, John Smith.
         Dim messages As New List(Of String)
-        Dim page As New Bitmap(850, 1100)
         Dim tools As New GUISubscriberTools.clsSubscriberTools With {.PrintDataValue = 1}
-        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(AdminSession(), id, New PanelServer.clsSubscriber),
-                      Sub(f)
-                          Activate(f)
-                          ' Mono prints only to an installed printer and this machine has none, so the page that
-                          ' btnPrint's PrintDocument1 would send is drawn here onto a bitmap.
-                          Dim doc = f.GetType().GetProperty("PrintDocument1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                          Dim area As New Rectangle(0, 0, 850, 1100)
-                          GetType(Printing.PrintDocument).GetMethod("OnPrintPage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(doc, {New Printing.PrintPageEventArgs(Graphics.FromImage(page), area, area, New Printing.PageSettings())})
-                      End Sub))
+        Dim page = PrintedText(Sub() messages.AddRange(ModalForm.Run("frmCustomerAdd", Sub() tools.ShowDetailForm(AdminSession(), 1, New PanelServer.clsSubscriber),
+                                                                     Sub(f)
+                                                                         Activate(f)
+                                                                         f.btnPrint.PerformClick()
+                                                                     End Sub)))
         Assert.Empty(messages)
-        ' The grey title bar and the black frame of the customer box.
-        Assert.Equal(Color.LightGray.ToArgb(), page.GetPixel(10, 10).ToArgb())
-        Assert.Equal(Color.Black.ToArgb(), page.GetPixel(100, 30).ToArgb())
+        ' The field values in their boxes.
+        For Each value In {"A01001", "1234", "Smith", "John"}
+            Assert.Contains(value, page)
+        Next
     End Sub
 
     ' Opens Customer Detail of a Piranha site (0 = add) as 012 Frmcustomer.4.vb:74 does and runs the step on it.

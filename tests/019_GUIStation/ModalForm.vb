@@ -100,6 +100,26 @@ Friend Module TestData
         Return IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), prefix & Guid.NewGuid().ToString("N"))).FullName
     End Function
 
+    ' Runs the step and returns the text (pdftotext, with the options given) of the PDF that it printed: the default
+    ' printer, CUPS' PDF queue (scripts/env.sh), writes it to $PRINTOUT a moment later. "" when none comes in 30 s.
+    Friend Function PrintedText(ByVal printStep As Action, Optional ByVal options As String = "") As String
+        Dim folder = Environment.GetEnvironmentVariable("PRINTOUT")
+        Dim before = IO.Directory.GetFiles(folder, "*.pdf").ToDictionary(Function(f) f, Function(f) IO.File.GetLastWriteTime(f))
+        printStep()
+        Dim started = Date.Now
+        Do
+            For Each pdf In IO.Directory.GetFiles(folder, "*.pdf")
+                If before.ContainsKey(pdf) AndAlso before(pdf) = IO.File.GetLastWriteTime(pdf) Then Continue For
+                Dim p = Process.Start(New ProcessStartInfo("pdftotext", options & " """ & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim text = p.StandardOutput.ReadToEnd()
+                p.WaitForExit()
+                If p.ExitCode = 0 Then Return text
+            Next
+            Threading.Thread.Sleep(500)
+        Loop While (Date.Now - started).TotalSeconds < 30
+        Return ""
+    End Function
+
     Friend Function Sql(ByVal text As String) As Object
         Using cn As New System.Data.Odbc.OdbcConnection("DSN=SQLCompass;UID=sa;PWD=;")
             cn.Open()
