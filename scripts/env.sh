@@ -75,15 +75,18 @@ case ":$PATH:" in *":$INST/exe:"*) ;; *) export PATH="$INST/exe:$PATH";; esac
 export CHILD_PROGRAM_LOG="$DATA/ChildProgram.log"
 
 # The printer: CUPS (a system service, reached through /run/cups/cups.sock) with cups-pdf's queue PDF as the default
-# printer; printed pages land as PDF files in .data/printout. cups-pdf runs as the user who printed (root here, as
-# the program and the tests run) and writes only to a folder that user may write, so the folder is made here by the
-# same user; its Out setting is machine-wide: the checkout that sourced env.sh last gets the pages.
+# printer, on A4 (Mono gives A4 to every PrinterSettings of a process but the first, whatever the printer's paper);
+# printed pages land as PDF files in .data/printout. cups-pdf writes them as the user who printed (root here,
+# as the program and the tests run; a folder under /root is fine for it) and only to a folder that user may write, so
+# the folder is made here by the same user. Its Out setting is machine-wide: the checkout that sourced env.sh last
+# gets the pages.
 export PRINTOUT="$DATA/printout"
 mkdir -p "$PRINTOUT"
 if command -v cupsd >/dev/null && [ -f /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd ]; then
   lpstat -r 2>/dev/null | grep -q 'scheduler is running' || { cupsd; sleep 1; }
   lpstat -v PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
   lpstat -d 2>/dev/null | grep -q ': PDF$' || lpadmin -d PDF
+  grep -q '^\*DefaultPageSize: A4' /etc/cups/ppd/PDF.ppd 2>/dev/null || lpadmin -p PDF -o PageSize=A4
   grep -qx "Out $PRINTOUT" /etc/cups/cups-pdf.conf || sed -i "s|^#\?Out .*|Out $PRINTOUT|" /etc/cups/cups-pdf.conf
 fi
 

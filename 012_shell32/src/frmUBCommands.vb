@@ -734,8 +734,14 @@ L5:
 
 	Private Sub MSDLInformationLog_PrintInformation(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-		Dim FontHeading As Font = New Font("Arial", 10, FontStyle.Bold)
-		Dim FontInformation As Font = New Font("Arial", 8)
+		Dim FontHeading As Font = New Font("Arial", 10 / 0.72F, FontStyle.Bold)
+		Dim FontInformation As Font = New Font("Arial", 8 / 0.72F)
+		Dim FontRow As New Font(lstResults.Font.FontFamily, lstResults.Font.Size / 0.72F, lstResults.Font.Style, lstResults.Font.Unit)
+		' Hundredths of an inch as points scaled by 0.72, since Mono places text at its coordinates read as points
+		' whatever the page unit; the fonts are sized up to match. The scale is set, not added: Mono draws every page
+		' on one Graphics.
+		e.Graphics.PageUnit = GraphicsUnit.Point
+		e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
 		Dim myBrush As Brush = Brushes.Black
 		Dim lines As Integer = 0
 		Dim format As StringFormat = New StringFormat
@@ -785,7 +791,7 @@ L5:
 					If (numLstResultsCount Mod 2 = 1) Then
 						e.Graphics.FillRectangle(Brushes.LightGray, New Rectangle(30, lines, 730, lstResults.ItemHeight))
 					End If
-					e.Graphics.DrawString(lstResults.Items(numLstResultsCount).ToString(), lstResults.Font, Brushes.Black, New RectangleF(30, lines, 730, lstResults.ItemHeight), format)
+					e.Graphics.DrawString(lstResults.Items(numLstResultsCount).ToString(), FontRow, Brushes.Black, New RectangleF(30, lines, 730, lstResults.ItemHeight), format)
 					numLstResultsCount += 1
 
 				End While

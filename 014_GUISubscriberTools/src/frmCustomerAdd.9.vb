@@ -49,7 +49,7 @@ Partial Friend Class frmCustomerAdd
         ' coordinates read as points whatever the page unit (a value fell below the box it is clipped to). The
         ' fonts are sized up to match.
         g.PageUnit = GraphicsUnit.Point
-        g.ScaleTransform(0.72F, 0.72F)
+        g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
         pen2Black = New Pen(Color.Black, 2)
         ' This pen is black and 1 pixel wide, and it outlines every field box.
         penWhite = New Pen(Color.Black, 1)

@@ -766,8 +766,14 @@ SetScroller_Error:
     ''' </summary>
     Private Sub InformationLog_PrintInformation(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        Dim fontTitle As New Font("Arial", 10, FontStyle.Bold)
-        Dim fontValue As New Font("Arial", 8)
+        Dim fontTitle As New Font("Arial", 10 / 0.72F, FontStyle.Bold)
+        Dim fontValue As New Font("Arial", 8 / 0.72F)
+        Dim fontRow As New Font(lstResults.Font.FontFamily, lstResults.Font.Size / 0.72F, lstResults.Font.Style, lstResults.Font.Unit)
+        ' Hundredths of an inch as points scaled by 0.72, since Mono places text at its coordinates read as points
+        ' whatever the page unit; the fonts are sized up to match. The scale is set, not added: Mono draws every page
+        ' on one Graphics.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
         Dim myBrush As Brush = Brushes.Black
         Const leftMargin As Integer = 30
 
@@ -812,7 +818,7 @@ SetScroller_Error:
                         If numLstResultsCount Mod 2 = 1 Then
                             e.Graphics.FillRectangle(Brushes.LightGray, New Rectangle(leftMargin, yPos_Elate, 730, lstResults.ItemHeight))
                         End If
-                        e.Graphics.DrawString(lstResults.Items.Item(numLstResultsCount).ToString(), lstResults.Font, Brushes.Black, New RectangleF(leftMargin, yPos_Elate, 730, lstResults.ItemHeight), myStringFormat)
+                        e.Graphics.DrawString(lstResults.Items.Item(numLstResultsCount).ToString(), fontRow, Brushes.Black, New RectangleF(leftMargin, yPos_Elate, 730, lstResults.ItemHeight), myStringFormat)
                         numLstResultsCount = numLstResultsCount + 1
                     End If
                 Loop

@@ -203,6 +203,8 @@ cmbsort_change_error:
         ' The cell is looked up by its localized column name, so this name must match the grid
         ' column's name.
         frmUBCommands.Text = frmUBCommands.Text & " " & tg_customer.Rows(tg_customer.CurrentRow.Index).Cells(I18N(157, "Rcvr - Acct #")).Value
+        ' The panel name that the printed log's pages end with.
+        strPrintPanel_Name = tg_customer.Rows(tg_customer.CurrentRow.Index).Cells("Panel Name").Value.ToString()
 
         frmUBCommands.ShowDialog()
     End Sub

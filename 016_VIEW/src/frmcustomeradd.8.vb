@@ -14,14 +14,19 @@ Partial Friend Class frmcustomeradd
 #Region "Printing"
 
     ''' <summary>
-    ''' Draws the whole customer record on one page. Coordinates are in the print Graphics' default
-    ''' page unit, hundredths of an inch, so x 805 and y 1000 fit a letter sheet.
+    ''' Draws the whole customer record on one page. Coordinates are in hundredths of an inch, so
+    ''' x 805 and y 1000 fit a letter sheet.
     ''' </summary>
     Private Sub ViewerCustomer_PrintInformation(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        Dim fontBig As Font = New Font("Arial", 10, FontStyle.Bold) 'Font
-        Dim font As Font = New Font("Arial", 8) 'Font
+        Dim fontBig As Font = New Font("Arial", 10 / 0.72F, FontStyle.Bold) 'Font
+        Dim font As Font = New Font("Arial", 8 / 0.72F) 'Font
         Dim g As Graphics = e.Graphics
+        ' Hundredths of an inch as points scaled by 0.72, since Mono places text at its coordinates read as points
+        ' whatever the page unit; the fonts are sized up to match. The scale is set, not added: Mono draws every page
+        ' on one Graphics.
+        g.PageUnit = GraphicsUnit.Point
+        g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
         Dim pn As New Pen(System.Drawing.Color.Black, 2.0F)
         Dim pn2 As New Pen(System.Drawing.Color.Black, 1.0F)
         Dim br As Brush = Brushes.Black

@@ -336,9 +336,10 @@ Namespace Printing.Compatibility.VB6
             Dim n As Integer = 0
             AddHandler doc.PrintPage, Sub(sender, e)
                                           ' Hundredths of an inch as points scaled by 0.72: Mono places text at its
-                                          ' coordinates read as points, whatever the page unit.
+                                          ' coordinates read as points, whatever the page unit. Set, not added to:
+                                          ' Mono draws every page on one Graphics.
                                           e.Graphics.PageUnit = GraphicsUnit.Point
-                                          e.Graphics.ScaleTransform(0.72F, 0.72F)
+                                          e.Graphics.Transform = New Matrix(0.72F, 0, 0, 0.72F, 0, 0)
                                           e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY)
                                           For Each draw As Action(Of Graphics) In pages(n)
                                               draw(e.Graphics)

@@ -6,7 +6,8 @@ Public Class PrintJobTests
         Return Reflection.Assembly.Load("View").GetType("VIEW." & typeName, True).GetMethod(name).Invoke(Nothing, args)
     End Function
 
-    ' A letter page with the account heading, then a page with a row of lettered boxes.
+    ' A page with the account heading, then a page with a row of lettered boxes (the queue's paper is A4, which the
+    ' letter check lets pass).
     <Fact> Public Sub PrintJob_LaysOutItsPages()
         Dim bbox = PrintedText(Sub()
                                    Dim printer As New Printer
@@ -21,14 +22,14 @@ Public Class PrintJobTests
         ' Each page's words and their tops, in points from the page's top.
         Dim pages = Text.RegularExpressions.Regex.Split(bbox, "<page ").Skip(1).Select(
             Function(p) Text.RegularExpressions.Regex.Matches(p, "yMin=""([\d.]+)""[^>]*>([^<]*)<").Cast(Of Text.RegularExpressions.Match)().
-                ToDictionary(Function(m) m.Groups(2).Value, Function(m) Double.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture))).ToList()
+                Select(Function(m) New KeyValuePair(Of String, Double)(m.Groups(2).Value, Double.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture))).ToList()).ToList()
         Assert.Equal(2, pages.Count)
-        ' Rows are 11/66 inch (12 points) from ScaleTop -3: the heading is in the page's first half inch, nothing below.
+        ' Rows are a 66th of the page from ScaleTop -3: the heading is in the page's first half inch, nothing below.
         Assert.True(pages(0).Any(Function(w) w.Key.Contains("001-1234") AndAlso w.Value < 36), "heading")
-        Assert.True(pages(0).Values.All(Function(y) y < 36), "below the heading")
-        ' The boxes' letters, on the rows from CurrentY 10 on: 1.4 to 2.2 inches down.
+        Assert.True(pages(0).All(Function(w) w.Value < 36), "below the heading")
+        ' The boxes are two rows of 66 high from row 13 (CurrentY 10 from ScaleTop -3): on A4, 166 to 191 points down.
         For Each letter In {"A", "B", "C"}
-            Assert.InRange(pages(1)(letter), 100.0, 160.0)
+            Assert.InRange(pages(1).Single(Function(w) w.Key = letter).Value, 166.0, 191.0)
         Next
     End Sub
 End Class
