@@ -295,8 +295,7 @@ CmdExport_Click_Error:
                     Next
                     If AlreadyExists = False Then
                         mDisplayOperator.Load(ReturnValue)
-                        Dim listindex As Integer = lstOperators.Items.Add(UCase(mDisplayOperator.Name))
-                        VB6.SetItemData(lstOperators, listindex, mDisplayOperator.id)
+                        Dim listindex As Integer = lstOperators.Items.Add(New VB6.ListBoxItem(UCase(mDisplayOperator.Name), mDisplayOperator.id))
                         lstOperators.SelectedIndex = listindex
                         update_privilege_display(mDisplayOperator)
                     End If

@@ -276,8 +276,7 @@ ErrorHandler:
             ' Only a new operator is added to the list, upper-cased, with its Id as item data
             ' for the delete check above.
             If vseAdd.Text <> Internationalization.I18N(12, "Change Password") Then
-                Dim index As Integer = lstoperators.Items.Add(UCase(mDisplayOperator.Name))
-                VB6.SetItemData(lstoperators, index, mDisplayOperator.Id)
+                Dim index As Integer = lstoperators.Items.Add(New VB6.ListBoxItem(UCase(mDisplayOperator.Name), mDisplayOperator.Id))
                 ' Setting the index raises the selection handler for the new entry.
                 lstoperators.SelectedIndex = index     'the new one.....
                 update_privilege_display(mDisplayOperator)

@@ -11,6 +11,11 @@ Public Class OperatorsFormTests
     Private Shared Sub SelectOperator(ByVal f As Object, ByVal name As String)
         Dim l As ListBox = f.lstOperators
         l.SelectedIndex = l.FindStringExact(name)
+        Settle()
+    End Sub
+
+    ' Lets the form's own timer show the selected operator.
+    Private Shared Sub Settle()
         Dim until = Date.Now.AddMilliseconds(700)
         Do While Date.Now < until : Application.DoEvents() : Loop
     End Sub
@@ -47,6 +52,25 @@ Public Class OperatorsFormTests
                           End Sub)
         Assert.Equal("PW1", CStr(Sql("SELECT password FROM users WHERE name = 'OPNEW'")))
         DropOperator("OPNEW")
+    End Sub
+
+    ' A new name sorted before the selected one: the new entry is the one shown, and Update acts on it.
+    <Fact> Public Sub Add_ShowsTheNewOperatorSortedBeforeTheSelected()
+        DropOperator("AANEW")
+        WithOperatorsForm(Sub(f)
+                              SelectOperator(f, "ADMIN")
+                              f.btnAdd.PerformClick()
+                              f.txtnewuser.Text = "AANEW"
+                              f.txtnewuserpassword.Text = "PW1"
+                              f.txtnewuserpassword2.Text = "PW1"
+                              f.btndelete.PerformClick()
+                              Settle()
+                              Assert.Equal("AANEW", f.TxtName.Text)
+                              f._chkOtherAccess_3.Checked = True
+                              f.btnupdate.PerformClick()
+                          End Sub)
+        Assert.NotEqual(0, OptionValue("AANEW", 17))
+        DropOperator("AANEW")
     End Sub
 
     <Fact> Public Sub Add_RefusesPasswordsThatDiffer()
