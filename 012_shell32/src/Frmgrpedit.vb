@@ -52,7 +52,7 @@ Friend Class Frmgrpedit
                 cmd.ExecuteNonQuery()
             End Using
             strGroupName = strName
-            Frmcustomer.RefreshMe()
+            Frmcustomer.displaygroupgrid()
         End If
         Me.Close()
     End Sub

@@ -3,7 +3,8 @@ Option Explicit On
 ''' <summary>
 ''' Confirms and deletes the download schedule of a mass-download job (the Status tab's row
 ''' mtstatus(gnStatusInfoRow)) or of one account (the More Info row gSubscriberPanel1(gnMoreInfoRow)),
-''' through FrmMDL.deleteexistingjobs. Sets gbDelAllRec when something was deleted.
+''' through FrmMDL.deleteexistingjobs. Sets gbDelAllRec when something was deleted. The Status
+''' tab's list is read again here: its caller only binds mDatatable_Status again.
 ''' </summary>
 Friend Class frmstatusdelete
     Inherits System.Windows.Forms.Form
@@ -62,6 +63,7 @@ Friend Class frmstatusdelete
             FrmMDL.deleteexistingjobs(id)
         Next
         gbDelAllRec = True
+        If Not IsMoreInfo() Then FrmMDL.Displaystatusgrid(0)
         Me.Close()
     End Sub
 

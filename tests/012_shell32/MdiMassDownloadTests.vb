@@ -24,16 +24,19 @@ Public Class MdiMassDownloadTests
         Assert.Matches("Schedule.exe\t/accountid=\d+ /Group_id=1 /Panel_Type_Rev_ID=10 ", log)
     End Sub
 
-    ' Status tab > Delete: the chosen job's pending batch and the job's schedule are deleted.
+    ' Status tab > Delete: the chosen job's pending batch and the job's schedule are deleted, and its row leaves the list.
     <Fact> Public Sub StatusDelete_DeletesTheJobsSchedule()
         Dim steps As New Dictionary(Of String, Action(Of Object))
+        Dim rows = -1
         steps("FrmMDL") = Sub(x)
                               x.MdlTab.SelectedIndex = 2
                               x.cmdDelStatus.PerformClick()
+                              rows = CType(x.tg_status, DataGridView).Rows.Count
                           End Sub
         steps("frmstatusdelete") = Sub(d) d.btnOK.PerformClick()
         Try
             MdiTests.RunMdi(AddressOf OpenJob, steps)
+            Assert.Equal(0, rows)
             Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")))
             Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Unattended_Groups WHERE Unattended_GroupID = 1")))
         Finally
@@ -44,14 +47,39 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
-    ' MassDownload Jobs toolbar, job JOB1 chosen in the job list, Mass Download.
-    Private Shared Sub OpenJob(ByVal m As Object)
+    ' Job list > Detail: the new name is saved and the job list shows it.
+    <Fact> Public Sub Edit_ShowsTheNewNameInTheJobList()
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("Frmgrpedit") = Sub(d)
+                                  d.txtGroupName.Text = "JOB1E"
+                                  d.btnOK.PerformClick()
+                              End Sub
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                Dim c = SelectJob(m)
+                                c.cmdEdit.PerformClick()
+                                Dim jobs = CType(c.Controls.Find("tg_group", True)(0), DataGridView)
+                                Assert.Equal("JOB1E", CStr(jobs.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("group_id").Value) = 1).Cells(1).Value).Trim())
+                            End Sub, steps)
+            Assert.Equal("JOB1E", CStr(Sql("SELECT Groupname FROM Groupname WHERE group_id = 1")))
+        Finally
+            Sql("UPDATE Groupname SET Groupname = 'JOB1' WHERE group_id = 1")
+        End Try
+    End Sub
+
+    ' MassDownload Jobs toolbar, job JOB1 chosen in the job list.
+    Private Shared Function SelectJob(ByVal m As Object) As Object
         MdiTests.Click(m, "ToolBarScheduledJobs")
         Dim c As Object = MdiTests.DefaultForm("Frmcustomer")
         Dim jobs = CType(c.Controls.Find("tg_group", True)(0), DataGridView)
         For Each r As DataGridViewRow In jobs.Rows
             If CInt(r.Cells("group_id").Value) = 1 Then r.Selected = True : jobs.CurrentCell = r.Cells(0)
         Next
-        c.cmdmodify.PerformClick()
+        Return c
+    End Function
+
+    ' MassDownload Jobs toolbar, job JOB1 chosen in the job list, Mass Download.
+    Private Shared Sub OpenJob(ByVal m As Object)
+        SelectJob(m).cmdmodify.PerformClick()
     End Sub
 End Class
