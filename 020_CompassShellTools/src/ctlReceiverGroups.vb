@@ -813,7 +813,7 @@ ErrHandler:
            If r.Receiver_CS_Phone_ID <> 0 Then
                r.Receiver_CS_Phone_ID = 0
            End If
-           r.Receiver_Group = arrList(0).ToString
+           If arrList.Count > 0 Then r.Receiver_Group = arrList(0).ToString
            ' Cleared after each save attempt so the next row's edits start again at index 0.
            arrList.Clear()
 
@@ -1553,7 +1553,7 @@ ErrHandler:
                        dt_search.Columns.Add(Dcol)
                        Dcol = New DataColumn("Receiver_Group")
                        dt_search.Columns.Add(Dcol)
-                       Dcol = New DataColumn("Primary_Phone")
+                       Dcol = New DataColumn("CS_Phone")
                        dt_search.Columns.Add(Dcol)
                        Dcol = New DataColumn("Secondary_phone")
                        dt_search.Columns.Add(Dcol)

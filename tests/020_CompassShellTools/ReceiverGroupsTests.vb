@@ -79,6 +79,20 @@ Public Class ReceiverGroupsTests
         End Try
     End Sub
 
+    ' Ok on the blank row left empty: the control's own checks answer (the first Add since loading shows no
+    ' empty-group message, so Add and Ok twice), and nothing is written.
+    <Fact> Public Sub Add_RefusesTheEmptyRow()
+        Dim count = CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones"))
+        Dim messages = WithReceiverGroups(Sub(c)
+                                              For i = 1 To 2
+                                                  Part(c, "cmdAdd").PerformClick()
+                                                  Part(c, "cmdAdd").PerformClick()
+                                              Next
+                                          End Sub)
+        Assert.Contains(messages, Function(m) m.StartsWith("Enter valid Receiver group"))
+        Assert.Equal(count, CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones")))
+    End Sub
+
     <Fact> Public Sub Edit_SavesTheChangedPhone()
         Seed("RG0003", "5551004")
         WithReceiverGroups(Sub(c)
@@ -109,6 +123,8 @@ Public Class ReceiverGroupsTests
                                Part(c, "txtReceiverSearch").Text = "RGS"
                                Part(c, "btnSearch").PerformClick()
                                Assert.Equal("Total Records: 2", Part(c, "Label3").Text)
+                               Dim g As DataGridView = Part(c, "tg_Receiver")
+                               Assert.Equal("5551011", CStr(g(2, RowOf(g, "RGS001")).Value))
                                Part(c, "btnAllAccounts").PerformClick()
                                Assert.Equal("Total Records: " & CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones")), Part(c, "Label3").Text)
                            End Sub)
