@@ -23,16 +23,19 @@ if ! mariadb-admin --socket="$SOCK" -uroot ping >/dev/null 2>&1; then
 fi
 export COMPASS_SQL="mariadb --socket=$SOCK -uroot"
 
-# ODBC driver and DSNs: each DSN name that the code uses points at a MariaDB database. The main database is named
-# dbo, SQL Server's schema: the code's SQL names its tables dbo.X and its columns dbo.Subscriber.X.
-# The SQL Server driver names that 008 ODBCUtil.ReadConnectionString builds DRIVER= strings with point at it too.
+# ODBC driver and DSNs: each DSN name that the code uses points at a MariaDB database, through the SQL Server
+# stand-in on port 1433 (below). The main database is named dbo, SQL Server's schema: the code's SQL names its tables
+# dbo.X and its columns dbo.Subscriber.X.
+# The SQL Server driver names that 008 ODBCUtil.ReadConnectionString builds DRIVER= strings with point at it too; such
+# a string names no port, and the client library's default port is MYSQL_TCP_PORT.
+export MYSQL_TCP_PORT=1433
 for drv in "MariaDB" "SQL Server" "ODBC Driver 11 for SQL Server" "ODBC Driver 13 for SQL Server"; do
   printf '[%s]\nDriver=%s\nThreading=0\n\n' "$drv" "$(ls /usr/lib/*/odbc/libmaodbc.so 2>/dev/null | head -1)"
 done >"$ODBCSYSINI/odbcinst.ini"
 : >"$ODBCINI"
 for pair in SQLCompass:dbo Download:dbo Main:dbo History:dbo Fixed2k:fixed2k E20001:e20001; do
   dsn=${pair%%:*}; db=${pair#*:}
-  printf '[%s]\nDriver=MariaDB\nSERVER=127.0.0.1\nPORT=3306\nDATABASE=%s\nUSER=sa\nPASSWORD=\nOPTION=3\n\n' "$dsn" "$db" >>"$ODBCINI"
+  printf '[%s]\nDriver=MariaDB\nSERVER=127.0.0.1\nPORT=1433\nDATABASE=%s\nUSER=sa\nPASSWORD=\nOPTION=67108867\n\n' "$dsn" "$db" >>"$ODBCINI"
 done
 
 # Schema and seed (db/*.sql), loaded when the databases are missing or COMPASS_DB_RESET=1 (one loader at a time).
@@ -41,13 +44,13 @@ done
   if [ "${COMPASS_DB_RESET:-0}" = 1 ] || [ ! -f "$DATA/db.loaded" ] || ! $COMPASS_SQL -e "USE dbo" 2>/dev/null; then
     rm -f "$DATA/db.loaded"
     $COMPASS_SQL -e "DROP DATABASE IF EXISTS compass; DROP DATABASE IF EXISTS fixed2k; DROP DATABASE IF EXISTS e20001;
-      DROP DATABASE IF EXISTS dbo; DROP VIEW IF EXISTS sys.objects;
+      DROP DATABASE IF EXISTS dbo; DROP DATABASE IF EXISTS master; DROP VIEW IF EXISTS sys.objects;
       DROP USER IF EXISTS ''@'localhost'; DROP USER IF EXISTS ''@'$(hostname)';
       CREATE USER IF NOT EXISTS 'sa'@'127.0.0.1' IDENTIFIED BY ''; CREATE USER IF NOT EXISTS 'sa'@'localhost' IDENTIFIED BY '';
       GRANT ALL ON *.* TO 'sa'@'127.0.0.1' WITH GRANT OPTION; GRANT ALL ON *.* TO 'sa'@'localhost' WITH GRANT OPTION;
-      CREATE DATABASE fixed2k; CREATE DATABASE e20001; CREATE DATABASE dbo"
+      CREATE DATABASE fixed2k; CREATE DATABASE e20001; CREATE DATABASE dbo; CREATE DATABASE master"
     ok=1
-    for f in fixed2k compass e20001 compass_views fixed2k_seed compass_seed; do
+    for f in fixed2k compass e20001 master compass_views fixed2k_seed compass_seed; do
       db=${f%%_*}; [ $db = compass ] && db=dbo
       case $f in *_*) cat "$ROOT/db/$f.sql";; *) cat "$ROOT/db/routines.sql" "$ROOT/db/$f.sql";; esac |
         $COMPASS_SQL $db || { ok=0; echo "env.sh: db/$f.sql failed" >&2; }
@@ -55,6 +58,23 @@ done
     [ $ok = 1 ] && touch "$DATA/db.loaded"
   fi
 ) 9>"$DATA/db.lock"
+
+# The SQL Server stand-in (stubs/TSqlProxy, once built) on 127.0.0.1:1433 in front of MariaDB; log in
+# .data/TSqlProxy.log. It reads the databases' catalogue when it starts, so it is started again after they were
+# reloaded or it was rebuilt.
+PROXY="$ROOT/out/exe/TSqlProxy.exe"
+if [ -f "$PROXY" ]; then
+  pid=$(cat "$DATA/tsqlproxy.pid" 2>/dev/null)
+  if [ -n "$pid" ] && grep -qs TSqlProxy "/proc/$pid/cmdline" &&
+     { [ "$DATA/db.loaded" -nt "$DATA/tsqlproxy.pid" ] || [ "$PROXY" -nt "$DATA/tsqlproxy.pid" ]; }; then
+    kill "$pid"; while kill -0 "$pid" 2>/dev/null; do sleep 0.2; done
+  fi
+  if ! (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null; then
+    setsid mono "$PROXY" >>"$DATA/TSqlProxy.log" 2>&1 </dev/null &
+    echo $! >"$DATA/tsqlproxy.pid"
+    for i in $(seq 1 60); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.25; done
+  fi
+fi
 
 # Install layout: out/exe is the exe folder (the build output); Storage, LanguageFiles (from 028's build), bitmaps,
 # help, ... sit beside it. Files under install/ are copied there when missing or older than install/ (@INSTALL@ in
