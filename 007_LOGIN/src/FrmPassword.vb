@@ -1423,7 +1423,7 @@ ErrHandler:
             cmdstr = "SELECT name FROM master.dbo.sysdatabases where name not in ('master','model','msdb','pubs','tempdb','Northwind','Resource','Distribution','ReportServer$" & strdb & "','ReportServer$" & strdb & "TempDB')order by name"
 
         End If
-        rdoDatabases = DatabaseList(connect_out)
+        rdoDatabases.Open(cmdstr, connect_out)
 
 
 2:

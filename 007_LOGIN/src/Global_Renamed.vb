@@ -156,43 +156,6 @@ Module Global_Renamed
 
     Friend Declare Function SQLAllocHandlePtr Lib "odbc32.dll" Alias "SQLAllocHandle" (ByVal HandleType As Short, ByVal InputHandle As IntPtr, ByRef OutputHandle As IntPtr) As Short
     Friend Declare Function SQLSetEnvAttrPtr Lib "odbc32.dll" Alias "SQLSetEnvAttr" (ByVal EnvironmentHandle As IntPtr, ByVal Attri As Integer, ByVal ValuePtr As IntPtr, ByVal StringLength As Integer) As Short
-    Private Declare Ansi Function SQLDriverConnectPtr Lib "odbc32.dll" Alias "SQLDriverConnect" (ByVal hdbc As IntPtr, ByVal hwnd As IntPtr, ByVal InConnectionString As String, ByVal StringLength1 As Short, ByVal OutConnectionString As System.Text.StringBuilder, ByVal BufferLength As Short, ByRef StringLength2Ptr As Short, ByVal DriverCompletion As Short) As Short
-    Private Declare Ansi Function SQLTables Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal CatalogName As String, ByVal NameLength1 As Short, ByVal SchemaName As String, ByVal NameLength2 As Short, ByVal TableName As String, ByVal NameLength3 As Short, ByVal TableType As String, ByVal NameLength4 As Short) As Short
-    Private Declare Function SQLFetchPtr Lib "odbc32.dll" Alias "SQLFetch" (ByVal hstmt As IntPtr) As Short
-    Private Declare Ansi Function SQLGetDataText Lib "odbc32.dll" Alias "SQLGetData" (ByVal hstmt As IntPtr, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByVal TargetValue As System.Text.StringBuilder, ByVal BufferLength As IntPtr, ByRef StrLen_or_Ind As IntPtr) As Short
-    Private Declare Function SQLDisconnectPtr Lib "odbc32.dll" Alias "SQLDisconnect" (ByVal hdbc As IntPtr) As Short
-    Private Declare Function SQLFreeHandlePtr Lib "odbc32.dll" Alias "SQLFreeHandle" (ByVal HandleType As Short, ByVal Handle As IntPtr) As Short
-
-    ''' <summary>
-    ''' The databases of the server that strConnect reaches, as a recordset with one field "name",
-    ''' read through the ODBC catalog function (SQLTables with catalog "%").
-    ''' </summary>
-    Public Function DatabaseList(ByVal strConnect As String) As ADODB.Recordset
-        Dim hEnv, hDbc, hStmt, nLen As IntPtr
-        Dim nOut As Short
-        Dim sbName As New System.Text.StringBuilder(256)
-        DatabaseList = New ADODB.Recordset
-        DatabaseList.Fields.Append("name", ADODB.DataTypeEnum.adVarWChar, 128)
-        DatabaseList.Open()
-        SQLAllocHandlePtr(SQL_HANDLE_ENV, IntPtr.Zero, hEnv)
-        SQLSetEnvAttrPtr(hEnv, SQL_ATTR_ODBC_VERSION, New IntPtr(SQL_OV_ODBC3), 0)
-        SQLAllocHandlePtr(SQL_HANDLE_DBC, hEnv, hDbc)
-        If SQLDriverConnectPtr(hDbc, IntPtr.Zero, strConnect, Len(strConnect), sbName, 256, nOut, SQL_DRIVER_NOPROMPT) >= 0 Then
-            SQLAllocHandlePtr(SQL_HANDLE_STMT, hDbc, hStmt)
-            If SQLTables(hStmt, "%", 1, "", 0, "", 0, "", 0) >= 0 Then
-                While SQLFetchPtr(hStmt) = SQL_SUCCESS
-                    SQLGetDataText(hStmt, 1, 1, sbName, New IntPtr(256), nLen)
-                    DatabaseList.AddNew(New Object() {"name"}, New Object() {sbName.ToString()})
-                End While
-            End If
-            SQLFreeHandlePtr(SQL_HANDLE_STMT, hStmt)
-            SQLDisconnectPtr(hDbc)
-        End If
-        SQLFreeHandlePtr(SQL_HANDLE_DBC, hDbc)
-        SQLFreeHandlePtr(SQL_HANDLE_ENV, hEnv)
-        If DatabaseList.RecordCount > 0 Then DatabaseList.MoveFirst()
-    End Function
-
     Declare Function SQLSetEnvAttr Lib "odbc32.dll" (ByVal EnvironmentHandle As Integer, ByVal Attri As Short, ByVal ValuePtr As Short, ByVal StringLength As Short) As Short
     Declare Function SQLAllocHandle Lib "odbc32.dll" (ByVal HandleType As Short, ByVal InputHandle As Integer, ByRef OutputHandlePtr As Integer) As Short
     Declare Function SQLExecDirect Lib "odbc32.dll" (ByVal StatementHandle As Integer, ByVal StatementText As String, ByVal TextLength As Short) As Short
