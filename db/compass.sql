@@ -193,7 +193,8 @@ BEGIN
   END IF;
 END //
 -- The accounts of the Focus users report (012 FrmReports.3/.6): type 6 gives their count, type 5 the rows
--- record1..record2 (1-based, by receiver group and account number).
+-- record1..record2 (1-based, by receiver group and account number). A range bound left out (NULL, T-SQL's default for a
+-- parameter the call does not give) leaves that end open.
 CREATE PROCEDURE ADTREPORTS(IN ReportType int, IN record1 varchar(20), IN record2 varchar(20))
 BEGIN
   IF ReportType = 6 THEN
@@ -205,7 +206,7 @@ BEGIN
         ROW_NUMBER() OVER (ORDER BY s.receiver_group, s.account_number) AS rn
       FROM subscriber s INNER JOIN panel p ON p.panel_id = s.panel_id INNER JOIN panel_e2 e ON e.panel_id = s.panel_id
       WHERE s.subscriber_status = 1 AND (e.E2_New IS NOT NULL OR e.E2_New_LongBinary IS NOT NULL)) r
-    WHERE rn BETWEEN CAST(record1 AS int) AND CAST(record2 AS int) ORDER BY rn;
+    WHERE rn BETWEEN IFNULL(CAST(record1 AS int), 1) AND IFNULL(CAST(record2 AS int), rn) ORDER BY rn;
   END IF;
 END //
 DELIMITER ;

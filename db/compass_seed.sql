@@ -1,14 +1,10 @@
 -- One operator ADMIN/ADMIN (plain passwords: secattrib.uinfo = 0) with every security option granted (-1 = true),
--- this station and the corporate one, and one customer with its panel and jobs, so that the jobs have something to work on.
+-- this station, and one customer with its panel and jobs, so that the jobs have something to work on.
 INSERT INTO users (User_ID, name, password, group_id, User_type_id) VALUES (1, 'ADMIN', 'ADMIN', NULL, 1);
 INSERT INTO user_security_options (User_ID, Global_Option_Id, Value) SELECT 1, Global_Options_Id, '-1' FROM fixed2k.Global_Security_Options;
 INSERT INTO secattrib VALUES (0);
 INSERT INTO station (Station_ID, Name, e2_file, Security_Level, User_field1_caption, User_field2_caption, CSID,
   Write_CSID_on_Download, allow_unattended_modes) VALUES (1, 'STATION1', 'e20001.mdb', 0, 'User Field 1', 'User Field 2', '00000000', 0, 3);
--- The corporate row as 013 DBStation.AddNewStation inserts it.
-INSERT INTO station (Station_ID,Name,e2_file,Security_Level,User_field1_caption,User_field2_caption,CSID,CSID2,CSID3,CSID4,CSID5,
-  CSID6,CSID7,long_dist_access,long_dist_carrier,Write_CSID_on_Download,allow_unattended_modes,upsize_ts) VALUES
-  (2,'Default','e20001.mdb',0,'user_field_1','user_field_2','FFFFFFFF','28C41A19','564B046E','C452B1F7','B7F1F328',NULL,NULL,NULL,811,0,NULL,NULL);
 INSERT INTO Class (Class_ID, Class_text) VALUES (1, 'None');
 INSERT INTO Global_Feature VALUES ('1', '0'), ('2', '0'), ('3', '0'), ('4', '0'), ('5', '0'), ('7', '0'), ('8', '0'), ('9', '0');
 INSERT INTO Receiver_CS_Phones (Receiver_Group, CS_Phone) VALUES ('A01001', '5550000');
