@@ -7,6 +7,7 @@ export COMPASS_ROOT="$ROOT"
 DATA="$ROOT/.data"
 SOCK="$DATA/mysqld.sock"
 export MONO_IOMAP=all
+export FONTCONFIG_FILE="$ROOT/scripts/fonts.conf"   # the designers' Windows font families, mapped to Debian's
 export ODBCSYSINI="$DATA/odbc"
 export ODBCINI="$ODBCSYSINI/odbc.ini"
 mkdir -p "$DATA" "$ODBCSYSINI"
