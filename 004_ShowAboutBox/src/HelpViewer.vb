@@ -4,8 +4,8 @@ Option Explicit On
 Partial Public Module HelpViewer
 
 	''' <summary>
-	''' Created by HelpViewer_Initialize and released by HelpViewer_ShutDown. ShowHelp uses
-	''' m_objHtmlHelp without checking it, so Initialize must run first.
+	''' Created by HelpViewer_Initialize and released by HelpViewer_ShutDown. The module is shared by
+	''' the forms of several parts, so ShowHelp creates it again when another form's ShutDown released it.
 	''' </summary>
 	Private m_objHtmlHelp As CompassHelpViewer.clsHtmlHelp
 	Private objCompassUtil As CompassUtil.Common
@@ -71,6 +71,7 @@ ErrHelpViewer_ShutDown:
 		Dim nWindowID As Integer
 
 		nWindowID = nId
+		If m_objHtmlHelp Is Nothing Then HelpViewer_Initialize()
 
 		Select Case hlpType
 			Case tagHELPTYPE.HELP_INDEX
