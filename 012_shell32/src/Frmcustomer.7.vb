@@ -214,28 +214,14 @@ Partial Friend Class Frmcustomer
                 Case 1 'frm of viewer mode
                     Dim active As Boolean = Not (gProcess(3).hProcess = 0)
                     Dim existing As String = "View"
-                    ' If the viewer is already running, it is maximized and brought forward
-                    ' instead of starting a second copy. It counts as running when gProcess(3)
-                    ' holds a nonzero handle or a "View" process is found. If no window turns up,
-                    ' the code falls through and launches anyway.
+                    ' If the viewer is already running, it is brought forward instead of starting a
+                    ' second copy: the one this shell started (gProcess(3)), or else a "View" process.
+                    ' When none runs, the code falls through and launches it.
                     If active Or (GetExistingProcess(existing) > 0) Then
-                        Dim CLASS_ As String = Nothing
-                        Dim windowName As String = "Viewer - [Customers]"
-                        ' First look for the viewer by its full window title, with any window
-                        ' class.
-                        lngFrmViewer = FindWindow(CLASS_, windowName)
-                        If (lngFrmViewer <= 0) Then
-                            windowName = Nothing
-                            CLASS_ = "Viewer"
-                            ' Fallback search. FindWindow takes its arguments as (class, title),
-                            ' so here the class is Nothing and the window title must be exactly
-                            ' "Viewer", whatever the variable names say.
-                            lngFrmViewer = FindWindow(windowName, CLASS_)
-                        End If
+                        Dim objViewer As Process = TryCast(HandleObject(gProcess(3).hProcess), Process)
+                        lngFrmViewer = If(objViewer Is Nothing OrElse objViewer.HasExited, GetExistingProcess(existing), objViewer.Id)
                         If lngFrmViewer > 0 Then
-                            ' 3 is SW_MAXIMIZE.
-                            ShowWindow(lngFrmViewer, 3)
-                            SetForegroundWindow(lngFrmViewer)
+                            AppActivate(lngFrmViewer)
                             Exit Sub
                         End If
                     End If
