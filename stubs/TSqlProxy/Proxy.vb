@@ -17,15 +17,14 @@ Module Proxy
         listener.Start()
         Console.WriteLine("listening on 127.0.0.1:1433")
         Do
-            Dim client As TcpClient = listener.AcceptTcpClient()
-            Dim th As New Thread(Sub() Serve(client)) With {.IsBackground = True}
-            th.Start()
+            Dim th As New Thread(AddressOf Serve) With {.IsBackground = True}
+            th.Start(listener.AcceptTcpClient())
         Loop
     End Sub
 
     ' One client connection: its packets to MariaDB on this thread, MariaDB's answers back on another.
-    Private Sub Serve(ByVal client As TcpClient)
-        Dim server As New TcpClient()
+    Private Sub Serve(ByVal accepted As Object)
+        Dim client As TcpClient = CType(accepted, TcpClient), server As New TcpClient()
         Try
             server.Connect(IPAddress.Loopback, 3306)
             client.NoDelay = True : server.NoDelay = True
