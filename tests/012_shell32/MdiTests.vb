@@ -88,4 +88,14 @@ Public Class MdiTests
         Assert.Empty(msgs)
         Assert.Contains(String.Join(vbTab, "Panel One", 10, 1, Sql("SELECT COUNT(*) FROM panel WHERE panel_type_rev_id = 10"), ""), IO.File.ReadAllText(file))
     End Sub
+
+    ' Help > About, closed, then Help > Contents: the help the About box shares with the window still answers.
+    <Fact> Public Sub HelpContents_AnswersAfterTheAboutBox()
+        Dim steps As New Dictionary(Of String, Action(Of Object)) From {{"frmAbout", Sub(a) a.Close()}}
+        Dim msgs = RunMdi(Sub(m)
+                              Click(m, "mnuHelpAbout")
+                              Click(m, "mnuContents")
+                          End Sub, steps)
+        Assert.Empty(msgs)
+    End Sub
 End Class
