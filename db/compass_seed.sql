@@ -48,3 +48,28 @@ INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, c
   (1, 1, 'UPLOAD', 'Upload', 1, NULL, 0, NULL, 0, NULL),
   (2, 1, 'UPLOAD', 'Upload', 1, NULL, 0, 'Upload complete', 1, NOW() - INTERVAL 22 HOUR);
 INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) VALUES (1, NOW() - INTERVAL 2 HOUR, 1);
+-- Mass-download window (FrmMDL, frmUBCommands, frmGDelog): account 21 with a last communication in the Assign tab's
+-- default search range (two days back to one ahead); a command and an activity-log entry of JOB1's batch 4 (Status >
+-- More Info > Activity Log); a deleted job JOB21 holding its panel-type account (*21000, status 3) with the panel's
+-- change history and a finished batch with its command and error (Tools > Restore/Purge Mass Download Jobs > Purge).
+INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload, last_upload, last_download) VALUES
+  (21, 10, 'e20001.mdb', '5553456', 0, NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 10 DAY), (22, 10, 'E20001.mdb', NULL, 0, NULL, NULL);
+INSERT INTO panel_e2 (panel_id) VALUES (21), (22);
+INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
+  first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable) VALUES
+  (21, 21, 'A01001', '3456', 1, '', 'Green', 'Paul', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0),
+  (22, 22, '*21000', '0001', 3, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 21, 0);
+INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, command_text, [partition], results_success) VALUES
+  (4, 1, 'DOWNLOAD', 'Download', 1, 0);
+INSERT INTO Unattended_Errors (Batch_ID, Account_ID, Error_text, Date_Time) VALUES (4, 1, 'Dialing 5551234', NOW() - INTERVAL 1 HOUR);
+INSERT INTO Groupname (group_id, Groupname, status) VALUES (21, 'JOB21', 0);
+INSERT INTO Unattended_Groups (Unattended_GroupID, Group_ID, state, PC_Initiated, Submit_DateTime, Start_DateTime, End_DateTime,
+  Retry_Count, User_ID) VALUES (21, 21, 3, 0, NOW() - INTERVAL 30 DAY, NOW() - INTERVAL 30 DAY, NOW() - INTERVAL 25 DAY, 0, 1);
+INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number,
+  Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES
+  (21, 22, 1, 1, 0, '-', NOW() - INTERVAL 30 DAY, NOW() - INTERVAL 30 DAY, NOW() - INTERVAL 25 DAY, 0, 3, 0, 21, 21);
+INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, command_text, [partition], results_success) VALUES
+  (21, 1, 'DOWNLOAD', 'Download', 1, 1);
+INSERT INTO Unattended_Errors (Batch_ID, Account_ID, Error_text, Date_Time) VALUES (21, 22, 'Download complete', NOW() - INTERVAL 29 DAY);
+INSERT INTO panel_changes_header (change_header_id, panel_id, user_id, date_time) VALUES (21, 22, 1, NOW() - INTERVAL 30 DAY);
+INSERT INTO panel_changes_detail (change_header_id, global_feature_id, feature_index, old_value, new_value) VALUES (21, 1, 1, '0', '1');

@@ -320,7 +320,7 @@ Partial Friend Class FrmMDL
                                 ' This replaces gsql1 outright, so the receiver group and
                                 ' search text filters added earlier are dropped. Only the
                                 ' panel revision filter is added again below.
-                                gsql1 = "select * from (SELECT Subscriber.account_number ,Subscriber.last_name ,Subscriber.first_name ,Subscriber.zip ,Subscriber.Business ,Subscriber.user_field1 ,Subscriber.user_field2 ,"
+                                gsql1 = "  * from (select Subscriber.account_number ,Subscriber.last_name ,Subscriber.first_name ,Subscriber.zip ,Subscriber.Business ,Subscriber.user_field1 ,Subscriber.user_field2 ,"
                                 gsql1 = gsql1 & "Subscriber.Account_id,Subscriber.panel_ID ,Panel.panel_type_rev_id ,Subscriber.receiver_group, "
                                 gsql1 = gsql1 & "groupname.status,groupname.groupname , Panel.Last_Upload,Panel.Last_Download,panel.panel_phone,Panel.Last_Upload as Date_Time,subscriber.date_entered,subscriber.date_modify,date_order ="
                                 ' date_order is the later of Last_Upload and Last_Download,

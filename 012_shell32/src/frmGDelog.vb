@@ -109,9 +109,9 @@ ProcError:
     End Sub
 
     ''' <summary>
-    ''' Removes a job and everything hanging off it, children before parents. Only panels whose
-    ''' subscribers have status 3 or 4 are deleted. Subscribers with status 0 or 1 are kept and
-    ''' only detached from the group.
+    ''' Removes a job and everything hanging off it. Only panels whose subscribers have status 3 or 4
+    ''' are deleted, before those subscribers, through which they are found. Subscribers with status
+    ''' 0 or 1 are kept and only detached from the group.
     ''' </summary>
     Public Sub Delete_Group(ByVal groupname As String, ByVal groupID As Integer)
 
@@ -251,15 +251,15 @@ ProcError:
         sSQL = "DELETE FROM Unattended_groups WHERE group_id = " & groupID
         lError = objDnetDBSubsriber.GeneralUpdateQry(sSQL)
 
+        sSQL = "DELETE FROM Panel WHERE Panel.Panel_id in ( " & tsGetPanelList & " )"
+        lError = objDnetDBSubsriber.GeneralUpdateQry(sSQL)
+
         'delete from subscriber
         sSQL = "delete from subscriber where group_id = " & groupID & " and subscriber_status in (3,4)"
         lError = objDnetDBSubsriber.GeneralUpdateQry(sSQL)
 
         ' Statuses 0 and 1 keep their subscriber rows; only the group link is cleared.
         sSQL = "update subscriber set group_id = null where group_id = " & groupID & " and subscriber_status in (1,0)"
-        lError = objDnetDBSubsriber.GeneralUpdateQry(sSQL)
-
-        sSQL = "DELETE FROM Panel WHERE Panel.Panel_id in ( " & tsGetPanelList & " )"
         lError = objDnetDBSubsriber.GeneralUpdateQry(sSQL)
 
         'delete from groupname

@@ -27,7 +27,7 @@ Module Rules
             DropSetOptions(s)
             If Not s.Exists(Function(t) t.Significant) Then texts.Add("DO 0") : Continue For
             For Each rule As Action(Of List(Of Tok)) In New Action(Of List(Of Tok))() {AddressOf ThreePartNames, AddressOf DropHints,
-                    AddressOf QuoteReserved, AddressOf Functions, AddressOf Aliases, AddressOf DeleteFrom, AddressOf UpdateFrom,
+                    AddressOf QuoteReserved, AddressOf Functions, AddressOf Aliases, AddressOf StarItem, AddressOf DeleteFrom, AddressOf UpdateFrom,
                     AddressOf UnionOrder, AddressOf InsertColumns, AddressOf CallDefaults}
                 rule(s)
                 s = Tokenize(Join(s))
@@ -161,6 +161,70 @@ Module Rules
             Next
         Next
     End Sub
+
+    ' 12. In a select list, a bare * after other items stands for every column of the FROM clause's tables, as
+    ' t.* does for each of them in MariaDB (which takes a bare * only as the first item).
+    Private Sub StarItem(ByVal s As List(Of Tok))
+        For i As Integer = s.Count - 1 To 0 Step -1
+            If Not s(i).Is_("SELECT") Then Continue For
+            Dim d As Integer = s(i).Depth, e As Integer = ListEndOf(s, i + 1, d)
+            If Not At(s, e, Function(t) t.Is_("FROM")) Then Continue For
+            Dim stars As New List(Of Integer)
+            For k As Integer = i + 1 To e - 1
+                If s(k).Depth = d AndAlso s(k).Text = "*" AndAlso At(s, Sig(s, k, -1), Function(t) t.Kind = TokKind.Comma) AndAlso
+                        (Sig(s, k) = e OrElse At(s, Sig(s, k), Function(t) t.Kind = TokKind.Comma)) Then stars.Add(k)
+            Next
+            If stars.Count = 0 Then Continue For
+            Dim src As List(Of Tok) = Tokenize(Join(s.GetRange(e + 1, ListEndOf(s, e + 1, d) - e - 1)))
+            Dim all As String = String.Join(", ", FromTables(src).Select(Function(t) t & ".*"))
+            If all = "" Then Continue For
+            For Each k As Integer In Enumerable.Reverse(stars)
+                s(k) = New Tok(TokKind.Other, all)
+            Next
+        Next
+    End Sub
+
+    ' The index of the word or ";" that ends, at depth d, the clause that starts at i.
+    Private Function ListEndOf(ByVal s As List(Of Tok), ByVal i As Integer, ByVal d As Integer) As Integer
+        While i < s.Count AndAlso s(i).Depth >= d AndAlso Not (s(i).Depth = d AndAlso (s(i).Kind = TokKind.Semi OrElse s(i).Is_(ListEnd)))
+            i += 1
+        End While
+        Return i
+    End Function
+
+    ' The name (or alias) of each table and derived table in a FROM clause, through joins in parentheses.
+    Private Function FromTables(ByVal src As List(Of Tok)) As List(Of String)
+        Dim names As New List(Of String), lists As New HashSet(Of Integer) From {0}, want As Boolean = True, i As Integer = Sig(src, -1)
+        While i < src.Count
+            Dim t As Tok = src(i)
+            If t.Kind = TokKind.Open AndAlso At(src, Sig(src, i), Function(x) x.Is_("SELECT")) Then
+                i = CloseOf(src, i)
+                If want Then
+                    Dim a As Integer = Sig(src, i)
+                    If At(src, a, Function(x) x.Is_("AS")) Then a = Sig(src, a)
+                    If At(src, a, Function(x) x.IsName AndAlso Not x.Is_(JoinWords)) Then names.Add(src(a).Text) : i = a
+                    want = False
+                End If
+            ElseIf t.Kind = TokKind.Open Then
+                If want Then lists.Add(t.Depth + 1)
+            ElseIf t.Kind = TokKind.Close Then
+                lists.Remove(t.Depth + 1)
+            ElseIf want AndAlso t.IsName Then
+                Dim e As Integer = NameEnd(src, i), a As Integer = Sig(src, e)
+                If At(src, a, Function(x) x.Is_("AS")) Then a = Sig(src, a)
+                If At(src, a, Function(x) x.IsName AndAlso Not x.Is_(JoinWords)) Then
+                    names.Add(src(a).Text) : e = a
+                Else
+                    names.Add(Join(src.GetRange(i, e - i + 1)))
+                End If
+                i = e : want = False
+            ElseIf t.Is_("JOIN") OrElse (t.Kind = TokKind.Comma AndAlso lists.Contains(t.Depth)) Then
+                want = True
+            End If
+            i = Sig(src, i)
+        End While
+        Return names
+    End Function
 
     ' 4. DELETE [FROM] t FROM src ... deletes the rows of t that src joins: DELETE t FROM src ...
     Private Sub DeleteFrom(ByVal s As List(Of Tok))
