@@ -67,6 +67,62 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
+    ' Assign tab: the account chosen in the customer list joins the job (Assign >>); chosen in the job's list, it leaves
+    ' the job (<< Remove).
+    <Fact> Public Sub AssignAndRemove_SetTheAccountsJob()
+        Dim assigned As Object = Nothing
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              ChooseRow(x.tg_panel_1, "A01001-5678")
+                              MdiTests.Click(x, "_Cmdassign_0")
+                              assigned = Sql("SELECT group_id FROM Subscriber WHERE Account_id = 2")
+                              ChooseRow(x.tg_panel_0, "A01001-5678")
+                              MdiTests.Click(x, "_Cmdassign_1")
+                          End Sub
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+            Assert.Equal(1, CInt(assigned))
+            Assert.IsType(Of DBNull)(Sql("SELECT group_id FROM Subscriber WHERE Account_id = 2"))
+        Finally
+            ' the job's panel-type account that the assignment added
+            Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id = 2; DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
+        End Try
+    End Sub
+
+    ' Tools > Restore/Purge Mass Download Jobs > Purge, a deleted job checked: the job, its panel-type account with the
+    ' panel and the panel's change history, and its batch with the batch's commands are deleted.
+    <Fact> Public Sub Purge_DeletesTheJobAndItsData()
+        Sql("INSERT INTO Groupname (group_id, Groupname, status) VALUES (31, 'JOB31', 0); INSERT INTO panel (panel_id, panel_type_rev_id, e2_file) VALUES (31, 10, 'E20001.mdb'); " &
+            "INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, group_id, msg_enable) VALUES (31, 31, '*31000', '0001', 3, 31, 0); " &
+            "INSERT INTO panel_changes_header (change_header_id, panel_id, user_id) VALUES (31, 31, 1); INSERT INTO panel_changes_detail (change_header_id, global_feature_id, feature_index) VALUES (31, 1, 1); " &
+            "INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, group_id) VALUES (31, 31, 1, 31); INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence) VALUES (31, 1)")
+        Const Remaining As String = "SELECT (SELECT COUNT(*) FROM Groupname WHERE group_id = 31) + (SELECT COUNT(*) FROM subscriber WHERE account_id = 31) + " &
+            "(SELECT COUNT(*) FROM panel WHERE panel_id = 31) + (SELECT COUNT(*) FROM panel_changes_detail WHERE change_header_id = 31) + " &
+            "(SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 31) + (SELECT COUNT(*) FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 31)"
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmGDel") = Sub(d)
+                               d.lstJobs.SelectedIndex = d.lstJobs.Items.IndexOf("JOB31")
+                               d.lstJobs.SetItemChecked(d.lstJobs.SelectedIndex, True)
+                               d.cmdPurge.PerformClick()
+                           End Sub
+        steps("frmGDelog") = Sub(d) d.btnOK.PerformClick()
+        Try
+            MdiTests.RunMdi(Sub(m) MdiTests.Click(m, "mnuMass"), steps)
+            Assert.Equal(0, CInt(Sql(Remaining)))
+        Finally
+            Sql("DELETE FROM Groupname WHERE group_id = 31; DELETE FROM subscriber WHERE account_id = 31; DELETE FROM panel WHERE panel_id = 31; DELETE FROM panel_changes_header WHERE change_header_id = 31; " &
+                "DELETE FROM panel_changes_detail WHERE change_header_id = 31; DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 31; DELETE FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 31")
+        End Try
+    End Sub
+
+    ' The row of a mass-download grid whose receiver-account is `account`, chosen as a click chooses it.
+    Private Shared Sub ChooseRow(ByVal grid As DataGridView, ByVal account As String)
+        Dim r = grid.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells(0).Value).Trim() = account)
+        grid.ClearSelection()
+        grid.CurrentCell = r.Cells(0)
+        r.Selected = True
+    End Sub
+
     ' MassDownload Jobs toolbar, job JOB1 chosen in the job list.
     Private Shared Function SelectJob(ByVal m As Object) As Object
         MdiTests.Click(m, "ToolBarScheduledJobs")
