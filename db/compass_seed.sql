@@ -48,3 +48,25 @@ INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, c
   (1, 1, 'UPLOAD', 'Upload', 1, NULL, 0, NULL, 0, NULL),
   (2, 1, 'UPLOAD', 'Upload', 1, NULL, 0, 'Upload complete', 1, NOW() - INTERVAL 22 HOUR);
 INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) VALUES (1, NOW() - INTERVAL 2 HOUR, 1);
+-- The viewer (016), in its default date range: a pending job of an account on each revision of Panel-Three (All revs),
+-- a pending TCP/IP job (phone '-', PC initiated), a failed job with its command (partition 2) and activity entries,
+-- and more unsolicited uploads than one page of the viewer's grid holds (1024 rows).
+INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload) VALUES (16, 160, 'e20001.mdb', '5551600', 0),
+  (17, 161, 'e20001.mdb', '5551700', 0);
+INSERT INTO panel_e2 (panel_id) VALUES (16), (17);
+INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
+  first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
+  VALUES (16, 16, 'A01001', '1600', 1, '', 'Green', 'Paul', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0),
+  (17, 17, 'A01001', '1700', 1, '', 'White', 'Rose', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0);
+INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number,
+  Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, Last_Attempt_DateTime, state, mode) VALUES
+  (160, 16, 1, 1, 0, '5551600', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, NULL, 0, 0),
+  (161, 17, 1, 1, 0, '5551700', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, NULL, 0, 0),
+  (162, 3, 1, 1, 1, '-', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, NULL, 0, 0),
+  (163, 2, 1, 1, 0, '5555678', NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 2 HOUR, 4, NOW() - INTERVAL 3 HOUR, 4, 0);
+INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, command_text, [partition], string_parameter,
+  results_status, results_text_message, results_success, results_DateTime) VALUES
+  (163, 1, 'DOWNLOAD', 'Download', 2, NULL, 0, 'No answer', 0, NOW() - INTERVAL 3 HOUR);
+INSERT INTO Unattended_Errors (Batch_ID, Account_ID, Error_text, Date_Time) VALUES (1, 1, 'Dialing 5551234', NOW() - INTERVAL 30 MINUTE),
+  (163, 2, 'No answer from 5555678', NOW() - INTERVAL 3 HOUR);
+INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) SELECT 3, NOW() - INTERVAL seq MINUTE, 0 FROM seq_1_to_1030;

@@ -33,6 +33,7 @@ Partial Public Class FrmCustomer
                 gSubscriberPanel(i).account_number = CStr(m_dsAllSubscribers.Tables(0).Rows(i).Item("account_number"))
             End If
             'END story TAAS-29256, increase size of account number field
+            If Not IsDBNull(m_dsAllSubscribers.Tables(0).Rows(i).Item("last_name")) Then gSubscriberPanel(i).last_name = CStr(m_dsAllSubscribers.Tables(0).Rows(i).Item("last_name"))
             If Not IsDBNull(m_dsAllSubscribers.Tables(0).Rows(i).Item("first_name")) Then gSubscriberPanel(i).First_name = CStr(m_dsAllSubscribers.Tables(0).Rows(i).Item("first_name"))
             If Not IsDBNull(m_dsAllSubscribers.Tables(0).Rows(i).Item("zip")) Then gSubscriberPanel(i).Zip = CStr(m_dsAllSubscribers.Tables(0).Rows(i).Item("zip"))
             If Not IsDBNull(m_dsAllSubscribers.Tables(0).Rows(i).Item("Business")) Then gSubscriberPanel(i).Business = CStr(m_dsAllSubscribers.Tables(0).Rows(i).Item("Business"))

@@ -54,7 +54,8 @@ Partial Public Class FrmCustomer
 
                 lst_comm_msg = LastCommunication_Date()
 
-                If tg_customer.SelectedRows.Count > 0 Then
+                ' Mono counts a row among SelectedRows only after its RowStateChanged, which calls this.
+                If tg_customer.SelectedRows.Count > 0 OrElse tg_customer.CurrentRow.Selected Then
                     If tg_customer.CurrentRow Is Nothing Then
                         txtRecordPos.Text = I18N(260, "Record ") & " 1 " & I18N(261, " of ") & tg_customer.RowCount     'Record x of y recs
                     Else

@@ -523,13 +523,14 @@ ShowError_Err:
         'connect to the data source
         '
         '0100: connect to datasource through System.Data.Odbc, whose connection stands for the
-        '      environment and connection handles; the string it connected with is the one returned
+        '      environment and connection handles; the string it connected with, completed with its
+        '      database as the driver completes it, is the one returned
         '
         rc = SQL_ERROR
         gOdbcConn = New System.Data.Odbc.OdbcConnection(connString)
         gOdbcConn.Open()
-        connString2 = connString
-        x = Len(connString)
+        connString2 = connString & ";DATABASE=" & gOdbcConn.Database
+        x = Len(connString2)
         rc = SQL_SUCCESS
         If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
             MsgBox(I18N(20, "Unable to Connect to ODBC data source ") & UCase(strDSN) & vbCr & I18N(21, "SQLConnect returned ") & rc, MsgBoxStyle.OkOnly)
