@@ -5,7 +5,7 @@ Public Class ViewerTests
     Private Shared ReadOnly View As Assembly = Assembly.Load("View")
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    Private Shared Function RunViewer(ByVal stepAction As Action(Of Form), Optional ByVal filePath As String = Nothing) As List(Of String)
+    Private Shared Function RunViewer(ByVal stepAction As Action(Of Form), Optional ByVal filePath As String = Nothing, Optional ByVal steps As Dictionary(Of String, Action(Of Object)) = Nothing) As List(Of String)
         Sql("DELETE FROM users WHERE name = 'VIEWTEST'")
         Sql("INSERT INTO users (name, password, User_type_id) VALUES ('VIEWTEST', 'PW', 1)")
         Sql("UPDATE users SET user_id = 0 WHERE name = 'VIEWTEST'")
@@ -23,15 +23,59 @@ Public Class ViewerTests
                         CType(cust.GetType().GetField("_cmdExit", Flags).GetValue(cust), Button).PerformClick()
                         If Not mdi.IsDisposed Then mdi.Close()
                     End Try
-                End Sub, False, filePath)
+                End Sub, False, filePath, steps)
         Finally
             Sql("DELETE FROM users WHERE name = 'VIEWTEST'")
         End Try
     End Function
 
     Private Shared Sub Search(ByVal cust As Form, ByVal jobType As Integer)
-        CType(cust.GetType().GetField("_cmbBatchStatus", Flags).GetValue(cust), ComboBox).SelectedIndex = jobType
-        CType(cust.GetType().GetField("__cmdrefresh_0", Flags).GetValue(cust), Button).PerformClick()
+        CType(Ctl(cust, "cmbBatchStatus"), ComboBox).SelectedIndex = jobType
+        CType(Ctl(cust, "_cmdrefresh_0"), Button).PerformClick()
+    End Sub
+
+    Private Shared Function Ctl(ByVal cust As Form, ByVal name As String) As Control
+        Return CType(cust.GetType().GetField("_" & name, Flags).GetValue(cust), Control)
+    End Function
+
+    ' The receiver and account number of each row of the job grid.
+    Private Shared Function Rows(ByVal cust As Form) As List(Of String)
+        Return CType(Ctl(cust, "tg_customer"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Rcvr - Acct #").Value)).ToList()
+    End Function
+
+    ' The scheduled jobs of a panel type with All revs: the seeded jobs of both revisions of Panel-Three, and no other.
+    <Fact>
+    Public Sub SearchByPanelTypeWithAllRevisionsListsTheJobsOfEachRevision()
+        Dim found As List(Of String) = Nothing
+        RunViewer(Sub(cust)
+                      CType(Ctl(cust, "ctlSingleList1"), PanelsListBox.ctlSingleList).panel_type_rev_id = 161
+                      CType(Ctl(cust, "chkAllRevisions"), CheckBox).Checked = True
+                      Search(cust, 1)
+                      found = Rows(cust)
+                  End Sub)
+        Assert.Equal({"A01001-1600", "A01001-1700"}, found.OrderBy(Function(r) r))
+    End Sub
+
+    ' Delete > Delete Current Unattended Job marks the selected job deleted (state 10) by the signed-on user.
+    <Fact>
+    Public Sub DeleteMarksTheSelectedJobDeleted()
+        Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode) VALUES (917, 2, 1, 1, 0, '5555678', NOW(), NOW(), NOW() + INTERVAL 1 DAY, 0, 0, 0)")
+        Try
+            Dim messages = RunViewer(Sub(cust)
+                                         Search(cust, 1)
+                                         Dim grid = CType(Ctl(cust, "tg_customer"), DataGridView)
+                                         grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Unattended_Batch_ID").Value) = 917).Cells("Rcvr - Acct #")
+                                         ' SECURITY's option cache starts at user 0, the test's user, so its options are never read
+                                         ' and Delete stays off: the button is enabled as the delete option enables it.
+                                         Ctl(cust, "btndelete").Enabled = True
+                                         CType(Ctl(cust, "btndelete"), Button).PerformClick()
+                                     End Sub, steps:=New Dictionary(Of String, Action(Of Object)) From {{"frmdelog", Sub(d) d.btnOk.PerformClick()}})
+            Assert.Contains(messages, Function(m) m.Contains("delete the unattended log for the selected unattended job"))
+            Assert.Equal(10, CInt(Sql("SELECT state FROM Unattended_Batches WHERE Unattended_Batch_ID = 917")))
+            Assert.Equal(0, CInt(Sql("SELECT user_id FROM Unattended_Batches WHERE Unattended_Batch_ID = 917")))
+        Finally
+            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 917")
+        End Try
     End Sub
 
     ' Searching the scheduled jobs first marks pending jobs whose end time has passed as expired (state 8).
@@ -64,6 +108,7 @@ Public Class ViewerTests
                                      End Sub, file)
             Dim text = IO.File.ReadAllText(file)
             Assert.Contains("Unattended Job Details", text)
+            Assert.Contains("Database Name: " & vbTab & "dbo", text)
             Assert.Contains("5678", text)
             Assert.Contains("Jones", text)
             Assert.Contains(messages, Function(m) m.Contains("Successfully Exported"))
