@@ -849,8 +849,7 @@ L1:
             If Not rs Is Nothing Then
                 If Not rs.EOF Then
                     GetPanelFeatures = rs
-                End If
-                If rs.State = 1 Then
+                ElseIf rs.State = 1 Then
                     rs.Close()
                 End If
                 rs = Nothing
@@ -890,8 +889,7 @@ L1:
             If Not rs Is Nothing Then
                 If Not rs.EOF Then
                     GetPanelFeaturesByGFID = rs
-                End If
-                If rs.State = 1 Then
+                ElseIf rs.State = 1 Then
                     rs.Close()
                 End If
                 rs = Nothing

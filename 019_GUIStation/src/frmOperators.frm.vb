@@ -109,7 +109,10 @@ ErrorHandler:
                     ' On success the list falls back to the first entry and the selection
                     ' handler reloads it.
                     mDisplayOperator = Nothing
+                    ' Mono raises the selection change inside RemoveAt, before the entry is gone.
+                    RemoveHandler lstoperators.SelectedIndexChanged, AddressOf lstoperators_SelectedIndexChanged
                     lstoperators.Items.RemoveAt(lstoperators.SelectedIndex)
+                    AddHandler lstoperators.SelectedIndexChanged, AddressOf lstoperators_SelectedIndexChanged
                     lstoperators.SelectedIndex = 0
                 End If
                 ' Runs for every result except 614, so the display is refreshed even when
