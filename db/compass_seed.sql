@@ -48,3 +48,32 @@ INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, c
   (1, 1, 'UPLOAD', 'Upload', 1, NULL, 0, NULL, 0, NULL),
   (2, 1, 'UPLOAD', 'Upload', 1, NULL, 0, 'Upload complete', 1, NOW() - INTERVAL 22 HOUR);
 INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) VALUES (1, NOW() - INTERVAL 2 HOUR, 1);
+-- Jobs of the customers, tools and templates screens: a deleted customer (Tools > Restore/Purge Customer) with its
+-- panel's history, event log and unattended log, and history and event logs of customer 1 (Tools > Purge History,
+-- Purge Event Logs for one account), old and new.
+INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload) VALUES (4, 10, 'e20001.mdb', '5553456', 0);
+INSERT INTO panel_e2 (panel_id) VALUES (4);
+INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
+  first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable)
+  VALUES (4, 4, 'A01001', '3456', 0, '', 'Green', 'Paul', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0);
+INSERT INTO panel_changes_header (change_header_id, panel_id, user_id, date_time, [date]) VALUES
+  (1, 4, 1, NOW() - INTERVAL 2 DAY, NOW() - INTERVAL 2 DAY), (2, 1, 1, NOW() - INTERVAL 2 YEAR, NOW() - INTERVAL 2 YEAR),
+  (3, 1, 1, NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 1 DAY);
+INSERT INTO panel_changes_detail (change_header_id, global_feature_id, feature_index, old_value, new_value) VALUES
+  (1, 1, 1, 'a', 'b'), (2, 1, 1, 'a', 'b'), (3, 1, 1, 'b', 'c');
+INSERT INTO Log_Header (Log_Header_id, panel_id, Last_Modified_Date) VALUES (1, 4, NOW() - INTERVAL 2 DAY),
+  (2, 1, NOW() - INTERVAL 2 YEAR), (3, 1, NOW() - INTERVAL 1 DAY);
+INSERT INTO Log_Event_Detail (Log_Header_id, Date_Time, Data) VALUES (1, NOW() - INTERVAL 2 DAY, 'event'),
+  (2, NOW() - INTERVAL 2 YEAR, 'event'), (3, NOW() - INTERVAL 1 DAY, 'event');
+INSERT INTO Log_Alarm_detail (Log_Header_id, Date_Time, Data) VALUES (1, NOW() - INTERVAL 2 DAY, 'alarm'),
+  (2, NOW() - INTERVAL 2 YEAR, 'alarm'), (3, NOW() - INTERVAL 1 DAY, 'alarm');
+INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) VALUES (4, NOW() - INTERVAL 2 DAY, 0);
+-- Activity log rows of this machine's port COM_1 (Reports > Activity Log Details), in the report's default date range.
+INSERT INTO Unattended_Errors (Batch_ID, Account_ID, Error_text, Date_Time, routine, severity, MediaID, HostName) VALUES
+  (1, 1, 'Dialing 5551234', NOW() - INTERVAL 3 HOUR, 'Dial', 0, '1', 'STATION1'),
+  (1, 1, 'Connected', NOW() - INTERVAL 3 HOUR + INTERVAL 20 SECOND, 'Dial', 0, '1', 'STATION1'),
+  (1, 1, 'Upload complete', NOW() - INTERVAL 3 HOUR + INTERVAL 90 SECOND, 'Upload', 0, '1', 'STATION1');
+-- A job of account 2 not completed at its first attempt (Reports > Unattended Job Reports), retried two hours ago.
+INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number,
+  Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, Last_Attempt_DateTime, state, mode) VALUES
+  (5, 2, 1, 1, 0, '5555678', NOW() - INTERVAL 4 HOUR, NOW() - INTERVAL 4 HOUR, NOW() + INTERVAL 5 DAY, 2, NOW() - INTERVAL 2 HOUR, 9, 0);

@@ -55,3 +55,7 @@ INSERT INTO UI_Features VALUES (60030, 20, 1);
 -- Option ids as 005 ImportExportOperator maps them to slots: 1-11, then 13 on (12 is not used).
 INSERT INTO Global_Security_Options (Global_Options_Id, Description, [Default])
   SELECT seq, CONCAT('Security option ', seq), 0 FROM seq_1_to_29 WHERE seq <> 12;
+-- A Focus panel type (UI feature 50014), which Reports > Users > Focus panels lists before it generates.
+INSERT INTO panel_names VALUES (50, 'Focus Panel', 1, 50, 'Focus.exe', 512, NULL, 256);
+INSERT INTO Panel_type_revision VALUES (50, 50, NULL, 1, 0, 'Focus Panel Rev 1', 1, NULL, NULL, 0);
+INSERT INTO UI_Features VALUES (50014, 50, 1);

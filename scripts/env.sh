@@ -45,14 +45,16 @@ done
   if [ "${COMPASS_DB_RESET:-0}" = 1 ] || [ ! -f "$DATA/db.loaded" ] || ! $COMPASS_SQL -e "USE dbo" 2>/dev/null; then
     rm -f "$DATA/db.loaded"
     $COMPASS_SQL -e "DROP DATABASE IF EXISTS compass; DROP DATABASE IF EXISTS fixed2k; DROP DATABASE IF EXISTS e20001;
-      DROP DATABASE IF EXISTS dbo; DROP DATABASE IF EXISTS master; DROP VIEW IF EXISTS sys.objects;
+      DROP DATABASE IF EXISTS dbo; DROP DATABASE IF EXISTS download2; DROP DATABASE IF EXISTS master; DROP VIEW IF EXISTS sys.objects;
       DROP USER IF EXISTS ''@'localhost'; DROP USER IF EXISTS ''@'$(hostname)';
       CREATE USER IF NOT EXISTS 'sa'@'127.0.0.1' IDENTIFIED BY ''; CREATE USER IF NOT EXISTS 'sa'@'localhost' IDENTIFIED BY '';
       GRANT ALL ON *.* TO 'sa'@'127.0.0.1' WITH GRANT OPTION; GRANT ALL ON *.* TO 'sa'@'localhost' WITH GRANT OPTION;
-      CREATE DATABASE fixed2k; CREATE DATABASE e20001; CREATE DATABASE dbo; CREATE DATABASE master"
+      CREATE DATABASE fixed2k; CREATE DATABASE e20001; CREATE DATABASE dbo; CREATE DATABASE download2; CREATE DATABASE master"
     ok=1
-    for f in fixed2k compass e20001 master compass_views fixed2k_seed compass_seed; do
+    # download2: a second download database, the same schema and seed (Customers > Switch Database, in BRARANIX).
+    for f in fixed2k compass e20001 master compass_views fixed2k_seed compass_seed download2:compass download2:compass_views download2:compass_seed; do
       db=${f%%_*}; [ $db = compass ] && db=dbo
+      case $f in *:*) db=${f%%:*}; f=${f#*:};; esac
       case $f in *_*) cat "$ROOT/db/$f.sql";; *) cat "$ROOT/db/routines.sql" "$ROOT/db/$f.sql";; esac |
         $COMPASS_SQL $db || { ok=0; echo "env.sh: db/$f.sql failed" >&2; }
     done
@@ -142,15 +144,16 @@ regkey 'SOFTWARE\Microsoft\Shared Tools\MSINFO' PATH "$INST/exe/msinfo32.exe"
 regkey 'HARDWARE\DESCRIPTION\System\CentralProcessor\0' Identifier "Intel64 Family 6 Model 85 Stepping 7"
 regkey 'SYSTEM\CurrentControlSet\Control\Session Manager\Environment' PROCESSOR_ARCHITECTURE AMD64
 
-# odbc.txt (the encrypted ODBC connection string that 008 ODBCUtil reads from <Path>Compass20\Database), written
-# through the built ODBCUtil/EncryptDecrypt when it is missing; needs the build and Mono's csharp.
+# odbc.txt (the encrypted ODBC connection string that 008 ODBCUtil reads from <Path>Compass20\Database; with the
+# database, as the login's data source choice writes it), written through the built ODBCUtil/EncryptDecrypt when it is
+# missing; needs the build and Mono's csharp.
 ODBC_TXT="$INST/Compass20/Database/odbc.txt"
 if [ ! -s "$ODBC_TXT" ] && [ -f "$INST/exe/EncryptDecrypt.dll" ] && command -v csharp >/dev/null; then
   if [ -f "$INST/exe/ODBCUtil.dll" ]; then
-    code="new ODBCUtil.ODBCUtil().WriteConnection(\"$INST/Compass20/Database\", \"$CN_MAIN\");"
+    code="new ODBCUtil.ODBCUtil().WriteConnection(\"$INST/Compass20/Database\", \"${CN_MAIN}DATABASE=dbo\");"
     refs="-r:$INST/exe/ODBCUtil.dll -r:$INST/exe/EncryptDecrypt.dll"
   else
-    code="System.IO.File.WriteAllText(\"$ODBC_TXT\", EncryptDecrypt.EncryptDecryptEngine.Encrypt(\"$CN_MAIN\", true));"
+    code="System.IO.File.WriteAllText(\"$ODBC_TXT\", EncryptDecrypt.EncryptDecryptEngine.Encrypt(\"${CN_MAIN}DATABASE=dbo\", true));"
     refs="-r:$INST/exe/EncryptDecrypt.dll"
   fi
   (cd "$INST/exe" && csharp $refs -e "$code" >"$DATA/odbctxt.log" 2>&1) || echo "env.sh: writing odbc.txt failed, see $DATA/odbctxt.log" >&2

@@ -27,7 +27,7 @@ Module Rules
             DropSetOptions(s)
             If Not s.Exists(Function(t) t.Significant) Then texts.Add("DO 0") : Continue For
             For Each rule As Action(Of List(Of Tok)) In New Action(Of List(Of Tok))() {AddressOf ThreePartNames, AddressOf DropHints,
-                    AddressOf QuoteReserved, AddressOf Functions, AddressOf Aliases, AddressOf DeleteFrom, AddressOf UpdateFrom,
+                    AddressOf QuoteReserved, AddressOf CatalogViews, AddressOf Functions, AddressOf Aliases, AddressOf DeleteFrom, AddressOf UpdateFrom,
                     AddressOf UnionOrder, AddressOf InsertColumns, AddressOf CallDefaults}
                 rule(s)
                 s = Tokenize(Join(s))
@@ -65,6 +65,21 @@ Module Rules
                     s.RemoveAt(i + 1)
                 End If
             End If
+        Next
+    End Sub
+
+    ' 6. A database's INFORMATION_SCHEMA views show its own objects; MariaDB's show every database's: the view read in a
+    ' FROM is narrowed to the current database.
+    Private Sub CatalogViews(ByVal s As List(Of Tok))
+        For i As Integer = s.Count - 3 To 0 Step -1
+            If Not (s(i).IsName AndAlso s(i).Bare.Equals("INFORMATION_SCHEMA", StringComparison.OrdinalIgnoreCase) AndAlso
+                    s(i + 1).Kind = TokKind.Dot AndAlso s(i + 2).IsName AndAlso At(s, Sig(s, i, -1), Function(t) t.Is_("FROM", "JOIN"))) Then Continue For
+            Dim view As String = s(i + 2).Bare.ToUpperInvariant(), a As Integer = Sig(s, i + 2)
+            Dim owner As String = If(view = "ROUTINES", "ROUTINE_SCHEMA", If(view = "PARAMETERS", "SPECIFIC_SCHEMA", "TABLE_SCHEMA"))
+            If Not {"TABLES", "COLUMNS", "VIEWS", "TABLE_CONSTRAINTS", "KEY_COLUMN_USAGE", "ROUTINES", "PARAMETERS"}.Contains(view) Then Continue For
+            Dim aliased As Boolean = At(s, a, Function(t) t.Is_("AS") OrElse (t.IsName AndAlso Not Keywords.Contains(t.Text)))
+            s.RemoveRange(i, 3)
+            s.Insert(i, New Tok(TokKind.Other, "(SELECT * FROM information_schema." & view & " WHERE " & owner & " = DATABASE())" & If(aliased, "", " AS " & view)))
         Next
     End Sub
 
