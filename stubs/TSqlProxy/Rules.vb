@@ -55,9 +55,15 @@ Module Rules
         End While
     End Sub
 
-    ' 6. db.dbo.t (and db..t) is db.t: MariaDB's databases have no schemas.
+    ' 6. db.dbo.t (and db..t) is db.t, and dbo.t (dbo.t.col) the current database's t: MariaDB's databases have no schemas.
     Private Sub ThreePartNames(ByVal s As List(Of Tok))
-        For i As Integer = s.Count - 3 To 1 Step -1
+        For i As Integer = s.Count - 3 To 0 Step -1
+            If s(i).IsName AndAlso s(i).Bare.Equals("dbo", StringComparison.OrdinalIgnoreCase) AndAlso s(i + 1).Kind = TokKind.Dot AndAlso
+                    s(i + 2).IsName AndAlso Not (i > 0 AndAlso s(i - 1).Kind = TokKind.Dot) Then
+                s.RemoveRange(i, 2)
+                Continue For
+            End If
+            If i = 0 Then Exit For
             If s(i - 1).IsName AndAlso Not (i >= 2 AndAlso s(i - 2).Kind = TokKind.Dot) AndAlso s(i).Kind = TokKind.Dot Then
                 If s(i + 1).IsName AndAlso s(i + 1).Bare.Equals("dbo", StringComparison.OrdinalIgnoreCase) AndAlso s(i + 2).Kind = TokKind.Dot AndAlso i + 3 < s.Count AndAlso s(i + 3).IsName Then
                     s.RemoveRange(i + 1, 2)

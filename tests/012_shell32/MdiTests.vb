@@ -52,6 +52,29 @@ Public Class MdiTests
         End Try
     End Sub
 
+    ' Tools > Restore/Purge Customer > Purge: the deleted account chosen in the list, its panel and the panel's history
+    ' are gone.
+    <Fact> Public Sub PurgeCustomer_RemovesTheAccountAndItsHistory()
+        Sql("INSERT INTO panel (panel_type_rev_id, e2_file, panel_phone) VALUES (10, 'e20001.mdb', '5559901')")
+        Dim panel = CInt(Sql("SELECT MAX(panel_id) FROM panel WHERE panel_phone = '5559901'"))
+        Sql("INSERT INTO subscriber (panel_id, receiver_group, account_number, subscriber_status, last_name) VALUES (" & panel & ", 'P99001', '9901', 0, 'PURGED')")
+        Dim id = CInt(Sql("SELECT account_id FROM subscriber WHERE panel_id = " & panel))
+        Sql("INSERT INTO panel_changes_header (panel_id, user_id, date_time) VALUES (" & panel & ", 1, NOW())")
+        Sql("INSERT INTO panel_changes_detail (change_header_id, global_feature_id, old_value, new_value) SELECT change_header_id, 1, 'a', 'b' FROM panel_changes_header WHERE panel_id = " & panel)
+        Dim header = CInt(Sql("SELECT change_header_id FROM panel_changes_header WHERE panel_id = " & panel))
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmdelete") = Sub(d)
+                                 For Each r As DataGridViewRow In d.tg_deleted.Rows
+                                     If CInt(r.Cells("Account_ID").Value) = id Then d.tg_deleted.CurrentCell = r.Cells(0)
+                                 Next
+                                 d.cmdPurge.PerformClick()
+                             End Sub
+        RunMdi(Sub(m) Click(m, "mnuRestore"), steps)
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE account_id = " & id)))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel WHERE panel_id = " & panel)))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel_changes_detail WHERE change_header_id = " & header)))
+    End Sub
+
     ' Customer grid's context menu > View log: the event viewer is started for the selected account and waited for.
     <Fact> Public Sub ViewLog_StartsTheEventViewer()
         Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")

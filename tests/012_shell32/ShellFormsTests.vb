@@ -43,6 +43,22 @@ Public Class ShellFormsTests
         Assert.Equal(1, CInt(Sql("SELECT zone_alpha_num FROM Zone_Alpha_Mapping WHERE mapping_id = 900")))
     End Sub
 
+    ' Zone alpha mapping > Add: the description typed and the word chosen become a mapping of the panel group (TYCMSM128,
+    ' 47) with the word's alpha number.
+    <Fact> Public Sub AlphaMapAdd_AddsTheMapping()
+        Sql("DELETE FROM Zone_Alpha_Mapping WHERE focus_point_desc = 'T901'")
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmAlphaMap") = Sub(x)
+                                   Ctl(x, "txtZoneVal").Text = "T901"
+                                   Ctl(x, "cmbZoneVal").Text = "FRONT"
+                                   x.btnConfigure.PerformClick()
+                               End Sub
+        Dim f = CType(MdiTests.DefaultForm("frmZoneAlphaMapping"), Form)
+        ModalForm.Run("frmZoneAlphaMapping", Sub() f.ShowDialog(), Sub(x) CType(Ctl(x, "btn_Add"), Button).PerformClick(), steps:=steps)
+        Assert.Equal(1, CInt(Sql("SELECT zone_alpha_num FROM Zone_Alpha_Mapping WHERE focus_point_desc = 'T901' AND word_group_id = 47 AND alpha_word = 'FRONT'")))
+        Sql("DELETE FROM Zone_Alpha_Mapping WHERE focus_point_desc = 'T901'")
+    End Sub
+
     ' Reports > Installer Code: one row per active account whose panel image holds user code 1 (here a feature row for
     ' user codes on revision 10 and one account whose stored image carries 4321 there).
     <Fact> Public Sub InstallerCodeReport_WritesEachAccountsCode()

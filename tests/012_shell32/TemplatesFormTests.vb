@@ -52,6 +52,21 @@ Public Class TemplatesFormTests
         End Try
     End Sub
 
+    ' Delete, confirmed: the template and its panel's history are purged.
+    <Fact> Public Sub Delete_PurgesTheTemplateAndItsHistory()
+        Dim id = TemplateTests.AddTemplate(SubscriberToolsTests.Rcvr("TPL"))
+        Dim panel = CInt(Sql("SELECT panel_id FROM subscriber WHERE account_id = " & id))
+        Sql("INSERT INTO panel_changes_header (panel_id, user_id, date_time) VALUES (" & panel & ", 1, NOW())")
+        Try
+            Dim msgs = OnTemplate(id, Sub(t) t.cmddelete.PerformClick())
+            Assert.Single(msgs)
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE account_id = " & id)))
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel_changes_header WHERE panel_id = " & panel)))
+        Finally
+            TemplateTests.Drop(id)
+        End Try
+    End Sub
+
     <Fact> Public Sub CopyToTemplate_CopiesTheCustomersPanelData()
         Dim r = SubscriberToolsTests.Rcvr("C")
         Dim source = SubscriberToolsTests.AddAccount(r)

@@ -128,6 +128,19 @@ Public Class OperatorsFormTests
         Assert.Equal(0, Users("OPDEL"))
     End Sub
 
+    ' The first entry (sorted before ADMIN) leaves the list too: Mono raises the selection change inside RemoveAt.
+    <Fact> Public Sub Delete_RemovesTheFirstEntry()
+        SeedOperator("AAADEL")
+        Dim messages = WithOperatorsForm(Sub(f)
+                                             SelectOperator(f, "AAADEL")
+                                             Assert.Equal(0, CType(f.lstOperators, ListBox).SelectedIndex)
+                                             f.btndelete.PerformClick()
+                                             Assert.Equal(-1, CType(f.lstOperators, ListBox).FindStringExact("AAADEL"))
+                                         End Sub)
+        Assert.Equal(1, messages.Count)
+        Assert.Equal(0, Users("AAADEL"))
+    End Sub
+
     <Fact> Public Sub Delete_RefusesTheSignedOnOperator()
         Dim messages = WithOperatorsForm(Sub(f)
                                              SelectOperator(f, "ADMIN")
