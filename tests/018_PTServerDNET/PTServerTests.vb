@@ -10,7 +10,7 @@ Public Class PTServerTests
             rs.MoveNext()
         Loop
         ids.Sort()
-        Assert.Equal(New Integer() {10, 11, 20, 30, 40, 228, 905}, ids.ToArray())
+        Assert.Equal(New Integer() {10, 11, 20, 30, 40, 50, 228, 905}, ids.ToArray())
         Assert.Equal("Panel2.exe", products.ExeFileName(20))
     End Sub
 
