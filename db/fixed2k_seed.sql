@@ -60,3 +60,7 @@ INSERT INTO Global_Security_Options (Global_Options_Id, Description, [Default])
 INSERT INTO panel_names VALUES (16, 'Panel-Three', 1, 16, 'Panel3.exe', 512, NULL, 256);
 INSERT INTO Panel_type_revision VALUES (160, 16, NULL, 1, 0, 'Panel-Three Rev 1', 1, NULL, NULL, 0),
   (161, 16, 160, 2, 0, 'Panel-Three Rev 2', 1, NULL, NULL, 0);
+-- A Focus panel type (UI feature 50014), which Reports > Users > Focus panels lists before it generates.
+INSERT INTO panel_names VALUES (50, 'Focus Panel', 1, 50, 'Focus.exe', 512, NULL, 256);
+INSERT INTO Panel_type_revision VALUES (50, 50, NULL, 1, 0, 'Focus Panel Rev 1', 1, NULL, NULL, 0);
+INSERT INTO UI_Features VALUES (50014, 50, 1);
