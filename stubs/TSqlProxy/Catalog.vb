@@ -45,7 +45,7 @@ Module Catalog
             Using r As OdbcDataReader = cmd.ExecuteReader()
                 While r.Read() : words.Add(r.GetString(0)) : End While
             End Using
-                        For Each w As String In words
+            For Each w As String In words
                 If Keywords.Contains(w) Then Continue For
                 cmd.CommandText = "SELECT 1 AS " & w
                 Try

@@ -169,10 +169,7 @@ Module Rules
                 If At(s, j, Function(t) t.Is_("PERCENT")) Then j = Sig(s, j)
                 If At(s, j, Function(t) t.Is_("WITH")) Then j = Sig(s, Sig(s, j))
             End If
-            Dim e As Integer = j
-            While e < s.Count AndAlso s(e).Depth >= d AndAlso Not (s(e).Depth = d AndAlso (s(e).Kind = TokKind.Semi OrElse s(e).Is_(ListEnd)))
-                e += 1
-            End While
+            Dim e As Integer = ListEndOf(s, j, d)
             Dim items As List(Of Integer()) = Parts(s, j, e, d)
             For x As Integer = items.Count - 1 To 0 Step -1
                 Dim a As Integer = Sig(s, items(x)(0) - 1), b As Integer = Sig(s, a)
