@@ -1723,7 +1723,7 @@ errors:
 						' no overwrite from dbpanel
 					Else
 						fldValue = recStation.Fields(fld).Value
-						If (fldValue = "") Then
+						If (TypeOf fldValue Is String AndAlso fldValue = "") Then
 							rec.Fields(fld).Value = System.DBNull.Value
 						Else
 							rec.Fields(fld).Value = fldValue

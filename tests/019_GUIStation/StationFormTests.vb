@@ -25,6 +25,8 @@ Public Class StationFormTests
                             End Sub)
             Assert.Equal("1234ABCD", CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 1")))
             Assert.Equal("Building", CStr(Sql("SELECT User_field1_caption FROM station WHERE Station_ID = 1")))
+            ' The corporate row 2 gets the captions too.
+            Assert.Equal("Building", CStr(Sql("SELECT User_field1_caption FROM station WHERE Station_ID = 2")))
             ' The CSID of station 1 is copied to every station row.
             Assert.Equal("1234ABCD", CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 2")))
         Finally
