@@ -320,13 +320,13 @@ ErrHandler:
 				End If
 			Next i
 		End If
-		If Me.tg_panel_0.Rows.Count > 0 And Me.tg_panel_0.SelectedRows.Count > 0 Then
+		If Me.tg_panel_0.Rows.Count > 0 And Me.tg_panel_0.SelectedRows.Count > 0 And Not Me.tg_panel_0.CurrentRow Is Nothing Then
 			_lblrecordposassign_0.Text = CStr(I18N(115, "Record ")) & CStr(Me.tg_panel_0.CurrentRow.Index + 1) & CStr(I18N(113, " of ")) & CStr(Me.tg_panel_0.Rows.Count)
 		Else
 			_lblrecordposassign_0.Text = ""
 		End If
 
-		If Me.tg_panel_1.Rows.Count > 0 And Me.tg_panel_1.SelectedRows.Count > 0 Then
+		If Me.tg_panel_1.Rows.Count > 0 And Me.tg_panel_1.SelectedRows.Count > 0 And Not Me.tg_panel_1.CurrentRow Is Nothing Then
 			_lblrecordposassign_1.Text = CStr(I18N(115, "Record ")) & CStr(Me.tg_panel_1.CurrentRow.Index + 1) & CStr(I18N(113, " of ")) & CStr(Me.tg_panel_1.Rows.Count)
 		Else
 			_lblrecordposassign_1.Text = ""

@@ -89,6 +89,30 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
+    ' Assign tab, three accounts chosen at once (Shift+click), Assign >>, then all three chosen in the job's list,
+    ' << Remove: no message comes up and each time both grids show the new state at once.
+    <Fact> Public Sub AssignAndRemoveThree_ShowTheNewState()
+        Dim three = {"A01001-1234", "A01001-1600", "A01001-1700"}
+        Dim shown As New List(Of String)
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              Dim rows = Function(g As DataGridView) String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Trim()))
+                              ChooseRow(x.tg_panel_1, three)
+                              MdiTests.Click(x, "_Cmdassign_0")
+                              shown.Add(rows(x.tg_panel_0) & "|" & rows(x.tg_panel_1))
+                              ChooseRow(x.tg_panel_0, three)
+                              MdiTests.Click(x, "_Cmdassign_1")
+                              shown.Add(rows(x.tg_panel_0) & "|" & rows(x.tg_panel_1))
+                          End Sub
+        Try
+            Assert.Empty(MdiTests.RunMdi(AddressOf OpenJob, steps))
+            Assert.Equal({"A01001-1234,A01001-1600,A01001-1700|A01001-3456,A01001-5678,A01001-9012",
+                          "|A01001-1234,A01001-1600,A01001-1700,A01001-3456,A01001-5678,A01001-9012"}, shown)
+        Finally
+            Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id IN (1, 16, 17); DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
+        End Try
+    End Sub
+
     ' Tools > Restore/Purge Mass Download Jobs > Purge, a deleted job checked: the job, its panel-type account with the
     ' panel and the panel's change history, and its batch with the batch's commands are deleted.
     <Fact> Public Sub Purge_DeletesTheJobAndItsData()
@@ -115,12 +139,12 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
-    ' The row of a mass-download grid whose receiver-account is `account`, chosen as a click chooses it.
-    Private Shared Sub ChooseRow(ByVal grid As DataGridView, ByVal account As String)
-        Dim r = grid.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells(0).Value).Trim() = account)
+    ' The rows of a mass-download grid whose receiver-accounts are `accounts`, chosen as a click (Shift+click) chooses them.
+    Private Shared Sub ChooseRow(ByVal grid As DataGridView, ByVal ParamArray accounts() As String)
+        Dim rs = grid.Rows.Cast(Of DataGridViewRow).Where(Function(x) accounts.Contains(CStr(x.Cells(0).Value).Trim())).ToList()
         grid.ClearSelection()
-        grid.CurrentCell = r.Cells(0)
-        r.Selected = True
+        grid.CurrentCell = rs(0).Cells(0)
+        For Each r In rs : r.Selected = True : Next
     End Sub
 
     ' MassDownload Jobs toolbar, job JOB1 chosen in the job list.
