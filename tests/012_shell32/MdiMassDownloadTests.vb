@@ -67,38 +67,18 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
-    ' Assign tab: the account chosen in the customer list joins the job (Assign >>); chosen in the job's list, it leaves
-    ' the job (<< Remove).
+    ' Assign tab: the accounts chosen in the customer list (three at once, Shift+click) join the job (Assign >>); chosen
+    ' in the job's list, they leave it (<< Remove). No message comes up and each time both grids show the new state.
     <Fact> Public Sub AssignAndRemove_SetTheAccountsJob()
-        Dim assigned As Object = Nothing
-        Dim steps As New Dictionary(Of String, Action(Of Object))
-        steps("FrmMDL") = Sub(x)
-                              ChooseRow(x.tg_panel_1, "A01001-5678")
-                              MdiTests.Click(x, "_Cmdassign_0")
-                              assigned = Sql("SELECT group_id FROM Subscriber WHERE Account_id = 2")
-                              ChooseRow(x.tg_panel_0, "A01001-5678")
-                              MdiTests.Click(x, "_Cmdassign_1")
-                          End Sub
-        Try
-            MdiTests.RunMdi(AddressOf OpenJob, steps)
-            Assert.Equal(1, CInt(assigned))
-            Assert.IsType(Of DBNull)(Sql("SELECT group_id FROM Subscriber WHERE Account_id = 2"))
-        Finally
-            ' the job's panel-type account that the assignment added
-            Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id = 2; DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
-        End Try
-    End Sub
-
-    ' Assign tab, three accounts chosen at once (Shift+click), Assign >>, then all three chosen in the job's list,
-    ' << Remove: no message comes up and each time both grids show the new state at once.
-    <Fact> Public Sub AssignAndRemoveThree_ShowTheNewState()
         Dim three = {"A01001-1234", "A01001-1600", "A01001-1700"}
+        Dim assigned As Object = Nothing
         Dim shown As New List(Of String)
         Dim steps As New Dictionary(Of String, Action(Of Object))
         steps("FrmMDL") = Sub(x)
                               Dim rows = Function(g As DataGridView) String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Trim()))
                               ChooseRow(x.tg_panel_1, three)
                               MdiTests.Click(x, "_Cmdassign_0")
+                              assigned = Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (1, 16, 17) AND group_id = 1")
                               shown.Add(rows(x.tg_panel_0) & "|" & rows(x.tg_panel_1))
                               ChooseRow(x.tg_panel_0, three)
                               MdiTests.Click(x, "_Cmdassign_1")
@@ -106,9 +86,12 @@ Public Class MdiMassDownloadTests
                           End Sub
         Try
             Assert.Empty(MdiTests.RunMdi(AddressOf OpenJob, steps))
+            Assert.Equal(3, CInt(assigned))
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (1, 16, 17) AND group_id IS NOT NULL")))
             Assert.Equal({"A01001-1234,A01001-1600,A01001-1700|A01001-3456,A01001-5678,A01001-9012",
                           "|A01001-1234,A01001-1600,A01001-1700,A01001-3456,A01001-5678,A01001-9012"}, shown)
         Finally
+            ' the job's panel-type accounts that the assignment added
             Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id IN (1, 16, 17); DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
         End Try
     End Sub
