@@ -1401,27 +1401,27 @@ errorHandler:
 
                 lngRetStatus = get_DefaultSecurityOptions()
 
-                intDefaultOptionsCount = UBound(mDefaultSecurityOptions)
+                intDefaultOptionsCount = mDefaultSecurityOptions.Length
 
                 LogTraceInfo(0, "CompassStationServer->clsOperator->SyncOperator", "AvailableOptionsCount=" & CStr(intDefaultOptionsCount))
 
                 If intOperatorSecurityOptionsCount = 0 Then        'mSecurityopionsarray is empty - use default options
                     ReDim tempSecurityOptions(intDefaultOptionsCount)
                     For i = 1 To intDefaultOptionsCount
-                        tempSecurityOptions(i).option_id = mDefaultSecurityOptions(i).option_id
-                        tempSecurityOptions(i).Value = mDefaultSecurityOptions(i).Value
+                        tempSecurityOptions(i).option_id = mDefaultSecurityOptions(i - 1).option_id
+                        tempSecurityOptions(i).Value = mDefaultSecurityOptions(i - 1).Value
                     Next
                 ElseIf Not intOperatorSecurityOptionsCount = intDefaultOptionsCount Then
                     ReDim Preserve tempSecurityOptions(intDefaultOptionsCount)
 
                     For i = 1 To intDefaultOptionsCount
                         'When does this section runs ???          'When number of securityoptions changes....upgrade scenario
-                        intOptionID = mDefaultSecurityOptions(i).option_id
+                        intOptionID = mDefaultSecurityOptions(i - 1).option_id
                         lngOptionValue = Operator_Renamed.getOptionValue(intOptionID, tempSecurityOptions)
 
                         If lngOptionValue = 610 Then
                             intOperatorSecurityOptionsCount = intOperatorSecurityOptionsCount + 1
-                            tempSecurityOptions(intOperatorSecurityOptionsCount) = mDefaultSecurityOptions(i)
+                            tempSecurityOptions(intOperatorSecurityOptionsCount) = mDefaultSecurityOptions(i - 1)
                         End If
                     Next
                 End If

@@ -38,4 +38,17 @@ Public Class OperatorTests
         Assert.True(newId > 0)
         Assert.True(op.Validate(name, "PW2"))
     End Sub
+
+    ' Opening Customers in the International edition syncs every operator as 012's SyncOpertorsToPiranha does; ADMIN
+    ' holds every default security option.
+    <Fact> Public Sub SyncOperator_EveryOperatorAsCustomersOpens()
+        Dim mgr As New SessionServer.clsSessionManager
+        Dim sess = mgr.Login(SessionManagerTests.Request(mgr, "ADMIN", "ADMIN"))
+        Dim rs = sess.Station.OperatorsList
+        Dim op As New CompassStationServer.clsOperator
+        Do While Not rs.EOF
+            op.SyncOperator(rs.Fields("user_id").Value, "", "")
+            rs.MoveNext()
+        Loop
+    End Sub
 End Class
