@@ -124,3 +124,13 @@ INSERT INTO Unattended_Errors (Batch_ID, Account_ID, Error_text, Date_Time, rout
 INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number,
   Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, Last_Attempt_DateTime, state, mode) VALUES
   (5, 2, 1, 1, 0, '5555678', NOW() - INTERVAL 4 HOUR, NOW() - INTERVAL 4 HOUR, NOW() + INTERVAL 5 DAY, 2, NOW() - INTERVAL 2 HOUR, 9, 0);
+-- Reports > Accounts Information (012 FrmReports.11.vb:155) lists the panels with a MAC address on the network panel
+-- names 555-569: a deleted customer on Panel 565 Rev 1 (revision 40) with its MAC address and stored image, and an
+-- active customer on Panel 555 Rev 1 (revision 30), whose revision the other reports list too.
+INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload, NetworkDeviceMACAddr) VALUES
+  (30, 30, 'e20001.mdb', '5553000', 0, NULL), (40, 40, 'e20001.mdb', '5554000', 0, '001122334455');
+INSERT INTO panel_e2 (panel_id, E2_New_LongBinary) VALUES (30, NULL), (40, REPEAT(X'00', 512));
+INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
+  first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable) VALUES
+  (30, 30, 'A01001', '3000', 1, '', 'Gray', 'Tom', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0),
+  (40, 40, 'A01001', '4000', 0, '', 'Stone', 'Ella', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0);

@@ -439,6 +439,7 @@ Partial Public Class FrmReports
     End Sub
     Function Fill_E2_Length() As Integer
         Try
+            aDictionaryCollection.Clear() : PanelNameCollection.Clear()
             Dim rec As ADODB.Recordset
             Dim sqlstr As String
             ' An empty rev_List gives an empty IN list. Any query error is caught below, leaving
@@ -456,9 +457,6 @@ Partial Public Class FrmReports
                 Do Until (rec.EOF) = True
                     rev_id = CType(rec.Fields(0).Value, String)
                     e2_length = CType(rec.Fields(1).Value, String)
-                    ' Dictionary.Add throws on a key that is already present. Calling this twice
-                    ' without clearing both dictionaries raises an error that is caught below, and
-                    ' FillRepeatCount is then skipped.
                     aDictionaryCollection.Add(rev_id, e2_length)
                     PanelNameCollection.Add(rev_id, Products.panelNameUsed(rev_id))
                     rec.MoveNext()

@@ -1,9 +1,9 @@
 
 ' Reports that write files, run through FrmReports' own code (helpers and session set-up from ShellFormsTests).
 Public Class ReportsTests
-    Private Shared Function Report(ByVal routine As String, Optional ByVal prepare As Action(Of Object) = Nothing, Optional ByVal args() As Object = Nothing) As String
+    Private Shared Function Report(ByVal routine As String, Optional ByVal prepare As Action(Of Object) = Nothing, Optional ByVal args() As Object = Nothing, Optional ByVal form As Object = Nothing) As String
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), routine & Guid.NewGuid().ToString("N") & ".xls")
-        Dim f As Object = ShellFormsTests.NewForm("FrmReports")
+        Dim f As Object = If(form, ShellFormsTests.NewForm("FrmReports"))
         ModalForm.Run("FrmReports", Sub() f.ShowDialog(), Sub(x)
                                                               If prepare IsNot Nothing Then prepare(x)
                                                               ShellFormsTests.CallPrivate(x, routine, If(args, New Object() {}))
@@ -11,12 +11,12 @@ Public Class ReportsTests
         Return IO.File.ReadAllText(file)
     End Function
 
-    ' Reports > Panel Details: one row per panel type in use (by name: Lynx, then Panel One), with its count of active accounts.
+    ' Reports > Panel Details: one row per panel type in use (by name: Lynx, Panel 555, then Panel One), with its count of active accounts.
     <Fact> Public Sub PanelDetailsReport_CountsTheAccountsOfEachPanelType()
         Dim active = CInt(Sql("SELECT COUNT(*) FROM CompiranhaView WHERE subscriber_status = 1 AND panel_type_rev_id = 10"))
         Dim text = Report("SavePanelDetails")
         Assert.Contains("Panels / Accounts Report", text)
-        Assert.Matches("2\tPanel One Rev 1\t10\t" & active & "\t", text)
+        Assert.Matches("3\tPanel One Rev 1\t10\t" & active & "\t", text)
     End Sub
 
     ' Reports > Unattended Job Reports (failure details): the report is written for the chosen date range.
@@ -35,6 +35,14 @@ Public Class ReportsTests
         Dim text = Report("SaveUserReportDetails", args:=New Object() {8})
         Assert.Contains("RF Jamming - Lynx Panels Report", text)
         Assert.Matches("1\tA01001-9012\tLynx[^\t]*\t1\tDisabled", text)
+    End Sub
+
+    ' Reports > Accounts Information after RF Jamming on the same form, as the shell shows it again: the seeded deleted
+    ' customer on panel 565 (revision 40, which RF Jamming does not list) is exported with its MAC address.
+    <Fact> Public Sub AccountsInformation_AfterRFJamming_ListsTheMacAddressPanel()
+        Dim f As Object = ShellFormsTests.NewForm("FrmReports")
+        Report("SaveUserReportDetails", args:=New Object() {8}, form:=f)
+        Assert.Contains("001122334455", Report("FillCSIDReport", form:=f))
     End Sub
 
     ' The edition comes from the fixed Releases table at start-up (GLOBAL_Renamed Initialize_Company_Build): the seeded
