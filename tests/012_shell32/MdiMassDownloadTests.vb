@@ -88,8 +88,8 @@ Public Class MdiMassDownloadTests
             Assert.Empty(MdiTests.RunMdi(AddressOf OpenJob, steps))
             Assert.Equal(3, CInt(assigned))
             Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (1, 16, 17) AND group_id IS NOT NULL")))
-            Assert.Equal({"A01001-1234,A01001-1600,A01001-1700|A01001-3456,A01001-5678,A01001-9012",
-                          "|A01001-1234,A01001-1600,A01001-1700,A01001-3456,A01001-5678,A01001-9012"}, shown)
+            Assert.Equal({"A01001-1234,A01001-1600,A01001-1700|A01001-3000,A01001-3456,A01001-5678,A01001-9012",
+                          "|A01001-1234,A01001-1600,A01001-1700,A01001-3000,A01001-3456,A01001-5678,A01001-9012"}, shown)
         Finally
             ' the job's panel-type accounts that the assignment added
             Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id IN (1, 16, 17); DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
