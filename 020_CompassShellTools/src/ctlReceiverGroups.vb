@@ -1549,7 +1549,7 @@ ErrHandler:
                        dt_search.Rows.Clear()
                        Dim Dcol As DataColumn
 
-                       Dcol = New DataColumn("receiver_CS_Phone_ID")
+                       Dcol = New DataColumn("receiver_CS_Phone_ID", GetType(Integer))
                        dt_search.Columns.Add(Dcol)
                        Dcol = New DataColumn("Receiver_Group")
                        dt_search.Columns.Add(Dcol)

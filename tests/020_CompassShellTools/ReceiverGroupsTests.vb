@@ -119,6 +119,8 @@ Public Class ReceiverGroupsTests
     <Fact> Public Sub SearchAndAll_FilterTheGridByPrefix()
         Seed("RGS001", "5551011")
         Seed("RGS002", "5551012")
+        ' ids of two lengths: the found rows are paged in id order, which a text sort gets wrong
+        Sql("UPDATE Receiver_CS_Phones SET Receiver_CS_Phone_ID = CASE Receiver_Group WHEN 'RGS001' THEN 99 ELSE 100 END WHERE Receiver_Group LIKE 'RGS%'")
         WithReceiverGroups(Sub(c)
                                Part(c, "txtReceiverSearch").Text = "RGS"
                                Part(c, "btnSearch").PerformClick()
