@@ -239,7 +239,7 @@ ErrHand:
 
         rs = GetDownloadRecords("SELECT receiver_group, account_number, panel_type_rev_id, panel_ID FROM CompiranhaView WHERE subscriber_status = 1 ORDER BY receiver_group, account_number", True)
         If grecAllProducts Is Nothing Then getAllProducts()
-        rev_List.Clear() : rev_List_with_Parent.Clear() : aDictionaryCollection.Clear() : PanelNameCollection.Clear()
+        rev_List.Clear() : rev_List_with_Parent.Clear()
         Do While Not rs.EOF
             If Not rev_List.Contains(CStr(rs.Fields("panel_type_rev_id").Value)) Then rev_List.Add(CStr(rs.Fields("panel_type_rev_id").Value))
             rs.MoveNext()
