@@ -7,7 +7,7 @@ CREATE TABLE panel_names (panel_name_id int NOT NULL PRIMARY KEY, panel_name var
   exe_file_name varchar(50), e2_length int, e2_new_length int, eventLog_length int);
 CREATE TABLE Panel_type_revision (panel_type_rev_id int NOT NULL PRIMARY KEY, panel_name_id int, parent_panel_type_rev_id int,
   panel_rev int, panel_sub_rev int, panel_rev_text varchar(50), word_group_id int, e2_length int, e2_new_length int,
-  tcp_ip_value int);
+  tcp_ip_value varchar(10));
 CREATE TABLE panel_name_substitute_or_adds (Panel_Name_Substitute_or_Add_id int NOT NULL PRIMARY KEY, panel_name_id int,
   company_id int, panel_name varchar(50));
 CREATE TABLE company_exceptions (panel_name_id int, company_id int);

@@ -4,13 +4,13 @@ INSERT INTO Companies VALUES (1, 'Company One', NULL, -1, 0), (2, 'Company Two',
 -- The Piranha product, as 012 frmcustomer.12.vb:62 (company 1002) and 014 SubscriberDetail.vb:2225 (revision 905) take it.
 INSERT INTO Companies VALUES (1002, 'Piranha', NULL, -1, 0);
 INSERT INTO panel_names VALUES (1002, 'Piranha', 1002, 1002, 'Piranha.exe', 512, NULL, 256);
-INSERT INTO Panel_type_revision VALUES (905, 1002, NULL, 1, 0, 'Piranha 100', 1, NULL, NULL, 0);
+INSERT INTO Panel_type_revision VALUES (905, 1002, NULL, 1, 0, 'Piranha 100', 1, NULL, NULL, NULL);
 INSERT INTO UI_Features VALUES (31, 905, 10);
 INSERT INTO Releases VALUES ('2.0', '2026-01-01', '1', 'Generic');
 -- A Lynx panel (name 76, revision 228, as 012 frmRFJamming.vb:20,27 lists them) with its RF jamming setting (global
 -- feature 2064): the first byte of its 16-byte image.
 INSERT INTO panel_names VALUES (76, 'Lynx', 1, 76, 'Lynx.exe', 16, NULL, 256);
-INSERT INTO Panel_type_revision VALUES (228, 76, NULL, 1, 0, 'Lynx Rev 1', 1, NULL, NULL, 0);
+INSERT INTO Panel_type_revision VALUES (228, 76, NULL, 1, 0, 'Lynx Rev 1', 1, NULL, NULL, NULL);
 INSERT INTO [Global] (Global_Feature_ID, Description, English, Global_group_ID, hide_history) VALUES
   (2064, 'RF Jamming', 'RF Jamming', 3, 0);
 INSERT INTO Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, Display_index, Global_group_ID, vb_start,
@@ -18,16 +18,17 @@ INSERT INTO Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, 
   e2_nibble_upper, e2_bit_start, e2_bit_length, value_min, value_max, value_invalid, conversion_space, repeat_count,
   nibble_offset, bit_offset, default_value, decode_routine_id) VALUES
   (228, 2064, 1, 1, 3, 0, -2, 0, 1, 2, 15, 0, 1, 1, 0, 0, 0, 255, 256, 0, 1, 0, 0, '0', 1);
+-- Panel Two Rev 1 is the network panel: its tcp_ip_value is one that 014/015/016 name ('ECP'), so a customer on it has a MAC address.
 INSERT INTO panel_names VALUES (1, 'Panel One', 1, 1, 'Panel1.exe', 512, NULL, 256),
   (2, 'Panel Two', 2, 2, 'Panel2.exe', 1024, NULL, 256);
-INSERT INTO Panel_type_revision VALUES (10, 1, NULL, 1, 0, 'Panel One Rev 1', 1, NULL, NULL, 0),
-  (11, 1, 10, 2, 0, 'Panel One Rev 2', 1, NULL, NULL, 0), (20, 2, NULL, 1, 0, 'Panel Two Rev 1', 2, NULL, NULL, 1);
+INSERT INTO Panel_type_revision VALUES (10, 1, NULL, 1, 0, 'Panel One Rev 1', 1, NULL, NULL, NULL),
+  (11, 1, 10, 2, 0, 'Panel One Rev 2', 1, NULL, NULL, NULL), (20, 2, NULL, 1, 0, 'Panel Two Rev 1', 2, NULL, NULL, 'ECP');
 -- A panel that migrates and the one it migrates to (names 555 -> 565, as 012 frmGenericMigrate.vb:289 lists them for the
 -- Generic release; 555 is the panel name MODULE_CONSTANTS gives ADS_SESCOMSDC4, which frmcustomer.12.vb:82 lets migrate).
 INSERT INTO panel_names VALUES (555, 'Panel 555', 1, 555, 'Panel555.exe', 512, NULL, 256),
   (565, 'Panel 565', 1, 565, 'Panel565.exe', 512, NULL, 256);
-INSERT INTO Panel_type_revision VALUES (30, 555, NULL, 1, 0, 'Panel 555 Rev 1', 1, NULL, NULL, 0),
-  (40, 565, NULL, 1, 0, 'Panel 565 Rev 1', 1, NULL, NULL, 0);
+INSERT INTO Panel_type_revision VALUES (30, 555, NULL, 1, 0, 'Panel 555 Rev 1', 1, NULL, NULL, NULL),
+  (40, 565, NULL, 1, 0, 'Panel 565 Rev 1', 1, NULL, NULL, NULL);
 INSERT INTO [Global] (Global_Feature_ID, Description, English, Global_group_ID, hide_history) VALUES
   (875, 'Account Number', 'Account Number', 1, 0), (605, 'Phone Number', 'Phone Number', 1, 0),
   (100, 'Zone 1 Description', 'Zone 1 Description', 2, 0), (392, 'Panel Family', 'Panel Family', 3, -1);
@@ -58,9 +59,9 @@ INSERT INTO Global_Security_Options (Global_Options_Id, Description, [Default])
 -- The viewer (016): a panel name with a dash and two revisions. Its search by panel type with All revs takes every
 -- revision whose list text shares the text up to the dash (016 frmCustomer.3.vb:148).
 INSERT INTO panel_names VALUES (16, 'Panel-Three', 1, 16, 'Panel3.exe', 512, NULL, 256);
-INSERT INTO Panel_type_revision VALUES (160, 16, NULL, 1, 0, 'Panel-Three Rev 1', 1, NULL, NULL, 0),
-  (161, 16, 160, 2, 0, 'Panel-Three Rev 2', 1, NULL, NULL, 0);
+INSERT INTO Panel_type_revision VALUES (160, 16, NULL, 1, 0, 'Panel-Three Rev 1', 1, NULL, NULL, NULL),
+  (161, 16, 160, 2, 0, 'Panel-Three Rev 2', 1, NULL, NULL, NULL);
 -- A Focus panel type (UI feature 50014), which Reports > Users > Focus panels lists before it generates.
 INSERT INTO panel_names VALUES (50, 'Focus Panel', 1, 50, 'Focus.exe', 512, NULL, 256);
-INSERT INTO Panel_type_revision VALUES (50, 50, NULL, 1, 0, 'Focus Panel Rev 1', 1, NULL, NULL, 0);
+INSERT INTO Panel_type_revision VALUES (50, 50, NULL, 1, 0, 'Focus Panel Rev 1', 1, NULL, NULL, NULL);
 INSERT INTO UI_Features VALUES (50014, 50, 1);
