@@ -840,6 +840,7 @@ ErrHandler:
            ' A type mismatch (error 13), such as converting a non-numeric cell, skips only the
            ' failing statement and carries on.
            If Err.Number = 13 Then Resume Next
+           arrList.Clear()
            DisplayErrorMsg(Err.Number, Err.Description, "ValidateAndUpdate")
        End Sub
 

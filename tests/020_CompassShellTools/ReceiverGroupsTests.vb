@@ -47,6 +47,11 @@ Public Class ReceiverGroupsTests
         Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGA001' OR CS_Phone = '5551041'")
         WithReceiverGroups(Sub(c)
                                Dim g As DataGridView = Part(c, "tg_Receiver")
+                               ' first an add with the group cell skipped, refused with an error
+                               Part(c, "cmdAdd").PerformClick()
+                               TypeCell(g, 2, g.CurrentRow.Index, "5551041")
+                               TypeCell(g, 3, g.CurrentRow.Index, "5551042")
+                               Part(c, "cmdAdd").PerformClick()
                                Part(c, "cmdAdd").PerformClick()
                                Dim row = g.CurrentRow.Index
                                TypeCell(g, 1, row, "RGA001")
