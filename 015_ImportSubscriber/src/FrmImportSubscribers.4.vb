@@ -479,7 +479,7 @@ SLPanelRevTextFnd:
                         ' then sees no MAC for this record. The import recordset must therefore be
                         ' updatable.
                         If GetTCPValue(lPanelRevId) = "" Then
-                            rsImport.Fields(intMACAddrPos - 1).Value = vbNullString
+                            rsImport.Fields(intMACAddrPos - 1).Value = ""
                         End If
                     End If
                     ' Panel revision id 905 sends the record down the site-detail path (objDbSite,

@@ -2,13 +2,13 @@
 ' Tools > Define Import Sources through clsImportSubscriber.ShowSubscriber (012 frmMDI.9.vb:136): import a file.
 Public Class ImportTests
 
-    ' An import source of its own: receiver group, account, panel name, last name; type 0 delimited, 1 fixed length.
-    Friend Shared Function NewSource(ByVal fileType As Integer, ByVal delimiter As String) As String
+    ' An import source of its own: receiver group, account, panel name, last name (and MAC address); type 0 delimited, 1 fixed length.
+    Friend Shared Function NewSource(ByVal fileType As Integer, ByVal delimiter As String, Optional ByVal mac As Boolean = False) As String
         Dim name = "IMP" & (DateTime.Now.Ticks Mod 100000000).ToString()
         Sql("INSERT INTO Import_sources (Description, Default_file_extension, File_type, Delimiters, CR_between_records, Default_receiver_group, Allow_Override_receiver_group) VALUES ('" & name & "', 'txt', " & fileType & ", '" & delimiter & "', 1, '', 1)")
         Dim id = CInt(Sql("SELECT MAX(Import_Source_ID) FROM Import_sources"))
         Dim order = 1
-        For Each fld In {"15, 6", "16, 4", "18, 16", "2, 10"}
+        For Each fld In {"15, 6", "16, 4", "18, 16", "2, 10", "19, 12"}.Take(If(mac, 5, 4))
             Sql("INSERT INTO Import_sources_Fields (Import_source_ID, Field_ID, Field_length, Field_order) VALUES (" & id & ", " & fld & ", " & order & ")")
             order += 1
         Next
@@ -49,9 +49,13 @@ Public Class ImportTests
 
     <Fact> Public Sub Import_DelimitedAddsTheSubscribers()
         Dim r = SubscriberToolsTests.Rcvr("I")
-        Dim messages = Import(NewSource(0, ","), TempFile(r & ",1234,Panel One Rev 1,SMITH", r & ",1235,Panel One Rev 1,JONES"))
+        ' The MAC address is kept for the network panel (Panel Two Rev 1) and cleared for another.
+        Dim messages = Import(NewSource(0, ",", True), TempFile(r & ",1234,Panel Two Rev 1,SMITH,00A0B1C2D3E4", r & ",1235,Panel One Rev 1,JONES,00A0B1C2D3E5"))
         Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
         Assert.Equal("JONES", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
+        Dim mac = "SELECT NetworkDeviceMACAddr FROM panel WHERE panel_id = (SELECT panel_id FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '"
+        Assert.Equal("00A0B1C2D3E4", Sql(mac & "1234')").ToString())
+        Assert.Equal("", Sql(mac & "1235')").ToString())
     End Sub
 
     <Fact> Public Sub Import_FixedLengthAddsTheSubscriber()
