@@ -297,7 +297,7 @@ ErrHandler:
 			For i = 0 To nSelFromLeft - 1
 				If i < tgsender.SelectedRows.Count Then
 					nRowIndex = tgsender.SelectedRows.Item(i).Index
-					If tgsender.Name = "tg_panel_1" And mtpanel_count1 > 0 Then
+					If tgsender.Name = "tg_panel_1" And nRowIndex < mtpanel_count1 Then
 						mmarkedAssign(nRowIndex) = (mmarkedAssign(nRowIndex)) Xor (-1)
 						' mma keeps marks across selection changes, unlike mmarkedAssign, which is
 						' rebuilt on every event.
@@ -313,7 +313,7 @@ ErrHandler:
 					' Rows past index 499 all land on slot 499, so mmarkedRemove and mmr are only
 					' ever indexed from 0 to 499 here. The assign loop above has no such clamp.
 					If nRowIndex > 499 Then nRowIndex = 499
-					If tgsender.Name = "tg_panel_0" And mtpanel_count > 0 Then
+					If tgsender.Name = "tg_panel_0" And nRowIndex < mtpanel_count Then
 						mmarkedRemove(nRowIndex) = (mmarkedRemove(nRowIndex)) Xor (-1)
 						mmr(nRowIndex) = -1 '2364
 					End If

@@ -67,10 +67,10 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
-    ' Assign tab: the accounts chosen in the customer list (three at once, Shift+click) join the job (Assign >>); chosen
-    ' in the job's list, they leave it (<< Remove). No message comes up and each time both grids show the new state.
+    ' Assign tab: the last three accounts of the customer list, chosen at once (Shift+click), join the job (Assign >>); the
+    ' last two of the job's list leave it (<< Remove). No message comes up and each time both grids show the new state.
     <Fact> Public Sub AssignAndRemove_SetTheAccountsJob()
-        Dim three = {"A01001-1234", "A01001-1600", "A01001-1700"}
+        Dim three = {"A01001-3456", "A01001-5678", "A01001-9012"}
         Dim assigned As Object = Nothing
         Dim shown As New List(Of String)
         Dim steps As New Dictionary(Of String, Action(Of Object))
@@ -78,21 +78,21 @@ Public Class MdiMassDownloadTests
                               Dim rows = Function(g As DataGridView) String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Trim()))
                               ChooseRow(x.tg_panel_1, three)
                               MdiTests.Click(x, "_Cmdassign_0")
-                              assigned = Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (1, 16, 17) AND group_id = 1")
+                              assigned = Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (2, 3, 21) AND group_id = 1")
                               shown.Add(rows(x.tg_panel_0) & "|" & rows(x.tg_panel_1))
-                              ChooseRow(x.tg_panel_0, three)
+                              ChooseRow(x.tg_panel_0, three(1), three(2))
                               MdiTests.Click(x, "_Cmdassign_1")
                               shown.Add(rows(x.tg_panel_0) & "|" & rows(x.tg_panel_1))
                           End Sub
         Try
             Assert.Empty(MdiTests.RunMdi(AddressOf OpenJob, steps))
             Assert.Equal(3, CInt(assigned))
-            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (1, 16, 17) AND group_id IS NOT NULL")))
-            Assert.Equal({"A01001-1234,A01001-1600,A01001-1700|A01001-3000,A01001-3456,A01001-5678,A01001-9012",
-                          "|A01001-1234,A01001-1600,A01001-1700,A01001-3000,A01001-3456,A01001-5678,A01001-9012"}, shown)
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (2, 3) AND group_id IS NOT NULL")))
+            Assert.Equal({"A01001-3456,A01001-5678,A01001-9012|A01001-1234,A01001-1600,A01001-1700,A01001-3000",
+                          "A01001-3456|A01001-1234,A01001-1600,A01001-1700,A01001-3000,A01001-5678,A01001-9012"}, shown)
         Finally
             ' the job's panel-type accounts that the assignment added
-            Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id IN (1, 16, 17); DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
+            Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id IN (2, 3, 21); DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
         End Try
     End Sub
 
