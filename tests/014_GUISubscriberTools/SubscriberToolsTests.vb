@@ -25,10 +25,15 @@ Public Class SubscriberToolsTests
     End Function
 
     ' Adds account 1234 of panel type 10 in the receiver group (and the mass-download job) and returns its account id
-    ' (0 when refused).
-    Friend Shared Function AddAccount(ByVal r As String, Optional ByVal messages As List(Of String) = Nothing, Optional ByVal job As String = Nothing) As Integer
+    ' (0 when refused). With a MAC: on the network panel Panel Two, chosen in its list as a user does, with that MAC.
+    Friend Shared Function AddAccount(ByVal r As String, Optional ByVal messages As List(Of String) = Nothing, Optional ByVal job As String = Nothing, Optional ByVal mac As String = Nothing) As Integer
         Return Detail(0, Sub(f)
                              f.ctlPanelsList1.panel_type_rev_id = 10
+                             If mac IsNot Nothing Then
+                                 Dim names As ComboBox = f.ctlPanelsList1.Controls(0)
+                                 names.SelectedIndex = names.Items.IndexOf("Panel Two")
+                                 f.txtMACAddr.Text = mac
+                             End If
                              f.txtReceiver.Text = r
                              f.txtAccount.Text = "1234"
                              f.txtLastName.Text = "ADDED"
@@ -39,10 +44,12 @@ Public Class SubscriberToolsTests
 
     <Fact> Public Sub Add_WritesTheSubscriber()
         Dim r = Rcvr("T")
-        Dim id = AddAccount(r)
+        Dim id = AddAccount(r, mac:="A" & Right(r, 5))
         Assert.True(id > 0)
         Assert.Equal("ADDED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
         Assert.Equal(r, CStr(Sql("SELECT receiver_group FROM subscriber WHERE account_id = " & id)))
+        Assert.Equal("00D02DA" & Right(r, 5), CStr(Sql("SELECT NetworkDeviceMACAddr FROM panel p JOIN subscriber s ON s.panel_id = p.panel_id WHERE account_id = " & id)))
+        Detail(id, Sub(f) Assert.True(f.vseMACNet.Visible))
     End Sub
 
     <Fact> Public Sub Add_RefusesAnAccountThatExists()
