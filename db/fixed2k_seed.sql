@@ -19,17 +19,20 @@ INSERT INTO Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, 
   e2_nibble_upper, e2_bit_start, e2_bit_length, value_min, value_max, value_invalid, conversion_space, repeat_count,
   nibble_offset, bit_offset, default_value, decode_routine_id) VALUES
   (228, 2064, 1, 1, 3, 0, -2, 0, 1, 2, 15, 0, 1, 1, 0, 0, 0, 255, 256, 0, 1, 0, 0, '0', 1);
--- Panel Two Rev 1 is the network panel: its tcp_ip_value is one that 014/015/016 name ('ECP'), so a customer on it has a MAC address.
 INSERT INTO panel_names VALUES (1, 'Panel One', 1, 1, 'Panel1.exe', 512, NULL, 256),
   (2, 'Panel Two', 2, 2, 'Panel2.exe', 1024, NULL, 256);
 INSERT INTO Panel_type_revision VALUES (10, 1, NULL, 1, 0, 'Panel One Rev 1', 1, NULL, NULL, NULL),
-  (11, 1, 10, 2, 0, 'Panel One Rev 2', 1, NULL, NULL, NULL), (20, 2, NULL, 1, 0, 'Panel Two Rev 1', 2, NULL, NULL, 'ECP');
+  (11, 1, 10, 2, 0, 'Panel One Rev 2', 1, NULL, NULL, NULL), (20, 2, NULL, 1, 0, 'Panel Two Rev 1', 2, NULL, NULL, NULL);
 -- A panel that migrates and the one it migrates to (names 555 -> 565, as 012 frmGenericMigrate.vb:289 lists them for the
 -- Generic release; 555 is the panel name MODULE_CONSTANTS gives ADS_SESCOMSDC4, which frmcustomer.12.vb:82 lets migrate).
 INSERT INTO panel_names VALUES (555, 'Panel 555', 1, 555, 'Panel555.exe', 512, NULL, 256),
   (565, 'Panel 565', 1, 565, 'Panel565.exe', 512, NULL, 256);
 INSERT INTO Panel_type_revision VALUES (30, 555, NULL, 1, 0, 'Panel 555 Rev 1', 1, NULL, NULL, NULL),
-  (40, 565, NULL, 1, 0, 'Panel 565 Rev 1', 1, NULL, NULL, NULL);
+  (40, 565, NULL, 1, 0, 'Panel 565 Rev 1', 1, NULL, NULL, 'ECP');
+-- Panel 565 Rev 1 is the network panel: its tcp_ip_value is one that 014/015/016 name ('ECP'), so a customer on it has a
+-- MAC address (Reports > Accounts Information lists those of panels 555-569); it is 32-bit (UI feature 40001), as
+-- Customers' Detail opens only those.
+INSERT INTO UI_Features VALUES (40001, 40, 1);
 INSERT INTO [Global] (Global_Feature_ID, Description, English, Global_group_ID, hide_history) VALUES
   (875, 'Account Number', 'Account Number', 1, 0), (605, 'Phone Number', 'Phone Number', 1, 0),
   (100, 'Zone 1 Description', 'Zone 1 Description', 2, 0), (392, 'Panel Family', 'Panel Family', 3, -1);

@@ -11,12 +11,12 @@ Public Class ReportsTests
         Return IO.File.ReadAllText(file)
     End Function
 
-    ' Reports > Panel Details: one row per panel type in use (by name: Lynx, Panel 555, then Panel One), with its count of active accounts.
+    ' Reports > Panel Details: one row per panel type in use (by name), with its count of active accounts.
     <Fact> Public Sub PanelDetailsReport_CountsTheAccountsOfEachPanelType()
         Dim active = CInt(Sql("SELECT COUNT(*) FROM CompiranhaView WHERE subscriber_status = 1 AND panel_type_rev_id = 10"))
         Dim text = Report("SavePanelDetails")
         Assert.Contains("Panels / Accounts Report", text)
-        Assert.Matches("3\tPanel One Rev 1\t10\t" & active & "\t", text)
+        Assert.Matches("\n\d+\tPanel One Rev 1\t10\t" & active & "\t", text)
     End Sub
 
     ' Reports > Unattended Job Reports (failure details): the report is written for the chosen date range.

@@ -25,13 +25,13 @@ Public Class SubscriberToolsTests
     End Function
 
     ' Adds account 1234 of panel type 10 in the receiver group (and the mass-download job) and returns its account id
-    ' (0 when refused). With a MAC: on the network panel Panel Two, chosen in its list as a user does, with that MAC.
+    ' (0 when refused). With a MAC: on the network panel Panel 565, chosen in its list as a user does, with that MAC.
     Friend Shared Function AddAccount(ByVal r As String, Optional ByVal messages As List(Of String) = Nothing, Optional ByVal job As String = Nothing, Optional ByVal mac As String = Nothing) As Integer
         Return Detail(0, Sub(f)
                              f.ctlPanelsList1.panel_type_rev_id = 10
                              If mac IsNot Nothing Then
                                  Dim names As ComboBox = f.ctlPanelsList1.Controls(0)
-                                 names.SelectedIndex = names.Items.IndexOf("Panel Two")
+                                 names.SelectedIndex = names.Items.IndexOf("Panel 565")
                                  f.txtMACAddr.Text = mac
                              End If
                              f.txtReceiver.Text = r
