@@ -31,11 +31,13 @@ INSERT INTO Panel_type_revision VALUES (30, 555, NULL, 1, 0, 'Panel 555 Rev 1', 
   (40, 565, NULL, 1, 0, 'Panel 565 Rev 1', 1, NULL, NULL, 'ECP');
 -- Panel 565 Rev 1 is the network panel: its tcp_ip_value is one that 014/015/016 name ('ECP'), so a customer on it has a
 -- MAC address (Reports > Accounts Information lists those of panels 555-569); it is 32-bit (UI feature 40001), as
--- Customers' Detail opens only those.
+-- Customers' Detail opens only those. Its CS phone (global feature 390, 16 characters from byte 1) is what adding an
+-- account in a receiver group with a Receiver_CS_Phones row writes into the new panel's image (024 clsSubscriber.AddNew).
 INSERT INTO UI_Features VALUES (40001, 40, 1);
 INSERT INTO [Global] (Global_Feature_ID, Description, English, Global_group_ID, hide_history) VALUES
   (875, 'Account Number', 'Account Number', 1, 0), (605, 'Phone Number', 'Phone Number', 1, 0),
-  (100, 'Zone 1 Description', 'Zone 1 Description', 2, 0), (392, 'Panel Family', 'Panel Family', 3, -1);
+  (100, 'Zone 1 Description', 'Zone 1 Description', 2, 0), (392, 'Panel Family', 'Panel Family', 3, -1),
+  (390, 'CS Phone', 'CS Phone', 1, 0);
 INSERT INTO Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, Display_index, Global_group_ID, vb_start,
   vb_type_length, vb_structure, e2_byte_start, e2_nibble_length, e2_nibble_mask, e2_nibble_reverse, e2_nibble_binary,
   e2_nibble_upper, e2_bit_start, e2_bit_length, value_min, value_max, value_invalid, conversion_space, repeat_count,
@@ -43,7 +45,8 @@ INSERT INTO Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, 
   (10, 875, 1, 1, 1, 0, 4, 0, 1, 4, 15, 0, 0, 1, 0, 0, 0, 15, 15, 0, 1, 0, 0, '0000', 1),
   (10, 100, 2, 2, 2, 4, 16, 0, 9, 0, 0, 0, 0, 0, 0, 0, 0, 255, 255, 0, 1, 0, 0, '', 1),
   (11, 100, 2, 2, 2, 4, 16, 0, 9, 0, 0, 0, 0, 0, 0, 0, 0, 255, 255, 0, 1, 0, 0, 'ZONE 1', 1),
-  (20, 875, 1, 1, 1, 0, 6, 0, 1, 6, 15, 0, 0, 1, 0, 0, 0, 15, 15, 0, 1, 0, 0, '000000', 1);
+  (20, 875, 1, 1, 1, 0, 6, 0, 1, 6, 15, 0, 0, 1, 0, 0, 0, 15, 15, 0, 1, 0, 0, '000000', 1),
+  (40, 390, 1, 1, 1, 0, 16, 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 255, 255, 0, 1, 0, 0, '', 1);
 INSERT INTO non_e2_panel_features VALUES (10, 605, ''), (20, 605, '');
 INSERT INTO Feature_choices VALUES (1, 392, 1, NULL, NULL, '10;11'), (2, 392, 2, NULL, NULL, '20');
 INSERT INTO words VALUES (1, 'FRONT', 1, 1, 1), (1, 'BACK', 2, 2, 2), (1, 'DOOR', 3, 3, 3), (2, 'FRONT', 1, 1, 1),

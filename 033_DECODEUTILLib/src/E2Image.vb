@@ -8,12 +8,12 @@ Friend Module E2Image
     ''' <summary>
     ''' Panel_Features rows (with [Global].hide_history) of the revision, and of its parent for
     ''' the features the revision does not define: one global feature, or all with id 0. Error 5
-    ''' when there are none.
+    ''' when there are none (Nothing when not Required).
     ''' </summary>
-    Friend Function PanelFeatureRows(ByVal PanelTypeRevId As Integer, ByVal GlobalFeatureId As Integer) As ADODB.Recordset
+    Friend Function PanelFeatureRows(ByVal PanelTypeRevId As Integer, ByVal GlobalFeatureId As Integer, Optional ByVal Required As Boolean = True) As ADODB.Recordset
         Dim selection() As Integer = {GlobalFeatureId, GlobalFeatureId}
         PanelFeatureRows = New PTDBServerDNET.clsDBPanelFeatures().get_DBPanelFeatures(PanelTypeRevId, New PTDBServerDNET.clsDBPanelType().DBParentPanelTypeRevId(PanelTypeRevId), IIf(GlobalFeatureId = 0, "All", "Selected"), selection)
-        If PanelFeatureRows Is Nothing Then Err.Raise(5, "DECODEUTILLib", "Global feature " & GlobalFeatureId & " is not defined for panel type revision " & PanelTypeRevId)
+        If PanelFeatureRows Is Nothing And Required Then Err.Raise(5, "DECODEUTILLib", "Global feature " & GlobalFeatureId & " is not defined for panel type revision " & PanelTypeRevId)
     End Function
 
     Friend Function PanelTypeRevision(ByVal PanelTypeRevId As Integer) As ADODB.Recordset

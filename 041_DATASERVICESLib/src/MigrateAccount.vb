@@ -19,11 +19,14 @@ Public Class MigrateAccount
     End Sub
 
     ''' <summary>
-    ''' Sets repeat Index (from 0) of a global feature in the panel's stored image to Value.
+    ''' Sets repeat Index (from 0) of a global feature in the panel's stored image to Value; a panel
+    ''' without a stored image starts from its revision's default image, and a panel type without
+    ''' the feature has nothing to set.
     ''' </summary>
     Public Sub UpdateSavedAccNum(ByVal PanelId As Integer, ByVal PanelTypeRevId As Integer, ByVal GlobalFeatureId As Integer, ByVal Index As Integer, ByVal Value As String)
         Dim image() As Byte
-        image = DECODEUTILLib.PanelE2(PanelId, PanelTypeRevId)
+        If DECODEUTILLib.PanelFeatureRows(PanelTypeRevId, GlobalFeatureId, False) Is Nothing Then Exit Sub
+        image = If(New DBPanelServerDNET.DBe2Segment().data_exists(PanelId, "e2_new"), DECODEUTILLib.PanelE2(PanelId, PanelTypeRevId), DefaultE2(PanelTypeRevId))
         image = New DECODEUTILLib.Decode().UpdateGlobalFtrWithRepeatCount2(PanelTypeRevId, GlobalFeatureId, image, Value, 0, Index + 1)
         StoreE2(PanelId, image)
     End Sub
@@ -32,19 +35,26 @@ Public Class MigrateAccount
     ''' Stores the default image of the L5100 PC panel type (every feature at its default value).
     ''' </summary>
     Public Sub DefaultL5100PCAccount_WithoutComm(ByVal PanelId As Integer)
+        StoreE2(PanelId, DefaultE2(L5100PC_PANEL_TYPE_REV_ID))
+    End Sub
+
+    ''' <summary>
+    ''' The default image of the panel type revision (every feature at its default value).
+    ''' </summary>
+    Private Function DefaultE2(ByVal PanelTypeRevId As Integer) As Byte()
         Dim recFeatures, recValues As ADODB.Recordset
         Dim segment As E2Utility.clsE2
         Dim length As Integer
         Dim image() As Byte
-        length = DECODEUTILLib.PanelTypeRevision(L5100PC_PANEL_TYPE_REV_ID).Fields("e2_length").Value
+        length = DECODEUTILLib.PanelTypeRevision(PanelTypeRevId).Fields("e2_length").Value
         ReDim image(length - 1)
-        recFeatures = DECODEUTILLib.PanelFeatureRows(L5100PC_PANEL_TYPE_REV_ID, 0)
+        recFeatures = DECODEUTILLib.PanelFeatureRows(PanelTypeRevId, 0)
         segment = DECODEUTILLib.E2Segment(image)
         recValues = E2Utility.Decoder.new_decode_e2_panel(segment, -1, recFeatures)
         segment.create_compare(recValues, recFeatures, Nothing, 1, 0, 0, 0, "")
         Array.Copy(segment.e2_data, 1, image, 0, length)
-        StoreE2(PanelId, image)
-    End Sub
+        DefaultE2 = image
+    End Function
 
     ''' <summary>
     ''' Writes the image to panel_e2.e2_new, packed when that makes it shorter.

@@ -44,8 +44,12 @@ Public Class SubscriberToolsTests
 
     <Fact> Public Sub Add_WritesTheSubscriber()
         Dim r = Rcvr("T")
+        ' A group with a CS phone (as A01001 has): the add writes it into the new panel's image.
+        Sql("INSERT INTO Receiver_CS_Phones (Receiver_Group, CS_Phone) VALUES ('" & r & "', '5550000')")
         Dim id = AddAccount(r, mac:="A" & Right(r, 5))
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = '" & r & "'")
         Assert.True(id > 0)
+        Assert.StartsWith("5550000", Text.Encoding.ASCII.GetString(New DECODEUTILLib.Decode().GetGlobalFeature(id, 390)))
         Assert.Equal("ADDED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
         Assert.Equal(r, CStr(Sql("SELECT receiver_group FROM subscriber WHERE account_id = " & id)))
         Assert.Equal("00D02DA" & Right(r, 5), CStr(Sql("SELECT NetworkDeviceMACAddr FROM panel p JOIN subscriber s ON s.panel_id = p.panel_id WHERE account_id = " & id)))
