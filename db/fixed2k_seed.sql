@@ -3,10 +3,11 @@
 INSERT INTO Companies VALUES (1, 'Company One', NULL, -1, 0), (2, 'Company Two', 1, -1, 0), (5, 'Company Five', NULL, 0, 0);
 -- The Piranha product, as 012 frmcustomer.12.vb:62 (company 1002) and 014 SubscriberDetail.vb:2225 (revision 905) take it.
 -- An IP device: its tcp_ip_value shows 014's network frame (frmCustomerAdd.8.vb:100), which holds the site's IP address.
+-- It is 32-bit (UI feature 40001): 012's Customers Detail, Modify and View Log open a site only past that check.
 INSERT INTO Companies VALUES (1002, 'Piranha', NULL, -1, 0);
 INSERT INTO panel_names VALUES (1002, 'Piranha', 1002, 1002, 'Piranha.exe', 512, NULL, 256);
 INSERT INTO Panel_type_revision VALUES (905, 1002, NULL, 1, 0, 'Piranha 100', 1, NULL, NULL, 'ECP');
-INSERT INTO UI_Features VALUES (31, 905, 10);
+INSERT INTO UI_Features VALUES (31, 905, 10), (40001, 905, 1);
 INSERT INTO Releases VALUES ('2.0', '2026-01-01', '1', 'Generic');
 -- A Lynx panel (name 76, revision 228, as 012 frmRFJamming.vb:20,27 lists them) with its RF jamming setting (global
 -- feature 2064): the first byte of its 16-byte image.

@@ -71,7 +71,7 @@
         Do While Not recPanels.EOF
             If recPanels.Fields("panel_name_id").Value = mNameIds(cboName.SelectedIndex) Then
                 mRevIds.Add(recPanels.Fields("panel_type_rev_id").Value)
-                cboRev.Items.Add("" & recPanels.Fields("panel_name_used").Value)
+                cboRev.Items.Add("" & recPanels.Fields("panel_rev_text").Value)
             End If
             recPanels.MoveNext()
         Loop

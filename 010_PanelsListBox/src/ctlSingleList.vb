@@ -18,7 +18,7 @@
         If g_strPanelsSupported = "" Then GetPanelsSupported(g_strPanelsSupported, g_strCompaniesSupported)
         recPanels = get_panels_recordset()
         Do While Not recPanels.EOF
-            cboPanels.Items.Add("" & recPanels.Fields("panel_name_used").Value)
+            cboPanels.Items.Add("" & recPanels.Fields("panel_rev_text").Value)
             mRevIds.Add(recPanels.Fields("panel_type_rev_id").Value)
             recPanels.MoveNext()
         Loop

@@ -306,6 +306,33 @@ Public Class CustomerContextMenuTests
     End Sub
 End Class
 
+' A Piranha site on a customer form of its own process.
+Public Class CustomerSiteTests
+    ' Customers > Detail on a Piranha site (revision 905, 32-bit): the site's form opens with its contact, no 16-bit box.
+    <Fact> Public Sub SiteDetail_OpensTheSiteForm()
+        Sql("INSERT INTO Site_Details (account_number, Site_Name, Contact_Name, Panel_Family, Panel_Model, Panel_Version, Remote_IP_Address1, Remote_IP_Address2, Remote_IP_Address3, Remote_IP_Address4) VALUES ('8001', 'A00013', 'SITECONTACT', 14, 96, 100, 10, 0, 0, 1)")
+        Dim id = CInt(Sql("SELECT AM_Site_ID FROM Site_Details WHERE Site_Name = 'A00013'"))
+        Sql("INSERT INTO Site_User_Fields (AM_Site_ID) VALUES (" & id & ")")
+        Dim contact As String = Nothing
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmCustomerAdd") = Sub(f) contact = f.txtfirstName.Text
+        Try
+            Dim msgs = MdiTests.RunMdi(Sub(m)
+                                           m.toolbarCustomer.PerformClick()
+                                           Dim c = MdiTests.DefaultForm("Frmcustomer")
+                                           CType(ShellFormsTests.Ctl(c, "tg_customer"), DataGridView).Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Account_id").Value) = id AndAlso CInt(r.Cells("panel_type_rev_id").Value) = 905).Selected = True
+                                           MdiTests.Click(c, "cmdSubscriberDetail")
+                                       End Sub, steps)
+            Assert.Empty(msgs)
+            Assert.Equal("SITECONTACT", contact)
+        Finally
+            For Each t In {"ComPiranha_Site", "Site_User_Fields", "Site_Details"}
+                Sql("DELETE FROM " & t & " WHERE AM_Site_ID = " & id)
+            Next
+        End Try
+    End Sub
+End Class
+
 ' The grid layout on a customer form of its own process (a form that a test before closed keeps no columns).
 Public Class CustomerLayoutTests
     ' Customers, Options > Save checked: closing the form saves the grid's column widths for the operator, and the
