@@ -9,7 +9,7 @@ Public Class PanelsListTests
             Assert.True(list.ListCount >= 3)
             Dim i = Enumerable.Range(0, list.ListCount).First(Function(n) list.panel_type_rev_idAt(n) = 11)
             Assert.Equal(list.Panel_rev_textAt(i), list.Panel_rev_text)
-            Assert.Equal("Panel One Rev 2", list.Panel_rev_text)
+            Assert.Equal("Panel One-Rev 2", list.Panel_rev_text)
             list.panel_type_rev_id = 20
             Assert.Equal(list.get_Panel_rev_textAt(Enumerable.Range(0, list.ListCount).First(Function(n) list.get_panel_type_rev_idAt(n) = 20)), list.Panel_rev_text)
         End Using
@@ -23,7 +23,7 @@ Public Class PanelsListTests
             list.panel_type_rev_id = 11
             Assert.True(list.IsValid)
             Assert.Equal(1, list.panel_name_id)
-            Assert.Equal("Panel One Rev 2", list.Panel_rev_text)
+            Assert.Equal("Panel One-Rev 2", list.Panel_rev_text)
             Dim events As New List(Of PanelsListBox.ctlPanelsList.ChangeIdEventArgs)
             AddHandler list.ChangeId, Sub(s, e) events.Add(e)
             Dim names = CType(list.Controls(0), ComboBox)

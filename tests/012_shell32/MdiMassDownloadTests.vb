@@ -96,6 +96,25 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
+    ' Assign tab, Panel One-Rev 1 with All Revisions, Search: the customer list holds the accounts of both revisions.
+    <Fact> Public Sub AssignSearchAllRevisions_ListsEveryRevision()
+        Sql("INSERT INTO panel (panel_id, panel_type_rev_id, e2_file) VALUES (32, 11, 'E20001.mdb'); INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, msg_enable) VALUES (32, 32, 'A01001', '1100', 1, 0)")
+        Dim shown As New List(Of String)
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              x.combopanel1.panel_type_rev_id = 10
+                              x.checkallrev.Checked = True
+                              MdiTests.Click(x, "_cmdsearch_0")
+                              shown.AddRange(CType(x.tg_panel_1, DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Trim()))
+                          End Sub
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+        Finally
+            Sql("DELETE FROM subscriber WHERE account_id = 32; DELETE FROM panel WHERE panel_id = 32")
+        End Try
+        Assert.Equal({"A01001-1100", "A01001-1234", "A01001-3456"}, shown)
+    End Sub
+
     ' Tools > Restore/Purge Mass Download Jobs > Purge, a deleted job checked: the job, its panel-type account with the
     ' panel and the panel's change history, and its batch with the batch's commands are deleted.
     <Fact> Public Sub Purge_DeletesTheJobAndItsData()

@@ -109,7 +109,7 @@ Public Class MdiTests
                               Click(m, "mnuPanelDetails")
                           End Sub, filePath:=file)
         Assert.Empty(msgs)
-        Assert.Contains(String.Join(vbTab, "Panel One", 10, 1, Sql("SELECT COUNT(*) FROM panel WHERE panel_type_rev_id = 10"), ""), IO.File.ReadAllText(file))
+        Assert.Contains(String.Join(vbTab, "Panel One-Rev 1", 10, 1, Sql("SELECT COUNT(*) FROM panel WHERE panel_type_rev_id = 10"), ""), IO.File.ReadAllText(file))
     End Sub
 
     ' Help > About, closed, then Help > Contents: the help the About box shares with the window still answers.

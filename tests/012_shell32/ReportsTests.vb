@@ -16,7 +16,7 @@ Public Class ReportsTests
         Dim active = CInt(Sql("SELECT COUNT(*) FROM CompiranhaView WHERE subscriber_status = 1 AND panel_type_rev_id = 10"))
         Dim text = Report("SavePanelDetails")
         Assert.Contains("Panels / Accounts Report", text)
-        Assert.Matches("\n\d+\tPanel One Rev 1\t10\t" & active & "\t", text)
+        Assert.Matches("\n\d+\tPanel One-Rev 1\t10\t" & active & "\t", text)
     End Sub
 
     ' Reports > Unattended Job Reports (failure details): the report is written for the chosen date range.
@@ -56,8 +56,8 @@ Public Class ReportsTests
         Assert.Equal(New String() {"Panel Details", "RF Jamming Report", "Accounts Information report", "CS Phone Number Report"}, items.ToArray())
     End Sub
 
-    ' Reports > Duress Status (BRARANIX edition): the accounts of the panels with UI feature 60030 (seeded: Panel Two
-    ' Rev 1) with their duress state, off where the panel holds no programming.
+    ' Reports > Duress Status (BRARANIX edition): the accounts of the panels with UI feature 60030 (seeded: Panel Two-Rev
+    ' 1) with their duress state, off where the panel holds no programming.
     <Fact> Public Sub DuressStatus_ListsTheFocusPanelsAccounts()
         Dim glob = MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True)
         glob.GetField("g_IsBRARANIX").SetValue(Nothing, True)
@@ -79,6 +79,6 @@ Public Class ReportsTests
             glob.GetField("g_IsBRARANIX").SetValue(Nothing, False)
             glob.GetField("gODBC").SetValue(Nothing, odbc)
         End Try
-        Assert.Contains("A01001-5678|Panel Two|False", rows)
+        Assert.Contains("A01001-5678|Panel Two-Rev 1|False", rows)
     End Sub
 End Class

@@ -101,7 +101,7 @@ Public Class TemplatesFormTests
                                                 Application.DoEvents()
                                             End While
                                         End Sub))
-            Assert.Contains("PanelEeEditor.exe" & vbTab & id & ";1;Panel Two; /nover /S=", IO.File.ReadAllText(log).Substring(before))
+            Assert.Contains("PanelEeEditor.exe" & vbTab & id & ";1;Panel Two-Rev 1; /nover /S=", IO.File.ReadAllText(log).Substring(before))
         Finally
             TemplateTests.Drop(id)
         End Try

@@ -5,7 +5,7 @@ Public Class CopyTests
     Private Shared Function CopyForm(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing) As Integer
         Dim sess = AdminSession()
         Dim tools As New GUISubscriberTools.clsSubscriberTools
-        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("FrmCustomerCopy", Sub() tools.ShowCopyForm(sess, id, "Panel One Rev 1"), stepAction))
+        Call If(messages, New List(Of String)).AddRange(ModalForm.Run("FrmCustomerCopy", Sub() tools.ShowCopyForm(sess, id, "Panel One-Rev 1"), stepAction))
         Return tools.New_AccontID
     End Function
 

@@ -71,7 +71,7 @@ Public Class TemplateTests
         Sql("UPDATE panel_e2 SET e2_new = 0x0A0B0C WHERE panel_id = " & panel)
         Dim sess = AdminSession()
         Try
-            Dim msgs = ModalForm.Run("frmBrowseTemplates", Sub() Call New GUISubscriberTools.clsSubscriberTools().ShowBrowseTemplateForm(sess, account, "Panel One Rev 1"),
+            Dim msgs = ModalForm.Run("frmBrowseTemplates", Sub() Call New GUISubscriberTools.clsSubscriberTools().ShowBrowseTemplateForm(sess, account, "Panel One-Rev 1"),
                                      Sub(f)
                                          Dim grid = CType(CType(f, Form).Controls.Find("tgTemplates", True)(0), DataGridView)
                                          For Each r As DataGridViewRow In grid.Rows

@@ -25,20 +25,20 @@ Public Class ExportTests
         Dim lines = Export(ImportTests.NewSource(0, ","), messages)
         Assert.Contains("Subscribers are exported", messages)
         Assert.Equal("Receiver_Group,account_number,Panel_name,last_name", lines(0))
-        Assert.Contains("A01001,1234,Panel One,Smith", lines)
+        Assert.Contains("A01001,1234,Panel One-Rev 1,Smith", lines)
     End Sub
 
     ' Every column is cut or padded to its own field length (6, 4, 16, 10), not to the last one's.
     <Fact> Public Sub Export_FixedLengthPadsEachColumnToItsLength()
         Dim lines = Export(ImportTests.NewSource(1, ","))
         Assert.Equal("Receiv" & "acco" & "Panel_name".PadRight(16) & "last_name ", lines(0))
-        Assert.Contains("A01001" & "1234" & "Panel One".PadRight(16) & "Smith".PadRight(10), lines)
+        Assert.Contains("A01001" & "1234" & "Panel One-Rev 1".PadRight(16) & "Smith".PadRight(10), lines)
     End Sub
 
     <Fact> Public Sub Export_SpreadsheetWritesTabSeparatedColumns()
         Dim lines = Export(ImportTests.NewSource(101, vbTab))
         Assert.Equal(String.Join(vbTab, "Receiver_Group", "account_number", "Panel_name", "last_name"), lines(0))
-        Assert.Contains(String.Join(vbTab, "A01001", "5678", "Panel Two", "Jones"), lines)
+        Assert.Contains(String.Join(vbTab, "A01001", "5678", "Panel Two-Rev 1", "Jones"), lines)
     End Sub
 
     ' A product list as 012 passes it: panel type revision and the panel name shown for it.
@@ -70,7 +70,7 @@ Public Class ExportTests
 
     ' 012 passes its one product list to every export: closing the export screen leaves it open for the next.
     <Fact> Public Sub Export_LeavesTheCallersProductListOpen()
-        Dim prods = Products({10, "Panel One"})
+        Dim prods = Products({10, "Panel One-Rev 1"})
         Dim shared012 = prods
         ExportIds(ImportTests.NewSource(0, ","), {1}, False, prods)
         Assert.Equal(1, shared012.State)
@@ -78,8 +78,8 @@ Public Class ExportTests
 
     ' A PAC export names the columns as the PAC screens do.
     <Fact> Public Sub Export_PACRenamesTheHeader()
-        Dim lines = ExportIds(ImportTests.NewSource(0, ","), {1}, True, Products({10, "Panel One"}))
-        Assert.Equal({"Receiver_Group,account_number,Panel_name,Owner Name", "A01001,1234,Panel One,Smith"}, lines)
+        Dim lines = ExportIds(ImportTests.NewSource(0, ","), {1}, True, Products({10, "Panel One-Rev 1"}))
+        Assert.Equal({"Receiver_Group,account_number,Panel_name,Owner Name", "A01001,1234,Panel One-Rev 1,Smith"}, lines)
     End Sub
 
     ' The site's query names Account_Number of two tables (refused), so these sources hold no account column.
@@ -95,9 +95,9 @@ Public Class ExportTests
         Sql("INSERT INTO Site_Details (AM_Site_ID, account_number, Site_Name, Contact_Name, Panel_Family, Panel_Model, Panel_Version, Record_Deleted) VALUES (" & site & ", '4321', 'SITE1', 'PIRANHA', '14', '96', '100', 0)")
         Sql("INSERT INTO Site_User_Fields (AM_Site_ID) VALUES (" & site & ")")
         Try
-            Dim prods = Products({10, "Panel One"}, {905, "Piranha"})
-            Assert.Equal({"Receiver_Group,Panel_name,last_name", "A01001,Panel One,Smith", "SITE1,Piranha,"}, ExportIds(SourceWithoutAccount(), {1, site}, False, prods.Clone()))
-            Assert.Equal({"Receiver_Group,Panel_name,last_name", "SITE1,Piranha,"}, ExportIds(SourceWithoutAccount(), {site}, False, prods))
+            Dim prods = Products({10, "Panel One-Rev 1"}, {905, "Piranha-100"})
+            Assert.Equal({"Receiver_Group,Panel_name,last_name", "A01001,Panel One-Rev 1,Smith", "SITE1,Piranha-100,"}, ExportIds(SourceWithoutAccount(), {1, site}, False, prods.Clone()))
+            Assert.Equal({"Receiver_Group,Panel_name,last_name", "SITE1,Piranha-100,"}, ExportIds(SourceWithoutAccount(), {site}, False, prods))
         Finally
             Sql("DELETE FROM ComPiranha_Site WHERE AM_Site_ID = " & site)
             Sql("DELETE FROM Site_User_Fields WHERE AM_Site_ID = " & site)

@@ -49,8 +49,8 @@ Public Class ImportTests
 
     <Fact> Public Sub Import_DelimitedAddsTheSubscribers()
         Dim r = SubscriberToolsTests.Rcvr("I")
-        ' The MAC address is kept for the network panel (Panel 565 Rev 1) and cleared for another.
-        Dim messages = Import(NewSource(0, ",", True), TempFile(r & ",1234,Panel 565 Rev 1,SMITH,00A0B1C2D3E4", r & ",1235,Panel One Rev 1,JONES,00A0B1C2D3E5"))
+        ' The MAC address is kept for the network panel (Panel 565-Rev 1) and cleared for another.
+        Dim messages = Import(NewSource(0, ",", True), TempFile(r & ",1234,Panel 565-Rev 1,SMITH,00A0B1C2D3E4", r & ",1235,Panel One-Rev 1,JONES,00A0B1C2D3E5"))
         Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
         Assert.Equal("JONES", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
         Dim mac = "SELECT NetworkDeviceMACAddr FROM panel WHERE panel_id = (SELECT panel_id FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '"
@@ -60,22 +60,22 @@ Public Class ImportTests
 
     <Fact> Public Sub Import_FixedLengthAddsTheSubscriber()
         Dim r = SubscriberToolsTests.Rcvr("F")
-        Import(NewSource(1, ","), TempFile(r & "1234" & "Panel One Rev 1".PadRight(16) & "FIXED".PadRight(10)))
+        Import(NewSource(1, ","), TempFile(r & "1234" & "Panel One-Rev 1".PadRight(16) & "FIXED".PadRight(10)))
         Assert.Equal("FIXED", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1234'")))
     End Sub
 
     <Fact> Public Sub Import_AgainUpdatesTheSubscriber()
         Dim r = SubscriberToolsTests.Rcvr("U")
         Dim source = NewSource(0, ";")
-        Import(source, TempFile(r & ";1234;Panel One Rev 1;FIRST"))
-        Import(source, TempFile(r & ";1234;Panel One Rev 1;SECOND"))
+        Import(source, TempFile(r & ";1234;Panel One-Rev 1;FIRST"))
+        Import(source, TempFile(r & ";1234;Panel One-Rev 1;SECOND"))
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
         Assert.Equal("SECOND", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
     End Sub
 
     <Fact> Public Sub Import_SkipsARecordWithoutAnAccount()
         Dim r = SubscriberToolsTests.Rcvr("S")
-        Dim messages = Import(NewSource(0, ","), TempFile(r & ",,Panel One Rev 1,NOACCT", r & ",1234,Panel One Rev 1,GOOD"))
+        Dim messages = Import(NewSource(0, ","), TempFile(r & ",,Panel One-Rev 1,NOACCT", r & ",1234,Panel One-Rev 1,GOOD"))
         Assert.Contains(messages, Function(m) m.Contains("Record 1 is ignored") OrElse m.Contains("null Receiver group"))
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
     End Sub
@@ -83,16 +83,16 @@ Public Class ImportTests
     <Fact> Public Sub Import_SpreadsheetAddsTheSubscriber()
         Dim r = SubscriberToolsTests.Rcvr("W")
         ' A spreadsheet source (type 101) reads the tab-separated sheet that the export writes.
-        Import(NewSource(101, vbTab), TempFile(String.Join(vbTab, r, "1234", "Panel One Rev 1", "SHEET")))
+        Import(NewSource(101, vbTab), TempFile(String.Join(vbTab, r, "1234", "Panel One-Rev 1", "SHEET")))
         Assert.Equal("SHEET", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
     End Sub
 
     <Fact> Public Sub Import_UpdateOnlyLeavesOutNewAccounts()
         Dim r = SubscriberToolsTests.Rcvr("O")
         Dim source = NewSource(0, ",")
-        Import(source, TempFile(r & ",1234,Panel One Rev 1,FIRST"))
+        Import(source, TempFile(r & ",1234,Panel One-Rev 1,FIRST"))
         ' Action > Update Only (the file holds no action column, so the menu's choice applies).
-        Import(source, TempFile(r & ",1234,Panel One Rev 1,SECOND", r & ",1235,Panel One Rev 1,NEW"), Sub(f) f._mnuImportAction_2.PerformClick())
+        Import(source, TempFile(r & ",1234,Panel One-Rev 1,SECOND", r & ",1235,Panel One-Rev 1,NEW"), Sub(f) f._mnuImportAction_2.PerformClick())
         Assert.Equal("SECOND", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1234'")))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
     End Sub
@@ -100,8 +100,8 @@ Public Class ImportTests
     <Fact> Public Sub Import_AddOnlyLeavesExistingAccounts()
         Dim r = SubscriberToolsTests.Rcvr("A")
         Dim source = NewSource(0, ",")
-        Import(source, TempFile(r & ",1234,Panel One Rev 1,FIRST"))
-        Dim messages = Import(source, TempFile(r & ",1234,Panel One Rev 1,SECOND", r & ",1235,Panel One Rev 1,NEW"), Sub(f) f._mnuImportAction_1.PerformClick())
+        Import(source, TempFile(r & ",1234,Panel One-Rev 1,FIRST"))
+        Dim messages = Import(source, TempFile(r & ",1234,Panel One-Rev 1,SECOND", r & ",1235,Panel One-Rev 1,NEW"), Sub(f) f._mnuImportAction_1.PerformClick())
         Assert.Equal("FIRST", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1234'")))
         Assert.Equal("NEW", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
         Assert.Contains(messages, Function(m) m.Contains("Already existing Accounts have been ignored"))

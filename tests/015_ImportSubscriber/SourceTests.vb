@@ -56,7 +56,7 @@ Public Class SourceTests
     ' Test: the file's records are shown in the grid, parsed by the source's fields (the first line, a header row, left out).
     <Fact> Public Sub Test_PreviewsTheFileInTheGrid()
         Dim file = IO.Path.Combine(NewFolder("prev"), "prev.txt")
-        IO.File.WriteAllLines(file, {"R1,1234,Panel One Rev 1,SMITH", "R1,1235,Panel One Rev 1,JONES"})
+        IO.File.WriteAllLines(file, {"R1,1234,Panel One-Rev 1,SMITH", "R1,1235,Panel One-Rev 1,JONES"})
         Call New SystemUtilityDNET.clsIniFile().ini_write("Import Subscribers", "Source Directory", IO.Path.GetDirectoryName(file))
         Dim name = ImportTests.NewSource(0, ",")
         Dim rows As New List(Of String)
@@ -71,7 +71,7 @@ Public Class SourceTests
                                                  Next
                                              End Sub}}, file)
         ImportTests.DropSource(name)
-        Assert.Equal({"R1,1235,Panel One Rev 1,JONES"}, rows)
+        Assert.Equal({"R1,1235,Panel One-Rev 1,JONES"}, rows)
     End Sub
 
     ' Help > Info shows the About box.
