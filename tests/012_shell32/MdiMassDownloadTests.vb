@@ -75,7 +75,7 @@ Public Class MdiMassDownloadTests
         Dim shown As New List(Of String)
         Dim steps As New Dictionary(Of String, Action(Of Object))
         steps("FrmMDL") = Sub(x)
-                              Dim rows = Function(g As DataGridView) String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Trim()))
+                              Dim rows = Function(g As DataGridView) String.Join(",", Accounts(g))
                               ChooseRow(x.tg_panel_1, three)
                               MdiTests.Click(x, "_Cmdassign_0")
                               assigned = Sql("SELECT COUNT(*) FROM Subscriber WHERE Account_id IN (2, 3, 21) AND group_id = 1")
@@ -105,7 +105,7 @@ Public Class MdiMassDownloadTests
                               x.combopanel1.panel_type_rev_id = 10
                               x.checkallrev.Checked = True
                               MdiTests.Click(x, "_cmdsearch_0")
-                              shown.AddRange(CType(x.tg_panel_1, DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Trim()))
+                              shown.AddRange(Accounts(x.tg_panel_1))
                           End Sub
         Try
             MdiTests.RunMdi(AddressOf OpenJob, steps)
@@ -140,6 +140,11 @@ Public Class MdiMassDownloadTests
                 "DELETE FROM panel_changes_detail WHERE change_header_id = 31; DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 31; DELETE FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 31")
         End Try
     End Sub
+
+    ' The receiver-accounts that a mass-download grid shows, in its order.
+    Private Shared Function Accounts(ByVal grid As DataGridView) As IEnumerable(Of String)
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Trim())
+    End Function
 
     ' The rows of a mass-download grid whose receiver-accounts are `accounts`, chosen as a click (Shift+click) chooses them.
     Private Shared Sub ChooseRow(ByVal grid As DataGridView, ByVal ParamArray accounts() As String)

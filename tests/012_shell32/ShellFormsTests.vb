@@ -326,9 +326,7 @@ Public Class CustomerSiteTests
             Assert.Empty(msgs)
             Assert.Equal("SITECONTACT", contact)
         Finally
-            For Each t In {"ComPiranha_Site", "Site_User_Fields", "Site_Details"}
-                Sql("DELETE FROM " & t & " WHERE AM_Site_ID = " & id)
-            Next
+            SubscriberToolsTests.DropSite(id)
         End Try
     End Sub
 End Class

@@ -164,6 +164,11 @@ Public Class SubscriberToolsTests
         Assert.Empty(messages)
         Assert.Equal("CHANGED", CStr(Sql("SELECT contact_name FROM site_details WHERE AM_Site_ID = " & id)))
         Assert.Equal("10.0.0.1", CStr(Sql("SELECT CONCAT_WS('.', Remote_IP_Address1, Remote_IP_Address2, Remote_IP_Address3, Remote_IP_Address4) FROM site_details WHERE AM_Site_ID = " & id)))
+        DropSite(id)
+    End Sub
+
+    ' Deletes the site with the rows written beside it (its ComPiranha_Site row comes from a trigger).
+    Friend Shared Sub DropSite(ByVal id As Integer)
         For Each t In {"ComPiranha_Site", "Site_User_Fields", "Site_Details"}
             Sql("DELETE FROM " & t & " WHERE AM_Site_ID = " & id)
         Next

@@ -99,9 +99,7 @@ Public Class ExportTests
             Assert.Equal({"Receiver_Group,Panel_name,last_name", "A01001,Panel One-Rev 1,Smith", "SITE1,Piranha-100,"}, ExportIds(SourceWithoutAccount(), {1, site}, False, prods.Clone()))
             Assert.Equal({"Receiver_Group,Panel_name,last_name", "SITE1,Piranha-100,"}, ExportIds(SourceWithoutAccount(), {site}, False, prods))
         Finally
-            Sql("DELETE FROM ComPiranha_Site WHERE AM_Site_ID = " & site)
-            Sql("DELETE FROM Site_User_Fields WHERE AM_Site_ID = " & site)
-            Sql("DELETE FROM Site_Details WHERE AM_Site_ID = " & site)
+            SubscriberToolsTests.DropSite(site)
         End Try
     End Sub
 End Class
