@@ -525,7 +525,7 @@ namespace CompassDiagnosticsTool.ClassFiles
         /// </summary>
         static string m_strKeyInstallCompass32 = "HKEY_LOCAL_MACHINE\\SOFTWARE\\Honeywell\\Installation_compass";
 
-        static string m_strKeyInstallCompass64 = "HKEY_LOCAL_MACHINE\\Wow6432Node\\SOFTWARE\\Honeywell\\Installation_compass";
+        static string m_strKeyInstallCompass64 = "HKEY_LOCAL_MACHINE\\SOFTWARE\\Wow6432Node\\Honeywell\\Installation_compass";
 
         /// <summary>
         /// Returns the Registry path for software- HKEY_LOCAL_MACHINE\SOFTWARE\Honeywell\Installation_compass
