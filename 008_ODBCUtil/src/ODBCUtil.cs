@@ -89,6 +89,7 @@ namespace ODBCUtil {
 					// an empty string.
 					return ConnectionString;
 				} else {
+					strPrompt = strPrompt.Replace("\0", string.Empty);
 					strIn = strPrompt;
 					ConnectionString = strPrompt;
 					// The result is persisted so later calls skip the prompt.
