@@ -43,7 +43,6 @@ namespace ODBCUtil {
 		public string ReadConnection(string folderPath, int formHandle) {
 			string strIn = string.Empty;
 			string strFileName;
-			Int16 strOut = default(Int16);
 			string ConnectionString = string.Empty;
 			// A trailing backslash is added so "odbc.txt" can be appended; an empty folderPath
 			// makes Substring throw.
@@ -55,9 +54,9 @@ namespace ODBCUtil {
 			// With no saved file the driver dialog is shown and its result is saved; otherwise the
 			// saved text is decrypted and no dialog appears.
 			if (!My.MyProject.Computer.FileSystem.FileExists(strFileName)) {
-				IntPtr nativestrOut;
+				IntPtr lngDbc;
 				IntPtr lngEnv = IntPtr.Zero;
-				nativestrOut = IntPtr.Zero;
+				lngDbc = IntPtr.Zero;
 				Int16 returnVal = SQLAllocHandle(SQL_HANDLE_ENV, IntPtr.Zero, ref lngEnv);
 				// A failed step is only logged and the next step still runs with a zero handle, so
 				// the real failure shows up at SQLDriverConnect.
@@ -70,7 +69,7 @@ namespace ODBCUtil {
 				if (returnVal != SQL_SUCCESS & returnVal != SQL_SUCCESS_WITH_INFO) {
 					WriteLog("ReadConnection:" + folderPath + ":" + formHandle + ":Unable to allocate an Environment for ODBC Error No:" + returnVal);
 				}
-				returnVal = SQLAllocHandle(SQL_HANDLE_DBC, lngEnv, ref nativestrOut);
+				returnVal = SQLAllocHandle(SQL_HANDLE_DBC, lngEnv, ref lngDbc);
 				if (returnVal != SQL_SUCCESS & returnVal != SQL_SUCCESS_WITH_INFO) {
 					WriteLog("ReadConnection:" + folderPath + ":" + formHandle + ":Unable to allocate a Connection for ODBC Error No:" + returnVal);
 				}
