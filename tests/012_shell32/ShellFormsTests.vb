@@ -199,7 +199,6 @@ Public Class ShellFormsTests
         Assert.Equal("English", lang)
         Assert.Equal("English", chosen)
     End Sub
-    ' Mass Download Jobs > Add: the name typed in the dialog becomes a new job.
     ' Tools > RF Jamming: a Lynx search lists the seeded Lynx account 3 (its image's jamming feature 2064 is 0); checked
     ' and configured, its image gets the setting, so the next search lists it no more.
     <Fact> Public Sub RFJammingConfigure_EnablesJammingOnTheLynxAccount()
@@ -226,6 +225,7 @@ Public Class ShellFormsTests
         Assert.Equal(0, after)
     End Sub
 
+    ' Mass Download Jobs > Add: the name typed in the dialog becomes a new job.
     <Fact> Public Sub MdlJobAdd_CreatesTheJob()
         Sql("DELETE FROM Groupname WHERE Groupname = 'T12ADD'")
         Dim steps As New Dictionary(Of String, Action(Of Object))
