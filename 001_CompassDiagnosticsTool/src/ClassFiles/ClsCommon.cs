@@ -406,7 +406,7 @@ namespace CompassDiagnosticsTool.ClassFiles
         {
             get
             {
-                string str = Is32Bit ? m_strKeyCompass32 : m_strKeyCompass64; ;
+                string str = Is32Bit ? m_strKeyCompass32 : m_strKeyCompass64;
 
                 return str;
             }
