@@ -66,15 +66,15 @@ namespace InstallationUtilDNET
                 
                 // The fixed database is reached through its ODBC data source.
                 string connectionString = "DSN=Fixed2k";
-                OdbcConnection ole = new OdbcConnection(connectionString);
-                ole.Open();
+                OdbcConnection conn = new OdbcConnection(connectionString);
+                conn.Open();
                 OdbcCommand cmd = new OdbcCommand();
-                cmd.Connection = ole;
+                cmd.Connection = conn;
                 // The connection opens first, so a database error is reported before a missing
                 // script.
                 if (!File.Exists(strSQLFileName))
                 {
-                    ole.Close();
+                    conn.Close();
                     if (file != null)
                     {
                         strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Input file does not exist: {0}", strSQLFileName);
@@ -118,7 +118,7 @@ namespace InstallationUtilDNET
                         }
                     }
                 }
-                ole.Close();
+                conn.Close();
 
             }
             catch (Exception err)
