@@ -17,7 +17,7 @@ namespace CompassDiagnosticsTool
             {
                 ClsLog.Write("ZIPLogs::Zipping Started");
                 Directory.CreateDirectory(ClassFiles.ClsCommon.ZipOutStorePath);
-                strZipPath = Assembly.GetEntryAssembly().GetName().Name.ToString() + ".EmbeddedResources.Ionic.Zip.dll";
+                strZipPath = Assembly.GetEntryAssembly().GetName().Name + ".EmbeddedResources.Ionic.Zip.dll";
                 System.Reflection.Assembly thisExe;
                 thisExe = System.Reflection.Assembly.GetEntryAssembly();
                 System.IO.UnmanagedMemoryStream BinaryFile;

@@ -112,7 +112,7 @@ namespace InstallationUtilDNET
                         {
                             if (err.Message != null)
                             {
-                                strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Fail to Execute: {0}; Error: {1}", sql, err.Message.ToString());
+                                strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Fail to Execute: {0}; Error: {1}", sql, err.Message);
                                 file.WriteLine(strMessage);
                             }
                         }
@@ -125,7 +125,7 @@ namespace InstallationUtilDNET
             {
                 if (err.Message != null)
                 {
-                    strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Fail to Execute: {0}", err.Message.ToString());
+                    strMessage = string.Format("ClsUtilities::ExecuteSQLFileDNET - Fail to Execute: {0}", err.Message);
                     file.WriteLine(strMessage);
                 }
                 if (file != null)
