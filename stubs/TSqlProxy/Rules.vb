@@ -11,7 +11,7 @@ Module Rules
 
     ' The SQL text of one command, rewritten. Statements are cut at each ";" outside parentheses. The ODBC driver counts
     ' them in the text it was given, prepares each alone (MariaDB prepares one at a time), and reads one result a
-    ' statement of a query: a statement that rule 1 empties is "DO 0", and a prepared command of more statements
+    ' statement of a query: a statement that DropSetOptions empties is "DO 0", and a prepared command of more statements
     ' (which MariaDB refuses) passes as it is.
     Function Translate(ByVal sql As String, ByVal prepared As Boolean) As String
         Dim all As List(Of Tok) = Tokenize(sql), stmts As New List(Of List(Of Tok)), st As Integer = 0
@@ -37,7 +37,7 @@ Module Rules
         Return String.Join(";", texts)
     End Function
 
-    ' 1. SET STATISTICS IO|TIME|PROFILE|XML[, ...] ON|OFF and SET IDENTITY_INSERT t ON|OFF: MariaDB keeps no such
+    ' SET STATISTICS IO|TIME|PROFILE|XML[, ...] ON|OFF and SET IDENTITY_INSERT t ON|OFF: MariaDB keeps no such
     ' settings and takes explicit identity values as they come.
     Private Sub DropSetOptions(ByVal s As List(Of Tok))
         Dim i As Integer = 0
@@ -55,7 +55,7 @@ Module Rules
         End While
     End Sub
 
-    ' 6. db.dbo.t (and db..t) is db.t, and dbo.t (dbo.t.col) the current database's t: MariaDB's databases have no schemas.
+    ' db.dbo.t (and db..t) is db.t, and dbo.t (dbo.t.col) the current database's t: MariaDB's databases have no schemas.
     Private Sub ThreePartNames(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 3 To 0 Step -1
             If s(i).IsName AndAlso s(i).Bare.Equals("dbo", StringComparison.OrdinalIgnoreCase) AndAlso s(i + 1).Kind = TokKind.Dot AndAlso
@@ -74,7 +74,7 @@ Module Rules
         Next
     End Sub
 
-    ' 6. A database's INFORMATION_SCHEMA views show its own objects; MariaDB's show every database's: the view read in a
+    ' A database's INFORMATION_SCHEMA views show its own objects; MariaDB's show every database's: the view read in a
     ' FROM is narrowed to the current database.
     Private Sub CatalogViews(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 3 To 0 Step -1
@@ -89,7 +89,7 @@ Module Rules
         Next
     End Sub
 
-    ' 7. Table hints, WITH (NOLOCK, ...) or (fastfirstrow) after a table, are dropped: MariaDB has none of them.
+    ' Table hints, WITH (NOLOCK, ...) or (fastfirstrow) after a table, are dropped: MariaDB has none of them.
     Private Sub DropHints(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 1 To 0 Step -1
             If s(i).Kind <> TokKind.Open OrElse Not At(s, Sig(s, i), Function(t) t.Is_(Hints)) Then Continue For
@@ -106,7 +106,7 @@ Module Rules
         Next
     End Sub
 
-    ' 11. A name that T-SQL allows and MariaDB reserves (a column "partition") is quoted where it stands as a name,
+    ' A name that T-SQL allows and MariaDB reserves (a column "partition") is quoted where it stands as a name,
     ' that is not before BY or "(" as the keyword.
     Private Sub QuoteReserved(ByVal s As List(Of Tok))
         For i As Integer = 0 To s.Count - 1
@@ -117,7 +117,7 @@ Module Rules
         Next
     End Sub
 
-    ' 3. ISNULL(a, b) is IFNULL(a, b); CONVERT(type, expr[, style]) is CAST(expr AS type), in a type that CAST takes.
+    ' ISNULL(a, b) is IFNULL(a, b); CONVERT(type, expr[, style]) is CAST(expr AS type), in a type that CAST takes.
     Private Sub Functions(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 1 To 0 Step -1
             Dim o As Integer = Sig(s, i)
@@ -155,7 +155,7 @@ Module Rules
         Return Nothing
     End Function
 
-    ' 2. In a select list, name = expr, 'name' = expr and [name] = expr name the column: expr AS name
+    ' In a select list, name = expr, 'name' = expr and [name] = expr name the column: expr AS name
     ' (@var = expr assigns a variable and stays).
     Private Sub Aliases(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 1 To 0 Step -1
@@ -180,7 +180,7 @@ Module Rules
         Next
     End Sub
 
-    ' 12. In a select list, a bare * after other items stands for every column of the FROM clause's tables, as
+    ' In a select list, a bare * after other items stands for every column of the FROM clause's tables, as
     ' t.* does for each of them in MariaDB (which takes a bare * only as the first item).
     Private Sub StarItem(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 1 To 0 Step -1
@@ -244,7 +244,7 @@ Module Rules
         Return names
     End Function
 
-    ' 4. DELETE [FROM] t FROM src ... deletes the rows of t that src joins: DELETE t FROM src ...
+    ' DELETE [FROM] t FROM src ... deletes the rows of t that src joins: DELETE t FROM src ...
     Private Sub DeleteFrom(ByVal s As List(Of Tok))
         Dim i As Integer = Sig(s, -1)
         If Not At(s, i, Function(t) t.Is_("DELETE")) Then Return
@@ -254,7 +254,7 @@ Module Rules
         End If
     End Sub
 
-    ' 4. UPDATE t SET ... FROM src [WHERE ...] updates t as src joins it: UPDATE src SET ... [WHERE ...], or
+    ' UPDATE t SET ... FROM src [WHERE ...] updates t as src joins it: UPDATE src SET ... [WHERE ...], or
     ' UPDATE t, src where src does not name t; the SET columns are t's. The ? parameters keep their order: a statement
     ' with them in both SET and FROM stays as it is.
     Private Sub UpdateFrom(ByVal s As List(Of Tok))
@@ -303,7 +303,7 @@ Module Rules
         Return tables
     End Function
 
-    ' 8. After a UNION, ORDER BY names the result's columns: ORDER BY t.col is ORDER BY col.
+    ' After a UNION, ORDER BY names the result's columns: ORDER BY t.col is ORDER BY col.
     Private Sub UnionOrder(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 1 To 0 Step -1
             If Not s(i).Is_("ORDER") Then Continue For
@@ -322,7 +322,7 @@ Module Rules
         Next
     End Sub
 
-    ' 9. INSERT [INTO] t VALUES (...) without a column list, into a table with an identity column: the values are
+    ' INSERT [INTO] t VALUES (...) without a column list, into a table with an identity column: the values are
     ' for the other columns, so their list is given.
     Private Sub InsertColumns(ByVal s As List(Of Tok))
         Dim i As Integer = Sig(s, -1)
@@ -339,7 +339,7 @@ Module Rules
         End If
     End Sub
 
-    ' 10. A procedure called with fewer arguments than it declares takes its defaults for the rest: NULL here, which
+    ' A procedure called with fewer arguments than it declares takes its defaults for the rest: NULL here, which
     ' the procedure reads as its default.
     Private Sub CallDefaults(ByVal s As List(Of Tok))
         Dim i As Integer = s.FindIndex(Function(t) t.Is_("CALL")), n As Integer = Sig(s, i), count As Integer = 0
