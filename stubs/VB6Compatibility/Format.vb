@@ -95,7 +95,7 @@ Namespace VB6
             Dim sb As New StringBuilder
             For k As Integer = 0 To tokens.Count - 1
                 Dim t As String = tokens(k)
-                If (t = "m" OrElse t = "mm") AndAlso (PrevToken(tokens, k, -1).StartsWith("h") OrElse PrevToken(tokens, k, 1).StartsWith("s")) Then t = If(t = "m", "n", "nn")
+                If (t = "m" OrElse t = "mm") AndAlso (NearestDateToken(tokens, k, -1).StartsWith("h") OrElse NearestDateToken(tokens, k, 1).StartsWith("s")) Then t = If(t = "m", "n", "nn")
                 Dim hour As Integer = If(twelve, If(dt.Hour Mod 12 = 0, 12, dt.Hour Mod 12), dt.Hour)
                 Select Case t
                     Case "c"
@@ -143,7 +143,7 @@ Namespace VB6
         End Function
 
         ' The nearest date token before (dir -1) or after (dir 1) position k, or "".
-        Private Function PrevToken(ByVal tokens As List(Of String), ByVal k As Integer, ByVal dir As Integer) As String
+        Private Function NearestDateToken(ByVal tokens As List(Of String), ByVal k As Integer, ByVal dir As Integer) As String
             k += dir
             While k >= 0 AndAlso k < tokens.Count
                 If IsDateToken(tokens(k)) Then Return tokens(k)
