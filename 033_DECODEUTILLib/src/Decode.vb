@@ -23,10 +23,8 @@ Public Class Decode
     ''' </summary>
     Public Function GetGlobalFeature(ByVal AccountId As Integer, ByVal GlobalFeatureId As Integer) As Byte()
         Dim PanelTypeRevId As Integer
-        Dim E2() As Byte
         PanelTypeRevId = New DBPanelServerDNET.DBSubscriber().Panel_Type_rev_id(AccountId)
-        E2 = AccountE2(AccountId, PanelTypeRevId)
-        GetGlobalFeature = FeatureBytes(PanelTypeRevId, GlobalFeatureId, E2, 0)
+        GetGlobalFeature = FeatureBytes(PanelTypeRevId, GlobalFeatureId, AccountE2(AccountId, PanelTypeRevId), 0)
     End Function
 
     ''' <summary>
