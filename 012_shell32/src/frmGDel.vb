@@ -54,7 +54,7 @@ Friend Class frmGDel
         End If
     End Sub
 
-    Private Sub Hand(ByVal nRestorePurge As Short)
+    Private Sub OpenRestorePurge(ByVal nRestorePurge As Short)
         Dim i As Integer
         If lstJobs.Items.Count = 0 Then Exit Sub
         For i = 0 To lstJobs.Items.Count - 1
@@ -71,11 +71,11 @@ Friend Class frmGDel
     End Sub
 
     Private Sub cmdRestore_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRestore.Click
-        Hand(1)
+        OpenRestorePurge(1)
     End Sub
 
     Private Sub cmdPurge_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPurge.Click
-        Hand(2)
+        OpenRestorePurge(2)
     End Sub
 
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
