@@ -708,7 +708,7 @@ Partial Module GLOBAL_Renamed
         If ctl Is Nothing Then Return 0
         If wCmd = 5 Then Return If(ctl.Controls.Count > 0, ctl.Controls(0).Handle.ToInt32, 0)
         If ctl.Parent Is Nothing Then Return 0
-        Dim i As Integer = If(wCmd = 0, 0, ctl.Parent.Controls.IndexOf(ctl) + 1)
+        Dim i As Integer = If(wCmd = gw_hwndfirst, 0, ctl.Parent.Controls.IndexOf(ctl) + 1)
         Return If(i < ctl.Parent.Controls.Count, ctl.Parent.Controls(i).Handle.ToInt32, 0)
     End Function
     ''' <summary>
