@@ -255,7 +255,7 @@ ErrHand:
             Panel_type_rev_id = CStr(rs.Fields("panel_type_rev_id").Value)
             compressedE2 = e2_read_data_Focus(CLng(rs.Fields("panel_ID").Value))
             ' RF jamming sub-types list only their own panel family (the name-id lists of the RF jamming screen).
-            If nReport >= 8 AndAlso Array.IndexOf(Split(Choose(nReport - 7, frmRFJamming.strLynxNameList, frmRFJamming.strVistaNameList, frmRFJamming.strVistaCommercialNameList), ","), CStr(GetPanelName(CInt(Panel_type_rev_id)))) < 0 Then compressedE2 = Nothing
+            If nReport >= 8 AndAlso Array.IndexOf(Split(Choose(nReport - 7, frmRFJamming.strLynxNameList, frmRFJamming.strVistaNameList, frmRFJamming.strVistaCommercialNameList), ","), GetPanelName(CInt(Panel_type_rev_id))) < 0 Then compressedE2 = Nothing
             If Not compressedE2 Is Nothing And aDictionaryCollection.ContainsKey(Panel_type_rev_id) Then
                 E2_Length1 = CInt(aDictionaryCollection(Panel_type_rev_id))
                 If CheckE2Data() Then
