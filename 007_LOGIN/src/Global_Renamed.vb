@@ -189,7 +189,7 @@ Module Global_Renamed
         rc = SQL_SUCCESS
 
         reg = New SystemUtilityDNET.CRegistry()
-        connectionString = reg.GetSqlPath(0)
+        connectionString = reg.GetSqlPath(GetDesktopWindow())
 
         LogTraceInfo(0, "odbc_Connect", "connect_in = " & connectionString)
 
