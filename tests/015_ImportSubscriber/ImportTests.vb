@@ -50,7 +50,7 @@ Public Class ImportTests
     <Fact> Public Sub Import_DelimitedAddsTheSubscribers()
         Dim r = SubscriberToolsTests.Rcvr("I")
         ' The MAC address is kept for the network panel (Panel 565-Rev 1) and cleared for another.
-        Dim messages = Import(NewSource(0, ",", True), TempFile(r & ",1234,Panel 565-Rev 1,SMITH,00A0B1C2D3E4", r & ",1235,Panel One-Rev 1,JONES,00A0B1C2D3E5"))
+        Import(NewSource(0, ",", True), TempFile(r & ",1234,Panel 565-Rev 1,SMITH,00A0B1C2D3E4", r & ",1235,Panel One-Rev 1,JONES,00A0B1C2D3E5"))
         Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
         Assert.Equal("JONES", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
         Dim mac = "SELECT NetworkDeviceMACAddr FROM panel WHERE panel_id = (SELECT panel_id FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '"
