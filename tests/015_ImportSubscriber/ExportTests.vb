@@ -71,9 +71,8 @@ Public Class ExportTests
     ' 012 passes its one product list to every export: closing the export screen leaves it open for the next.
     <Fact> Public Sub Export_LeavesTheCallersProductListOpen()
         Dim prods = Products({10, "Panel One-Rev 1"})
-        Dim shared012 = prods
         ExportIds(ImportTests.NewSource(0, ","), {1}, False, prods)
-        Assert.Equal(1, shared012.State)
+        Assert.Equal(1, prods.State)
     End Sub
 
     ' A PAC export names the columns as the PAC screens do.
