@@ -1,17 +1,19 @@
 
 Public Class CompassDiagnosticsTests
+    Private Shared ReadOnly TestDir As String = IO.Path.GetDirectoryName(GetType(CompassDiagnosticsTests).Assembly.Location)
+    Private Shared ReadOnly ToolExe As String = IO.Path.Combine(TestDir, "../exe/CompassDiagnostics.exe")
+
     ' The tool runs in its own domain (ClsZip finds the zip library in the entry assembly), collects this machine's
     ' diagnostics into its working folder, zips it into the password-protected archive, opens the archive's folder in
     ' the file browser (the stand-in) and quits.
     <Fact> Public Sub Run_CollectsDiagnosticsIntoArchiveAndOpensFolder()
         Dim childLog = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
         Dim before = If(IO.File.Exists(childLog), IO.File.ReadAllLines(childLog).Length, 0)
-        Dim exe = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CompassDiagnosticsTests).Assembly.Location), "../exe/CompassDiagnostics.exe")
-        Using zip = RunTool(exe)
-            Dim lines = Function(name As String) EntryLines(zip, exe, name)
+        Using zip = RunTool()
+            Dim lines = Function(name As String) EntryLines(zip, name)
             Assert.Contains("ToolLogs.txt", zip.EntryFileNames)
             Assert.Contains("subscriber", lines("Files/DownloadTables.txt"), StringComparer.OrdinalIgnoreCase)
-            Assert.Contains(lines("Files/FileVersionInfo.csv"), Function(l) l.StartsWith("""" & IO.Path.GetFullPath(exe) & """,""0.0.0.0"""))
+            Assert.Contains(lines("Files/FileVersionInfo.csv"), Function(l) l.StartsWith("""" & IO.Path.GetFullPath(ToolExe) & """,""0.0.0.0"""))
             Assert.Equal("UserName,Domain,Machine,Administrator,OSVersion", lines("Files/UserInfo.csv")(0))
             Assert.Equal("DisplayName,DisplayVersion,Publisher,InstallDate", lines("Files/AppInfo.csv")(0))
             Dim honeywell = lines("Regfiles/Honeywell.txt")
@@ -27,14 +29,13 @@ Public Class CompassDiagnosticsTests
     ' On a 64-bit machine (a Wow6432Node key) the install path is read from the 32-bit view's key, and the program's
     ' files are listed with their versions.
     <Fact> Public Sub Run_On64BitReadsTheInstallPathUnderWow6432Node()
-        Dim exe = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CompassDiagnosticsTests).Assembly.Location), "../exe/CompassDiagnostics.exe")
         Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Wow6432Node\Honeywell\Installation_compass")
             key.SetValue("Path", Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Honeywell\Installation_Compass", "Path", ""))
             key.Flush() ' the tool's domain reads the registry from disk
         End Using
         Try
-            Using zip = RunTool(exe)
-                Assert.Contains(EntryLines(zip, exe, "Files/FileVersionInfo.csv"), Function(l) l.StartsWith("""" & IO.Path.GetFullPath(exe) & """,""0.0.0.0"""))
+            Using zip = RunTool()
+                Assert.Contains(EntryLines(zip, "Files/FileVersionInfo.csv"), Function(l) l.StartsWith("""" & IO.Path.GetFullPath(ToolExe) & """,""0.0.0.0"""))
             End Using
         Finally
             Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Wow6432Node")
@@ -42,12 +43,12 @@ Public Class CompassDiagnosticsTests
     End Sub
 
     ' Runs the tool in its own domain until it quits and opens the archive it wrote.
-    Private Shared Function RunTool(exe As String) As Ionic.Zip.ZipFile
+    Private Shared Function RunTool() As Ionic.Zip.ZipFile
         Dim archive = IO.Path.GetTempPath() & "COMPASS_LOG/CompassLogs.clg"
         IO.File.Delete(archive)
-        Dim domain = AppDomain.CreateDomain("CompassDiagnostics", Nothing, New AppDomainSetup With {.ApplicationBase = IO.Path.GetDirectoryName(GetType(CompassDiagnosticsTests).Assembly.Location)})
+        Dim domain = AppDomain.CreateDomain("CompassDiagnostics", Nothing, New AppDomainSetup With {.ApplicationBase = TestDir})
         domain.DoCallBack(AddressOf CloseMessageBoxes)
-        Dim run = New Threading.Thread(Sub() domain.ExecuteAssembly(exe))
+        Dim run = New Threading.Thread(Sub() domain.ExecuteAssembly(ToolExe))
         run.Start()
         Assert.True(run.Join(60000), "the tool did not exit")
         AppDomain.Unload(domain)
@@ -55,8 +56,8 @@ Public Class CompassDiagnosticsTests
     End Function
 
     ' The lines of a file in the archive, opened with the tool's password.
-    Private Shared Function EntryLines(zip As Ionic.Zip.ZipFile, exe As String, name As String) As String()
-        Dim password = Assembly.LoadFrom(exe).GetType("CompassDiagnosticsTool.ClassFiles.ClsCommon").GetProperty("ZipPassword").GetValue(Nothing)
+    Private Shared Function EntryLines(zip As Ionic.Zip.ZipFile, name As String) As String()
+        Dim password = Assembly.LoadFrom(ToolExe).GetType("CompassDiagnosticsTool.ClassFiles.ClsCommon").GetProperty("ZipPassword").GetValue(Nothing)
         Return New IO.StreamReader(zip(name).OpenReader(password)).ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
