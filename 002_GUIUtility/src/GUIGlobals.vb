@@ -4,7 +4,7 @@
 ''' an edit box's read-only flag. A message the control does not take returns 0, as Windows does.
 ''' </summary>
 Module GUIGlobals
-    Private Const EM_SETREADONLY As Integer = &H41F
+    Private Const EM_SETREADONLY As Integer = &HCF
     Private Const LB_SETHORIZONTALEXTENT As Integer = &H194
     Private Const LB_GETCOUNT As Integer = &H18B
     Private Const LB_GETITEMHEIGHT As Integer = &H1A1

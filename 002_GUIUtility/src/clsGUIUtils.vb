@@ -14,13 +14,13 @@ Imports Microsoft.VisualBasic.Compatibility
     ''' </summary>
     Enum GUI_API_Const
         WM_USER = &H400 '  1024
-        EM_SETREADONLY = WM_USER + 31
+        EM_SETREADONLY = &HCF '  207
         LB_FINDSTRING = 399
         LB_FINDSTRINGEXACT = 418
         CB_FINDSTRING = 332
         GFSR_SYSTEMRESOURCES = 0
         WF_ENHANCED = &H20 '  32
-        CB_SETEXTENDEDUI = 1045
+        CB_SETEXTENDEDUI = 341
         CB_FINDSTRINGEXACT = 344
         LB_GETCOUNT = 395
         LB_GETITEMHEIGHT = 417
