@@ -71,9 +71,9 @@ RaiseError:
 10:         limit = LBound(feature_selections)
 11:         x = UBound(feature_selections)
 ' The labels 1, 10, 11 and 12 are what Erl reports, and the handler tests for 10, so they must
-' keep their numbers. An array whose only index is 0 gives x = 0 and is treated as missing.
+' keep their numbers. An array with no elements gives x below limit and is treated as missing.
 GetSelected:
-12:         If x > 0 Then
+12:         If Not feature_selections Is Nothing AndAlso x >= limit Then
                 For i = limit To x
                     selection_list = selection_list & feature_selections(i) & ","
                 Next i
@@ -103,8 +103,8 @@ GetSelected:
         sql = sql & " WHERE Panel_Features.panel_type_rev_id=" & panel_type_rev_id
         sql = sql & " AND Panel_Features.vb_start <> -3" 'exclude non-MTS 1.1 features
 
-        ' With action_flag "All", x stays 0, so no IN filter is applied.
-        If x > 0 Then
+        ' With action_flag "All", selection_list stays empty, so no IN filter is applied.
+        If Len(selection_list) > 0 Then
             sql = sql & " AND Panel_Features.global_feature_id IN (" & selection_list & ")"
         End If
 
@@ -123,7 +123,7 @@ GetSelected:
                 sql = sql & "  FROM [Global] INNER JOIN [Panel_Features] P"
                 sql = sql & " ON [Global].Global_Feature_ID = P.Global_Feature_ID"
                 sql = sql & " WHERE p.panel_type_rev_id= " & parent_panel_type_rev_id
-                If x > 0 Then
+                If Len(selection_list) > 0 Then
                     sql = sql & " AND p.global_feature_id IN (" & selection_list & ")"
                 End If
                 ' A panel row for the same Global_Feature_Id hides the parent's, so a feature the
