@@ -37,6 +37,7 @@ Public Class clsDBPanelType
                         parent_panel_type_rev_id = CInt(str)
                     End If
                 End If
+                rs.Close()
                 rs = Nothing
             End If
             If Not (DBProduct Is Nothing) Then
@@ -123,6 +124,7 @@ Public Class clsDBPanelType
             End If
 CleanUp:
             If Not (RS_vb_type_length Is Nothing) Then
+                If RS_vb_type_length.State = ADODB.ObjectStateEnum.adStateOpen Then RS_vb_type_length.Close()
                 RS_vb_type_length = Nothing
             End If
             If Not (recordset_uifvalue Is Nothing) Then
@@ -137,6 +139,9 @@ CleanUp:
 LclErr:
             Select Case Err.Number
                 Case Else
+                    If Not (RS_vb_type_length Is Nothing) Then
+                        If RS_vb_type_length.State = ADODB.ObjectStateEnum.adStateOpen Then RS_vb_type_length.Close()
+                    End If
                     Call Err.Raise(Err.Number, Err.Source, Err.Description)
                     Resume CleanUp
             End Select
