@@ -71,6 +71,7 @@ Imports SystemUtil
         dlgAbout.SetUserName = m_strUserName
         dlgAbout.SetLoginDate = m_strLoginDate
         Call dlgAbout.ShowDialog()
+        dlgAbout.Dispose()
         ' Returns -1 once the dialog has closed, however it was closed. Any error returns 0.
         Show = -1
         Exit Function
