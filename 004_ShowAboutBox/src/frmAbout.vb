@@ -122,7 +122,7 @@ GetDBReleaseVersion_Error:
         Dim parentFormNode As XmlNode = xmlDoc.SelectSingleNode("Compass2Help/" & "ParentForm[@Name='" & Me.Name & "']")
         If Not parentFormNode Is Nothing Then
             Dim formhelpTopicID As String
-            formhelpTopicID = parentFormNode.Attributes("HelpTopicID").Value
+            If Not parentFormNode.Attributes("HelpTopicID") Is Nothing Then formhelpTopicID = parentFormNode.Attributes("HelpTopicID").Value
             If Not formhelpTopicID Is Nothing Then
                 HelpProvider1.SetHelpKeyword(Me, formhelpTopicID)
                 HelpProvider1.SetHelpNavigator(Me, HelpNavigator.TopicId)
@@ -236,6 +236,7 @@ ERR_cmdOk_Click:
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         frmViewer.ShowDialog()
+        frmViewer.Dispose()
         Exit Sub
 
 ERR_cmdShowVersion_Click:
@@ -419,7 +420,9 @@ ReadRegistry_Error:
                 ' When the key is absent, OpenSubKey returns Nothing. The error that follows ends
                 ' the list here, returning 0 without the path row, the operator rows or the
                 ' scrolling setting.
-                strInstallationType = My.Computer.Registry.LocalMachine.OpenSubKey(REGPATH_InstallationType).GetValue(REGKEY_InstallationType)
+                Dim keyInstallationType As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(REGPATH_InstallationType)
+                strInstallationType = keyInstallationType.GetValue(REGKEY_InstallationType)
+                keyInstallationType.Close()
                 lstinfo.Items.Add("      " & Internationalization.I18N(6, "Installation type        : ") & LCase(strInstallationType))
             End If
 
@@ -490,7 +493,7 @@ InitializeListView_Error:
 
         ' Without the file the header stays empty.
         If Not IO.File.Exists(Filepath) Then Exit Sub
-        img = Image.FromStream(IO.File.OpenRead(Filepath))
+        img = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Filepath)))
 
         ImageHeight = img.Height
         ImageWidth = img.Width
@@ -521,6 +524,9 @@ InitializeListView_Error:
         graph.DrawImage(bmtTemp, 0, 0, _
             bmtNew.Width + 1, bmtNew.Height + 1)
         PictureBox1.Image = bmtNew
+        graph.Dispose()
+        bmtTemp.Dispose()
+        img.Dispose()
 
     End Sub
     ''' <summary>
@@ -537,6 +543,7 @@ InitializeListView_Error:
             Else
                 ctlNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls(i).Name & "']")
                 If ctlNode Is Nothing Then Continue For
+                If ctlNode.Attributes("HelpTopicID") Is Nothing Then Continue For
                 helpTopicID = ctlNode.Attributes("HelpTopicID").Value
                 If helpTopicID Is Nothing Then Continue For
                 HelpProvider1.SetHelpKeyword(ctrl.Controls(i), helpTopicID)
@@ -560,9 +567,10 @@ InitializeListView_Error:
         End If
 
         ' Str puts a leading space before a positive number, so Str(107) is " 107" and Trim leaves
-        ' "107" for InStr. Only the first occurrence in the list is examined.
+        ' "107" for InStr. Each occurrence in the list is examined in turn.
         nIndex = InStr(ActiveCompanies, Trim(Str(nCount)))
 
+CheckNextMatch_IsCompanyActive:
         If nIndex = 0 Then 'Not present in 'Fixed Database System Setup'
             IsCompanyActive = False
             Exit Function
@@ -577,12 +585,16 @@ InitializeListView_Error:
             If nIndex > 1 Then 'Not the first token (not first in 'Fixed Database System Setup')
                 If Mid(ActiveCompanies, nIndex - 1, 1) <> "," Then
                     IsCompanyActive = False
+                    nIndex = InStr(nIndex + 1, ActiveCompanies, Trim(Str(nCount)))
+                    GoTo CheckNextMatch_IsCompanyActive
                 End If
             ElseIf nIndex = 1 Then
                 Exit Function
             End If
         Else
             IsCompanyActive = False
+            nIndex = InStr(nIndex + 1, ActiveCompanies, Trim(Str(nCount)))
+            GoTo CheckNextMatch_IsCompanyActive
         End If
 
 IsCompanyActive_End:
