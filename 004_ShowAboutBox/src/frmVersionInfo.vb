@@ -31,6 +31,7 @@ Friend Class frmVersionInfo
 	
 	Private Sub cmdSort_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSort.Click
 		
+		lstInfo.Sorting = System.Windows.Forms.SortOrder.Ascending
 		lstInfo.Sort()
 		
 	End Sub
@@ -182,11 +183,11 @@ Not_Empty:
 5000:   Me.cmnSaveSave.Filter = I18N(23, "Activity Log Files(*.xls)|*.xls") + vbNullString
         Me.cmnSaveSave.DefaultExt = ".xls"
         On Error GoTo Exit_ExportToFile
-        Me.cmnSaveSave.ShowDialog()
+        If Me.cmnSaveSave.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then GoTo Exit_ExportToFile
         If Erl() = 4999 Then Resume Next
 
         On Error GoTo Err_ExportToFile
-        ' The dialog result is not read, so only an empty file name stops the export.
+        ' A cancelled dialog or an empty file name stops the export.
         If Me.cmnSaveSave.FileName = vbNullString Then
             Call MsgBox(I18N(24, "Please enter a valid file name!"), MsgBoxStyle.Exclamation, I18N(25, "Version Info"))
             GoTo Exit_ExportToFile
@@ -231,7 +232,8 @@ Err_ExportToFile:
         ElseIf Err.Number = 2 Then
             Resume Exit_ExportToFile
         End If
-        If Erl() = 5559 Then Resume Next
+        If Erl() = 5559 AndAlso TypeOf Err.GetException() Is System.ArgumentOutOfRangeException Then Resume Next
+        If Err.Number <> 70 Then Call MsgBox(Err.Description, MsgBoxStyle.Exclamation, I18N(25, "Version Info"))
         Resume Exit_ExportToFile
     End Function
 End Class

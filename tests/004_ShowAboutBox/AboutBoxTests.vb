@@ -9,7 +9,8 @@ Public Class AboutBoxTests
     End Function
 
     ' Show opens the About box with its header and the product, database, install and operator rows;
-    ' in develop mode Show Version lists the install's programs with their versions and exports the list.
+    ' in develop mode Show Version lists the install's programs with their versions and exports the list (the save dialog
+    ' answered with its Save button).
     <Fact> Public Sub Show_ListsVersionsDatabaseAndOperator()
         Dim about As New ShowAboutBox.clsAboutBox
         about.SetDevelopOption = 1
@@ -24,7 +25,7 @@ Public Class AboutBoxTests
                                    Dim box = OpenForm("frmAbout")
                                    Dim others = Application.OpenForms.Cast(Of Form)().Where(Function(o) o IsNot versions And o IsNot box).ToList()
                                    If others.Count > 0 Then
-                                       others.ForEach(Sub(o) o.Close())
+                                       others.ForEach(Sub(o) If o.AcceptButton Is Nothing Then o.Close() Else o.AcceptButton.PerformClick())
                                    ElseIf versions IsNot Nothing And versionRows Is Nothing Then
                                        CType(versions.Controls.Find("cmdSort", True)(0), Button).PerformClick()
                                        versionRows = Rows(versions, "lstInfo")
@@ -50,5 +51,21 @@ Public Class AboutBoxTests
         Assert.Contains(aboutRows, Function(r) r.Contains("Operator Name") And r.EndsWith("ADMIN"))
         Assert.Contains(versionRows, Function(r) r.StartsWith("CompassDiagnostics.exe" & vbTab & "0.0.0.0"))
         Assert.Contains(IO.File.ReadAllLines(export), Function(l) l.StartsWith("CompassDiagnostics.exe" & vbTab & "0.0.0.0" & vbTab))
+    End Sub
+
+    ' An export cancelled in the save dialog writes nothing, not even to the file name chosen before.
+    <Fact> Public Sub Export_CancelledDialog_WritesNoFile()
+        Dim export = IO.Path.Combine(IO.Path.GetTempPath(), "t004cancelled.xls")
+        IO.File.Delete(export)
+        Using versions As Form = Activator.CreateInstance(GetType(ShowAboutBox.clsAboutBox).Assembly.GetType("ShowAboutBox.frmVersionInfo"), True)
+            CType(versions.GetType().GetField("cmnSaveSave").GetValue(versions), SaveFileDialog).FileName = export
+            Dim timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(o) o IsNot versions).ToList().ForEach(Sub(o) o.Close())
+            timer.Start()
+            versions.Show()
+            CType(versions.Controls.Find("cmdExport", True)(0), Button).PerformClick()
+            timer.Stop()
+        End Using
+        Assert.False(IO.File.Exists(export))
     End Sub
 End Class
