@@ -44,6 +44,7 @@ Module ImportExportOperator
         Dim tot_length As Integer
         Dim szItem As Short
         Dim i As Integer
+        Dim pwd_start, pwd_end As Integer
 
         Dim ini As New SystemUtilityDNET.clsIniFile
         Dim retvalb, status As Boolean
@@ -145,6 +146,8 @@ GoTo PROC_EXIT
                 fs.WriteLine("itemsize = " & szItem)
                 ' The trace shows a mask, but the record still carries the trimmed password text.
                 fs.WriteLine("item = ********")
+                pwd_start = tot_length - szItem
+                pwd_end = tot_length
                 fs.WriteLine("total_length = " & tot_length)
 
 
@@ -209,7 +212,7 @@ GoTo PROC_EXIT
             fs.Close()
             file_os = New System.IO.StreamWriter((s_file_name & "\Storage\ExportArra.txt"))
             For i = 0 To byteResult.Length - 1
-                file_os.WriteLine("export_array(" + (i + 1).ToString + " ) = " + byteResult(i).ToString)
+                file_os.WriteLine("export_array(" + (i + 1).ToString + " ) = " + If(i >= pwd_start AndAlso i < pwd_end, "*", byteResult(i).ToString))
             Next
             file_os.Close()
             file_os.Dispose()
@@ -217,6 +220,8 @@ GoTo PROC_EXIT
 PROC_EXIT:
         Catch e As Exception
             MessageBox.Show(e.Message + e.StackTrace + " in ExportOperator")
+        Finally
+            fs.Close()
         End Try
     End Function
 

@@ -39,6 +39,14 @@ Public Class OperatorTests
         Assert.True(op.Validate(name, "PW2"))
     End Sub
 
+    ' Export's byte trace (Storage\ExportArra.txt) masks the 5 password bytes of ADMIN, as its item trace does.
+    <Fact> Public Sub Export_ByteTraceMasksThePassword()
+        Assert.NotNull(New CompassStationServer.clsOperator().ExportFile(1))
+        Dim folder = New SystemUtilityDNET.clsIniFile().ini_get("InstallationInfo", "InstalledPath", "c:\compass")
+        Dim lines = IO.File.ReadAllLines(folder & "\Storage\ExportArra.txt")
+        Assert.Equal(5, lines.Count(Function(l) l.EndsWith(" = *")))
+    End Sub
+
     ' Opening Customers in the International edition syncs every operator as 012's SyncOpertorsToPiranha does; ADMIN
     ' holds every default security option.
     <Fact> Public Sub SyncOperator_EveryOperatorAsCustomersOpens()
