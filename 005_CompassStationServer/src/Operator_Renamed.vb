@@ -277,7 +277,7 @@ ErrorHandler:
         Call LogTraceInfo(0, "DBPanelServer   Operator.bas   Map_SecurityOptions_to_Str", "Function Entry")
         UpperBound = CShort(UBound(SecurityOptions))
         For i = 1 To UpperBound
-            mySecurityOption.Buffer = CType(LSet(SecurityOptions(i).ToString, SecurityOptions(i).ToString.Length), Char())
+            mySecurityOption.Buffer = CType(BytesToStr(BitConverter.GetBytes(SecurityOptions(i).option_id)) & BytesToStr(BitConverter.GetBytes(SecurityOptions(i).Value)), Char())
             str_SecurityOptions = str_SecurityOptions & mySecurityOption.Buffer
         Next
 
@@ -304,7 +304,7 @@ ErrorHandler:
 
         ' Errors here return 0, while Map_SecurityOptions_to_Str returns Err.Number for the same
         ' case.
-        myOperator.Buffer = CType(LSet(OperatorProperties.ToString, OperatorProperties.ToString.Length), Char())
+        myOperator.Buffer = CType(BytesToStr(BitConverter.GetBytes(OperatorProperties.operator_id)) & LSet(New String(OperatorProperties.Name), 50) & LSet(New String(OperatorProperties.new_name), 50) & LSet(New String(OperatorProperties.password), 20) & BytesToStr(BitConverter.GetBytes(OperatorProperties.group_id)), Char())
         str_OperatorProperties = myOperator.Buffer
         Map_OperatorProperties_to_str = True
 ExitFunction:
@@ -448,7 +448,7 @@ ErrorHandler:
 
     ''' <summary>
     ''' Each character becomes exactly one byte through Asc, so byte offsets in the unpackers equal
-    ''' character offsets. An empty string returns -1 and leaves the array unassigned.
+    ''' character offsets. An empty string returns -1 and leaves the array unassigned; an error returns -1.
     ''' </summary>
     Public Function StringToByteArray(ByVal str As String, ByRef returnedbyteArray() As Byte) As Integer
         On Error GoTo ErrorHandler
@@ -467,6 +467,7 @@ ErrorHandler:
 ExitFunction:
         Exit Function
 ErrorHandler:
+        StringToByteArray = -1
         Resume ExitFunction
         Resume
     End Function
@@ -494,5 +495,11 @@ ExitFunction:
 ErrorHandler:
         Resume ExitFunction
         Resume
+    End Function
+
+    Private Function BytesToStr(ByVal bytes() As Byte) As String
+        Dim s As String = ""
+        ByteArrayToString(bytes, s)
+        Return s
     End Function
 End Module
