@@ -159,9 +159,9 @@ Module StaminaModule
             ' -1.
             DxBACvi = BitConverter.ToInt16(ByteArray, index)
         Catch ex As Exception
-            ' After the message is shown, the function returns 0. That is indistinguishable from a
-            ' stored zero.
+            ' After the message is shown, the error is raised to the caller.
             MessageBox.Show(ex.Message + " in DxBACvi")
+            Throw
         End Try
 
     End Function
@@ -186,10 +186,10 @@ Module StaminaModule
                 ArrayToSend(Counter) = SourceArray(ctr)
                 Counter = Counter + 1
             Next
-            ' If the range runs past SourceArray, the exception is swallowed and Nothing is
-            ' returned without any message.
+            ' If the range runs past SourceArray, the exception is raised to the caller.
             Return ArrayToSend
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
@@ -214,9 +214,9 @@ Module StaminaModule
             Next
             DxArrayScanNum = -1
         Catch ex As Exception
-            ' If SecurityOptions is Nothing, the failure lands here. The function then returns 0,
-            ' not -1.
+            ' If SecurityOptions is Nothing, the failure lands here. The function then returns -1.
             MessageBox.Show(ex.Message)
+            DxArrayScanNum = -1
         End Try
 
     End Function
