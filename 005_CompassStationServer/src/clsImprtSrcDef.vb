@@ -29,6 +29,7 @@ Imports VB = Microsoft.VisualBasic
 			mDBImportSourceDefinition = New DBPanelServerDNET.DBImportDefinition
 		End If
 		AddNew = mDBImportSourceDefinition.AddNew(Name)
+		mImportSourceDefinitionID = AddNew
 		mflgEditing = True
 	End Function
 
