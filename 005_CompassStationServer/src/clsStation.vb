@@ -770,9 +770,7 @@ Error_Handler:
 	
 	
 	''' <summary>
-	''' On any exception this shows a message box and returns Nothing, because LoadSubscribers is
-	''' never assigned on that path. Callers must check for Nothing rather than expect an empty
-	''' recordset.
+	''' On any exception this logs the error and raises it again to the caller.
 	''' </summary>
 	Public Function LoadSubscribers(ByVal index As Short, ByRef rcvr As String, ByRef Begin As String, ByRef ptrid_list() As Integer, ByVal SubscriberStatus As Short, ByRef nPageNo As Short) As ADODB.Recordset
         Try
@@ -789,13 +787,14 @@ Error_Handler:
                 AllAccountsFiltered = Nothing
             End If
         Catch ex As Exception
-            Windows.Forms.MessageBox.Show("in LoadSubscribers" & ex.Message)
+            LogTraceError(0, "CompassStationServer->clsStation->LoadSubscribers", ex.Message, Err.Number)
+            Throw
         End Try
 	End Function
 
     ''' <summary>
-    ''' On an exception, recordsCount keeps whatever value the caller passed in, and the function
-    ''' returns Nothing after the message box.
+    ''' On an exception, recordsCount keeps whatever value the caller passed in, and the error is
+    ''' logged and raised again to the caller.
     ''' </summary>
     Public Function LoadSubscribers_Pri(ByVal index As Short, ByRef rcvr As String, ByRef Begin As String, ByRef ptrid_list() As Integer, ByVal SubscriberStatus As Short, ByRef nPageNo As Short, ByVal SortStr As String, ByVal dtStart As String, ByVal dtEnd As String, ByRef recordsCount As Integer) As DataSet
         Try
@@ -812,13 +811,14 @@ Error_Handler:
                 AllAccountsFiltered = Nothing
             End If
         Catch ex As Exception
-            Windows.Forms.MessageBox.Show("in LoadSubscribers" & ex.Message)
+            LogTraceError(0, "CompassStationServer->clsStation->LoadSubscribers_Pri", ex.Message, Err.Number)
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' This returns whatever DBStation.AllSubscribers_Pri produces. It has the same error behaviour
-    ''' as LoadSubscribers: a message box and a Nothing result.
+    ''' as LoadSubscribers: the error is logged and raised again.
     ''' </summary>
     Public Function LoadSubscribers_Search(ByVal index As Short, ByRef rcvr As String, ByRef Begin As String, ByRef ptrid_list() As Integer, ByVal SubscriberStatus As Short, ByRef nPageNo As Short) As DataSet
         Try
@@ -832,7 +832,8 @@ Error_Handler:
                 AllAccountsFiltered = Nothing
             End If
         Catch ex As Exception
-            Windows.Forms.MessageBox.Show("in LoadSubscribers" & ex.Message)
+            LogTraceError(0, "CompassStationServer->clsStation->LoadSubscribers_Search", ex.Message, Err.Number)
+            Throw
         End Try
     End Function
     
