@@ -58,8 +58,8 @@ Public Class CRegistry
         HkeyCurrentUser = &H80000001
         HkeyLocalMachine = &H80000002
         HkeyUsers = &H80000003
-        HkeyCurrentConfig = &HFFFFFFFF
-        HkeyDynData = &HFFFFFFFF
+        HkeyCurrentConfig = &H80000005
+        HkeyDynData = &H80000006
     End Enum
 
     '---------------------------------------------------------------------------
@@ -75,7 +75,7 @@ Public Class CRegistry
     Private Const KEY_ENUMERATE_SUB_KEYS As Integer = &H8
     Private Const KEY_NOTIFY As Integer = &H10
     Private Const KEY_QUERY_VALUE As Integer = &H1
-    Private Const KEY_READ As Boolean = True        ' <<DNET May as well be boolean!
+    Private Const KEY_READ As Integer = (STANDARD_RIGHTS_READ Or KEY_QUERY_VALUE Or KEY_ENUMERATE_SUB_KEYS Or KEY_NOTIFY) And (Not SYNCHRONIZE)  ' <<DNET
     Private Const KEY_SET_VALUE As Integer = &H2
     Private Const KEY_WRITE As Boolean = True       ' <<DNET
 
@@ -91,7 +91,7 @@ Public Class CRegistry
     Private Const STANDARD_RIGHTS_WRITE As Integer = &H20000
     Private Const STANDARD_RIGHTS_EXECUTE As Integer = &H20000
     Private Const STANDARD_RIGHTS_REQUIRED As Integer = &HF0000
-    Private Const KEY_ALL_ACCESS As Boolean = True  ' <<DNET
+    Private Const KEY_ALL_ACCESS As Integer = (STANDARD_RIGHTS_ALL Or KEY_QUERY_VALUE Or KEY_SET_VALUE Or KEY_CREATE_SUB_KEY Or KEY_ENUMERATE_SUB_KEYS Or KEY_NOTIFY Or KEY_CREATE_LINK) And (Not SYNCHRONIZE)  ' <<DNET
     Private Const STANDARD_RIGHTS_ALL As Integer = &H1F0000
 
     ' Standard Registry Errors.
@@ -126,6 +126,7 @@ Public Class CRegistry
     ''' string reads in GetKeyInfo.
     ''' </summary>
     Private Declare Function RegEnumValueStr Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
+    Private Declare Function RegEnumValueBytes Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As Byte, ByRef lpcbData As Integer) As Integer
     Private Declare Function RegDeleteKey Lib "advapi32.dll" Alias "RegDeleteKeyA" (ByVal hKey As Integer, ByVal lpSubKey As String) As Integer
     Private Declare Function RegDeleteValue Lib "advapi32.dll" Alias "RegDeleteValueA" (ByVal hKey As Integer, ByVal lpValueName As String) As Integer
     Private Declare Function GetWinPlatform Lib "VB5STKIT.DLL" () As Integer
@@ -201,9 +202,9 @@ Public Class CRegistry
         sKeyA = m_varKey
         lRetVal = -1
         sSubKey = m_varKey + "\" + sKey
-        If ERROR_SUCCESS = RegOpenKeyEx(m_varRoot, sSubKey, 0, -1, lKey) Then
-            ' iKL never advances: each pass deletes the child at index 0, so the next pass finds
-            ' the child that followed it.
+        If ERROR_SUCCESS = RegOpenKeyEx(m_varRoot, sSubKey, 0, KEY_ALL_ACCESS, lKey) Then
+            ' iKL advances only past a child that could not be deleted: each pass deletes the
+            ' child at index iKL, so the next pass finds the child that followed it.
             iKL = 0
             Do
                 ' lLen is reset on every pass because RegEnumKeyEx overwrites it with the length
@@ -215,7 +216,7 @@ Public Class CRegistry
                 ' only once enumeration finds none, through a handle on its parent.
                 If lEnumKey = ERROR_NO_MORE_ITEMS Then
                     RegCloseKey(lKey)
-                    If ERROR_SUCCESS = RegOpenKeyEx(m_varRoot, m_varKey, 0, -1, lKey) Then
+                    If ERROR_SUCCESS = RegOpenKeyEx(m_varRoot, m_varKey, 0, KEY_ALL_ACCESS, lKey) Then
                         lRetVal = RegDeleteKey(lKey, sKey)
                     End If
                 Else
@@ -223,6 +224,7 @@ Public Class CRegistry
                     sChildKey = Left(sSub, lLen)
                     lRetVal = DeleteKeyAdv(sChildKey)
                     m_varKey = sKeyA
+                    If lRetVal <> ERROR_SUCCESS Then iKL = iKL + 1
                 End If
             Loop Until lEnumKey = ERROR_NO_MORE_ITEMS
             ' lKey now holds the parent handle opened above, so this call closes the parent; the
@@ -267,7 +269,7 @@ Er:
     End Function
     '==================================================
     Public Function GetSubKey(ByRef iIndex As Short) As String
-        If iIndex >= LBound(m_aSubKeyData) And iIndex <= UBound(m_aSubKeyData) Then GetSubKey = m_aSubKeyData(iIndex + 1)
+        If iIndex >= LBound(m_aSubKeyData) And iIndex < UBound(m_aSubKeyData) Then GetSubKey = m_aSubKeyData(iIndex + 1)
     End Function
 
 
@@ -288,7 +290,7 @@ Er:
     '-------------------------------------------------
     Public Function DeleteKey(ByVal KeyName As String) As Boolean
         On Error GoTo Er
-        DeleteKeyAdv(KeyName)
+        DeleteKey = (DeleteKeyAdv(KeyName) = ERROR_SUCCESS)
         Exit Function
 Er:
     End Function
@@ -356,7 +358,7 @@ ErrorHandler:
         ' # Description:
         ' # Open the specified key.
         ' #############################################################################
-        Private Function OpenKey(Optional ByRef lAccess As Integer = -1) As Boolean
+        Private Function OpenKey(Optional ByRef lAccess As Integer = KEY_ALL_ACCESS) As Boolean
             Dim eStatus As Short
 
             OpenKey = False
@@ -426,6 +428,7 @@ ErrorHandler:
             Dim vFT As FILETIME
             Dim iKeyLenMax As Integer
             Dim iClassMax As Integer
+            Dim iStrCnt As Integer
 
             On Error GoTo ErrorHandler
             On Error GoTo ErrorHandler
@@ -448,6 +451,7 @@ ErrorHandler:
             lRes = RegQueryInfoKey(m_lOpenKey, sValue, lClassSize, 0, iSubKeyCnt, iSubKeyLenMax, iClassMax, iValueCnt, iKeyLenMax, iValueLenMax, iSecurityLen, vFT)
 
             i = 0
+            ReDim m_aStringData(2, 0)
             Do
                 ' This first call passes no buffers and only fetches the type of entry i, so that
                 ' strings are read before any buffer is sized.
@@ -472,16 +476,18 @@ ErrorHandler:
                             sValue = "101" & vbNullChar
                         End If
                     End If
-                    m_aStringData(0, i) = sKey
-                    m_aStringData(1, i) = sValue
-                    i = i + 1
+                    m_aStringData(0, iStrCnt) = sKey
+                    m_aStringData(1, iStrCnt) = sValue
+                    iStrCnt = iStrCnt + 1
                 End If
+                i = i + 1
 
-            Loop While lRes = ERROR_SUCCESS
+            Loop While lRes = ERROR_SUCCESS Or lRes = ERROR_MORE_DATA
             ' The value count and the subkey count are taken from the loop counters, not from
             ' RegQueryInfoKey.
-            m_nKeyNamesCnt = i
+            m_nKeyNamesCnt = iStrCnt
             i = 0
+            ReDim m_aSubKeyData(0)
 
             Do
                 ' Lengths from RegQueryInfoKey exclude the terminating null, so one character is
@@ -611,8 +617,10 @@ Er:
 
                 m_varRoot = Value
 
-                ' Setting the root also opens the key with the current settings.
+                ' Setting the root also opens the key with the current settings, then releases
+                ' the handle.
                 OpenKey()
+                CloseKey()
                 Exit Property
 Er:
             End Set
@@ -680,8 +688,10 @@ Er:
                     ' begin at index 1.
                     index = index + 1
                     ReDim Preserve AllKeyValues(index)
-                    If res = ERROR_SUCCESS Then AllKeyValues(index) = Trim(KeyValue)
+                    If res = ERROR_SUCCESS Then AllKeyValues(index) = Trim(Split(KeyValue, vbNullChar)(0))
                 Loop Until res <> ERROR_SUCCESS
+            Else
+                ReDim AllKeyValues(0)
             End If
 
             ReDim Preserve KeyArray(UBound(AllKeyValues))
@@ -788,13 +798,13 @@ Er:
                 ValueName = Space(ValueLength) '  Preallocate the buffer.
                 ValueType = 4096
                 Dim Bytes(ValueType - 1) As Byte
-                lRet = RegEnumValue(hKey, Index, ValueName, ValueLength, 0, lType, Bytes(0), ValueType)
+                lRet = RegEnumValueBytes(hKey, Index, ValueName, ValueLength, 0, lType, Bytes(0), ValueType)
                 ' ERROR_MORE_DATA leaves the needed byte count in ValueType, so the buffer is
                 ' resized to exactly that and the same index is read again.
                 If lRet = ERROR_MORE_DATA Then
 
                     ReDim Bytes(ValueType - 1)
-                    lRet = RegEnumValue(hKey, Index, ValueName, ValueLength, 0, lType, Bytes(0), ValueType)
+                    lRet = RegEnumValueBytes(hKey, Index, ValueName, ValueLength, 0, lType, Bytes(0), ValueType)
                 End If
                 ' Any nonzero result ends the loop, including ERROR_NO_MORE_ITEMS after the last
                 ' value.
@@ -806,14 +816,14 @@ Er:
                 Dim intValue As Integer
                 Select Case lType
                     Case RegTypes.RegDword
-                        CopyMemory(intValue, Bytes(0), 4)
+                        intValue = BitConverter.ToInt32(Bytes, 0)
                         Data(1) = intValue
                         Data(2) = VariantType.Integer
                     Case RegTypes.RegSz, RegTypes.RegExpandSz
                         ' ValueType counts the terminating null, so one byte is dropped; an ANSI
                         ' "abc" comes back as 4 bytes and 3 are kept.
                         Value = Space(ValueType - 1)
-                        CopyMemory(Value, Bytes(0), ValueType - 1)
+                        Value = System.Text.Encoding.Default.GetString(Bytes, 0, ValueType - 1)
                         Data(1) = Value
                         Data(2) = VariantType.String
                     Case RegTypes.RegBinary
@@ -826,7 +836,7 @@ Er:
                         ' A multi-string ends in two nulls, so two bytes are dropped instead of
                         ' one.
                         Value = Space(ValueType - 2)
-                        CopyMemory(Value, Bytes(0), ValueType - 2)
+                        Value = System.Text.Encoding.Default.GetString(Bytes, 0, ValueType - 2)
                         Data(1) = Value
                         Data(2) = VariantType.String
                 End Select
