@@ -71,6 +71,7 @@ Public Class clsIniFile
         ' folder.
         datLen = WritePrivateProfileString(section, key, val, "..\\Storage\\Download32.ini")
         If datLen = 0 Then
+            Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())
         End If
     End Sub
 
@@ -81,6 +82,7 @@ Public Class clsIniFile
         ' With no path, Windows looks for this file in the Windows directory.
         datLen = WritePrivateProfileString(section, key, val, "download.ini")
         If datLen = 0 Then
+            Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())
         End If
     End Sub
 
