@@ -288,10 +288,11 @@ LError:
 LExit:
         mLoginComplete = True
 
-        ' The password form is created once in UserControl_Initialize and disposed here.
-        ' SetUserName, SetPassword and SetLogOutOPtion write to that form, so they only take
-        ' effect before Show finishes.
+        ' The password form is first created in UserControl_Initialize, disposed here and
+        ' replaced by a new one for the next call. SetUserName, SetPassword and SetLogOutOPtion
+        ' write to the current form, so they apply to the next Show.
         m_objFrmPassword.Dispose()
+        m_objFrmPassword = New FrmPassword
         Exit Function
 LError:
         ' VB error 9 (subscript out of range) is reported to the operator as an incompatible
@@ -362,6 +363,7 @@ LError:
         Exit Sub
 LError:
         LogTraceError(0, "Login.ocx->ShowPasswordForm", Err.Description, Err.Number)
+        If sync_done <> 0 Then CloseHandle(sync_done)
 
 
 End Sub
