@@ -60,6 +60,10 @@ Partial Friend Class FrmPassword
 
     Private Declare Function SQLConfigDataSource Lib "ODBCCP32.DLL" (ByVal hwndParent As Integer, ByVal fRequest As Integer, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Integer
 
+    Private Declare Function SQLDisconnect Lib "odbc32.dll" (ByVal hDbc As IntPtr) As Short
+
+    Private Declare Function SQLFreeHandle Lib "odbc32.dll" (ByVal HandleType As Short, ByVal Handle As IntPtr) As Short
+
     Private Declare Function IsCompatibleDatabase Lib "..\DLL\InstallationUtil.dll" _
                 (ByVal strServerName As String, _
                  ByVal strDBName As String, _
@@ -180,13 +184,14 @@ Partial Friend Class FrmPassword
         LogTraceInfo(0, "Login.ocx->frmPassword->BtnExit_Click", "mUserCancelled = True")
 
 
-        ' A negative handle means no host is waiting. Nothing is signalled, and the form stays
-        ' open because the Else branch only logs.
+        ' A negative handle means no host is waiting. Nothing is signalled, and the form is
+        ' closed instead.
         If m_lUnloadEvt >= 0 Then
             LogTraceInfo(0, "Login.ocx->frmPassword->BtnExit_Click", "SetEvent m_lUnloadEvt")
             SetEvent(m_lUnloadEvt)
         Else
             LogTraceInfo(0, "Login.ocx->frmPassword->BtnExit_Click", "Unload Me")
+            Me.Close()
 
         End If 'm_lUnloadEvt >= 0
 Err_Handler_Exit:
@@ -210,8 +215,8 @@ ErrHandler:
         LogTraceInfo(7, "Login.ocx->frmPassword->btnOk_Click", "FUNCTION ENTRY")
         LogTraceInfo(0, "Login.ocx->frmPassword->btnOk_Click", "FUNCTION ENTRY :::btnOk_Click")
 
-        ' This is set before any validation, so after any press of OK, even one that fails,
-        ' FormClosed skips releasing the database lock.
+        ' This is set before any validation and cleared again when the user-table or name
+        ' check fails; while it is set, FormClosed skips releasing the database lock.
         mblnOKClick = True
         LogTraceInfo(0, "Login.ocx->frmPassword->btnOk_Click", " m_strChangeDBName = " & m_strChangeDBName)
 
@@ -244,6 +249,7 @@ ErrHandler:
         If numUsers <= 0 Then
             LogTraceInfo(0, "Login.ocx->frmPassword->btnOk_Click", " There are no operator entries found in the Database")
             MsgBox(I18N(8, "There are no operator entries found in the Database. This can be either due to improper migration or improper installation. Please contact Technical support."), MsgBoxStyle.Exclamation, I18N(9, "Compass 2.0 Windows Downloader"))
+            mblnOKClick = False
             GoTo Err_Handler_Exit
         End If
 
@@ -254,6 +260,7 @@ ErrHandler:
             MsgBox(strUserName, MsgBoxStyle.Information, DOWNLOAD_CAPTION)
 
             TxtUserName.Focus()
+            mblnOKClick = False
             Exit Sub
         End If
 
@@ -624,8 +631,11 @@ ErrHandler:
 
                 Next startString
 
-                ' m_objIni must be set at this point. Form_Load creates it and BtnExit_Click
-                ' releases it.
+                ' Form_Load creates m_objIni and BtnExit_Click releases it, so it is created
+                ' again here when needed.
+                If m_objIni Is Nothing Then
+                    m_objIni = New SystemUtilityDNET.clsIniFile
+                End If
                 strcdbPath = m_objIni.ini_get("database", "mdbpath", "c:\compass\exe")
 
                 Dim strDBServerName As String = GETDSNDetails(strdsname, "SERVER")
@@ -653,9 +663,20 @@ Err_Handler_Exit:
         BtnOK.Enabled = True
         BtnExit.Enabled = True
 
+        If hDbc <> IntPtr.Zero Then
+            SQLDisconnect(hDbc)
+            SQLFreeHandle(SQL_HANDLE_DBC, hDbc)
+            hDbc = IntPtr.Zero
+        End If
+        If hEnv <> IntPtr.Zero Then
+            SQLFreeHandle(SQL_HANDLE_ENV, hEnv)
+            hEnv = IntPtr.Zero
+        End If
+
         Dim objDB As New DBPanelServerDNET.DBSubscriber
 
         If cmbDatabase.Text.Length > 0 Then
+            ParseConnectionString(connect_out, objODBCSettings)
             bIsMSDE = objDB.IsMSDE(objODBCSettings.strServerName, objODBCSettings.strUserName, objODBCSettings.strPassword, objODBCSettings.strTrustedConn)
             objDB = Nothing
             If bIsMSDE Then
@@ -899,12 +920,12 @@ form_activate:
             Dim varDB As Object
             Dim strSwapConnectOut As Object
             Dim strConpairs() As String
-            LogTraceInfo(0, "Login.ocx->frmPassword->Form_Load", "b4 connect_out =  " & connect_out)
+            LogTraceInfo(0, "Login.ocx->frmPassword->Form_Load", "b4 connect_out =  " & MaskConnectionPassword(connect_out))
             Dim strDatabase As String
             ' Chr(59) is ";". It terminates the last pair so the split in ParseConnectionString
             ' sees it as a complete pair.
             connect_out = connect_out & Chr(59)
-            LogTraceInfo(0, "Login.ocx->frmPassword->Form_Load", "b4 connect_out =  " & connect_out)
+            LogTraceInfo(0, "Login.ocx->frmPassword->Form_Load", "b4 connect_out =  " & MaskConnectionPassword(connect_out))
             Dim objODBCSettings As ODBC_SETTINGS
 
             LogTraceInfo(0, "Login.ocx->frmPassword->Form_Load", "b4 ParseConnectionString ")
@@ -1273,7 +1294,7 @@ Err_Handler_Exit:
         ParseConnectionString = False
 
         LogTraceInfo(0, "Login.ocx->frmPassword->PARSE CONNECTION STRING  :::", "Function Entry ")
-        LogTraceInfo(0, "Login.ocx->frmPassword->strConnectOut = ", strConnectOut)
+        LogTraceInfo(0, "Login.ocx->frmPassword->strConnectOut = ", MaskConnectionPassword(strConnectOut))
 
         Dim strConpairs() As String
         Dim strConPair As String
@@ -1387,7 +1408,7 @@ ErrHandler:
 
         LogTraceInfo(0, "Login.ocx->frmPassword->SetOdbcCon", "within SetOdbcCon ")
         strSwapConnectOut = connect_out
-        LogTraceInfo(0, "Login.ocx->frmPassword->SetOdbcCon", "strSwapConnectOut =  " & strSwapConnectOut)
+        LogTraceInfo(0, "Login.ocx->frmPassword->SetOdbcCon", "strSwapConnectOut =  " & MaskConnectionPassword(strSwapConnectOut))
 
         LogTraceInfo(0, "Login.ocx->frmPassword->SetOdbcCon", "b4 calling lConnectionStatus = odbc_Connect(bNewDatabase)")
         lConnectionStatus = odbc_Connect(bNewDatabase)
@@ -1408,7 +1429,7 @@ ErrHandler:
         rdoDatabases.CursorLocation = ADODB.CursorLocationEnum.adUseClient
 1:
 
-        LogTraceInfo(0, "Login.ocx->frmPassword->SetOdbcCon", "SELECT name FROM master.dbo.sysdatabases where name not in ('master','model','msdb','pubs','tempdb','Northwind','Resource','Distribution','ReportServer','ReportServerTempDB')order by name ==> connect_out  " & connect_out)
+        LogTraceInfo(0, "Login.ocx->frmPassword->SetOdbcCon", "SELECT name FROM master.dbo.sysdatabases where name not in ('master','model','msdb','pubs','tempdb','Northwind','Resource','Distribution','ReportServer','ReportServerTempDB')order by name ==> connect_out  " & MaskConnectionPassword(connect_out))
         cmdstr = "SELECT name FROM master.dbo.sysdatabases where name not in ('master','model','msdb','pubs','tempdb','Northwind','Resource','Distribution','ReportServer','ReportServerTempDB')order by name"
 
         ' A named instance such as "SRV\SQLEXPRESS" splits into two parts. The report server
@@ -1709,11 +1730,11 @@ ErrHandler:
 
         '18541 - dbutl
         ConnectOut = connect_out
-        LogTraceInfo(0, "Login.ocx->frmPassword->ChangeDBName", "strConnectOut  = " & ConnectOut)
+        LogTraceInfo(0, "Login.ocx->frmPassword->ChangeDBName", "strConnectOut  = " & MaskConnectionPassword(ConnectOut))
         ' Only the exact spelling "DATABASE=<current database>" is replaced before the string is
         ' written to the connection file.
         ConnectOut = Replace(ConnectOut, "DATABASE=" & gODBC_Database, "DATABASE=" & StrDB)
-        LogTraceInfo(0, "Login.ocx->frmPassword->ChangeDBName", "strConnectOut  = " & ConnectOut)
+        LogTraceInfo(0, "Login.ocx->frmPassword->ChangeDBName", "strConnectOut  = " & MaskConnectionPassword(ConnectOut))
         StrDB = gODBC_Database
         LogTraceInfo(0, "Login.ocx->frmPassword->ChangeDBName", "StrDB  = " & StrDB)
         Call write_connect_out_to_file(g_strConFilename, ConnectOut)
@@ -1783,6 +1804,11 @@ ErrHandler:
 
     End Function
 	
+
+    Friend Shared Function MaskConnectionPassword(ByVal strConn As String) As String
+        If strConn Is Nothing Then Return strConn
+        Return System.Text.RegularExpressions.Regex.Replace(strConn, "((?:PWD|Password)\s*=)[^;]*", "$1********", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+    End Function
 
     Private Structure ODBC_SETTINGS
         Dim strUserName As String

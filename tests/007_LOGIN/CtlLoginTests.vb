@@ -41,6 +41,21 @@ Public Class CtlLoginTests
         End Using
     End Sub
 
+    ' Closing the window after OK refused an empty name cancels the login, as Exit does.
+    <Fact> Public Sub Dialog_ClosedAfterAnEmptyNameIsCancelled()
+        Dim ctl As New LOGIN.ctlLogin
+        ctl.Commandline = ""
+        Dim sess As SessionServer.clsSession = Nothing
+        Dim messages = ModalForm.Run("FrmPassword", Sub() sess = ctl.newSession(Nothing),
+                                     Sub(f)
+                                         f.TxtUserName.Text = ""
+                                         f.BtnOK.PerformClick()
+                                     End Sub)
+        Assert.Null(sess)
+        Assert.NotEqual(CShort(0), ctl.OperatorCancelled)
+        Assert.DoesNotContain(messages, Function(m) m.Contains("maximum amount of signon attempts"))
+    End Sub
+
     <Fact> Public Sub Silent_LoginFromTheCommandLine()
         Dim ctl As New LOGIN.ctlLogin
         ctl.Commandline = "/NoLoginScreen=1 /UserName=ADMIN /Password=ADMIN"
