@@ -77,7 +77,7 @@ Module PanelsList
         ' Returns 0 when the recordset is Nothing or has no rows.
         If Not recPanelsList Is Nothing Then
             With recPanelsList
-                .MoveFirst()
+                If Not (.BOF And .EOF) Then .MoveFirst()
 
                 If Not .EOF Then
                     strFind = "panel_type_rev_id=" & ptrid
