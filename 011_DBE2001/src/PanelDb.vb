@@ -97,7 +97,7 @@ OpenConnection_Exit:
 OpenConnection_Error: 
         '    Trap errors and raise an error to the caller.
         My.Application.Log.WriteEntry(Err.Description & "(" & Err.Number & ")", TraceEventType.Warning)
-        Err.Raise(errNoConnection, "DBE20001, ERR_NO_DATABASE_CONNECTION")
+        Err.Raise(Err.Number, "DBE20001, ERR_NO_DATABASE_CONNECTION")
         Resume OpenConnection_Exit
         Resume
         
