@@ -95,7 +95,11 @@ ErrorHander:
         Exit Function
         
 ErrorHander:
-        Err.Raise(Err.Number, Err.Source, Err.Description)
+        Dim errNum As Integer = Err.Number
+        Dim errSource As String = Err.Source
+        Dim errDesc As String = Err.Description
+        If Not CN Is Nothing AndAlso CN.State = 1 Then CN.Close()
+        Err.Raise(errNum, errSource, errDesc)
         
         
     End Function
@@ -138,9 +142,11 @@ ErrorHander:
         
         Select Case Err.Number
             Case Else
-                iRetStatus = errCode
-                Err.Number = iRetStatus
-                Err.Raise(Err.Number, Err.Source, Err.Description)
+                iRetStatus = Err.Number
+                Dim errSource As String = Err.Source
+                Dim errDesc As String = Err.Description
+                If Not cnn Is Nothing AndAlso cnn.State = 1 Then cnn.Close()
+                Err.Raise(iRetStatus, errSource, errDesc)
                 Resume ExitQry
                 Resume
 
