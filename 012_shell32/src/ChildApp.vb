@@ -9,7 +9,7 @@ Module ChildApp
 	Private Const TH32CS_SNAPMODULE As Integer = &H8
 	Private Const INFINITE_WAIT As Integer = &HFFFF
 	Private Const STARTF_USESHOWWINDOW As Integer = &H1
-	Private Const TH32CS_SNAPALL As Boolean = (TH32CS_SNAPHEAPLIST Or TH32CS_SNAPPROCESS Or TH32CS_SNAPTHREAD Or TH32CS_SNAPMODULE)
+	Private Const TH32CS_SNAPALL As Integer = (TH32CS_SNAPHEAPLIST Or TH32CS_SNAPPROCESS Or TH32CS_SNAPTHREAD Or TH32CS_SNAPMODULE)
 	Private Const NORMAL_PRIORITY_CLASS As Integer = &H20
 	
 	'Set VDM or separate flags, only Shared will show up in task mgr
@@ -296,7 +296,7 @@ Module ChildApp
 		
 		Do While res
 			 
-			x = UCase(Trim(New string(procEntry.szExeFile)))
+			x = UCase(Trim(Split(New String(procEntry.szExeFile), Chr(0))(0)))
 			
 			
 			' Matches an exact name, or any entry containing "\NAME". Only the first match is
@@ -495,13 +495,19 @@ ErrHnd:
                 ExecCmdSynchronous = rc
             ' Nothing is recorded in gProcess for this option.
             Case 11 'ran by DL and PA, must not be stored
+                GetExitCodeProcess(proc.hProcess, rc)
+                CloseChildAppHandles(proc)
             Case 12 'In App launcher
                 gProcess(12) = proc
         End Select
         ' For cases 3, 4, 7, 9, 12 and 11 there was no wait, so this usually returns 259 because
-        ' the child has just started. Their handles stay open in gProcess until
+        ' the child has just started. Except for case 11, their handles stay open in gProcess until
         ' CloseChildAppHandles is called.
-        GetExitCodeProcess(proc.hProcess, rc)
+        Select Case intOption
+            Case 1, 2, 5, 6, 10, 11
+            Case Else
+                GetExitCodeProcess(proc.hProcess, rc)
+        End Select
         ExecCmdSynchronous = rc
     End Function
 
