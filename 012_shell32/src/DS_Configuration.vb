@@ -201,11 +201,11 @@ Public Class DS_Configuration
     Private Sub UpdateTxturl()
         Dim rs As New ADODB.Recordset
         ' Feature 6 is neither read nor written on this screen.
-        rs = objDbpanelServer.Execute("SELECT [Feature_Value] from [Global_Feature] WHERE [Feature_ID] in (1,2,3,4,5,7,8,9);")
+        rs = objDbpanelServer.Execute("SELECT [Feature_Value] from [Global_Feature] WHERE [Feature_ID] in (1,2,3,4,5,7,8,9) ORDER BY [Feature_ID];")
         Dim Values() As String
         ReDim Values(7)
-        ' Rows are matched to text boxes by position only. The mapping is right only if rows
-        ' arrive in Feature_ID order 1,2,3,4,5,7,8,9. More than eight rows would overrun Values.
+        ' Rows are matched to text boxes by position, in Feature_ID order 1,2,3,4,5,7,8,9.
+        ' More than eight rows would overrun Values.
         If rs.RecordCount > 0 Then
             rs.MoveFirst()
             Dim i As Integer
