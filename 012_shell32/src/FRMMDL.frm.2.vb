@@ -385,7 +385,7 @@ ErrorHandler:
         strOrderQuery = strQuery.Substring(iPos)
         strSQL = strSQL & strOrderQuery & " ) AS RowNum, "
 
-        strSelectwithoutquery = strQuery.Replace("SELECT", "")
+        strSelectwithoutquery = VB.Replace(strQuery, "SELECT", "", 1, 1)
         strSelectwithoutquery = strSelectwithoutquery.Replace(strOrderQuery, "")
         strSQL = strSQL & strSelectwithoutquery & " ) SELECT * FROM TempCache WHERE RowNum BETWEEN " & strStartRow & " AND " & strEndRow
 
