@@ -351,8 +351,8 @@ ErrorGenerate:
                 If Erl() = 900 Or Erl() = 901 Then
                     Resume Next
                 End If
+                FileClose(IntFileNum)
                 MessageBox.Show(Err.Description, "Viewer Generate Report Error", MessageBoxButtons.OK, MessageBoxIcon.Stop)
-                Resume
                 Resume ErrorExit
             Case 70
                 MsgBox("File is already opened. Please close and retry", MsgBoxStyle.OkOnly, "File Open")
