@@ -95,7 +95,7 @@ L0:
             nds = New DataSet
             ' Local times are written into this copy while the loop reads the original values from
             ' db_ds.
-            nds = db_ds.Copy
+            If Not db_ds Is Nothing Then nds = db_ds.Copy Else nds = Nothing
 
             If Not db_ds Is Nothing Then
                 If db_ds.Tables(0).Rows.Count > 0 Then
@@ -263,7 +263,7 @@ L0:
                 End Select
 
             Catch ex As Exception
-                MessageBox.Show(ex.InnerException.Message)
+                MessageBox.Show(ex.Message)
             End Try
         End If
         ' This is set even when the count fails, leaving 0 pages.
