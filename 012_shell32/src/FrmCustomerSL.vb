@@ -22,8 +22,8 @@ Public Class FrmCustomerSL
     Private Sub FrmCustomerSL_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
         ' Runs on every activation, so the buttons follow gPanelExeOpen after the timer or the
         ' launch handler has changed it.
-        BtnConnectUl.Enabled = ((SUB_COMMUNICATIONS <> 0) And Not gPanelExeOpen)
-        BtnModifyDl.Enabled = ((SUB_COMMUNICATIONS <> 0) And Not gPanelExeOpen)
+        BtnConnectUl.Enabled = ((SUB_COMMUNICATIONS <> 0) And Not gPanelExeOpen And Tg_Panels_SL.RowCount > 0)
+        BtnModifyDl.Enabled = ((SUB_COMMUNICATIONS <> 0) And Not gPanelExeOpen And Tg_Panels_SL.RowCount > 0)
         CommPrivLabl.Visible = Not (SUB_COMMUNICATIONS <> 0)
     End Sub
 
@@ -179,8 +179,8 @@ errorhandler:
         If Not assign_priv Then
             assign_priv = -1
             security_level = gobjSession.Station.SecurityLevel
-            sAssignPrivileges = " /S=" & CStr(security_level)
         End If
+        sAssignPrivileges = " /S=" & CStr(security_level)
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         rs = New ADODB.Recordset
@@ -213,7 +213,7 @@ errorhandler:
 
         sAppToLoad = exe_file_name(panelTypeId)
 
-        If sAppToLoad <> "" Then
+        If sAppToLoad = "" Then
             sAppToLoad = objIniFile.ini_get("Programs", "exename", "PanelEeEditor.exe")
         End If
 
@@ -348,7 +348,7 @@ CmdPanelEditProc:
                 Tg_Panels_SL.DataSource = Nothing
 
             End If
-            If Tg_Panels_SL.RowCount < 0 Then
+            If Tg_Panels_SL.RowCount = 0 Then
                 Tg_Panels_SL.Enabled = False
                 BtnConnectUl.Enabled = False
                 BtnModifyDl.Enabled = False
@@ -380,18 +380,21 @@ EndSetupPanelsGrid:
 
             MsgBox(I18N(190, "Unable to fetch data from database !"), MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
         End If
-        ' On any earlier error the jump skips this assignment, so the function returns Nothing.
-        ' SetUpPanelsGrid then fails on Tables(0) and shows the error in its Catch.
+        ' On any earlier error the handler passes the error on to the caller, and
+        ' SetUpPanelsGrid shows it in its Catch.
         GetDummyAccounts_DB = dsAccounts
 
 ExitGetDummyAccounts_DB:
+        If db_connection IsNot Nothing Then db_connection.Dispose()
         If dsAccounts IsNot Nothing Then
             ' This clears only the local variable; the result was already assigned.
             dsAccounts = Nothing
         End If
         Exit Function
 DBerrorhandler:
-        GoTo ExitGetDummyAccounts_DB
+        Dim dbError As Exception = Err.GetException()
+        If db_connection IsNot Nothing Then db_connection.Dispose()
+        Throw dbError
 
     End Function
 
