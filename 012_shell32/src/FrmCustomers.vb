@@ -84,10 +84,12 @@ ErrHandler:
         End If
         Exit Sub
 LogError:
-        ' Error numbers other than 94 are dropped without any message.
+        ' Error numbers other than 94 are reported through the general error message.
         Select Case Err.Number
             Case 94 'Invalid use of Null
                 MsgBox(I18N(120, "This customer has no receiver group. Event logs Dialog cannot be launched."), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, GLOBAL_Renamed.DOWNLOAD_CAPTION)
+            Case Else
+                DisplayErrorMsg(Err.Number, Err.Description, "cmdViewLog_Click")
         End Select
         GoTo ErrHandler
 		
@@ -373,7 +375,7 @@ LogError:
 
 
                     receiver = objRst.Fields("site_name").Value
-                    If IsDBNull(objRst.Fields("Panel_Family").Value) Then
+                    If IsDBNull(objRst.Fields("panel_type_rev_id").Value) Then
                         panel_type_rev_id = 0
                     Else
                         panel_type_rev_id = CInt(objRst.Fields("panel_type_rev_id").Value)
@@ -399,6 +401,7 @@ LogError:
 
 
                         strInUseMsg = "Receiver Group " & RTrim(receiver) & " Account number " & RTrim(account_number) & Chr(13) & I18N(127, "is currently in use/locked by ") & operator_name
+                        GLOBAL_Renamed.strResInfo = GLOBAL_Renamed.mobjCompassErrRes.Description(726)
                         chabortPressed = MsgBox(strInUseMsg & Chr(13) & Chr(13) & GLOBAL_Renamed.strResInfo, MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.DefaultButton2, GLOBAL_Renamed.NETWORK_WARNING)
                         If chabortPressed = MsgBoxResult.Cancel Then GoTo LogError
                     End If
@@ -422,8 +425,8 @@ LogError:
                     End If
 
 
-                    account_id = CInt(recsubscribersClone.Fields("Account_ID").Value)
                     panel_id = CInt(objRst.Fields("Panel_Family").Value)
+                    ' DeleteAccount looks the product up by revision id, which picks the site deletion.
                     DeleteAccount(account_id, panel_type_rev_id, GLOBAL_Renamed.gSignonId)
                 End If
             End If
