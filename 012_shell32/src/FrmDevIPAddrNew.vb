@@ -77,7 +77,10 @@ Public Class FrmDevIPAddrNew
         HelpProvider1.HelpNamespace = helpfilename & "\Compass20Help.chm"
 
         'Load XML Help File
-        xmlDoc.Load(helpfilename & "\compass2Help.xml")
+        Try
+            xmlDoc.Load(helpfilename & "\compass2Help.xml")
+        Catch ex As IOException
+        End Try
         '****Add some attributes to the DG
         dgIPAddressMap.Font = New Font("Calibri", 9)
 
@@ -85,7 +88,8 @@ Public Class FrmDevIPAddrNew
         xmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         If xmlNode Is Nothing Then
         Else
-            Dim parentFormHelpId As String = xmlNode.Attributes("HelpTopicID").Value
+            Dim parentFormHelpId As String = Nothing
+            If xmlNode.Attributes("HelpTopicID") IsNot Nothing Then parentFormHelpId = xmlNode.Attributes("HelpTopicID").Value
             If parentFormHelpId Is Nothing Then
             Else
                 HelpProvider1.SetHelpKeyword(Me, parentFormHelpId)
@@ -150,7 +154,8 @@ Public Class FrmDevIPAddrNew
                 Dim xmlNode As XmlNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls(i).Name & "']")
                 If xmlNode Is Nothing Then
                 Else
-                    Dim helpId As String = xmlNode.Attributes("HelpTopicID").Value
+                    Dim helpId As String = Nothing
+                    If xmlNode.Attributes("HelpTopicID") IsNot Nothing Then helpId = xmlNode.Attributes("HelpTopicID").Value
                     If helpId Is Nothing Then
                     Else
                         HelpProvider1.SetHelpKeyword(ctrl.Controls(i), helpId)
@@ -202,7 +207,7 @@ Public Class FrmDevIPAddrNew
 
     ''' <summary>
     ''' Rebuilds the columns and reloads every mapping from the station, then recomputes the paging
-    ''' state. It is also called after a delete.
+    ''' state and shows the current page. It is also called after a delete and by the paging buttons.
     ''' </summary>
     Public Sub Fill_Data_dgIPAddressMap()
 
@@ -234,6 +239,8 @@ Public Class FrmDevIPAddrNew
         ' With no mapping at all the station returns no recordset: page and count an empty table.
         If pageData Is Nothing Then pageData = New DataTable
         DeterminePageBoundaries(pageData)
+        ' The grid shows only the rows of the current page.
+        If nMaxPageNo > 1 Then dgIPAddressMap.DataSource = PageRows(pageData, LowerBoundary, UpperBoundary)
 
         ' The paging controls, hidden at load, are only shown when the data spans more than one
         ' page of 1024 rows.
@@ -407,8 +414,8 @@ Public Class FrmDevIPAddrNew
         NavClicked = NavButton.Go.ToString
 
         If IsNumeric(txtPageNumber.Text) Then
-            nPageNo = CInt(txtPageNumber.Text)
-            If CInt(txtPageNumber.Text) >= 32768 Then   '32768 = Max value the column can hold.
+            If CDbl(txtPageNumber.Text) < 32768 Then nPageNo = CInt(txtPageNumber.Text)
+            If CDbl(txtPageNumber.Text) >= 32768 Then   '32768 = Max value the column can hold.
                 MsgBox(I18N(206, "Invalid Page Number Specified. Displaying the First Page..."), _
                             MsgBoxStyle.Information + MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
                 txtPageNumber.Focus()
@@ -434,6 +441,7 @@ Public Class FrmDevIPAddrNew
                         MsgBoxStyle.Information + MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
             txtPageNumber.Focus()
         End If
+        Fill_Data_dgIPAddressMap()
         Me.NavClicked = ""
     End Sub
 
@@ -442,6 +450,7 @@ Public Class FrmDevIPAddrNew
         txtPageNumber.Text = ""
         NavClicked = NavButton.FirstRec.ToString
         nPageNo = 1
+        Fill_Data_dgIPAddressMap()
         Me.NavClicked = ""
         If dgIPAddressMap.CurrentRow IsNot Nothing Then
             ' CurrentRow.Index is 0-based within the grid and is offset by LowerBoundary. Row 0 on
@@ -459,6 +468,7 @@ Public Class FrmDevIPAddrNew
         If nPageNo > 0 Then
             nPageNo = nPageNo - 1
         End If
+        Fill_Data_dgIPAddressMap()
         Me.NavClicked = ""
         If dgIPAddressMap.CurrentRow IsNot Nothing Then
             index = dgIPAddressMap.CurrentRow.Index + LowerBoundary
@@ -474,6 +484,7 @@ Public Class FrmDevIPAddrNew
         If nPageNo < nMaxPageNo Then
             nPageNo = nPageNo + 1
         End If
+        Fill_Data_dgIPAddressMap()
         Me.NavClicked = ""
         If dgIPAddressMap.CurrentRow IsNot Nothing Then
             index = dgIPAddressMap.CurrentRow.Index + LowerBoundary
@@ -486,6 +497,7 @@ Public Class FrmDevIPAddrNew
         txtPageNumber.Text = ""
         NavClicked = NavButton.LastRec.ToString
         nPageNo = nMaxPageNo
+        Fill_Data_dgIPAddressMap()
         Me.NavClicked = ""
         If dgIPAddressMap.CurrentRow IsNot Nothing Then
             index = dgIPAddressMap.CurrentRow.Index + LowerBoundary
@@ -603,7 +615,7 @@ Public Class FrmDevIPAddrNew
             End If
             Me.nMaxPageNo = nMaxPageNo
         Catch ex As Exception
-            MessageBox.Show(ex.InnerException.Message)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

@@ -682,4 +682,14 @@ ErrHandler:
         gWaitForEventToComplete = 0
         Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
+
+    ''' <summary>
+    ''' Rows lower to upper (counted from 1) of table, in a table of the same columns: the page that a paged grid shows.
+    ''' </summary>
+    Function PageRows(ByVal table As DataTable, ByVal lower As Integer, ByVal upper As Integer) As DataTable
+        PageRows = table.Clone()
+        For i As Integer = lower - 1 To Math.Min(upper, table.Rows.Count) - 1
+            PageRows.ImportRow(table.Rows(i))
+        Next
+    End Function
 End Module
