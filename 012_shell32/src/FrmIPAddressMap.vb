@@ -113,6 +113,7 @@ Public Class FrmIPAddressMap
 
             If KeyCode = 45 And Shift = 1 Then
                 KeyCode = 0
+                e.SuppressKeyPress = True
             End If
 
             ' blocks invalid insertions
