@@ -114,10 +114,12 @@ Friend Class FrmLanguageSelect
 		MsgBox(I18N(547, "Language has been changed , Please restart Compass ."), MsgBoxStyle.Information, I18N(548, "Compass Windows Downloader"))
 		
 		'Close the form
+		Me.Close()
+		Exit Sub
 Err_Handler: 
-		' Err_Handler is also reached by normal flow after the restart message. Any error
-		' above, including one raised inside SetLanguage, ends up here and just closes the
-		' form.
+		' Any error above, including one raised inside SetLanguage, is reported here and then
+		' the form is closed.
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation, GLOBAL_Renamed.DOWNLOAD_CAPTION)
 		Me.Close()
 		Exit Sub
 	End Sub
