@@ -165,7 +165,7 @@ Partial Friend Class FrmMDL
                                 End If
                                 If Hour(tmpdate2) = 0 And Minute(tmpdate2) = 0 And Second(tmpdate2) = 0 Then
                                 Else
-                                    tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Hour, 0, CDate(tmpdate2))
+                                    tmpdate2 = CDate(tmpdate2).Date
                                     tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Minute, 0, CDate(tmpdate2))
                                     tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Second, 0, CDate(tmpdate2))
                                 End If
@@ -225,7 +225,7 @@ Partial Friend Class FrmMDL
                                 End If
                                 If Hour(tmpdate2) = 0 And Minute(tmpdate2) = 0 And Second(tmpdate2) = 0 Then
                                 Else
-                                    tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Hour, 0, CDate(tmpdate2))
+                                    tmpdate2 = CDate(tmpdate2).Date
                                     tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Minute, 0, CDate(tmpdate2))
                                     tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Second, 0, CDate(tmpdate2))
                                 End If
@@ -274,7 +274,7 @@ Partial Friend Class FrmMDL
                                 End If
                                 If Hour(tmpdate2) = 0 And Minute(tmpdate2) = 0 And Second(tmpdate2) = 0 Then
                                 Else
-                                    tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Hour, 0, CDate(tmpdate2))
+                                    tmpdate2 = CDate(tmpdate2).Date
                                     tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Minute, 0, CDate(tmpdate2))
                                     tmpdate2 = DateAdd(Microsoft.VisualBasic.DateInterval.Second, 0, CDate(tmpdate2))
                                 End If
@@ -324,10 +324,10 @@ Partial Friend Class FrmMDL
                                 gsql1 = gsql1 & "Subscriber.Account_id,Subscriber.panel_ID ,Panel.panel_type_rev_id ,Subscriber.receiver_group, "
                                 gsql1 = gsql1 & "groupname.status,groupname.groupname , Panel.Last_Upload,Panel.Last_Download,panel.panel_phone,Panel.Last_Upload as Date_Time,subscriber.date_entered,subscriber.date_modify,date_order ="
                                 ' date_order is the later of Last_Upload and Last_Download,
-                                ' with a null counting as 0. The CASE has no ELSE, so when
-                                ' both are equal, including both null, date_order is NULL and
-                                ' the row fails the BETWEEN in the outer query.
-                                gsql1 = gsql1 & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download"
+                                ' with a null counting as 0; Last_Upload when both are equal.
+                                ' When both are null it is NULL and the row fails the BETWEEN
+                                ' in the outer query.
+                                gsql1 = gsql1 & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download ELSE Last_Upload"
                                 gsql1 = gsql1 & " END from (panel INNER JOIN Subscriber ON panel.Panel_ID = Subscriber.panel_ID)  "
                                 gsql1 = gsql1 & " left JOIN GroupName ON Subscriber.group_id = GroupName.group_id WHERE"
                                 gsql1 = gsql1 & " ((Subscriber.Subscriber_status=1) AND (not Subscriber.group_id = " & intgroupid & " OR "
@@ -352,7 +352,7 @@ Partial Friend Class FrmMDL
                                 sqlcountGlobal = "select count(*) as abc from (SELECT Subscriber.account_number ,Subscriber.last_name ,Subscriber.first_name ,Subscriber.zip ,Subscriber.Business ,Subscriber.user_field1 ,Subscriber.user_field2 ,"
                                 sqlcountGlobal = sqlcountGlobal & "Subscriber.Account_id,Subscriber.panel_ID ,Panel.panel_type_rev_id ,Subscriber.receiver_group, "
                                 sqlcountGlobal = sqlcountGlobal & "groupname.status,groupname.groupname , Panel.Last_Upload,Panel.Last_Download,panel.panel_phone,Panel.Last_Upload as Date_Time,subscriber.date_entered,subscriber.date_modify,date_order ="
-                                sqlcountGlobal = sqlcountGlobal & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download"
+                                sqlcountGlobal = sqlcountGlobal & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download ELSE Last_Upload"
                                 sqlcountGlobal = sqlcountGlobal & " END from (panel INNER JOIN Subscriber ON panel.Panel_ID = Subscriber.panel_ID)  "
                                 sqlcountGlobal = sqlcountGlobal & " left JOIN GroupName ON Subscriber.group_id = GroupName.group_id WHERE"
                                 sqlcountGlobal = sqlcountGlobal & " ((Subscriber.Subscriber_status=1) AND (not Subscriber.group_id = " & intgroupid & " OR "
@@ -407,7 +407,7 @@ Partial Friend Class FrmMDL
                                 gsql1 = gsql1 & " Subscriber.receiver_group, Panel.Last_Upload, Panel.Last_Download,"
                                 gsql1 = gsql1 & " panel.panel_phone, Panel.Last_Upload as Date_Time,"
                                 gsql1 = gsql1 & " subscriber.date_entered, subscriber.date_modify, date_order ="
-                                gsql1 = gsql1 & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download"
+                                gsql1 = gsql1 & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download ELSE Last_Upload"
                                 gsql1 = gsql1 & " END from (panel INNER JOIN Subscriber ON panel.Panel_ID = Subscriber.panel_ID)  "
                                 ' Without the all-accounts check, only subscribers with
                                 ' group_id 0 or NULL are listed. GroupName is not joined here,
@@ -428,7 +428,7 @@ Partial Friend Class FrmMDL
                                 sqlcountGlobal = sqlcountGlobal & " Subscriber.receiver_group, Panel.Last_Upload, Panel.Last_Download,"
                                 sqlcountGlobal = sqlcountGlobal & " panel.panel_phone, Panel.Last_Upload as Date_Time,"
                                 sqlcountGlobal = sqlcountGlobal & " subscriber.date_entered, subscriber.date_modify, date_order ="
-                                sqlcountGlobal = sqlcountGlobal & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download"
+                                sqlcountGlobal = sqlcountGlobal & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download ELSE Last_Upload"
                                 sqlcountGlobal = sqlcountGlobal & " END from (panel INNER JOIN Subscriber ON panel.Panel_ID = Subscriber.panel_ID)  "
                                 sqlcountGlobal = sqlcountGlobal & " WHERE (Subscriber.Subscriber_status=1) AND (Subscriber.group_id = 0 OR Subscriber.group_id is NULL)"
                                 If lngLoad_PanelTypeRevID > 0 Then
@@ -484,14 +484,18 @@ Partial Friend Class FrmMDL
 
 
                         Else
-                            cmdcountLocal = cmdcountLocal & " AND ((Panel.Last_Download BETWEEN " & tmpDate & " or (Panel.Last_Upload BETWEEN " & tmpDate & ")"
+                            gsql1 = gsql1 & " AND ((Panel.Last_Download BETWEEN " & tmpDate & " or (Panel.Last_Upload BETWEEN " & tmpDate & ")"
                         End If
                     End If
                 End If
-                If gODBC Then
+                If gODBC And Len(tmpDate) > 0 Then
                     ' The sort goes through the alias ve because date_order exists only in the
                     ' derived table.
                     gsql1 = gsql1 & " ORDER BY ve.Date_Order"
+                ElseIf gODBC Then
+                    ' gsql1 was not rebuilt, so there is no ve; the later-of-two value is
+                    ' computed from the panel columns directly.
+                    gsql1 = gsql1 & " ORDER BY case WHEN ISNULL(Panel.Last_Upload, 0) > ISNULL(Panel.Last_Download, 0) THEN Panel.Last_Upload WHEN ISNULL(Panel.Last_Upload, 0) < ISNULL(Panel.Last_Download, 0) THEN Panel.Last_Download END"
                 Else
                     ' The Jet sort rebuilds the later-of-two value with IIf. Unlike the CASE,
                     ' a null timestamp yields the other one, and equal timestamps sort by
