@@ -172,7 +172,7 @@ Partial Friend Class FrmMDL
 							If CDate(start1).Hour = 0 And CDate(start1).Minute = 0 And CDate(start1).Second = 0 Then
 								'goes to enddate check
 							Else
-								start1 = DateAdd(DateInterval.Hour, CDbl(0), CDate(start1))
+								start1 = CDate(start1).Date
 								start1 = DateAdd(DateInterval.Minute, CDbl(0), CDate(start1))
 								start1 = DateAdd(DateInterval.Second, CDbl(0), CDate(start1))
 							End If
@@ -239,7 +239,7 @@ Partial Friend Class FrmMDL
 							If CDate(start1).Hour = 0 And CDate(start1).Minute = 0 And CDate(start1).Second = 0 Then
 								'goes to enddate check
 							Else
-								start1 = DateAdd(DateInterval.Hour, CDbl(0), CDate(start1))
+								start1 = CDate(start1).Date
 								start1 = DateAdd(DateInterval.Minute, CDbl(0), CDate(start1))
 								start1 = DateAdd(DateInterval.Second, CDbl(0), CDate(start1))
 							End If
@@ -269,6 +269,7 @@ Partial Friend Class FrmMDL
 						end1 = _CSDate1_1.Value
 						' For date_modify, a reversed range resets the pickers and returns at
 						' once. No date filter or ORDER BY is added.
+						gsql1 = Microsoft.VisualBasic.Left(gsql1, Microsoft.VisualBasic.Len(gsql1) - Microsoft.VisualBasic.Len(" AND (Subscriber.date_modify BETWEEN "))
 						Exit Sub
 					End If
 					If gODBC Then
@@ -302,7 +303,7 @@ Partial Friend Class FrmMDL
 							If CDate(start1).Hour = 0 And CDate(start1).Minute = 0 And CDate(start1).Second = 0 Then
 								'goes to enddate check
 							Else
-								start1 = DateAdd(DateInterval.Hour, CDbl(0), CDate(start1))
+								start1 = CDate(start1).Date
 								start1 = DateAdd(DateInterval.Minute, CDbl(0), CDate(start1))
 								start1 = DateAdd(DateInterval.Second, CDbl(0), CDate(start1))
 							End If
@@ -349,9 +350,9 @@ Partial Friend Class FrmMDL
 						gsql1 = gsql1 & " panel.panel_phone, Panel.Last_Upload as Date_Time,"
 						gsql1 = gsql1 & " subscriber.date_entered, subscriber.date_modify, date_order ="
 						' date_order is the later of Last_Upload and Last_Download, with nulls
-						' counted as 0. When both are equal, or both null, the CASE has no ELSE
-						' and gives NULL, so BETWEEN leaves that row out.
-						gsql1 = gsql1 & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download"
+						' counted as 0. When both are equal it is Last_Upload. When both are null
+						' it is NULL, so BETWEEN leaves that row out.
+						gsql1 = gsql1 & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download ELSE Last_Upload"
 						gsql1 = gsql1 & " END from (panel INNER JOIN Subscriber ON panel.Panel_ID = Subscriber.panel_ID)  "
 						' CShort raises an overflow for group ids above 32767, which sends control
 						' to HandleError.
@@ -375,7 +376,7 @@ Partial Friend Class FrmMDL
 						sqlcountGlobal = sqlcountGlobal & " Subscriber.receiver_group, Panel.Last_Upload, Panel.Last_Download,"
 						sqlcountGlobal = sqlcountGlobal & " panel.panel_phone, Panel.Last_Upload as Date_Time,"
 						sqlcountGlobal = sqlcountGlobal & " subscriber.date_entered, subscriber.date_modify, date_order ="
-						sqlcountGlobal = sqlcountGlobal & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download"
+						sqlcountGlobal = sqlcountGlobal & " case WHEN ISNULL(Last_Upload, 0) > ISNULL(Last_Download, 0) THEN Last_Upload WHEN ISNULL(Last_Upload, 0) < ISNULL(Last_Download, 0) THEN Last_Download ELSE Last_Upload"
 						sqlcountGlobal = sqlcountGlobal & " END from (panel INNER JOIN Subscriber ON panel.Panel_ID = Subscriber.panel_ID)  "
 						sqlcountGlobal = sqlcountGlobal & " WHERE (Subscriber.Subscriber_status=1) AND (Subscriber.group_id= " & CShort(intgroupid) & ")"
 						If iPanelTypeRevId > 0 Then
@@ -400,7 +401,7 @@ Partial Friend Class FrmMDL
 							End If
 						End If
 
-						sqlremoveGlobal = sqlremoveGlobal & " and ((Panel.Last_Download BETWEEN  " & strtargetstart & ") OR ((Panel.Last_Upload BETWEEN " & strtargetstart & ")"
+						sqlremoveGlobal = sqlremoveGlobal & " and ((Panel.Last_Download BETWEEN  " & strtargetstart & ") OR (Panel.Last_Upload BETWEEN " & strtargetstart & "))"
 						sqlremoveupdateGlobal = " WHERE ((Subscriber.Subscriber_status=1) AND (Subscriber.group_id=" & CShort(intgroupid) & ")) "
 						If iPanelTypeRevId > 0 Then
 							If InStr(sPanelRev, ",") Then
@@ -410,13 +411,13 @@ Partial Friend Class FrmMDL
 							End If
 						End If
 
-						sqlremoveupdateGlobal = sqlremove & " and ((Panel.Last_Download BETWEEN  " & strtargetstart & ") OR ((Panel.Last_Upload BETWEEN " & strtargetstart & ")"
+						sqlremoveupdateGlobal = sqlremoveupdateGlobal & " and ((Panel.Last_Download BETWEEN  " & strtargetstart & ") OR (Panel.Last_Upload BETWEEN " & strtargetstart & "))"
 
 
 						strtempsql = strtargetstart
 						intcheckLCDuppergrid = -1
 					Else
-						anothersql1 = anothersql1 & " AND ((Panel.Last_Download BETWEEN " & strtargetstart & " or (Panel.Last_Upload BETWEEN " & strtargetstart & ")"
+						gsql1 = gsql1 & " AND ((Panel.Last_Download BETWEEN " & strtargetstart & " or (Panel.Last_Upload BETWEEN " & strtargetstart & ")"
 					End If
 				End If
 

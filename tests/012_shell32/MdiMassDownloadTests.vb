@@ -47,6 +47,25 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
+    ' Job's accounts sorted by Last Communication Date, Refresh: an account whose panel's last upload and last download
+    ' are the same time in the date range is listed.
+    <Fact> Public Sub LastCommunicationSort_ListsEqualUploadAndDownload()
+        Sql("UPDATE panel SET last_download = last_upload WHERE panel_id = 21; UPDATE Subscriber SET group_id = 1 WHERE Account_id = 21")
+        Dim shown As New List(Of String)
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              x.cmbsort1.SelectedIndex = 10
+                              x.cmdSortRefresh1.PerformClick()
+                              shown.AddRange(Accounts(x.tg_panel_0))
+                          End Sub
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+        Finally
+            Sql("UPDATE panel SET last_download = NOW() - INTERVAL 10 DAY WHERE panel_id = 21; UPDATE Subscriber SET group_id = NULL WHERE Account_id = 21")
+        End Try
+        Assert.Equal({"A01001-3456"}, shown)
+    End Sub
+
     ' Job list > Detail: the new name is saved and the job list shows it.
     <Fact> Public Sub Edit_ShowsTheNewNameInTheJobList()
         Dim steps As New Dictionary(Of String, Action(Of Object))
