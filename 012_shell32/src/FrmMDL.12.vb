@@ -45,10 +45,13 @@ Partial Friend Class FrmMDL
 				If Records_CountAM1 > 0 Then
 					' A partial last page starts after the last full page. With 1234 records,
 					' remainder 234 gives start 1000 and end 1234. With exactly 1000 records the
-					' remainder is 0, so start and end keep their previous values.
+					' remainder is 0, so the last full page gives start 500 and end 1000.
 					lngModAM1 = Records_CountAM1 Mod 500
 					If lngModAM1 > 0 Then
 						lngStartNumAM1 = Records_CountAM1 - lngModAM1
+						lngEndNumAM1 = Records_CountAM1
+					Else
+						lngStartNumAM1 = Records_CountAM1 - 500
 						lngEndNumAM1 = Records_CountAM1
 					End If
 					If lngModAM1 > 0 Then
@@ -323,9 +326,13 @@ Handler:
         txtstatusgrp.Visible = True
         txtstatusgrp.Text = I18N(281, "Mass Download Job Name : ") & strGroupName
             'UPGRADE_WARNING: Couldn't resolve default property of object cmdactivitylog.Tag. Click for more: 'ms-help://MS.VSCC.v80/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            cmdactivitylog.Tag = cmdactivitylog.Tag & "|" & I18N(263, "Select to view the activity log")
+            If InStr(cmdactivitylog.Tag & "", "|" & I18N(263, "Select to view the activity log")) = 0 Then
+                cmdactivitylog.Tag = cmdactivitylog.Tag & "|" & I18N(263, "Select to view the activity log")
+            End If
             'UPGRADE_WARNING: Couldn't resolve default property of object BtnBack.Tag. Click for more: 'ms-help://MS.VSCC.v80/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            BtnBack.Tag = BtnBack.Tag & "|" & I18N(264, "Back to group")
+            If InStr(BtnBack.Tag & "", "|" & I18N(264, "Back to group")) = 0 Then
+                BtnBack.Tag = BtnBack.Tag & "|" & I18N(264, "Back to group")
+            End If
             moreinfo = 1
             groupflag = 0
             statusflag = 0
@@ -436,15 +443,14 @@ Handler:
 		Dim lngPage As Short
 		On Error GoTo Handler
 		If tg_moreinfo.Rows.Count > 0 Then
-			' The row index used here is the one btnmoreinfo_Click stored from tg_status, not the
-			' current row of tg_moreinfo.
+			' The row index used here is the current row of tg_moreinfo.
 			If intRowCount = -1 Then
 				gnMoreInfoRow = 0
 			End If
-			gnMoreInfoRow = CInt(intRowCount)
+			gnMoreInfoRow = tg_moreinfo.CurrentRow.Index
 			' Rows in State 2 are refused before the dialog opens, so nothing is reloaded for
 			' them.
-			If gSubscriberPanel1(CInt(intRowCount)).State = 2 Then
+			If gSubscriberPanel1(gnMoreInfoRow).State = 2 Then
 				MsgBox(I18N(284, "Job is in Processing state and cannot be deleted."), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
 				Exit Sub
 			End If
@@ -455,7 +461,7 @@ Handler:
 			If gbDelAllRec = True Then
 				If Not CStr(txtPageNumberMDll.Text) = "" Then
 					' Deleting steps the page back by one. Text "3" gives lngPage 2, a window of
-					' 1000 to 1500, and shows "2". Text "2" or "1" resets to the first window, 0
+					' 500 to 1000, and shows "2". Text "2" or "1" resets to the first window, 0
 					' to 500. Non-numeric text makes CShort raise an error, so nothing is
 					' reloaded.
 					lngPage = CShort(CShort(txtPageNumberMDll.Text) - 1)
@@ -476,7 +482,7 @@ Handler:
 							txtPageNumberMDll.Text = CStr(1)
 							btnmoreinfo_del.Enabled = True
 						Else
-							lngStartNumMI = lngPage * 500
+							lngStartNumMI = (lngPage - 1) * 500
 							lngEndNumMI = lngStartNumMI + 500
 							txtPageNumberMDll.Text = CStr(lngPage)
 							btnmoreinfo_del.Enabled = True

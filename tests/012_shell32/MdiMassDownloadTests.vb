@@ -47,6 +47,31 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
+    ' Status tab > More Info, the job's second account chosen > Delete: that account's batch is deleted, not the first's.
+    <Fact> Public Sub MoreInfoDelete_DeletesTheChosenAccountsBatch()
+        Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES (41, 21, 1, 1, 0, '5553456', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1)")
+        Dim chosen = ""
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              x.MdlTab.SelectedIndex = 2
+                              x.btnmoreinfo.PerformClick()
+                              ChooseRow(x.tg_moreinfo, "A01001-3456")
+                              chosen = String.Join(",", Accounts(x.tg_moreinfo))
+                              x.btnmoreinfo_del.PerformClick()
+                          End Sub
+        steps("frmstatusdelete") = Sub(d) d.btnOK.PerformClick()
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+            Assert.Equal("A01001-1234,A01001-3456", chosen)
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 41")))
+            Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")))
+        Finally
+            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 41")
+            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")
+            Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES (4, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1)")
+        End Try
+    End Sub
+
     ' Job's accounts sorted by Last Communication Date, Refresh: an account whose panel's last upload and last download
     ' are the same time in the date range is listed.
     <Fact> Public Sub LastCommunicationSort_ListsEqualUploadAndDownload()
