@@ -146,9 +146,9 @@ Partial Friend Class FrmMDL
                 ' inside it.
                 _CSDate1_0.Value = Now.AddDays(-2)
                 _CSDate1_1.Value = Now.AddDays(1)
-                ' Substring is zero-based, so Substring(3) drops the first three characters of the
-                ' item text. Mid(..., 5) drops four.
-                strTemp = cmbsort1.Items(rowIndex).ToString.Substring(3)
+                ' Mid is 1-based, so start 5 drops the first four characters of the item text, as
+                ' in the other branches.
+                strTemp = VB.Mid(VB6.GetItemString(cmbsort1, rowIndex), 5)
                 Label6.Text = "Start Date"
                 Label8.Text = "End Date"
                 _cmdsearch1_0.Tag = "|" & I18N(146, "Begins search using Receiver group and ") & strTemp & " criteria. |"
@@ -193,7 +193,7 @@ Partial Friend Class FrmMDL
                 txtbegin1.Tag = "Acct # Begins with"
                 Label9.Text = "Acct # Begins with"
                 txtbegin1.Tag = txtbegin1.Tag & "|" & I18N(141, "Enter the start of an Acct # to search for.") & "|"
-                _cmdsearch1_0.Tag = "|" & I18N(142, "Begins search using Receiver group and Acct # criteria. ") & "|"
+                _cmdsearch_0.Tag = "|" & I18N(142, "Begins search using Receiver group and Acct # criteria. ") & "|"
             ElseIf rowIndex < 8 Then
                 Dim strTemp As String
                 _CSDate2_0.Visible = False
@@ -206,7 +206,7 @@ Partial Friend Class FrmMDL
                 Label7.Text = "Rcvr#"
                 Label9.Text = strTemp & " Begins with"
                 txtbegin1.Tag = txtbegin1.Tag & "|" & I18N(126, "Enter the start of a ") & strTemp & " to search for." & "|"
-                _cmdsearch1_0.Tag = "|" & I18N(128, "Begins search using Receiver group and ") & strTemp & " criteria. |"
+                _cmdsearch_0.Tag = "|" & I18N(128, "Begins search using Receiver group and ") & strTemp & " criteria. |"
             ElseIf rowIndex < 11 Then
                 Dim strTemp As String
                 txtbegin1.Visible = False
@@ -230,6 +230,9 @@ Partial Friend Class FrmMDL
                 Dim strTemp As String
                 strTemp = VB.Mid(VB6.GetItemString(cmbsort2, rowIndex), 5)
                 txtbegin1.Tag = strTemp & I18N(125, " Begins with")
+                Label7.Text = "Rcvr#"
+                Label9.Visible = True
+                Label9.Text = strTemp & I18N(125, " Begins with")
                 txtbegin1.Tag = txtbegin1.Tag & "|" & I18N(126, "Enter the start of a ") & strTemp & I18N(127, " to search for.") & "|"
                 _cmdsearch_0.Tag = "|" & I18N(128, "Begins search using Receiver group and ") & strTemp & I18N(129, " criteria. ") & "|"
             End If
@@ -295,7 +298,10 @@ Partial Friend Class FrmMDL
             Else
                 UTILITY.gPanel_Name = ""
             End If
-            frmUBCommands.Text = frmUBCommands.Text & " " & I18N(285, "For Mass Download Jobs ")
+            Dim strTitleSuffix As String = " " & I18N(285, "For Mass Download Jobs ")
+            If Not frmUBCommands.Text.EndsWith(strTitleSuffix) Then
+                frmUBCommands.Text = frmUBCommands.Text & strTitleSuffix
+            End If
             ' ShowDialog blocks until the command log window is closed.
             frmUBCommands.ShowDialog()
         Else
