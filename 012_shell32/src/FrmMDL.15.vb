@@ -290,8 +290,7 @@ cmdConfigClose_Click_Error:
 		On Error GoTo cmdDelStatus_Click_Error
 		
 
-        ' When the grid is empty, intRowCount is left as it was and still picks the row checked
-        ' below.
+        ' When the grid is empty, nothing is selected and the dialog is not opened.
         If (tg_status.Rows.Count > 0) Then
             intRowCount = tg_status.CurrentRow.Index
             ' An index of -1 falls back to the first row.
@@ -299,6 +298,8 @@ cmdConfigClose_Click_Error:
                 gnStatusInfoRow = 0
                 intRowCount = 0
             End If
+        Else
+            GoTo cmdDelStatus_Click_Resume
         End If
 		' Set before the dialog opens, so gnStatusInfoRow holds the chosen row while
 		' frmstatusdelete is shown.
@@ -454,8 +455,8 @@ cmdDetails_Click_Error:
 
         End If
 
-        Me.Cursor = System.Windows.Forms.Cursors.Default
 cmdFirstAM_Click_Resume:
+        Me.Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
 cmdFirstAM_Click_Error: 
 		
@@ -494,10 +495,11 @@ cmdFirstAM_Click_Error:
             lngEndNumMI = 500
             txtPageNumberMDll.Text = 1
             Call do_sql1(cmbsort.SelectedIndex, txtrcvr.Text, txtbegin.Text, ctlSingleList1.panel_type_rev_id, chkAllRevisions.CheckState, 0)
-            If (intCounterst = 500 Or gSubscriberPanelcount1 <= 500) Then
-                btnmoreinfo_del.Enabled = True
+            btnmoreinfo_del.Enabled = True
+            If (intCounterst = 500 Or gSubscriberPanelcount1 = 500) Then
+                cmdNextMDll.Enabled = True
             Else
-                btnmoreinfo_del.Enabled = True
+                cmdNextMDll.Enabled = False
             End If
         ElseIf intstatus = 0 Then
             intGoNextLastSt = 0
@@ -513,8 +515,8 @@ cmdFirstAM_Click_Error:
                 cmdNextMDll.Enabled = False
             End If
         End If
-        Me.Cursor = System.Windows.Forms.Cursors.Default
 cmdFirstMDll_Click_Resume:
+        Me.Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
 cmdFirstMDll_Click_Error:
 
