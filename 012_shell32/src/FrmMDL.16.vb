@@ -20,7 +20,7 @@ Partial Friend Class FrmMDL
                 intGoNextLastAM1 = 3 'used to identify which button was selected go to last panel or first panel. This is used in the disply functions
                 intCheckAssign = 0 'reset the number of panels checked so that next time screen is displayed, nothing is checked
                 intCheckRemove = 0 'reset the number of panels checked for being removed so that next time screen is displayed, nothing is checked
-                If Val(_txtPageNumberAM_0.Text) <= lngTotalPagesAM1 Then 'check if pages > total number of pages
+                If Val(_txtPageNumberAM_0.Text) <= lngTotalPagesAM1 AndAlso Val(_txtPageNumberAM_0.Text) > 0 Then 'check if pages > total number of pages
                     g_nPGrpPageNo = Val(_txtPageNumberAM_0.Text) 'assign g_nPGrpPageNo so that the go button will display the page user selected
                 Else
                     g_nPGrpPageNo = 1 'if no number is selected, just display first set of 500 panels
@@ -41,7 +41,7 @@ Partial Friend Class FrmMDL
                 intGoNextLastAM2 = 3 'used to identify which button was selected go to last panel or first panel. This is used in the disply functions
                 intCheckAssign = 0
                 intCheckRemove = 0
-                If Val(_txtPageNumberAM_1.Text) <= totalPagesPanel1 Then
+                If Val(_txtPageNumberAM_1.Text) <= totalPagesPanel1 AndAlso Val(_txtPageNumberAM_1.Text) > 0 Then
                     g_nPGrpPageNo1 = Val(_txtPageNumberAM_1.Text) 'assign g_nPGrpPageNo so that the go button will display the page user selected
                 Else
                     g_nPGrpPageNo1 = 1 'if no number is selected, just display first set of 500 panels
@@ -91,7 +91,7 @@ ERROR_HANDLER:
             ' 3 marks a jump to the typed page. Unlike Last and Next, this handler never sets the
             ' flag back to 0, so it stays 3 until another button changes it.
             intGoNextLastGp = 3
-            If Val(txtPageNumberMDll.Text) <= totalPagesPanel0 Then
+            If Val(txtPageNumberMDll.Text) <= totalPagesPanel0 AndAlso Val(txtPageNumberMDll.Text) > 0 Then
                 ' g_nPGrpPageNo is the same field the tg_panel_0 buttons move, so a jump here
                 ' moves that grid's page as well.
                 g_nPGrpPageNo = Val(txtPageNumberMDll.Text)
