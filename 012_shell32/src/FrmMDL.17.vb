@@ -208,6 +208,8 @@ Partial Friend Class FrmMDL
                         accnt_id = field_account_id.Value
                         Exit Do
                     Loop
+                    rstrcdsAssignmentByCompany.Close()
+                    rstrcdsAssignmentByCompany = Nothing
                 End If
 
                 ' CInt(True) is -1 and CInt(False) is 0 in VB, so the 32-bit flag reaches the call
@@ -386,8 +388,8 @@ cmdsearch_Click_Err:
             Me.checkallrev1.CheckState = System.Windows.Forms.CheckState.Unchecked
 
 
-            lngStartNumAM2 = 0
-            lngEndNumAM2 = 500
+            lngStartNumAM1 = 0
+            lngEndNumAM1 = 500
             intCheckAssign = 0
             intCheckRemove = 0
 
