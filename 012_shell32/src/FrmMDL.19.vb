@@ -69,6 +69,7 @@ Partial Friend Class FrmMDL
                cmbsort.Items.Add("6 - Panel Phone")
                cmbsort.Items.Add("7 - " & muser_field1)
                cmbsort.Items.Add("8 - " & muser_field2)
+               cmbBatchStatus.Items.Clear()
                cmbBatchStatus.Items.Add("Unsolicited")
                ' Each entry's status code is stored as ItemData beside its text. Code that reads
                ' the code stays correct even if entries are reordered.
@@ -411,7 +412,7 @@ eherror:
                            ' The label reads as the panel name followed by "(State of
                            ' Account_ID)".
                            GetUserDataConfig = Products.panelNameUsed(mtpanel2(i).panel_type_rev_id) + "   (" + CStr(mtpanel2(i).State) + " of " + CStr(mtpanel2(i).Account_ID) + ")"
-                           If GetUserDataConfig = "" Then
+                           If Products.panelNameUsed(mtpanel2(i).panel_type_rev_id) = "" Then
                                GetUserDataConfig = "PTR_ID " + CStr(mtpanel2(i).panel_type_rev_id) + "   (" + CStr(mtpanel2(i).State) + " of " + CStr(mtpanel2(i).Account_ID) + ")"
                            End If
                        Else
