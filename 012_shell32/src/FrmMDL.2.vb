@@ -121,13 +121,15 @@ Partial Friend Class FrmMDL
         ElseIf intGoNextLastGp = 2 Then
             If Records_CountGp > 0 Then
                 ' Jumping to the last page with 1234 records gives mod 234, start 1000 and end
-                ' 1234. With exactly 1000 records the mod is 0, so start and end are left as they
-                ' were and only the page number becomes 2.
+                ' 1234. With exactly 1000 records the mod is 0, so start is 500, end is 1000 and
+                ' the page number becomes 2.
                 lngModGp = Records_CountGp Mod 500
                 If lngModGp > 0 Then
                     lngStartNumGp = Records_CountGp - lngModGp
-                    lngEndNumGp = Records_CountGp
+                Else
+                    lngStartNumGp = Records_CountGp - 500
                 End If
+                lngEndNumGp = Records_CountGp
                 If lngModGp > 0 Then
                     lngModGp = 1
                 End If
@@ -214,7 +216,7 @@ Partial Friend Class FrmMDL
                     cmdPreviousMDll.Enabled = False
                     cmdNextMDll.Enabled = False
                     cmdFirstMDll.Enabled = False
-                    cmdNextMDll.Enabled = False
+                    cmdLastMDll.Enabled = False
                     txtPageNumberMDll.Text = ""
                     txtPageNumberMDll.Focus()
                     System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -303,9 +305,9 @@ Partial Friend Class FrmMDL
             m_rsAllGroup.PageSize = 500
             If Not m_rsAllGroup.EOF Then
                 m_rsAllGroup.MoveFirst()
-                If LoadCurrentGroupPage(mRecGroupList, g_nPGrpPageNo) = False Then Exit Sub
+                If LoadCurrentGroupPage(mRecGroupList, g_nPGrpPageNo) = False Then GoTo ExitHandler
             Else
-                Exit Sub
+                GoTo ExitHandler
             End If
             intCounter = 0
             Do Until rs.EOF
@@ -422,13 +424,17 @@ Partial Friend Class FrmMDL
             End If
         End If
 ExitHandler:
+        On Error Resume Next
+        If Not rs Is Nothing Then
+            If rs.State <> ObjectStateEnum.adStateClosed Then rs.Close()
+        End If
         Exit Sub
 Err_Renamed:
         Select Case Err.Number
             ' Error 2004 on the local database gets an extra repair hint. Every other error only
             ' shows its number and text.
             Case 2004
-                If Not gODBC Then
+                If gODBC = 0 Then
                     MsgBox(CStr(Err.Number) & vbCr & ErrorToString() & vbCr & "Your database file Download.mdb" & vbCr & "is probably corrupt" & vbCr & "You need to run DBREPAIR.EXE", MsgBoxStyle.Information, "Displaygroupgrid")
                 Else
                     MsgBox(CStr(Err.Number) & vbCr & ErrorToString(), MsgBoxStyle.Information, "Displaygroupgrid")
