@@ -489,6 +489,12 @@ ErrorHandler:
         GetPartitionConfig = lValueParent
 
 TryExit:
+        If Not rst Is Nothing Then
+            If rst.State = ADODB.ObjectStateEnum.adStateOpen Then
+                rst.Close()
+            End If
+            rst = Nothing
+        End If
         If Not cls Is Nothing Then
             cls = Nothing
         End If
