@@ -10,7 +10,6 @@ Partial Friend Class FrmMDL
 		On Error GoTo L1
 		Dim tempDataSchedule, tempWrite As Object
 		
-		Col = 0
 		tempDataSchedule = ""
 		tempWrite = ""
 		
@@ -25,10 +24,11 @@ Partial Friend Class FrmMDL
                         ' The cell reads "<panel name>   (<State> of <Account_ID>)". When the
                         ' product lookup returns no name, the raw panel_type_rev_id is shown in
                         ' its place.
-                        tempWrite = Products.panelNameUsed(mtpanel2(index).panel_type_rev_id) + "   (" + CStr(mtpanel2(index).State) + " of " + CStr(mtpanel2(index).Account_ID) + ")"
+                        tempWrite = Products.panelNameUsed(mtpanel2(index).panel_type_rev_id)
                         If (tempWrite = "") Then
-                            tempWrite = "PTR_ID " + CStr(mtpanel2(index).panel_type_rev_id) + "   (" + CStr(mtpanel2(index).State) + " of " + CStr(mtpanel2(index).Account_ID) + ")"
+                            tempWrite = "PTR_ID " + CStr(mtpanel2(index).panel_type_rev_id)
                         End If
+                        tempWrite = tempWrite + "   (" + CStr(mtpanel2(index).State) + " of " + CStr(mtpanel2(index).Account_ID) + ")"
                     Else
                         tempWrite = "No Panel"
                     End If
