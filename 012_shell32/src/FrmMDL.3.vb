@@ -164,7 +164,7 @@ Partial Friend Class FrmMDL
 			cmdactivitylog.Enabled = False
 			btnmoreinfo_del.Enabled = False
 		Else
-			radSelectedPanel1 = VB6.GetItemData(cmbBatchStatusMI, cmbBatchStatusMI.SelectedIndex)
+			radSelectedPanel1 = VB6.GetItemData(cmbBatchStatusMI, Math.Max(cmbBatchStatusMI.SelectedIndex, 0))
 			cmdactivitylog.Enabled = True
 			btnmoreinfo_del.Enabled = True
 		End If
@@ -239,7 +239,7 @@ Partial Friend Class FrmMDL
 		'V4353-
 
 
-		If Set_WT_Flag = 2 Then
+		If Set_WT_Flag = 2 And PTR_ID <= 0 Then
 			'After loading the panel when user click "Add to List" Then
 			'We should directly give the Query for pc_initiated = 0
 		ElseIf gODBC Or Index = 5 Or PTR_ID > 0 Then
@@ -331,7 +331,7 @@ Partial Friend Class FrmMDL
 			SqlStmt = SqlStmt & " and unattended_batches.group_id = " & intgroupid & " and unattended_batches.unattended_group_id= " & gunattid & " AND Unattended_Batches.state IN (0,1,2,3,4,5,6,7,8,9)"
 			'V3791-
 		ElseIf radSelectedPanel1 = 15 Then
-			SqlStmt = SqlStmt & "and unattended_batches.group_id =" & intgroupid & " and unattended_batches.unattended_group_id= " & gunattid & " AND Unattended_Batches.state IN (0,1,2,5,7,9)"
+			SqlStmt = SqlStmt & " and unattended_batches.group_id =" & intgroupid & " and unattended_batches.unattended_group_id= " & gunattid & " AND Unattended_Batches.state IN (0,1,2,5,7,9)"
 		ElseIf radSelectedPanel1 = -2 Then 'in UI it is "Unscheduled"
 			SqlStmt = SqlStmt & "  and unattended_batches.group_id =" & intgroupid & " and unattended_batches.unattended_group_id= " & gunattid & " AND Unattended_Batches.state IN (0,5,9)"
 
@@ -406,7 +406,7 @@ Partial Friend Class FrmMDL
 						SqlStmt = SqlStmt & " ORDER BY Subscriber_status, case when Unattended_Batches.State = 0  then 'Pending' when Unattended_Batches.State = 1  then 'Editing' when Unattended_Batches.State = 2  then 'Processing' when Unattended_Batches.State = 3  then 'Finished' when Unattended_Batches.State = 4  then 'Failed' when Unattended_Batches.State = 5  then 'Priority' when Unattended_Batches.State = 6  then 'Finished with Info' when Unattended_Batches.State = 7  then 'Callback' when Unattended_Batches.State = 8  then 'Expired' when Unattended_Batches.State = 9  then 'Retry' end"
 					Else
 
-						SqlStmt = SqlStmt & " ORDER BY Subscriber_status, choose(Unattended_Batches.State+1, 'Pending', 'Editing', 'Processing', 'Finished', 'Failed', 'Priority', 'Finished with Info', 'Callback', 'Retry')"
+						SqlStmt = SqlStmt & " ORDER BY Subscriber_status, choose(Unattended_Batches.State+1, 'Pending', 'Editing', 'Processing', 'Finished', 'Failed', 'Priority', 'Finished with Info', 'Callback', 'Expired', 'Retry')"
 					End If
 					item = 2
 				Else
@@ -500,7 +500,7 @@ Partial Friend Class FrmMDL
 						cmdPreviousMDll.Enabled = False
 						cmdNextMDll.Enabled = False
 						cmdFirstMDll.Enabled = False
-						cmdNextMDll.Enabled = False
+						cmdLastMDll.Enabled = False
 						txtPageNumberMDll.Text = ""
 						txtPageNumberMDll.Focus()
 						System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -626,10 +626,10 @@ Partial Friend Class FrmMDL
 					If rs.RecordCount > 0 Then
 						field_panel_type_rev_ID = rs.Fields("panel_type_rev_id")
 					Else
-						field_panel_type_rev_ID = DBNull.Value
-						field_last_upload_datetime1 = DBNull.Value
-						field_last_download_datetime = DBNull.Value
-						field_panel_phone = DBNull.Value
+						field_panel_type_rev_ID = Nothing
+						field_last_upload_datetime1 = Nothing
+						field_last_download_datetime = Nothing
+						field_panel_phone = Nothing
 					End If
 					'V4616-
 				End If
@@ -765,7 +765,7 @@ Partial Friend Class FrmMDL
 							rs1 = mDBS_customer.GetMDLJobNamesQry(PTR_str)
 							If rs1.RecordCount > 0 Then
 								found_flag = True
-								If Not IsDBNull(field_panel_type_rev_ID.Value) Then
+								If Not field_panel_type_rev_ID Is Nothing AndAlso Not IsDBNull(field_panel_type_rev_ID.Value) Then
 									gSubscriberPanel1(gSubscriberPanelcount1).panel_type_rev_id = rs1.Fields("panel_type_rev_id").Value
 									If Not IsDBNull(rs1.Fields("Last_Upload").Value) Then
 										gSubscriberPanel1(gSubscriberPanelcount1).Last_Upload = rs1.Fields("Last_Upload").Value
@@ -778,9 +778,9 @@ Partial Friend Class FrmMDL
 									End If
 
 								End If
-								If rs1.State = 1 Then
-									rs1.Close()
-								End If
+							End If
+							If rs1.State = 1 Then
+								rs1.Close()
 							End If
 						Else
 							' -2 marks rows whose panel data was not looked up.
@@ -929,6 +929,14 @@ LbledGOTO:
 		If Not mDBS_customer Is Nothing Then
 			mDBS_customer = Nothing
 		End If
+		If Not objResultset Is Nothing Then
+			If objResultset.State = 1 Then objResultset.Close()
+			objResultset = Nothing
+		End If
+		If Not rs Is Nothing Then
+			If rs.State = 1 Then rs.Close()
+			rs = Nothing
+		End If
 		If rec_result Then
 		End If
 		If x Then
@@ -960,7 +968,7 @@ L1:
 			' Error 2004 under Jet is reported with a database repair hint; under ODBC the
 			' plain error is shown.
 			Case 2004
-				If Not gODBC Then
+				If gODBC = 0 Then
 					MsgBox(Err.Number & Chr(13) & ErrorToString() & Chr(13) & "Your database file  is probably corrupt" & Chr(13) & "You need to run DBREPAIR.EXE", MsgBoxStyle.Information, "do_sql1")
 				Else
 					MsgBox(Err.Number & Chr(13) & ErrorToString(), MsgBoxStyle.Information, "do_sql1")
