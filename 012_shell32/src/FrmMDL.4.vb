@@ -306,11 +306,14 @@ ErrHandler:
                 If Records_CountMI > 0 Then
                     ' The remainder is the size of a partial last page. With 1234 records it is
                     ' 234, so the last page starts at row 1000, ends at 1234 and is page
-                    ' Fix(2.468) + 1 = 3. With an exact multiple such as 1000, start and end keep
-                    ' their old values and only the page number is set, to 2.
+                    ' Fix(2.468) + 1 = 3. With an exact multiple such as 1000, the last page is a
+                    ' full one: start 500, end 1000 and page 2.
                     lngModMI = Records_CountMI Mod 500
                     If lngModMI > 0 Then
                         lngStartNumMI = Records_CountMI - lngModMI
+                        lngEndNumMI = Records_CountMI
+                    Else
+                        lngStartNumMI = Records_CountMI - 500
                         lngEndNumMI = Records_CountMI
                     End If
                     If lngModMI > 0 Then
@@ -350,6 +353,9 @@ ErrHandler:
                     If lngModMI > 0 Then
                         lngStartNumMI = Records_CountMI - lngModMI
                         lngEndNumMI = Records_CountMI
+                    Else
+                        lngStartNumMI = Records_CountMI - 500
+                        lngEndNumMI = Records_CountMI
                     End If
                     If lngModMI > 0 Then
                         lngModMI = 1
@@ -383,6 +389,9 @@ ErrHandler:
                 lngStartNumSt = lngStartNumSt + 500
                 If lngEndNumSt > 0 Then
                     lngEndNumSt = lngEndNumSt + 500
+                    If txtPageNumberMDll.Text = "" Then
+                        txtPageNumberMDll.Text = 1
+                    End If
                     txtPageNumberMDll.Text = CShort(txtPageNumberMDll.Text) + 1
                 End If
                 
@@ -392,6 +401,9 @@ ErrHandler:
                     lngModst = Records_CountSt Mod 500
                     If lngModst > 0 Then
                         lngStartNumSt = Records_CountSt - lngModst
+                        lngEndNumSt = Records_CountSt
+                    Else
+                        lngStartNumSt = Records_CountSt - 500
                         lngEndNumSt = Records_CountSt
                     End If
                     If lngModst > 0 Then
@@ -413,6 +425,9 @@ ErrHandler:
                 lngStartNumSt = lngStartNumSt + 500
                 If lngEndNumSt > 0 Then
                     lngEndNumSt = lngEndNumSt + 500
+                    If txtPageNumberMDll.Text = "" Then
+                        txtPageNumberMDll.Text = 1
+                    End If
                     txtPageNumberMDll.Text = CShort(txtPageNumberMDll.Text) + 1
                 End If
             ElseIf intGoNextLastSt = 2 Then
@@ -420,6 +435,9 @@ ErrHandler:
                     lngModst = Records_CountSt Mod 500
                     If lngModst > 0 Then
                         lngStartNumSt = Records_CountSt - lngModst
+                        lngEndNumSt = Records_CountSt
+                    Else
+                        lngStartNumSt = Records_CountSt - 500
                         lngEndNumSt = Records_CountSt
                     End If
                     If lngModst > 0 Then
@@ -432,7 +450,7 @@ ErrHandler:
             ElseIf intGoNextLastSt = 3 Then
                 If Val(txtPageNumberMDll.Text) > 0 Then
                     lngStartNumSt = (txtPageNumberMDll.Text * 500) - 500
-                    lngEndNumSt = lngStartNum + 500
+                    lngEndNumSt = lngStartNumSt + 500
                 End If
                 
             ElseIf intGoNextLastSt = 4 Then
