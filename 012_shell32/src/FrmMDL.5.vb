@@ -329,9 +329,7 @@ Partial Friend Class FrmMDL
                 sqlcount = "select Count(DISTINCT(GROUPNAME)) as abc " & Mid(Strsql, ABC)
             Else
                 sqlcount = "SELECT COUNT(GROUPNAME) AS abc FROM GROUPNAME WHERE GROUPNAME IN ("
-                sqlcount = sqlcount & "select distinct(groupname.groupname) FROM groupname inner join unattended_batches"
-                sqlcount = sqlcount & " on groupname.group_id = unattended_batches.group_id where unattended_batches.state =11 and "
-                sqlcount = sqlcount & "(unattended_batches.Unattended_Group_ID = 0  or unattended_batches.Unattended_Group_ID = null) )"
+                sqlcount = sqlcount & "select distinct(groupname.groupname)" & Mid(Strsql, ABC) & ")"
 
             End If
         End If
@@ -353,6 +351,7 @@ Partial Friend Class FrmMDL
                 ElseIf intGoNextLastSt = 3 Then
                     If Records_CountSt = 0 Then
                         MsgBox("There are no records in this Criteria.", MsgBoxStyle.Information, DOWNLOAD_CAPTION)
+                        rs.Close()
                         Exit Sub
                     ElseIf Records_CountSt > 0 Then
                         ' Page count is a ceiling division by 500. For 1234 records, 1234 Mod 500
@@ -373,10 +372,11 @@ Partial Friend Class FrmMDL
                         cmdPreviousMDll.Enabled = False
                         cmdNextMDll.Enabled = False
                         cmdFirstMDll.Enabled = False
-                        cmdNextMDll.Enabled = False
+                        cmdLastMDll.Enabled = False
                         txtPageNumberMDll.Text = ""
                         txtPageNumberMDll.Focus()
                         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+                        rs.Close()
                         Exit Sub
                     End If
                 ElseIf intGoNextLastSt = 4 Then
@@ -384,6 +384,7 @@ Partial Friend Class FrmMDL
                         MsgBox(I18N(257, "There are no records in this Criteria"), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                         btnmoreinfo.Enabled = False
                         cmdDelStatus.Enabled = False
+                        rs.Close()
                         Exit Sub
                     ElseIf Records_CountSt > 0 Then
                         lngModst = Records_CountSt Mod 500
@@ -403,6 +404,7 @@ Partial Friend Class FrmMDL
                         txtPageNumberMDll.Text = ""
                         txtPageNumberMDll.Focus()
                         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+                        rs.Close()
                         Exit Sub
                     End If
                 End If
@@ -452,6 +454,7 @@ Partial Friend Class FrmMDL
                     lngTotalPagesSt = lngPageNost + lngModst
                     lblTotalPagesMDll.Text = I18N(112, "Page Number ") & txtPageNumberMDll.Text & " of " & lngTotalPagesSt
                 End If
+                rs.Close()
 
             End If
         End If
@@ -499,6 +502,7 @@ Partial Friend Class FrmMDL
                         ' Jumping to no_panel skips the increment below, so the next record
                         ' overwrites this slot and a job with no active panels is left out of the
                         ' grid.
+                        rs_PC.Close()
                         GoTo no_panel
                     End If
                     panelCount = Nothing
@@ -526,6 +530,7 @@ Partial Friend Class FrmMDL
                         If individualCount.Value <> 0 Then
                             mtstatus(mtstatus_count).individualcount = individualCount.Value
                         Else
+                            rs_PC.Close()
                             GoTo no_panel
                         End If
                         individualCount = Nothing
@@ -534,12 +539,16 @@ Partial Friend Class FrmMDL
 
                     End If
 
-                    ' A Null date leaves that field as it already was in the slot.
-                    If Not IsDBNull(FSUBMITDATE.Value) Then mtstatus(mtstatus_count).Submit_DateTime1 = FSUBMITDATE.Value
-                    If Not IsDBNull(FSTARTDATE.Value) Then mtstatus(mtstatus_count).Start_DateTime1 = FSTARTDATE.Value
-                    If Not IsDBNull(FENDDATE.Value) Then mtstatus(mtstatus_count).End_DateTime1 = FENDDATE.Value
+                    ' A Null date clears that field in the slot.
+                    If Not IsDBNull(FSUBMITDATE.Value) Then mtstatus(mtstatus_count).Submit_DateTime1 = FSUBMITDATE.Value Else mtstatus(mtstatus_count).Submit_DateTime1 = Nothing
+                    If Not IsDBNull(FSTARTDATE.Value) Then mtstatus(mtstatus_count).Start_DateTime1 = FSTARTDATE.Value Else mtstatus(mtstatus_count).Start_DateTime1 = Nothing
+                    If Not IsDBNull(FENDDATE.Value) Then mtstatus(mtstatus_count).End_DateTime1 = FENDDATE.Value Else mtstatus(mtstatus_count).End_DateTime1 = Nothing
 
                     mtstatus(mtstatus_count).Retry_count = FRETRY_COUNT.Value & ""
+                Else
+                    mtstatus(mtstatus_count).Submit_DateTime1 = Nothing
+                    mtstatus(mtstatus_count).Start_DateTime1 = Nothing
+                    mtstatus(mtstatus_count).End_DateTime1 = Nothing
                 End If
 
                 mtstatus(mtstatus_count).State = fSTATE.Value & ""
@@ -552,7 +561,7 @@ Partial Friend Class FrmMDL
 
                     Strsql_PC = Strsql_PC & " where unattended_batches.group_id = " & mtstatus(mtstatus_count).group_id & "  "
                     Strsql_PC = Strsql_PC & " And unattended_batches.state = 11 and subscriber.subscriber_status=1"
-                    Strsql_PC = Strsql_PC & " And (unattended_batches.unattended_group_id =0 or unattended_batches.unattended_group_id = null)"
+                    Strsql_PC = Strsql_PC & " And (unattended_batches.unattended_group_id =0 or unattended_batches.unattended_group_id Is Null)"
 
                     rs_PC = DBSUBOBJECT.GetMDLJobNamesQry(Strsql_PC)
 

@@ -91,6 +91,26 @@ Public Class MdiMassDownloadTests
         Assert.Equal({"A01001-3456"}, shown)
     End Sub
 
+    ' Status tab, To be Scheduled, Show All: the job's row counts its two accounts whose batches belong to no unattended
+    ' group yet (unattended group NULL).
+    <Fact> Public Sub StatusToBeScheduled_CountsTheJobsAccounts()
+        Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, state, group_id) VALUES (41, 1, 1, 11, 1), (42, 2, 1, 11, 1)")
+        Dim shown As String = Nothing
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              x.MdlTab.SelectedIndex = 2
+                              x.cmbBatchStatus1.SelectedIndex = 4
+                              MdiTests.Click(x, "_cmdsrch_3")
+                              shown = CStr(CType(x.tg_status, DataGridView).Rows(0).Cells(0).Value).Trim()
+                          End Sub
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+        Finally
+            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID IN (41, 42)")
+        End Try
+        Assert.Equal("JOB1 ( 2 )", shown)
+    End Sub
+
     ' Job list > Detail: the new name is saved and the job list shows it.
     <Fact> Public Sub Edit_ShowsTheNewNameInTheJobList()
         Dim steps As New Dictionary(Of String, Action(Of Object))
