@@ -539,7 +539,7 @@ Err_Renamed:
     ''' <summary>
     ''' Copies one page of m_rsAllGroup into rsOut and returns True, which is stored as -1 in this
     ''' Short. It returns 0 when m_rsAllGroup is Nothing or any step raises an error, and the error
-    ''' itself is dropped.
+    ''' itself is shown in a message box.
     ''' </summary>
     Private Function LoadCurrentGroupPage(ByRef rsOut As ADODB.Recordset, ByVal lPage As Integer) As Short
 
@@ -604,7 +604,8 @@ Err_Exit:
         Exit Function
 
 Err_Renamed:
-        GoTo Err_Exit
+        MsgBox(Err.Number & vbCr & ErrorToString, MsgBoxStyle.Information, "LoadCurrentGroupPage")
+        Resume Err_Exit
 
     End Function
 
@@ -663,7 +664,8 @@ Err_Exit:
         Exit Function
 
 Err_Renamed:
-        GoTo Err_Exit
+        MsgBox(Err.Number & vbCr & ErrorToString, MsgBoxStyle.Information, "LoadCurrentGroupPage1")
+        Resume Err_Exit
 
     End Function
 
