@@ -104,12 +104,15 @@ Partial Friend Class FrmMDL
 CleanUp: 
 
 		If Not rs Is Nothing Then
+			If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
 			rs = Nothing
 		End If
 		If Not rsIn Is Nothing Then
+			If rsIn.State = ADODB.ObjectStateEnum.adStateOpen Then rsIn.Close()
 			rsIn = Nothing
 		End If
 		If Not rsOut Is Nothing Then
+			If rsOut.State = ADODB.ObjectStateEnum.adStateOpen Then rsOut.Close()
 			rsOut = Nothing
 		End If
 
