@@ -121,6 +121,7 @@ Partial Friend Class FrmMDL
 		Dim streq As String
 		Dim tmpstr As String
 		Dim rst_Renamed As ADODB.Recordset
+		Dim rs As ADODB.Recordset = Nothing
 		Dim counter As Integer
 		Dim countno As String
 		Dim tempf, tempc As String
@@ -352,7 +353,7 @@ Partial Friend Class FrmMDL
                             Me._cmdPreviousAM_1.Enabled = False
                             Me._cmdNextAM_1.Enabled = False
                             Me._cmdFirstAM_1.Enabled = False
-                            Me._cmdNextAM_1.Enabled = False
+                            Me._cmdLastAM_1.Enabled = False
                             Me._txtPageNumberAM_1.Text = "1"
                             Me._txtPageNumberAM_1.Focus()
                             Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -478,7 +479,6 @@ Partial Friend Class FrmMDL
             ' The end bound is passed as lngEndNumAM2 - 1, making it inclusive. For example, page
             ' 2 asks for rows 500 to 999.
             ReturnRowNumQuery(gsql1, lngStartNumAM2, lngEndNumAM2 - 1)
-            Dim rs As ADODB.Recordset
             rs = objSubscriberObj.GetMDLJobNames(gsql1)
 
             If rs.RecordCount > 0 Then
@@ -585,6 +585,7 @@ Partial Friend Class FrmMDL
 
 						If chkAllAcc.CheckState Then
 							If IsDBNull(tempsubstatus.Value) Then
+								mtpanel1(mtpanel_count1).status = Nothing
 							Else
                                 mtpanel1(mtpanel_count1).status = CShort(tempsubstatus.Value & "")
                             End If
@@ -719,6 +720,10 @@ Partial Friend Class FrmMDL
         End If
 
 EventExitSub:
+		If Not rs Is Nothing Then
+			If (rs.State And ObjectStateEnum.adStateOpen) <> 0 Then rs.Close()
+			rs = Nothing
+		End If
 		If tempcount1 <> 0 Then
 		End If
         If Not (objSubscriberObj Is Nothing) Then
@@ -729,8 +734,8 @@ EventExitSub:
 L2:
 		Select Case Err.Number
 			Case 2004
-				If Not gODBC Then
-					MsgBox((CStr(Err.Number) & Chr(13) & ErrorToString() & Chr(13) & "Your database file " & structupload.Name & Chr(13) & "is probably corrupt" & Chr(13) & "You need to run DBREPAIR.EXE"), MsgBoxStyle.Information, "Displaypanelgrid1")
+				If gODBC = 0 Then
+					MsgBox((CStr(Err.Number) & Chr(13) & ErrorToString() & Chr(13) & "Your database file " & If(structupload Is Nothing, "", structupload.Name) & Chr(13) & "is probably corrupt" & Chr(13) & "You need to run DBREPAIR.EXE"), MsgBoxStyle.Information, "Displaypanelgrid1")
 				Else
 					MsgBox(CStr(Err.Number) & Chr(13) & ErrorToString(), MsgBoxStyle.Information, "Displaypanelgrid1")
 				End If
