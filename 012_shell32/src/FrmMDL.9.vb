@@ -201,11 +201,14 @@ Err_Renamed:
 			ElseIf intGoNextLastAM2 = 2 Then 
 				If Records_CountAM2 > 0 Then
 					lngModAM2 = Records_CountAM2 Mod 500
-					' An exact multiple of 500 leaves the start and end unchanged. For example,
-					' 1000 records still shows page 2.
+					' An exact multiple of 500 makes the last page a full one. For example,
+					' 1000 records gives a start of 500 and an end of 1000.
 					If lngModAM2 > 0 Then
 						' For example, 1234 records gives a start of 1000 and an end of 1234.
 						lngStartNumAM2 = Records_CountAM2 - lngModAM2
+						lngEndNumAM2 = Records_CountAM2
+					Else
+						lngStartNumAM2 = Records_CountAM2 - 500
 						lngEndNumAM2 = Records_CountAM2
 					End If
 					' From here lngModAM2 is only a 0/1 flag for a partial last page.
@@ -250,6 +253,9 @@ Err_Renamed:
 					lngModAM2 = Records_CountAM2 Mod 500
 					If lngModAM2 > 0 Then
 						lngStartNumAM2 = Records_CountAM2 - lngModAM2
+						lngEndNumAM2 = Records_CountAM2
+					Else
+						lngStartNumAM2 = Records_CountAM2 - 500
 						lngEndNumAM2 = Records_CountAM2
 					End If
 					If lngModAM2 > 0 Then lngModAM2 = 1
