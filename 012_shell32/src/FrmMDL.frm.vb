@@ -179,7 +179,7 @@ Partial Friend Class FrmMDL
                     _cmdPreviousAM_0.Enabled = False
                     _cmdNextAM_0.Enabled = False
                     _cmdFirstAM_0.Enabled = False
-                    _cmdNextAM_0.Enabled = False
+                    _cmdLastAM_0.Enabled = False
                     _txtPageNumberAM_0.Text = "1"
                     _txtPageNumberAM_0.Focus()
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -321,10 +321,10 @@ Partial Friend Class FrmMDL
                     ' An empty result or a failed page load leaves here, before any of the
                     ' button states below are set.
                     If LoadCurrentGroupPage(mRecGroupList, g_nPGrpPageNo) = 0 Then
-                        Exit Sub
+                        GoTo ExitProc
                     End If
                 Else
-                    Exit Sub
+                    GoTo ExitProc
                 End If
             End If
 
@@ -437,7 +437,7 @@ Partial Friend Class FrmMDL
                     mdataSet_new0 = ConvertRecordsetToDataset(m_rsAllGroup)
                     SetUpGridFortg_Panel(mdataSet_new0, "tg_panel_0")
                 Else
-                    Exit Sub
+                    GoTo ExitProc
                 End If
                 tg_panel_0.Refresh()
             End If
@@ -536,6 +536,11 @@ Partial Friend Class FrmMDL
         End If
 
 ExitProc:
+        On Error Resume Next
+        If Not rs_1 Is Nothing Then
+            If rs_1.State <> ObjectStateEnum.adStateClosed Then rs_1.Close()
+            rs_1 = Nothing
+        End If
         If (Not MPanel Is Nothing) Then
             MPanel = Nothing
         End If
@@ -545,9 +550,9 @@ ExitProc:
 ErrorHandler:
         Select Case Err.Number
             Case 2004
-                If Not gODBC Then
+                If gODBC = 0 Then
 
-                    MsgBox(CStr(Err.Number) & vbCr & ErrorToString() & vbCr & "Your database file " & var_rsTemp.Name & vbCr & "is probably corrupt" & vbCr & "You need to run DBREPAIR.EXE", MsgBoxStyle.Information, "Displaypanelgrid")
+                    MsgBox(CStr(Err.Number) & vbCr & ErrorToString() & vbCr & "Your database file " & If(var_rsTemp Is Nothing, "", var_rsTemp.Name) & vbCr & "is probably corrupt" & vbCr & "You need to run DBREPAIR.EXE", MsgBoxStyle.Information, "Displaypanelgrid")
 
                 Else
                     MsgBox(CStr(Err.Number) & vbCr & ErrorToString(), MsgBoxStyle.Information, "Displaypanelgrid")
