@@ -76,9 +76,9 @@ Partial Public Class FrmReports
                 GFid = New Long() {131, 2215, 759, 2217, 766, 1325, 762, 1324, 2212, 2213, 2214, 5061, 5091, 5092, 766, 2216, 759, 2217, GLF_ID_USERNAME1, 833}
                 varByteArray = objDecode.GetGlobalFtrRevIdRepeatE2(CInt(Panel_type_rev_id), 404, uncompressedE2, 256)
                 ' Encoding.Default is the machine's ANSI code page, so non-ASCII text depends on
-                ' the host. Trim runs on the whole text before it is cut, so blank trailing
-                ' descriptions add no rows.
-                ZonelteralValue = Trim(System.Text.Encoding.Default.GetString(varByteArray))
+                ' the host. The text is cut without trimming, so every zone, blank or not, gets
+                ' a row.
+                ZonelteralValue = System.Text.Encoding.Default.GetString(varByteArray)
                 For x = 1 To Len(ZonelteralValue) Step 16
                     ' Each 16-character piece is one zone's description and becomes column A of a
                     ' new row.
@@ -158,6 +158,9 @@ Partial Public Class FrmReports
             Dbconn.Close()
         Catch e As Exception
             Console.WriteLine("Error: {0}", e)
+        Finally
+            If Dbr IsNot Nothing Then Dbr.Close()
+            If Dbconn IsNot Nothing Then Dbconn.Close()
         End Try
         Get_Zone_Desc = Zone_dsc
     End Function
@@ -261,6 +264,9 @@ Partial Public Class FrmReports
 
         Catch e As Exception
             Console.WriteLine("Error: {0}", e)
+        Finally
+            If WordsDbr IsNot Nothing Then WordsDbr.Close()
+            If WordsConn IsNot Nothing Then WordsConn.Close()
         End Try
     End Function
     'Added for loading the Alpha Word mapping from Non-E2 whichs stores the mappings only for the B6CT and antoich incription panels
@@ -290,6 +296,9 @@ Partial Public Class FrmReports
         Catch e As Exception
             Console.WriteLine("Error: {0}", e)
 
+        Finally
+            If Dbr IsNot Nothing Then Dbr.Close()
+            If Dbconn IsNot Nothing Then Dbconn.Close()
         End Try
     End Function
 
