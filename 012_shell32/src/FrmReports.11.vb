@@ -173,7 +173,12 @@ Partial Public Class FrmReports
         OdbcDataSubInfo.SelectCommand = dbCommand
 
         'Call fill method of Data adapter to fill data set
-        OdbcDataSubInfo.Fill(ds)
+        Try
+            OdbcDataSubInfo.Fill(ds)
+        Catch
+            dbConnection.Close()
+            Throw
+        End Try
 
         If ds.Tables(0).Rows.Count > 0 Then
 
@@ -296,6 +301,9 @@ Partial Public Class FrmReports
 
             MsgBox("Accounts information has been successfully exported.", MsgBoxStyle.Information, "Accounts information Report")
         Else
+            OdbcDataSubInfo.Dispose()
+            dbCommand.Dispose()
+            dbConnection.Close()
 
             MsgBox("There are no accounts available in Compass with CSID Configuration.", MsgBoxStyle.Information, "CSID Report")
 
@@ -498,6 +506,9 @@ CloseFile:
         objWriter = Nothing
         ini = Nothing
         dlgSaveFile = Nothing
+        If Not dbConnection Is Nothing Then
+            dbConnection.Close()
+        End If
         dbConnection = Nothing
         OdbcDataSubInfo = Nothing
         dbCommand = Nothing
