@@ -57,6 +57,7 @@ Error_Renamed:
 Exit_Renamed:
         Exit Function
 Error_Renamed:
+        StringToByteArray = -1
         Resume Exit_Renamed
         Resume
     End Function
