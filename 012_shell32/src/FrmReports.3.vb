@@ -83,6 +83,8 @@ Partial Public Class FrmReports
             cnn.Close()
         Catch e As Exception
             Console.WriteLine("Error: {0}", e)
+        Finally
+            cnn.Close()
         End Try
         ' Returns False when the query fails or returns no row.
         Return retval
@@ -105,6 +107,8 @@ Partial Public Class FrmReports
             cnn.Close()
         Catch e As Exception
             Console.WriteLine("Error: {0}", e)
+        Finally
+            If cnn IsNot Nothing Then cnn.Close()
         End Try
         ' Returns Nothing when no row matches or the query fails.
         Return retval
@@ -320,17 +324,22 @@ Partial Public Class FrmReports
         cmdBRARANIX1.CommandText = "{call ADTREPORTS(6)}"
         cmdBRARANIX1.CommandType = CommandType.StoredProcedure
         cmdBRARANIX1.Connection = ConBRARANIX1
-        ConBRARANIX1.Open()
-        Dim rdrBRARANIX1 As OdbcDataReader = cmdBRARANIX1.ExecuteReader()
-        While rdrBRARANIX1.Read
-            ' Keeps the first column of the last row read; count keeps its previous value if no
-            ' row comes back.
-            count = CLng(rdrBRARANIX1.Item(0))
+        Try
+            ConBRARANIX1.Open()
+            Dim rdrBRARANIX1 As OdbcDataReader = cmdBRARANIX1.ExecuteReader()
+            While rdrBRARANIX1.Read
+                ' Keeps the first column of the last row read; count keeps its previous value if no
+                ' row comes back.
+                count = CLng(rdrBRARANIX1.Item(0))
 
-        End While
-        rdrBRARANIX1.Dispose()
-        cmdBRARANIX1.Dispose()
-        ConBRARANIX1.Close()
+            End While
+            rdrBRARANIX1.Dispose()
+            cmdBRARANIX1.Dispose()
+            ConBRARANIX1.Close()
+        Finally
+            cmdBRARANIX1.Dispose()
+            ConBRARANIX1.Close()
+        End Try
         lbltotal.Text = "Total Available Focus Records  :  " & count
         ' The range boxes accept no more digits than the total has. For example, 12345 records
         ' limits both boxes to 5 characters.
@@ -362,6 +371,8 @@ Partial Public Class FrmReports
             cnn.Close()
         Catch e As Exception
             Console.WriteLine("Error: {0}", e)
+        Finally
+            If cnn IsNot Nothing Then cnn.Close()
         End Try
 
         ' Returns 0 when no row matches or the query fails; with several rows the last one wins.
