@@ -114,7 +114,7 @@ Partial Public Class FrmReports
                 PanelTotCnt = 0
                 strTempSQL = "Select panel_rev_text,panel_type_rev_id from panel_type_revision where panel_rev> 0"
                 rsPanelTypeName = GetFixedRecords(strTempSQL)
-                If rsPanelTypeName.RecordCount > 0 Then
+                If Not rsPanelTypeName Is Nothing AndAlso rsPanelTypeName.RecordCount > 0 Then
                     For i = 1 To rsPanelDetails.RecordCount
                         fld = rsPanelDetails.Fields(0)
                         Dim PanelTpRev As Object
@@ -198,6 +198,7 @@ ExitHand:
         Exit Sub
 ErrHand:
         Call LogTraceError(0, "****ERROR***Download32.exe -> frmMDI.frm->SavePanelDetails", Err.Description, Err.Number)
+        If Not objStream Is Nothing Then objStream.Close()
         Select Case Err.Number
             Case 32755
                 'Do Nothing
