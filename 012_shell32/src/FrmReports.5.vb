@@ -24,6 +24,7 @@ Partial Public Class FrmReports
         Dim objIni As clsIniFile = New clsIniFile()
         Dim str_tmp As String
         Dim sequence_id As String
+        Dim fileOpened As Boolean = False
         If (objIni Is Nothing) Then
             GoTo ext_Renamed
         End If
@@ -45,6 +46,7 @@ Partial Public Class FrmReports
         If fDialog = DialogResult.Cancel Then GoTo ext_Renamed
         fileNo = FreeFile()
         FileOpen(fileNo, cmnSaveSave.FileName, OpenMode.Output)
+        fileOpened = True
         ' A file that does not end in "XLS" gets dashed separator lines. An .xls file gets blank
         ' lines, which keeps the spreadsheet cells empty.
         If UCase(Microsoft.VisualBasic.Right(cmnSaveSave.FileName, 3)) <> "XLS" Then
@@ -87,6 +89,8 @@ Partial Public Class FrmReports
                 System.Windows.Forms.Application.DoEvents()
                 For i = 0 To rs1.Tables(0).Rows.Count - 1
                     PanelStructure = Nothing
+                    activitytime = Nothing
+                    tmp2 = ""
                     If Not IsDBNull(rs1.Tables(0).Rows(i)("Date_Time")) Then
                         activitytime = CDate(rs1.Tables(0).Rows(i)("Date_Time"))
                     End If
@@ -120,6 +124,7 @@ ext_Renamed:
 err_handler:
         LogTraceError(0, "****ERROR***viewer.exe -> Viewer->generatereport", Err.Description, Err.Number)
         LogTraceError(0, "****ERROR***viewer.exe -> Viewer->generatereport->failed Record no. " & i & " ->" & PanelStructure.account_number & PanelStructure.panel_type_rev_id, Err.Description, Err.Number)
+        If fileOpened Then FileClose(fileNo)
         If Err.Number = 32755 Then  ' Cancel button.
             Exit Sub
         End If
@@ -186,8 +191,8 @@ err_handler:
             MsgBox(I18N(211, "Invalid date range!  Setting Date Range to defaults."), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
             SDATE.Value = Now.AddDays(-2)
             EDATE.Value = Now.AddDays(1)
-            DT = SDATE.Value
-            DF = SDATE.Value
+            DT = EDATE.Value.ToUniversalTime
+            DF = SDATE.Value.ToUniversalTime
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub
         Else
