@@ -43,7 +43,7 @@ Partial Public Class FrmReports
         End If
         iReportType = CboSubRptType.SelectedIndex
 
-        If Trim(txtfrm.Text) = "" Or Trim(txtto.Text) = "" Then
+        If Not Integer.TryParse(Trim(txtfrm.Text), startrec) OrElse Not Integer.TryParse(Trim(txtto.Text), endrec) Then
             MessageBox.Show("Please enter valid 'From' and 'To' record values.", "User Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
             txtfrm.Focus()
         Else
@@ -139,12 +139,18 @@ Partial Public Class FrmReports
                 paramObj = New Odbc.OdbcParameter("@record2", SqlDbType.VarChar)
                 paramObj.Value = endrec
                 OdbcCmd.Parameters.Add(paramObj)
-                OBDCConn.Open()
-                OdbcDataAdapt.SelectCommand = OdbcCmd
-                OdbcDataAdapt.Fill(dsPanelData)
-                OdbcDataAdapt.Dispose()
-                OdbcCmd.Dispose()
-                OBDCConn.Close()
+                Try
+                    OBDCConn.Open()
+                    OdbcDataAdapt.SelectCommand = OdbcCmd
+                    OdbcDataAdapt.Fill(dsPanelData)
+                Catch
+                    FileClose(iRuid)
+                    Throw
+                Finally
+                    OdbcDataAdapt.Dispose()
+                    OdbcCmd.Dispose()
+                    OBDCConn.Close()
+                End Try
                 rev_List.Clear()
                 rev_List_with_Parent.Clear()
                 ' Builds the distinct revision ids of the fetched panels, plus each one's parent
@@ -360,13 +366,13 @@ Exit_Routine:
         Dim Connection As Odbc.OdbcConnection
         Dim STQuery As String
         Dim semiDecodedE2() As Byte
+        Dim reader As Odbc.OdbcDataReader = Nothing
 
         STQuery = "select e2_New,e2_New_longbinary from panel_e2 where Panel_id= ?"
         Try
 
             Connection = New Odbc.OdbcConnection(gStrDownloadRead)
             Connection.Open()
-            Dim reader As Odbc.OdbcDataReader
             Dim command As New Odbc.OdbcCommand(STQuery, Connection)
             command.Parameters.Add("@Panel_id", Odbc.OdbcType.Int).Value = panel_id
             reader = command.ExecuteReader()
@@ -392,6 +398,9 @@ Exit_Routine:
 
             ' On an exception the function ends without a Return, so the caller receives Nothing.
             Console.WriteLine("Error: {0}", ex)
+        Finally
+            If Not reader Is Nothing Then reader.Close()
+            If Not Connection Is Nothing Then Connection.Close()
         End Try
     End Function
 
@@ -425,8 +434,8 @@ Exit_Routine:
         ' e2_new_length is used when present, and the panel name's e2_length is used otherwise.
         ' The result is keyed by panel_type_rev_id.
         str = " SELECT iif(isnull(panel_type_revision.e2_new_length),panel_names.e2_length,panel_type_revision.e2_new_length) as e2_length,panel_type_revision.panel_type_rev_id FROM panel_names INNER JOIN panel_type_revision ON panel_names.panel_name_id = panel_type_revision.panel_name_id WHERE panel_type_revision.panel_type_rev_id in (" & g_strFocusPtrid & ")"
+        Dim objconnection As New Odbc.OdbcConnection(strConnect)
         Try
-            Dim objconnection As New Odbc.OdbcConnection(strConnect)
             objconnection.Open()
             cmd = New Odbc.OdbcCommand(str, objconnection)
             reader = cmd.ExecuteReader()
@@ -443,6 +452,9 @@ Exit_Routine:
 
             Console.WriteLine("Error: {0}", ex)
             Return e2_Data
+        Finally
+            If Not reader Is Nothing Then reader.Close()
+            objconnection.Close()
         End Try
 
     End Function

@@ -30,6 +30,16 @@ Public Class ReportsTests
         Assert.Contains("Total Number of failed jobs", text)
     End Sub
 
+    ' Reports > Users > Focus users with text pasted into the From box: the user is asked for valid record values.
+    <Fact> Public Sub FocusUsersReport_TextInTheRangeBox_AsksForValidValues()
+        Dim messages = ModalForm.Run("FrmReports", Sub() ShellFormsTests.NewForm("FrmReports").ShowDialog(), Sub(x)
+                                                                                                      CType(ShellFormsTests.Ctl(x, "txtfrm"), TextBox).Text = "1O"
+                                                                                                      CType(ShellFormsTests.Ctl(x, "txtto"), TextBox).Text = "5"
+                                                                                                      x.saveUserReportFocus()
+                                                                                                  End Sub)
+        Assert.Contains("Please enter valid 'From' and 'To' record values.", messages)
+    End Sub
+
     ' Reports > RF Jamming Report > Lynx Panels (report 8): one row per Lynx account with its jamming state.
     <Fact> Public Sub RFJammingReport_ListsTheLynxAccountsState()
         Dim text = Report("SaveUserReportDetails", args:=New Object() {8})
