@@ -119,9 +119,9 @@ Partial Public Class FrmReports
         ' count. Processing, Finished, Failed and Finished with Info need Retry_count > 1.
         Sql = Sql & "AND (Unattended_Batches.state IN (0,1,5,7,8,9) OR "
         Sql = Sql & " (Unattended_Batches.state IN (3,6,2,4) AND Retry_count > 1)) "
-        ' BETWEEN includes both ends, which is why the end date was pushed to 23:59:59. The dates
-        ' are written straight into the SQL text.
-        Sql = Sql & "AND (Unattended_Batches.last_Attempt_DateTime BETWEEN " & ODBC_DateToSQL(DateStart) & " AND " & ODBC_DateToSQL(DateEnd) & ""
+        ' BETWEEN includes both ends, which is why the end date was pushed to 23:59:59. The stored
+        ' times are UTC, so the picked local dates are turned into UTC for the SQL text.
+        Sql = Sql & "AND (Unattended_Batches.last_Attempt_DateTime BETWEEN " & ODBC_DateToSQL(DateStart.ToUniversalTime) & " AND " & ODBC_DateToSQL(DateEnd.ToUniversalTime) & ""
         ' This condition sits inside the same parentheses as the date test, so every row also
         ' needs Retry_count of at least 1.
         Sql = Sql & " AND Retry_count >= 1) "
@@ -262,8 +262,8 @@ Partial Public Class FrmReports
                         ' leading zeros.
                         PrintLine(fs, CStr(c1 + 1) & VB.vbTab & ReceiverGroup & "-" & Chr(160) & CustomerAcct & VB.vbTab & CStr(StartTimeMDY.ToLocalTime) & VB.vbTab & CStr(EndTimeMDY.ToLocalTime) & VB.vbTab & state2 & VB.vbTab & "                     " & VB.vbTab & ContactedBy & VB.vbTab & Panelbox & VB.vbTab & CustomerName & VB.vbTab & RetryCount & VB.vbTab & Zipcode & VB.vbTab & CustomerBusiness & VB.vbTab & Chr(160) & CommPhone & VB.vbTab & userdefined1 & VB.vbTab & userdefined2 & VB.vbTab & ContactStatus)
                     Else
-                        ' ToLocalTime treats a value whose Kind is unspecified as UTC. The printed
-                        ' times are therefore shifted by the machine's offset.
+                        ' The stored times are UTC. ToLocalTime (a value of unspecified Kind counts
+                        ' as UTC) prints them in the machine's time, as the date range was picked.
                         PrintLine(fs, CStr(c1 + 1) & VB.vbTab & ReceiverGroup & "-" & Chr(160) & CustomerAcct & VB.vbTab & CStr(StartTimeMDY.ToLocalTime) & VB.vbTab & CStr(EndTimeMDY.ToLocalTime) & VB.vbTab & state2 & VB.vbTab & CStr(LastAttemptDateTimeMDY.ToLocalTime) & VB.vbTab & ContactedBy & VB.vbTab & Panelbox & VB.vbTab & CustomerName & VB.vbTab & RetryCount & VB.vbTab & Zipcode & VB.vbTab & CustomerBusiness & VB.vbTab & Chr(160) & CommPhone & VB.vbTab & userdefined1 & VB.vbTab & userdefined2 & VB.vbTab & ContactStatus)
                     End If
 
