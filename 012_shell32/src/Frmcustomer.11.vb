@@ -426,7 +426,7 @@ L1:
 
         ' e.Shift is a Boolean, and True converts to -1, so (e.Shift And 3) = 3 holds whenever
         ' Shift is down.
-        If (e.Shift And 3) = 3 And e.KeyCode = System.Windows.Forms.Keys.OemQuestion Then ' Ctrl-Shift-? -> for Internal use 
+        If e.Control And (e.Shift And 3) = 3 And e.KeyCode = System.Windows.Forms.Keys.OemQuestion Then ' Ctrl-Shift-? -> for Internal use 
             ' This needs a current row. Without one, the error reaches the caller.
             mSelectedAccountId = tg_customer.Rows(tg_customer.CurrentRow.Index).Cells.Item("Account_id").Value
             Dim mSubID As Integer = mSelectedAccountId
@@ -449,7 +449,7 @@ L1:
                 ptrId = tg_customer.Rows(tg_customer.CurrentRow.Index).Cells.Item("panel_type_rev_id").Value
             End If
             MsgBox("Account_Id = " & CStr(mSubID) + vbCr + "Panel_ID = " + CStr(msPanelID) + vbCr + "Panel_type_rev_id = " + CStr(ptrId), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
-        ElseIf (e.Shift And 3) = 3 And e.KeyCode = System.Windows.Forms.Keys.E Then ' Ctrl-Shift-E -> for Internal use 
+        ElseIf e.Control And (e.Shift And 3) = 3 And e.KeyCode = System.Windows.Forms.Keys.E Then ' Ctrl-Shift-E -> for Internal use 
             mSelectedAccountId = tg_customer.Rows(tg_customer.CurrentRow.Index).Cells.Item("Account_id").Value
             Dim mSubID As Integer = mSelectedAccountId
             Dim objE2 As New DECODEUTILLib.E2FileManipulate
