@@ -62,10 +62,10 @@ Partial Friend Class Frmcustomer
                 nRecordsDeleted = True
             Else
                 nRecordsDeleted = True
-                ' The panel name is read once from the current row, using the column name returned
+                ' The panel name is read for each selected row, using the column name returned
                 ' by I18N(77, ...), and is reused in the confirmation text.
-                PanelName = tg_customer.CurrentRow.Cells(I18N(77, "Panel Name")).Value
                 For i As Integer = 0 To datarows.Count - 1
+                    PanelName = tg_customer.Rows(datarows(i).Index).Cells(I18N(77, "Panel Name")).Value
                     If Not IsPiranha Then
                         clsSubscriber = New PanelServer.clsSubscriber
                         Dim rowindex As Integer = tg_customer.Rows(datarows(i).Index).Index
@@ -182,7 +182,7 @@ Partial Friend Class Frmcustomer
                         End If
                     Else '*** For PIs
                         ClsSite = New PanelServer.clsSiteDetails
-                        mSelectedAccountId = CType(tg_customer.Rows(tg_customer.CurrentRow.Index).Cells("Account_id").Value, Integer)
+                        mSelectedAccountId = CType(tg_customer.Rows(datarows(i).Index).Cells("Account_id").Value, Integer)
                         AccountId = mSelectedAccountId
                         ClsSite.Load(gobjSession, AccountId, "", "")
                         'Get account info
@@ -201,7 +201,7 @@ Partial Friend Class Frmcustomer
 
                         acctName = AcctRs.Fields("account_number").Value()
                         Dim SiteName As String = AcctRs.Fields("site_name").Value()
-                        If IsDBNull(AcctRs.Fields("Panel_Family").Value) Then
+                        If IsDBNull(AcctRs.Fields("panel_type_rev_id").Value) Then
                             PanelType = 0
                         Else
                             PanelType = AcctRs.Fields("panel_type_rev_id").Value
@@ -227,6 +227,7 @@ Partial Friend Class Frmcustomer
                             AcctRs2 = New ADODB.Recordset
                             AcctRs2 = ClsSite.CurrentUseage
                             Dim Operator_name As String = AcctRs2.Fields("operator_name").Value
+                            strResInfo = mobjCompassErrRes.Description(726)
                             LIUser = I18N(382, "Receiver Group ") & RTrim(SiteName) & I18N(383, " Account number ") & RTrim(acctName) & vbCr & I18N(127, "is currently in use/locked by ") & Operator_name
                             nSelectedButton = MsgBox(LIUser & vbCr & vbCr & strResInfo, MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, NETWORK_WARNING)
 
@@ -455,14 +456,16 @@ RefreshSubscribers_Err:
         nShiftCtrlAlt = e.KeyData \ &H10000
         Dim strclip As String
 		On Error GoTo txtPageNumber_KeyDown_Err
-        ' Shift+Insert (&H2D with Shift) has its key code cleared here, so only Ctrl+V reaches the
-        ' paste code below.
+        ' Shift+Insert (&H2D with Shift) is suppressed here, so only Ctrl+V pastes, through the
+        ' check below; the box's own paste is suppressed for both.
         If (nKeyCode = &H2D) And (nShiftCtrlAlt = 1) Then
+            e.SuppressKeyPress = True
 
             nKeyCode = 0
         End If
         'Is the User pasting via Shift-Ins or Ctrl-V?
         If ((nKeyCode = System.Windows.Forms.Keys.V) And (nShiftCtrlAlt = 2)) Then
+            e.SuppressKeyPress = True
 
             'Yes, now get the text from the clipboard
             strclip = My.Computer.Clipboard.GetText
@@ -472,9 +475,8 @@ RefreshSubscribers_Err:
                 For cnt = 1 To Len(strclip)
                     I = Asc(Mid(strclip, cnt, 1))
                     Select Case I
-                        ' Keys.Delete is 46, the character code of ".", and that is what lets a
-                        ' decimal point through.
-                        Case Asc("0") To Asc("9"), System.Windows.Forms.Keys.Back, System.Windows.Forms.Keys.Delete, System.Windows.Forms.Keys.Multiply, System.Windows.Forms.Keys.NumPad3, Keys.OemPeriod
+                        ' Only digits and a decimal point are let through.
+                        Case Asc("0") To Asc("9"), Asc(".")
                             'OK, it's a number or decimal point, do nothing
                         Case Else
                             'Don't paste this text, it contains alpha and/or control characters
@@ -509,8 +511,8 @@ txtPageNumber_KeyDown_Err:
 		vbrX = VB6.PixelsToTwipsX(e.X)
 		Dim vbrY As Single
 		vbrY = VB6.PixelsToTwipsY(e.Y)
-		' Clicking the box empties the system clipboard for every application, not just this form.
-		My.Computer.Clipboard.Clear()
+		' The default context menu is replaced with an empty one, so it offers no paste.
+		If txtPageNumber.ContextMenu Is Nothing Then txtPageNumber.ContextMenu = New ContextMenu()
 		
 	End Sub
 	
@@ -524,8 +526,7 @@ txtPageNumber_KeyDown_Err:
 
 		Dim y As Single = VB6.PixelsToTwipsY(e.Y)
 
-		' Clicking this box also empties the system clipboard for every application.
-		My.Computer.Clipboard.Clear()
+		If txtPageNumberMDll.ContextMenu Is Nothing Then txtPageNumberMDll.ContextMenu = New ContextMenu()
 
     End Sub
 
