@@ -139,7 +139,7 @@ ErrHandler:
                 End If
             End If
             Call testGp()
-            lblTotalPagesMDll.Text = I18N(112, "Page ") & txtPageNumberMDll.Text & I18N(113, "  of  ") & CStr(lngPageNoGp + lngModGp)
+            lblTotalPagesMDll.Text = I18N(112, "Page ") & txtPageNumberMDll.Text & I18N(113, "  of  ") & CStr(Fix(Records_CountGp / PAGE_FIVE_HUNDRED) + IIf(Records_CountGp Mod PAGE_FIVE_HUNDRED > 0, 1, 0))
             ' Kept for the button-state checks at the end of the method.
             intGroup = lngTotalPagesGp
         End If
@@ -204,7 +204,7 @@ ErrHandler:
             ' there are no rows. Either way it exits before the grid is cleared, so tg_group keeps
             ' its earlier rows.
             If (rs.RecordCount) <= 0 Then
-                Exit Sub
+                GoTo ExitProc
             End If
             rs_field0 = rs.Fields("group_id")
             rs_field1 = rs.Fields("groupname")
@@ -224,7 +224,7 @@ ErrHandler:
 
             ' tg_group was unbound above, so leaving here leaves the grid empty.
             If LoadCurrentGroupPage(mRecGroupList, g_nPGrpPageNo) = 0 Then
-                Exit Sub
+                GoTo ExitProc
             End If
 
             txtPageNumberMDll.Text = CStr(g_nPGrpPageNo)
@@ -375,6 +375,10 @@ ErrHandler:
         End If
 
 ExitProc:
+        If Not rs Is Nothing Then
+            If rs.State = ObjectStateEnum.adStateOpen Then rs.Close()
+            rs = Nothing
+        End If
         Exit Sub
 
 notexist1:
@@ -382,7 +386,7 @@ notexist1:
         Select Case Err.Number
             Case 2004
 
-                If Not gODBC Then
+                If gODBC = 0 Then
                     MsgBox(Err.Number & vbCr & ErrorToString() & vbCr & "Your database file Download.mdb" & vbCr & _
                     "is probably corrupt" & vbCr & "You need to run DBREPAIR.EXE", MsgBoxStyle.Information, "Displaygroupgrid")
                 Else
@@ -424,10 +428,12 @@ notexist1:
                 lngModGp = Records_CountGp Mod PAGE_FIVE_HUNDRED
 
                 ' 1234 records give start 1000, end 1234 and page 3. When the count is an exact
-                ' multiple of 500 the bounds keep their earlier values, though the page number is
-                ' still set.
+                ' multiple of 500 the last page is a full one: 1000 records give start 500, end 1000.
                 If lngModGp > 0 Then
                     lngStartNumGp = Records_CountGp - lngModGp
+                    lngEndNumGp = Records_CountGp
+                Else
+                    lngStartNumGp = Records_CountGp - PAGE_FIVE_HUNDRED
                     lngEndNumGp = Records_CountGp
                 End If
 
