@@ -244,7 +244,7 @@ Form_Activate_Error:
 		If xmlnode Is Nothing Then
 			'Do nothing as we dont have an entry in the XML. 
 		Else
-			HelpTopicID = xmlnode.Attributes("HelpTopicID").Value
+			HelpTopicID = If(xmlnode.Attributes("HelpTopicID") Is Nothing, Nothing, xmlnode.Attributes("HelpTopicID").Value)
 			If HelpTopicID Is Nothing Then
 				'do nothing as there is no help topic ID
 			Else
