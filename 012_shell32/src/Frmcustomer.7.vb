@@ -228,12 +228,12 @@ Partial Friend Class Frmcustomer
                     objIniFile = New SystemUtilityDNET.clsIniFile
                     Path = objIniFile.ini_get("Viewer", DL_INI_FLDNAME_EXE_PATH, "c:\compass\exe")
                     ' The configured path is prefixed only when it differs from the current
-                    ' directory written with exactly one trailing backslash. A current directory
-                    ' of C:\APP is compared as C:\APP\.
-                    If (UCase(Path) <> CurDir() & IIf(Microsoft.VisualBasic.Right(CurDir(), 1) = "\", "", "\")) Then
+                    ' directory written with exactly one trailing backslash (C:\APP is compared
+                    ' as C:\APP\); else the viewer is started from the current directory.
+                    If (UCase(Path) <> UCase(CurDir() & IIf(Microsoft.VisualBasic.Right(CurDir(), 1) = "\", "", "\"))) Then
                         LaunchStr = Path
                     Else
-                        LaunchStr = ""
+                        LaunchStr = "."
                     End If
                     ' Str puts a leading space before a non-negative number, so Trim is needed.
                     ' Str(42) is " 42", and the argument becomes "/u=42".
@@ -273,6 +273,7 @@ Partial Friend Class Frmcustomer
                         MsgBox(I18N(QS_ALLEVENTS, "Add accounts to the customer screen and then proceed."), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                         cmdAddSubscriber.Enabled = False
                         optView_0.Checked = True
+                        Me.ResumeLayout()
                         GoTo optView_Click_Exit
                     End If
                     vseButtonsMDLL.Visible = True
