@@ -27,7 +27,7 @@ ReadDates:
         ' Null and 0 both mean "never". Only real dates take part in the comparison.
         If IsDBNull(disUp) Then
             DisDownload = DBNull.Value
-        ElseIf disUp = 0 Then
+        ElseIf Not TypeOf disUp Is Date AndAlso disUp = 0 Then
             DisDownload = DBNull.Value
         Else
             DisDownload = disUp
@@ -35,7 +35,7 @@ ReadDates:
 
         If IsDBNull(disT) Then
             DisUpload = DBNull.Value
-        ElseIf disT = 0 Then
+        ElseIf Not TypeOf disT Is Date AndAlso disT = 0 Then
             DisUpload = DBNull.Value
         Else
             DisUpload = disT
@@ -546,6 +546,10 @@ check_error:
                 columnString_len = Len(strtocmp)
 
                 strstartpos = InStr(strColumns, strtocmp)
+                If strstartpos = 0 Then
+                    ' not every column will be displayed, so a missing entry is skipped
+                    Continue For
+                End If
                 strstartpos = strstartpos + columnString_len 'move out of the ; condition
 
                 suffixstartpos = InStr(strstartpos, strColumns, ",")
