@@ -109,15 +109,15 @@ Partial Friend Class Frmcustomer
                     rset.Close()
                     rset = Nothing
                     Dim selection As Short
-                    ' Only counts of 0 or 1 are handled. If either count is 2 or more, selection
-                    ' stays 0, no branch below sets the mode, and the previous mode is used.
+                    ' A count of 1 or more is treated as an existing job, so one of the prompts
+                    ' below is always shown and sets the mode.
                     If MDLQryNoGroupID = 0 And scheduledQryNoGroupID = 0 Then
                         selection = MsgBox("Do you want to proceed with scheduling a Normal job or Recurrent job? " & Chr(13) & "Click Yes to proceed with Normal Scheduling." & Chr(13) & "Click No to proceed with Recurrent Scheduling.", vbInformation + vbYesNo, DOWNLOAD_CAPTION)
-                    ElseIf MDLQryNoGroupID = 0 And scheduledQryNoGroupID = 1 Then
+                    ElseIf MDLQryNoGroupID = 0 And scheduledQryNoGroupID >= 1 Then
                         selection = MsgBox("There is already a Normal scheduled job for this account." & Chr(13) & " Do you want to proceed with Normal Job resheduling or schedule a new Recurrent job. " & Chr(13) & "Click Yes to proceed with Normal job resheduling." & Chr(13) & "Click No to proceed with Recurrent Scheduling.", vbInformation + vbYesNo, DOWNLOAD_CAPTION)
-                    ElseIf MDLQryNoGroupID = 1 And scheduledQryNoGroupID = 0 Then
+                    ElseIf MDLQryNoGroupID >= 1 And scheduledQryNoGroupID = 0 Then
                         selection = MsgBox("There is already a Recurrent scheduled job for this account." & Chr(13) & " Do you want to proceed with resheduling for Recurrent job or schedule a new Normal job. " & Chr(13) & "Click Yes to proceed with Normal job resheduling." & Chr(13) & "Click No to proceed with Recurrent Scheduling.", vbInformation + vbYesNo, DOWNLOAD_CAPTION)
-                    ElseIf MDLQryNoGroupID = 1 And scheduledQryNoGroupID = 1 Then
+                    ElseIf MDLQryNoGroupID >= 1 And scheduledQryNoGroupID >= 1 Then
                         selection = MsgBox("There is already a Recurrent scheduled job and Normal Job scheduled for this account." & Chr(13) & " Do you want to proceed with resheduling for Normal job or resheduling Recurrent Job. " & Chr(13) & "Click Yes to proceed with Normal job resheduling." & Chr(13) & "Click No to proceed with Recurrent Job rescheduling.", vbInformation + vbYesNo, DOWNLOAD_CAPTION)
                     End If
                     ' Yes maps to mode 0 and No to mode 1, the same mode values the two counts
