@@ -68,9 +68,9 @@ Partial Module GLOBAL_Renamed
         ' is earlier than that moment.
         gsql1 = gsql1 & " AND Unattended_Batches.End_DateTime < " & UTILITY.ODBC_DateToSQL(Date.UtcNow)
         dbUpdategroupstatus.Execute(gsql1)
-        ' Returns one row per distinct group and state pair, so a group whose batches differ in
-        ' state is visited once for each such row.
-        gsql1 = "select DISTINCT Unattended_GroupID,state " & " FROM unattended_groups INNER JOIN unattended_batches ON unattended_groups.Group_ID = unattended_batches.group_id"
+        ' Returns one row per distinct group and its stored group state, so each group that
+        ' has batches is visited once.
+        gsql1 = "select DISTINCT Unattended_GroupID,unattended_groups.state " & " FROM unattended_groups INNER JOIN unattended_batches ON unattended_groups.Group_ID = unattended_batches.group_id"
         rsgroupstate = dbUpdategroupstatus.Execute(gsql1)
         If Not rsgroupstate Is Nothing Then
             If rsgroupstate.RecordCount > 0 Then

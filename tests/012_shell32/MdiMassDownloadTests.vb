@@ -24,6 +24,19 @@ Public Class MdiMassDownloadTests
         Assert.Matches("Schedule.exe\t/accountid=\d+ /Group_id=1 /Panel_Type_Rev_ID=10 ", log)
     End Sub
 
+    ' Status tab: the job's state is worked out again from its batches; a batch in progress makes the job 2 (processing).
+    <Fact> Public Sub StatusTab_SetsTheJobsStateFromItsBatches()
+        Sql("UPDATE Unattended_Batches SET state = 2 WHERE Unattended_Batch_ID = 4")
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x) x.MdlTab.SelectedIndex = 2
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+            Assert.Equal(2, CInt(Sql("SELECT state FROM Unattended_Groups WHERE Unattended_GroupID = 1")))
+        Finally
+            Sql("UPDATE Unattended_Batches SET state = 0 WHERE Unattended_Batch_ID = 4; UPDATE Unattended_Groups SET state = 0 WHERE Unattended_GroupID = 1")
+        End Try
+    End Sub
+
     ' Status tab > Delete: the chosen job's pending batch and the job's schedule are deleted, and its row leaves the list.
     <Fact> Public Sub StatusDelete_DeletesTheJobsSchedule()
         Dim steps As New Dictionary(Of String, Action(Of Object))
