@@ -61,6 +61,7 @@ Partial Friend Module GLOBAL_Renamed
                 in_clause += " FROM unattended_groups INNER JOIN Subscriber ON unattended_groups.Group_ID = Subscriber.group_id "
                 in_clause = in_clause & " WHERE ((unattended_groups.group_id=" & intgroupid & ") AND (Subscriber.Subscriber_status=1))"
                 in_clause += " AND unattended_groups.state IN (0,2,5,7,9)"
+                in_clause += " ORDER BY unattended_groups.Unattended_GroupID"
             End If
 
             ugrps = 0
@@ -102,6 +103,7 @@ Partial Friend Module GLOBAL_Renamed
                     in_clause += " FROM unattended_groups INNER JOIN Subscriber ON unattended_groups.Group_ID = Subscriber.group_id "
                     in_clause = in_clause & " WHERE ((unattended_groups.group_id=" & intgroupid & ") AND (Subscriber.Subscriber_status=1))"
                     in_clause += " AND unattended_groups.state IN (4,3,8,6)"
+                    in_clause += " ORDER BY unattended_groups.Unattended_GroupID"
                 End If
 
                 ugrps = 0
@@ -630,14 +632,17 @@ displayschedule_exit:
         End If
 
         If Not rs1 Is Nothing Then
+            If rs1.State <> ADODB.ObjectStateEnum.adStateClosed Then rs1.Close()
             rs1 = Nothing
         End If
 
         If Not rs3 Is Nothing Then
+            If rs3.State <> ADODB.ObjectStateEnum.adStateClosed Then rs3.Close()
             rs3 = Nothing
         End If
 
         If Not rs2 Is Nothing Then
+            If rs2.State <> ADODB.ObjectStateEnum.adStateClosed Then rs2.Close()
             rs2 = Nothing
         End If
 
