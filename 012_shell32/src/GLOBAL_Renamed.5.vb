@@ -228,11 +228,12 @@ ErrorCode:
 			' The file holds a 2-byte header with the uncompressed length, followed by the
 			' compressed bytes, so a reader must take the header first.
 			lRet = WriteFile(origFileAttributes, readw, 2, NumberOfBytesWritten, 0)
-			lRet = WriteFile(origFileAttributes, UBarray(0), num_bytes, NumberOfBytesWritten, 0)
+			lRet = WriteFile(origFileAttributes, UBarray, num_bytes, NumberOfBytesWritten, 0)
 			If lRet <> 0 Then
 				lRet = FlushFileBuffers(origFileAttributes)
-				lRet = CloseHandle(origFileAttributes)
 			End If
+			lRet = CloseHandle(origFileAttributes)
+			origFileAttributes = 0
 		End If
 		
 		
@@ -241,6 +242,9 @@ TraceError:
 ErrorCode: 
 		Select Case Err.Number
 			Case Else
+				If origFileAttributes <> 0 And origFileAttributes <> -1 Then
+					CloseHandle(origFileAttributes)
+				End If
 				Call DisplayErrorMsg(0, Str(Err.Number) & vbCr & ErrorToString, "Update ODBC con")
 				Resume TraceError
 		End Select
@@ -486,9 +490,9 @@ TraceError:
 			Exit Function
 		End If
 		
-		' Dir on the folder path tests whether the cache folder exists. g_strCacheFilePath must
+		' DirectoryExists on the folder path tests whether the cache folder exists. g_strCacheFilePath must
 		' already be set and end in "\", as GetCacheFileName leaves it.
-		If Dir(g_strCacheFilePath, FileAttribute.ReadOnly) <> vbNullString Then
+		If My.Computer.FileSystem.DirectoryExists(g_strCacheFilePath) Then
 			' File exists save in to the file
 			'NOTE: checking the status of the parent, so if the parent is not there create
 			rsin.Save(strFileName)
@@ -498,6 +502,8 @@ TraceError:
 			lRet = CreateDirectory(Mid(g_strCacheFilePath, 1, Len(g_strCacheFilePath) - 1), pSecAttr)
 			If lRet <> 0 Then
 				rsin.Save(strFileName)
+			Else
+				GoTo TraceError
 			End If
 		End If
 		
@@ -760,8 +766,11 @@ TraceError:
 				lpPortName = Space(255)
 				lPortNameLength = 255
 			Loop 
+			RegCloseKeyHandle(lValue)
 		End If
 	End Sub
+	
+	Private Declare Function RegCloseKeyHandle Lib "advapi32.dll" Alias "RegCloseKey" (ByVal hKey As Integer) As Integer
 	
 	Public Function isConfiguredPortID(ByRef PortName As String, ByRef PortNameLength As Integer) As Boolean
 		
@@ -809,6 +818,7 @@ TraceError:
 				lpPortName = Space(255)
 				lBufferSize = 255
 			Loop
+			RegCloseKeyHandle(lValue)
 		End If
 	End Function
 End Module
