@@ -150,8 +150,9 @@ L1:
         End If
 
         ' Str puts a leading space before a positive number, and Trim removes it so that "12" is
-        ' searched rather than " 12". Only the first occurrence in the list is examined.
+        ' searched rather than " 12". Later occurrences are examined when an earlier one is part of a longer number.
         nPosition = CShort(InStr(ActiveCompanies, Trim(Str(nCount))))
+L2:
         If nPosition = CShort(False) Then
             IsCompanyActive = CShort(False)
             Exit Function
@@ -168,12 +169,16 @@ L1:
                     ' 0. With nCount 12 the character before is ",", so the result is -1.
                     If Mid(ActiveCompanies, nPosition - 1, 1) <> "," Then
                         IsCompanyActive = CShort(False)
+                        nPosition = CShort(InStr(nPosition + 1, ActiveCompanies, Trim(Str(nCount))))
+                        GoTo L2
                     End If
                 ElseIf nPosition = 1 Then
                     IsCompanyActive = CShort(True)
                 End If
             Else
                 IsCompanyActive = CShort(False)
+                nPosition = CShort(InStr(nPosition + 1, ActiveCompanies, Trim(Str(nCount))))
+                GoTo L2
             End If
         End If
 
@@ -212,6 +217,14 @@ L1:
         LogTraceInfo(0, "Global.Vb->CopyFromBackUp2MainRegistry", "CopyFromBackUp2MainRegistry-REGPATH_PORT_SETTINGS_COMPASS ends")
 
         Dim regKeyTemp As Microsoft.Win32.RegistryKey
+
+        ' The main port values are only cleared when the backup key is there to refill them.
+        regKeyTemp = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(REGPATH_PORT_SETTINGS_COMPASS_BACKUP)
+        If regKeyTemp Is Nothing Then
+            LogTraceError(0, "Global.Vb->CopyFromBackUp2MainRegistry", "Backup port settings key not found", 0)
+            GoTo L1
+        End If
+        regKeyTemp.Close()
 
         LogTraceInfo(0, "Global.Vb->CopyFromBackUp2MainRegistry", "Registry.LocalMachine.OpenSubKey(REGPATH_PORT_SETTINGS_COMPASS")
         ' If a key is absent, OpenSubKey returns Nothing. The next call then jumps to L1, so every
