@@ -500,6 +500,9 @@ ErrorHandler:
             oCnn.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            Throw
+        Finally
+            oCnn.Close()
         End Try
     End Function
 
@@ -569,6 +572,7 @@ ErrorHandler:
             parm3.Direction = ParameterDirection.Output
             cmd.Parameters.Add(parm3)
             conn.Open()
+            Try
             ' The shared recordset is rewound before the loop and again after it, so other users
             ' of grecAllProducts start at the first record.
             grecAllProducts.MoveFirst()
@@ -593,7 +597,9 @@ ErrorHandler:
                 grecAllProducts.MoveNext()
 
             Next
+            Finally
             conn.Close()
+            End Try
 
             cmd = Nothing
             conn = Nothing
