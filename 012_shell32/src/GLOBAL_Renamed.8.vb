@@ -197,8 +197,8 @@ Partial Module GLOBAL_Renamed
         Try
             'Get the subscribers whose status is updated before a week
             strSql = "select [Account_id] from [Subscriber]" _
-                              + " where [Subscriber_status]=11 and DATEDIFF(DW," _
-                              + CStr(System.DateTime.UtcNow) + ",[date_entered])>7"
+                              + " where [Subscriber_status]=11 and DATEDIFF(DW,[date_entered],'" _
+                              + System.DateTime.UtcNow.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "')>7"
 
             objMove_data = New DBPanelServerDNET.clsDisconnectedRecordset
             adoRec = New ADODB.Recordset
@@ -264,7 +264,7 @@ Partial Module GLOBAL_Renamed
 
         Dim dtaSel As Odbc.OdbcDataAdapter = New Odbc.OdbcDataAdapter
         Dim cmd As Odbc.OdbcCommand = New Odbc.OdbcCommand(strSql, conn)
-        dtaSel.SelectCommand = cmd
+        dtaSel.SelectCommand = cmds
         dtaSel.Fill(rs)
 
         If rs Is Nothing Then
@@ -347,7 +347,7 @@ L1:
 
         Dim dtaSel As Odbc.OdbcDataAdapter = New Odbc.OdbcDataAdapter
         Dim cmd As Odbc.OdbcCommand = New Odbc.OdbcCommand(strSql, conn)
-        dtaSel.SelectCommand = cmd
+        dtaSel.SelectCommand = cmds
         dtaSel.Fill(rs)
 
         If rs Is Nothing Then
@@ -415,6 +415,12 @@ L1:
             ' After any error the function falls off its end and returns Nothing, so callers must
             ' check before using the dictionary.
             Console.WriteLine("Error: {0}", ex)
+            If reader_length IsNot Nothing Then
+                reader_length.Close()
+            End If
+            If conn IsNot Nothing Then
+                conn.Close()
+            End If
         End Try
 
     End Function

@@ -117,11 +117,12 @@ Module Rules
         Next
     End Sub
 
-    ' ISNULL(a, b) is IFNULL(a, b); CONVERT(type, expr[, style]) is CAST(expr AS type), in a type that CAST takes.
+    ' ISNULL(a, b) is IFNULL(a, b); CONVERT(type, expr[, style]) is CAST(expr AS type), in a type that CAST takes;
+    ' DATEDIFF(day, a, b) (dw, dd and d count days too) is DATEDIFF(b, a), a 'yyyymmdd hh:mm:ss' date written as MariaDB reads it.
     Private Sub Functions(ByVal s As List(Of Tok))
         For i As Integer = s.Count - 1 To 0 Step -1
             Dim o As Integer = Sig(s, i)
-            If Not s(i).Is_("ISNULL", "CONVERT") OrElse Not At(s, o, Function(t) t.Kind = TokKind.Open) Then Continue For
+            If Not s(i).Is_("ISNULL", "CONVERT", "DATEDIFF") OrElse Not At(s, o, Function(t) t.Kind = TokKind.Open) Then Continue For
             Dim c As Integer = CloseOf(s, o), args As List(Of Integer()) = Parts(s, o + 1, c, s(o).Depth + 1)
             If s(i).Is_("ISNULL") AndAlso args.Count = 2 Then
                 s(i).Text = "IFNULL"
@@ -131,6 +132,11 @@ Module Rules
                 Dim expr As String = Join(s.GetRange(args(1)(0), args(1)(1) - args(1)(0))).Trim()
                 s.RemoveRange(i, c - i + 1)
                 s.Insert(i, New Tok(TokKind.Other, "CAST(" & expr & " AS " & type & ")"))
+            ElseIf s(i).Is_("DATEDIFF") AndAlso args.Count = 3 AndAlso c < s.Count Then
+                If Not {"DAY", "DD", "D", "DW"}.Contains(Join(s.GetRange(args(0)(0), args(0)(1) - args(0)(0))).Trim().ToUpperInvariant()) Then Continue For
+                Dim dates() As String = args.Skip(1).Select(Function(a) RegularExpressions.Regex.Replace(Join(s.GetRange(a(0), a(1) - a(0))).Trim(), "^'(\d{4})(\d\d)(\d\d) ", "'$1-$2-$3 ")).ToArray()
+                s.RemoveRange(i, c - i + 1)
+                s.Insert(i, New Tok(TokKind.Other, "DATEDIFF(" & dates(1) & ", " & dates(0) & ")"))
             End If
         Next
     End Sub
