@@ -618,7 +618,7 @@ Partial Module GLOBAL_Renamed
     ''' lpValueName must be a preallocated string, and lpcbValueName must be set to its size before
     ''' every call, because the call overwrites it with the length actually written.
     ''' </summary>
-    Private Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As String, ByRef lpcbData As Integer) As Integer
+    Private Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
     ''' <summary>
     ''' This posts WM_QUIT only to the calling thread's queue and ends only that thread's message
     ''' loop.
@@ -696,9 +696,9 @@ Partial Module GLOBAL_Renamed
     Public Declare Function VarSegPtr Lib "COMPPL32.DLL" Alias "LSeg" (ByRef Variable As Object) As Integer
     Public Declare Function CreateFile Lib "kernel32" Alias "CreateFileA" (ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As Integer, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As Integer) As Integer
     Public Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As Integer) As Integer
-    Public Declare Function WriteFile Lib "kernel32" (ByVal hFile As Integer, ByRef lpBuffer As Object, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
+    Public Declare Function WriteFile Lib "kernel32" (ByVal hFile As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.AsAny)> ByVal lpBuffer As Object, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
     Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
-    Public Declare Function SFocus Lib "user" Alias "SetFocus" (ByVal handle As Short) As Short
+    Public Declare Function SFocus Lib "user32" Alias "SetFocus" (ByVal handle As Integer) As Short
 
     ' LCD changes
     Public Function GetWindow(ByVal hwnd As Integer, ByVal wCmd As Short) As Integer
@@ -716,7 +716,7 @@ Partial Module GLOBAL_Renamed
     ''' truncated.
     ''' </summary>
     Public Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
-    Public Declare Function GetWindowTextLength Lib "user32" (ByVal hwnd As Short) As Short
+    Public Declare Function GetWindowTextLength Lib "user32" (ByVal hwnd As Integer) As Short
     ''' <summary>
     ''' The point is in client coordinates of hwnd. A position from GetCursorPos is in screen
     ''' coordinates and must go through ScreenToClient first.
