@@ -193,14 +193,13 @@ Module Global_Login
                 ' Exactly 2 bytes are written from the Short, in the machine's little-endian
                 ' order.
                 return_code = WriteFile(connect_file, connect_out_short, 2, BytesWritten, 0)
-                return_code = WriteFile(connect_file, buf(0), bytes_got, BytesWritten, 0)
+                return_code = WriteFile(connect_file, buf, bytes_got, BytesWritten, 0)
 
-                ' return_code here holds only the result of the second WriteFile; the flush and
-                ' the close run only when it succeeded.
+                ' return_code here holds only the result of the second WriteFile; the flush
+                ' runs only when it succeeded.
                 If return_code Then
 
                     return_code = FlushFileBuffers(connect_file)
-                    return_code = CloseHandle(connect_file)
 
                 End If
             End If
@@ -209,6 +208,10 @@ Module Global_Login
             ' Errors are shown to the user and not rethrown, so callers cannot tell whether the
             ' file was written.
             MessageBox.Show(exc.Message & exc.StackTrace & "  in Write_connect_out_to_file")
+        Finally
+            If connect_file <> 0 AndAlso connect_file <> INVALID_HANDLE_VALUE Then
+                CloseHandle(connect_file)
+            End If
         End Try
 
 
@@ -350,7 +353,7 @@ MainERROR:
 
         Call LogTraceInfo(0, "Login.ocx->global.bas->getCopyRightFromDownload32INI", "b4 calling rc = rc = GetPrivateProfileString(AboutBox, CopyRight")
         Dim objIniFile As New clsIniFile
-        getCopyRightFromDownload32INI = objIniFile.ini_get("AboutBox", "CopyRight", "")
+        getCopyRightFromDownload32INI = objIniFile.ini_get("AboutBox", "CopyRight", strDefault)
         Call LogTraceInfo(0, "Login.ocx->global.bas->getCopyRightFromDownload32INI", "strReturnedString = " & strReturnedString)
         Call LogTraceInfo(0, "Login.ocx->global.bas->getCopyRightFromDownload32INI", "getCopyRightFromDownload32INI = " & getCopyRightFromDownload32INI)
         Exit Function
