@@ -123,6 +123,7 @@ ODBC_DateToVB_Error:
         Dim odbcCall As String
         Dim obj As Integer
         If mODBCConnected Then
+            rc = SQLDisconnect(hdbc)
 
             If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
                 MsgBox(I18N(328, "Error Disconnecting from ODBC connection ") & vbNewLine & I18N(329, "SQLDisconnect returned ") & CStr(rc), MsgBoxStyle.Critical, "Form Query Unload")
@@ -259,6 +260,7 @@ ExecDirectSQL_ExecDirect_Asynchronous_Error:
             odbcCall = "mysqlAllocStmt " & message
 
             obj = odbc_showError(0, odbcCall)
+            ODBC_Execute = -1
         Else
 
 32976:
@@ -516,7 +518,11 @@ ODBC_GetData_Error:
         ' rc starts at 0, so the loop runs at least once. It walks diagnostic records from 1 until
         ' none are left.
         While rc <> SQL_NO_DATA_FOUND
-            rc = SQLGetDiagRec(SQL_HANDLE_STMT, hstmt, record, state, nativeError, errormessage_long, Len(errormessage_long), headlen)
+            If hstmt = 0 Then
+                rc = SQLGetDiagRec(SQL_HANDLE_DBC, hdbc, record, state, nativeError, errormessage_long, Len(errormessage_long), headlen)
+            Else
+                rc = SQLGetDiagRec(SQL_HANDLE_STMT, hstmt, record, state, nativeError, errormessage_long, Len(errormessage_long), headlen)
+            End If
 
             If (rc = SQL_SUCCESS Or rc = SQL_SUCCESS_WITH_INFO) Then
                 ' A control character in the sixth position means the state is exactly HY000 or
@@ -534,7 +540,7 @@ ODBC_GetData_Error:
                     errormessage = Left(errormessage_long, headlen)
                 End If
 
-                errormessage = "Error in SQL Server"
+                errormessage = "Error in SQL Server" & vbCr & errormessage
 
                 ' Native error 207 is not shown; 0 is shown without the code prefix.
                 If nativeError <> 207 Then
@@ -543,7 +549,7 @@ ODBC_GetData_Error:
                     End If
                     MsgBox(errormessage, MsgBoxStyle.OkOnly, "ODBC_SHOWERROR")
 				End If
-            Else
+            ElseIf rc <> SQL_NO_DATA_FOUND Then
                 MsgBox(I18N(337, "An error occurred while calling") & vbCr & odbc_call & vbCr & I18N(338, "SQLError returned ") & CStr(rc), MsgBoxStyle.OkOnly, "ODBC_SHOWERROR")
                 Exit While
             End If
@@ -593,7 +599,7 @@ ODBC_ShowError_Error:
             If l_posn > 0 Then
                 r_posn = InStr(Mid(temp_sql, l_posn + 1), "'")
             End If
-            If r_posn + 1 > 255 And l_posn > 0 Then
+            If r_posn - 1 > 255 And l_posn > 0 Then
                 temp_sql = Mid(temp_sql, 1, l_posn) & Mid(temp_sql, l_posn + 1, 255) & Mid(temp_sql, l_posn + r_posn)
                 ' The shortened literal's closing quote now sits 256 characters after the opening
                 ' one, so the next search starts past it.
@@ -604,7 +610,7 @@ ODBC_ShowError_Error:
             cont_posn = InStr(Mid(temp_sql, l_posn + r_posn + 1), "'")
 
             If cont_posn > 0 Then
-                l_posn = cont_posn + l_posn + r_posn + 1
+                l_posn = cont_posn + l_posn + r_posn
             Else
                 Exit Do
             End If
@@ -668,6 +674,7 @@ Err_Cksl:
     Declare Function SQLFreeHandle Lib "odbc32.dll" (ByVal HandleType As Short, ByVal hdbc As Integer) As Short
     Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Short) As Short
     Declare Function SQLGetDiagRec Lib "odbc32.dll" (ByVal HandleType As Short, ByVal handle As Integer, ByVal RecNumber As Short, ByVal Sqlstate As String, ByRef NativeErrorPtr As Short, ByVal MessageText As String, ByVal BufferLength As Short, ByRef TextLengthPtr As Short) As Short
+    Declare Function SQLDisconnect Lib "odbc32.dll" (ByVal hdbc As Integer) As Short
     Declare Function SQLMoreResults Lib "odbc32.dll" (ByVal hstmt As Integer) As Short
     Declare Function SQLRowCount Lib "odbc32.dll" (ByVal hstmt As Integer, ByRef pcrow As Integer) As Short
     Declare Function SQLSetStmtAttr Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal fOption As Short, ByVal vParam As Integer, ByVal StringLength As Integer) As Short
