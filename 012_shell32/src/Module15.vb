@@ -8,15 +8,15 @@ Module Module15
 	'This function provides the ability to center getPrint text
 	' between two given X axis points.
 	Public Sub CenterPrint(ByVal text As Object, ByRef y As Single, ByRef X_Left As Single, ByRef X_Right As Single, ByRef attributes As String, ByRef FontSize As Double, ByRef FontName As String, ByRef Condensed_Font As String)
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 		On Error GoTo Proc_Err
 		Dim I As Object
 		Dim tx As Single
 		Dim old_font_type As String
 		Dim old_font_size As String
 
-		' Once the 482 message has been shown, printing is skipped until PrintInitialize or
-		' PrintInitializeLetter clears the flag.
+		' Once the 482 message has been shown, printing is skipped until PrintInitialize,
+		' PrintInitializeLegal or PrintInitializeLetter clears the flag.
 		If print_482_error_flag Then Exit Sub
 
 		Call SetFont(FontName, mFont_exists, mFont_exists_count)
@@ -107,7 +107,7 @@ Proc_Err:
 	End Sub
 
 	Public Sub cross(ByRef x As Single, ByRef y As Single)
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 		On Error GoTo Proc_Err
 		Dim side As Single
 		Dim up As Single
@@ -218,7 +218,7 @@ Proc_Err:
 	End Sub
 
 	Public Sub PrintData(ByVal text As Object, ByRef x As Single, ByRef y As Single, ByRef absolute_x As Short, ByRef absolute_y As Short, ByRef attributes As String, ByRef FontSize As Double, ByRef FontName As String, ByRef MaxWidth As Single, ByRef Condensed_Font As String)
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 		On Error GoTo Proc_Err
 		' Static across calls. It holds the X where the last text started, after any
 		' right-alignment shift, so a later call with x = 0 starts at the same left edge.
@@ -228,6 +228,7 @@ Proc_Err:
 		Dim old_font_type As String
 		Dim old_font_size As String
 		Dim got_right As Short
+		Dim tx As Single
 		If print_482_error_flag Then Exit Sub
 
 		' Chr(254) in BOLD_ON marks the markers as set up. These marker characters can be embedded
@@ -251,6 +252,7 @@ Proc_Err:
 		End If
 
 
+101:
 		Call SetFont(FontName, mFont_exists, mFont_exists_count)
 
 		If mGeneric_printer Then GoTo set_font
@@ -309,7 +311,11 @@ set_font:
 				End If
 
 				While printer_called.TextWidth(CStr(text)) > MaxWidth 'make condensed print conform to allowed space
+					tx = printer_called.FontSize
 					printer_called.FontSize = printer_called.FontSize - 0.5
+					If printer_called.FontSize = tx Then
+						Exit While 'no reduction occurred, so print without hope of containing in space
+					End If
 				End While
 
 			End If
@@ -415,7 +421,7 @@ Proc_Err:
 
 
 	Public Sub PrintInitialize()
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 
 
 		' Clearing the flag lets a new print run print again and show the 482 message again.
@@ -441,7 +447,9 @@ Proc_Err:
 	''' Returns -1 when the page matches and 0 otherwise. On failure the document is ended.
 	''' </summary>
 	Public Function PrintInitializeLegal() As Short
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
+
+		print_482_error_flag = 0
 
 		If printer_called.Height <> 14 * 1440 Or printer_called.Width <> 8.5 * 1440 Then
 			' unable to initialize rows and columns
@@ -466,7 +474,7 @@ Proc_Err:
 	'---------------------------------------------------------------------------------------
 	'
 	Public Function PrintInitializeLetter() As Short
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 
 		print_482_error_flag = 0
 		' Accepts a band of sizes rather than an exact one. The band contains 15840 by 12240 twips
@@ -488,7 +496,7 @@ Proc_Err:
 	' Returns the original printer orientation in case the caller wants to set it back
 	Public Function SetDefaultPrinterOrientation(ByVal hwnd As Integer, ByVal orientation As Short) As Short
 
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 		On Error GoTo Error_Return
 		' 4 (DMORIENT_GET) returns the current orientation. For other values the return is 0, and
 		' any error ends the function quietly.
@@ -512,7 +520,7 @@ Error_Return:
 	''' </summary>
 	Public Sub SetFont(ByRef FontName As String, ByRef Font_Exists() As font_exists_structure, ByRef font_exists_count As Short)
 
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 		On Error GoTo Proc_Err
 		Dim Found_Font As Short, I As Short, current_name As String, Actual_name As String
 		Dim insert_name As Short, fe32 As Short
@@ -658,7 +666,7 @@ Proc_Err:
 	End Sub
 
 	Public Sub Boxes(ByVal xLeft As Single, ByVal yTop As Single, ByVal xWidth As Single, ByVal yHeight As Single, ByRef LineDrawWidth As Short, ByRef quantity As Short, ByRef BoxSpacing As Single, ByVal PD As Short, ByVal Value As String, ByRef develop As Short)
-		Dim printer_called As New Printer
+		Dim printer_called As Printer = mPrinter
 		On Error GoTo Proc_Err
 
 		' Static: a zero width, height or left reuses the value from the previous call.
@@ -882,6 +890,8 @@ ProcErr:
 	End Structure
 
 	Private mGeneric_printer As Short
+
+	Private mPrinter As New Printer
 
 	Private mFont_exists() As font_exists_structure, mFont_exists_count As Short
 
