@@ -53,6 +53,7 @@ Module Products
 
         Exit Sub
 ErrHandler:
+        grecAllProducts = Nothing
         DisplayErrorMsg(Err.Number, Err.Description, "getAllProducts")
     End Sub
 
@@ -131,6 +132,8 @@ ErrHandler:
             r = "panel_type_rev_id = " & CStr(lPanelTypeRevID)
 
             With grecAllProducts
+                .Filter = adFilterNone
+                If .RecordCount > 0 Then .MoveFirst()
                 .Find(r)
 
                 If Not .EOF Then
@@ -330,6 +333,7 @@ ErrExit:
 
 
         GetFixedRecords = strmrec
+        Exit Function
 
 
 ErrHandler:
@@ -447,6 +451,7 @@ ErrHandler:
             grecAllProducts.Filter = adFilterNone
             With grecAllProducts
                 If .RecordCount > 0 Then
+                    .MoveFirst()
                     .Find(strCriteria)
                     If Not .EOF Then
                         PanelName = .Fields("panel_name_used").Value
