@@ -211,7 +211,6 @@ PROC_ERR:
 					End If
 				Else
 					strResInfo = mobjCompassErrRes.Description(1001)
-					MsgBox(strResInfo, MsgBoxStyle.Critical, "ScheduleSubscriberComm")
 					MsgBox(strResInfo, MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
 					GoTo ExitProc
 				End If
@@ -567,7 +566,7 @@ PROC_ERR:
 								RestorePiranhaAccount(lStationNo, sTemp, sTempAcctNumber)
 							End If
 						ElseIf action = CMD_DELETE Then
-							If dbobjSiteDetails.IsAccountDeleted(sTempAcctNumber, sTempRG) = True Then
+							If dbobjSiteDetails.IsAccountDeleted(sTempAcctNumber, sTemp) = True Then
 								blnDeleteError = True
 							Else
 								DeleteAccount((lStationNo), lrecoid, gSignonId)
@@ -1236,7 +1235,7 @@ PROC_ERR:
 								RestorePiranhaAccount((nStID), sTemp, sTempAcctNumber)
 							End If
 						ElseIf action = CMD_DELETE Then
-							If dbobjSiteDetails.IsAccountDeleted(sTempAcctNumber, sTempRG) = True Then
+							If dbobjSiteDetails.IsAccountDeleted(sTempAcctNumber, sTemp) = True Then
 								blnDeleteError = True
 							Else
 								DeleteAccount((nStID), lrecoid, gSignonId)

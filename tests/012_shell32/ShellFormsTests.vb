@@ -147,6 +147,28 @@ Public Class ShellFormsTests
         End Using
     End Function
 
+    ' Customers > Delete > Delete All Displayed over a Piranha site (revision 905) whose site name and account number a
+    ' deleted site holds: the site stays, with the message that such accounts are to be purged first.
+    <Fact> Public Sub DeleteAllDisplayed_KeepsASiteThatADeletedSiteRepeats()
+        Sql("INSERT INTO Site_Details (account_number, Site_Name, Panel_Family, Panel_Model, Panel_Version, Remote_IP_Address1, Remote_IP_Address2, Remote_IP_Address3, Remote_IP_Address4, Record_Deleted) VALUES ('8002', 'A00018', 14, 96, 100, 10, 0, 0, 1, 1), ('8002', 'A00018', 14, 96, 100, 10, 0, 0, 1, 0)")
+        Dim id = CInt(Sql("SELECT AM_Site_ID FROM Site_Details WHERE Site_Name = 'A00018' AND Record_Deleted = 0"))
+        Sql("INSERT INTO Site_User_Fields (AM_Site_ID) VALUES (" & id & ")")
+        Dim shown As New DataSet
+        shown.Tables.Add().Columns.Add("Account_ID")
+        shown.Tables(0).Columns.Add("panel_type_rev_id")
+        shown.Tables(0).Rows.Add(id, 905)
+        SetGlobal("gobjSession", AdminSession())
+        Try
+            Dim msgs = ModalForm.Run(Nothing, Sub() Shell.GetType("shell32.Subscribers", True).GetMethod("IterateSubscriberRecordset_pri").Invoke(Nothing, {shown, CShort(2)}), Nothing)
+            Assert.Equal(0, CInt(Sql("SELECT Record_Deleted FROM Site_Details WHERE AM_Site_ID = " & id)))
+            Assert.Contains(msgs, Function(m) m.StartsWith("Some of the accounts are not deleted"))
+        Finally
+            Sql("DELETE FROM ComPiranha_Site WHERE AM_Site_ID IN (SELECT AM_Site_ID FROM Site_Details WHERE Site_Name = 'A00018')")
+            Sql("DELETE FROM Site_User_Fields WHERE AM_Site_ID = " & id)
+            Sql("DELETE FROM Site_Details WHERE Site_Name = 'A00018'")
+        End Try
+    End Sub
+
     ' Tools > Restore/Purge Customer > Restore: the deleted customer comes back (status 1).
     <Fact> Public Sub RestoreCustomer_BringsTheAccountBack()
         Dim id = NewAccount("A00013", 0)
