@@ -117,6 +117,18 @@ Err_GetFullPath:
 
     End Function
 
+    ' Reads a little-endian 32-bit value from a byte-per-character buffer, starting at 1-based pos.
+    Private Function BufDword(ByVal s As String, ByVal pos As Integer) As Integer
+        Dim v As Long
+        Dim i As Integer
+        v = 0
+        For i = 3 To 0 Step -1
+            v = v * 256 + (Asc(Mid(s, pos + i, 1)) And &HFF)
+        Next i
+        If v > &H7FFFFFFFL Then v = v - &H100000000L
+        BufDword = CInt(v)
+    End Function
+
     ''' <summary>
     ''' Returns True (-1) when the file is acceptable and False (0) otherwise. An expected product
     ''' version of "none" means only that the file exists is checked. newer_dll controls the extra
@@ -229,14 +241,16 @@ Err_GetFullPath:
             ' passed as its length.
             success = GetFileVersionInfo(dll, 0, size_pvi, buff)
 
-            product_version_expected = Nothing
-            file_version_expected = Nothing
 
             '/* Everything OK? */
             If (success) Then
 
                 the_fbuffer.item = buff
                 fileinfo.szsig = LSet(the_fbuffer.item, Len(the_fbuffer.item))
+                fileinfo.dwfileVersionMS = BufDword(buff, 29)
+                fileinfo.dwfileVersionLS = BufDword(buff, 33)
+                fileinfo.dwProductVersionMS = BufDword(buff, 37)
+                fileinfo.dwProductVersionLS = BufDword(buff, 41)
                 ' Parsing keeps the text before the first dot, between the first and second dot,
                 ' and after the third dot. For "2.50.0.1606" that is major 2, minor 50, test 1606;
                 ' the third part is not kept.
@@ -304,7 +318,7 @@ Err_GetFullPath:
                     End If
                     ' Shown only when /NEWER_DLL was passed and the check failed.
                     If newer_dll And Not (retstat) Then
-                        msg = GetFullPath(dll) & I18N(396, " is newer than expected") & Chr(13) & _
+                        msg = GetFullPath(dll) & I18N(396, " is older than expected") & Chr(13) & _
                               I18N(397, "Expected Product Version: ") & product_version_expected & Chr(13) & _
                               I18N(398, "Your Product Version:") & product_version_actual & New_Line2 & _
                               I18N(399, "Please Contact NORVIBEX Database Applications Group.")
@@ -361,7 +375,7 @@ Err_GetFullPath:
                                         End If
                                     End If
                                     If newer_dll And Not (retstat) Then
-                                        msg = GetFullPath(dll) & I18N(396, " is newer than expected") & Chr(13) & _
+                                        msg = GetFullPath(dll) & I18N(396, " is older than expected") & Chr(13) & _
                                               I18N(397, "Expected Product Version: ") & product_version_expected & Chr(13) & _
                                               I18N(398, "Your Product Version:") & product_version_actual & New_Line2 & _
                                               I18N(400, "Expected File Version: ") & file_version_expected & Chr(13) & _
@@ -396,6 +410,7 @@ Err_GetFullPath:
 
                     'VERY UGLY When Recovery Fails, or User says NO
                     iThisIsSuperHacky = Rename_Old_Dll(dll)
+                    dash = True
 
                 Else
                     NullChar = InStr(TheOfStruct.szPathName, Chr(0))
