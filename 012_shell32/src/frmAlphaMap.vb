@@ -226,8 +226,13 @@ Err_Handler:
             If objRs3.EOF Or objRs3.BOF Then
                 bExist = False
             Else
-                Return True
+                bExist = True
             End If
+            objRs3.Close()
+        End If
+        objCn2.Close()
+        If bExist Then
+            Return True
         End If
 
         m_ObjRecSet.Filter = "word = '" & Replace(strWord, "'", "''") & "'"
@@ -242,6 +247,9 @@ Err_Handler:
         Return bExist
 Err_Handler:
         LogTraceInfo(0, "ValidateWord : ", Err.Description)
+        If Not objCn2 Is Nothing AndAlso (objCn2.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then
+            objCn2.Close()
+        End If
         Return bExist
 
     End Function
