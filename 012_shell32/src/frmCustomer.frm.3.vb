@@ -32,10 +32,12 @@ Partial Friend Class Frmcustomer
         ' 45 is the Insert key; with Shift alone the handler leaves before any paste of its own.
         If KeyCode = 45 And Shift = 1 Then 'ignore insert char
             KeyCode = 0
+            eventArgs.SuppressKeyPress = True
             Exit Sub
         End If
         ' 86 is the V key; only Ctrl+V with no other modifier gets this validated paste.
         If KeyCode = 86 And Shift = 2 Then 'Capture CRTL+V
+            eventArgs.SuppressKeyPress = True
             Dim strData As String
             strData = My.Computer.Clipboard.GetText() 'Paste the clipboard's content instead of ctrl+v
             ' An empty clipboard gives length 0, which counts as False and skips the check.
@@ -179,7 +181,7 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
                         ' as account.
                         Dim strSplitArr() As String = tg_customer.Rows(numLstResultsCount).Cells("Rcvr - Acct #").Value.ToString.Split("-")
                         GRFX.DrawString(strSplitArr(0).ToString, SmallPrintFont, drawBrush, (New RectangleF(300, 71, 400, 30)))
-                        If (strSplitArr(1) IsNot Nothing) Then
+                        If (strSplitArr.Length > 1) Then
                             GRFX.DrawString(strSplitArr(1).ToString, SmallPrintFont, drawBrush, (New RectangleF(300, 111, 400, 30)))
                         End If
                     End If
@@ -228,10 +230,10 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
                     GRFX.DrawString("Panel Revision", DtPrintFont, drawBrush, 30, 420)
                     If IsDBNull(tg_customer.Rows(numLstResultsCount).Cells("Panel Name").Value) = False Then
                         ' The name box gets the part before the first '-', while the revision box
-                        ' gets the full value.
+                        ' gets the part after the last one.
                         Dim strSplitArr() As String = tg_customer.Rows(numLstResultsCount).Cells("Panel Name").Value.ToString.Split("-")
                         GRFX.DrawString(strSplitArr(0).ToString, SmallPrintFont, drawBrush, (New RectangleF(300, 381, 400, 30)))
-                        GRFX.DrawString(tg_customer.Rows(numLstResultsCount).Cells("Panel Name").Value.ToString, SmallPrintFont, drawBrush, (New RectangleF(300, 421, 400, 30)))
+                        If strSplitArr.Length > 1 Then GRFX.DrawString(strSplitArr(UBound(strSplitArr)).ToString, SmallPrintFont, drawBrush, (New RectangleF(300, 421, 400, 30)))
                     End If
 
                     GRFX.DrawRectangle(thinPen, 300, 460, 400, 30)
@@ -258,10 +260,14 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
             End If
         Catch ex As Exception
         End Try
+        DtPrintFont.Dispose()
+        SmallPrintFont.Dispose()
+        thickPen.Dispose()
+        thinPen.Dispose()
     End Sub
     Private Sub filldbnames()
         Dim j As Short
-        Dim dbindex As Integer
+        Dim dbindex As Integer = -1
         Dim result As DataSet = New DataSet
         ' System and sample databases are left out, and names are returned sorted.
         Dim dbstring As String = "SELECT name FROM master.dbo.sysdatabases where name not in ('master','model','msdb','pubs','tempdb','Northwind','Resource','Distribution','ReportServer','ReportServerTempDB')order by name"
@@ -293,7 +299,7 @@ Private Sub CustomerGridDetail_PrintInformation(ByVal sender As Object, ByVal e 
                     End If
                 End If
                 ' Count - 1 points at the current database only when it was just added above.
-                If Trim(UCase(Dbname1)) = Trim(UCase(g_DbName)) Then
+                If Trim(UCase(Dbname1)) = Trim(UCase(g_DbName)) And CmbSwitchDB.Items.Contains(Dbname1) Then
                     'to set the index of the db name
                     dbindex = CmbSwitchDB.Items.Count - 1
 
