@@ -43,7 +43,9 @@ ErrHandler:
         ' directly.
         icon_path = gBitmapPath & icon_name
         Dim p As New System.Drawing.Icon(icon_path)
+        Dim oldIcon As System.Drawing.Icon = Me.Icon
         Me.Icon = p
+        If oldIcon IsNot Nothing Then oldIcon.Dispose()
         Me.ShowIcon = True
     End Sub
     Private Sub frmDevIPAddr_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -65,7 +67,10 @@ ErrHandler:
         ' folder.
         Dim helpfilepath As String = inif.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
         HelpProvider1.HelpNamespace = helpfilepath & "\" & "Compass20Help.chm"
-        xmlDoc.Load(helpfilepath & "\" & "compass2Help.xml")
+        Try
+            xmlDoc.Load(helpfilepath & "\" & "compass2Help.xml")
+        Catch ex As System.IO.IOException
+        End Try
 
         'Get the existing helptopics for the current form and set the helpprovider's keyword for the control name that matches
         objxmlnode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
@@ -73,7 +78,8 @@ ErrHandler:
         ' get help topics.
         If objxmlnode Is Nothing Then
         Else
-            strhelptopicid = objxmlnode.Attributes("HelpTopicID").Value
+            strhelptopicid = Nothing
+            If objxmlnode.Attributes("HelpTopicID") IsNot Nothing Then strhelptopicid = objxmlnode.Attributes("HelpTopicID").Value
             If (strhelptopicid Is Nothing) Then
             Else
                 HelpProvider1.SetHelpKeyword(Me, strhelptopicid)
@@ -105,7 +111,8 @@ ErrHandler:
                 ctrlNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls(IdxCtrl).Name & "']")
                 If ctrlNode Is Nothing Then
                 Else
-                    strhelptopicid = ctrlNode.Attributes("HelpTopicID").Value
+                    strhelptopicid = Nothing
+                    If ctrlNode.Attributes("HelpTopicID") IsNot Nothing Then strhelptopicid = ctrlNode.Attributes("HelpTopicID").Value
                     If (strhelptopicid Is Nothing) Then
                     Else
                         Me.HelpProvider1.SetHelpKeyword(ctrl.Controls(IdxCtrl), strhelptopicid)
