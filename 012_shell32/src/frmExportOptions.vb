@@ -49,7 +49,7 @@ Friend Class frmExportOptions
     Private m_rsProducts As ADODB.Recordset
     Private m_strUserField1 As String
     Private m_strUserField2 As String
-    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Long) As Long
+    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer) As Integer
     ''' <summary>
     ''' Splits the panel name for the Panel column.
     ''' </summary>
@@ -99,9 +99,9 @@ Friend Class frmExportOptions
     End Sub
 
     ''' <summary>
-    ''' Every path through this handler ends at L0 and releases both recordsets. That includes the
-    ''' missing-delimiter message, a cancelled dialog and a declined overwrite. So SetSubscriberData
-    ''' must be called again before another export.
+    ''' Every export attempt ends at L0 and releases both recordsets, so SetSubscriberData must be
+    ''' called again before another export. The missing-delimiter message, a cancelled dialog and a
+    ''' declined overwrite skip L0 and keep them.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         On Error GoTo L1
@@ -109,12 +109,13 @@ Friend Class frmExportOptions
         Me.Cursor = Cursors.WaitCursor
         If _optFile_1.Checked = True AndAlso (_optDelim_3.Checked = True And txtDelim.Text = vbNullString) Then
             MsgBox(I18N(228, "Please Enter a Delimiter!"), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
+            GoTo L2
         Else
             sFileName = Me.GetFilePath()
             If ValidateFileName(sFileName) Then
-                If MsgBox(sFileName & I18N(31, " already exists.") & vbNewLine & I18N(32, "Do you want to replace it?"), MsgBoxStyle.Information Or MsgBoxStyle.YesNo, DOWNLOAD_CAPTION) = MsgBoxResult.No Then GoTo L0
+                If MsgBox(sFileName & I18N(31, " already exists.") & vbNewLine & I18N(32, "Do you want to replace it?"), MsgBoxStyle.Information Or MsgBoxStyle.YesNo, DOWNLOAD_CAPTION) = MsgBoxResult.No Then GoTo L2
             End If
-            If sFileName = vbNullString Then GoTo L0
+            If sFileName = vbNullString Then GoTo L2
             ' On success the form closes. On failure it stays open, but the recordsets are
             ' released at L0 either way.
             If Me.WriteToFile(m_rsSubscribers, m_rsProducts, sFileName) = 0 Then
@@ -133,6 +134,7 @@ L0:
             m_rsProducts = Nothing
         End If
 
+L2:
         Me.Cursor = Cursors.Default
         Exit Sub
 L1:
@@ -343,9 +345,8 @@ L1:
                 If Not (IsDBNull(rstLog.Fields(FLDCallerIdName).Value) Or IsNothing(rstLog.Fields(FLDCallerIdName).Value)) Then strCallerIDName = rstLog.Fields(FLDCallerIdName).Value
                 If Not (IsDBNull(rstLog.Fields(FLDCallerIdPhone).Value) Or IsNothing(rstLog.Fields(FLDCallerIdPhone).Value)) Then strCallerIDPhone = rstLog.Fields(FLDCallerIdPhone).Value
                 ' The date uses the system short date plus " HH:NN", e.g. "mmm/dd/yyyy HH:NN",
-                ' then a line break, then name and phone joined with no separator. A date
-                ' therefore puts a line break inside the row text.
-                If strDatetime <> Nothing Then strtemp = VB6.Format(strDatetime, strDateFormat & " HH:NN") & vbNewLine
+                ' then a space, then name and phone joined with no separator.
+                If strDatetime <> Nothing Then strtemp = VB6.Format(strDatetime, strDateFormat & " HH:NN") & " "
                 strtemp = strtemp & strCallerIDName & strCallerIDPhone
                 If Not (strtemp = "") And Not (strtemp = vbNewLine) Then strOutput = strOutput & strtemp
                 strOutput = strOutput & strDelim
@@ -379,6 +380,7 @@ L1:
         WriteToFile = CShort(-1)
 
 L0:
+        If iFileNum <> 0 Then FileClose(iFileNum)
         If Not rstLog Is Nothing Then
             If rstLog.State = ADODB.ObjectStateEnum.adStateOpen Then rstLog.Close()
             rstLog = Nothing
@@ -393,11 +395,10 @@ L0:
         If Not objSubscriber Is Nothing Then objSubscriber = Nothing
         Exit Function
 L1:
-        ' Resume Next continues with the statement after the one that failed, so later steps still
-        ' run after an error. Erl reports the nearest preceding numbered label, 900, for any line
-        ' in this function.
+        ' Resume L0 skips the remaining steps and runs the cleanup, so an error returns 0. Erl
+        ' reports the nearest preceding numbered label, 900, for any line in this function.
         DisplayErrorMsg(Err.Number, Err.Description, Erl())
-        Resume Next
+        Resume L0
     End Function
 
     ''' <summary>
@@ -632,12 +633,16 @@ L1:
         Const Section As String = "Intl"
         Const Key As String = "sShortDate"
         Dim Result As Long
+        Dim strBuffer As String
         On Error GoTo L0
 
         GetCurrentSystemFormat = "mmm/dd/yyyy"
-        Result = GetProfileString(Section, Key, "", GetCurrentSystemFormat, 256)
+        strBuffer = New String(Chr(0), 256)
+        Result = GetProfileString(Section, Key, "", strBuffer, 256)
         If Result <= 0 Then
             GetCurrentSystemFormat = "mmm/dd/yyyy"
+        Else
+            GetCurrentSystemFormat = VB.Left(strBuffer, CInt(Result))
         End If
         Exit Function
 L0:
