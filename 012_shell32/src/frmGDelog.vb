@@ -149,8 +149,8 @@ ProcError:
         tsGetPanelList = "select Panel_ID from subscriber where group_id = " & groupID & " and subscriber_status in (3,4)"
         sSQL = "select Panel_ID from subscriber where group_id = " & groupID & " and subscriber_status in (3,4)"
         rsTemp = objDnetDBSubsriber.GetMDLJobNamesQry(sSQL)
-        ' With no matching panels the list stays empty. All panel-level and batch-child
-        ' deletes are then skipped, but batches, groups, subscribers and the group name are
+        ' With no matching panels the list stays empty. All panel-level deletes are then
+        ' skipped, but batch children, batches, groups, subscribers and the group name are
         ' still removed.
         If rsTemp.RecordCount = 0 Then
             sPanelList = ""
@@ -220,6 +220,7 @@ ProcError:
                 sSQL = "DELETE FROM Unattended_Log WHERE Panel_ID in " & sPanelList
                 lError = objDnetDBSubsriber.GeneralUpdateQry(sSQL)
             End If
+        End If
 
             'delete from unattended batch commands
             Dim tsGetBatches As String
@@ -241,7 +242,6 @@ ProcError:
             'delete from download commands
             sSQL = "DELETE FROM Download_Commands WHERE Download_Batch_ID IN ( " & tsGetBatches & " )"
             lError = objDnetDBSubsriber.GeneralUpdateQry(sSQL)
-        End If
 
         'delete from unattended batches
         sSQL = "DELETE FROM Unattended_Batches WHERE group_id = " & groupID
@@ -497,7 +497,7 @@ ProcError:
         If parentFormNode Is Nothing Then
         Else
 
-            helpfileName = parentFormNode.Attributes("HelpTopicID").Value
+            helpfileName = If(parentFormNode.Attributes("HelpTopicID") Is Nothing, Nothing, parentFormNode.Attributes("HelpTopicID").Value)
 
             If helpfileName Is Nothing Then
             Else
@@ -535,7 +535,7 @@ ProcError:
                 If childControlNode Is Nothing Then
                 Else
 
-                    helpfileName = childControlNode.Attributes("HelpTopicID").Value
+                    helpfileName = If(childControlNode.Attributes("HelpTopicID") Is Nothing, Nothing, childControlNode.Attributes("HelpTopicID").Value)
 
                     If helpfileName Is Nothing Then
                     Else

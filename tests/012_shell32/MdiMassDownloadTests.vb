@@ -202,20 +202,40 @@ Public Class MdiMassDownloadTests
         Const Remaining As String = "SELECT (SELECT COUNT(*) FROM Groupname WHERE group_id = 31) + (SELECT COUNT(*) FROM subscriber WHERE account_id = 31) + " &
             "(SELECT COUNT(*) FROM panel WHERE panel_id = 31) + (SELECT COUNT(*) FROM panel_changes_detail WHERE change_header_id = 31) + " &
             "(SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 31) + (SELECT COUNT(*) FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 31)"
-        Dim steps As New Dictionary(Of String, Action(Of Object))
-        steps("frmGDel") = Sub(d)
-                               d.lstJobs.SelectedIndex = d.lstJobs.Items.IndexOf("JOB31")
-                               d.lstJobs.SetItemChecked(d.lstJobs.SelectedIndex, True)
-                               d.cmdPurge.PerformClick()
-                           End Sub
-        steps("frmGDelog") = Sub(d) d.btnOK.PerformClick()
         Try
-            MdiTests.RunMdi(Sub(m) MdiTests.Click(m, "mnuMass"), steps)
+            Purge("JOB31")
             Assert.Equal(0, CInt(Sql(Remaining)))
         Finally
             Sql("DELETE FROM Groupname WHERE group_id = 31; DELETE FROM subscriber WHERE account_id = 31; DELETE FROM panel WHERE panel_id = 31; DELETE FROM panel_changes_header WHERE change_header_id = 31; " &
                 "DELETE FROM panel_changes_detail WHERE change_header_id = 31; DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 31; DELETE FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 31")
         End Try
+    End Sub
+
+    ' Purge of a deleted job whose accounts are all active (none deleted with it): its batch's commands go with the batch.
+    <Fact> Public Sub Purge_DeletesTheBatchCommandsOfAJobWithNoDeletedAccounts()
+        Sql("INSERT INTO Groupname (group_id, Groupname, status) VALUES (33, 'JOB33', 0); INSERT INTO panel (panel_id, panel_type_rev_id, e2_file) VALUES (33, 10, 'E20001.mdb'); " &
+            "INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, group_id, msg_enable) VALUES (33, 33, '*33000', '0001', 1, 33, 0); " &
+            "INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, group_id) VALUES (33, 33, 1, 33); INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence) VALUES (33, 1)")
+        Try
+            Purge("JOB33")
+            Assert.Equal(0, CInt(Sql("SELECT (SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 33) + (SELECT COUNT(*) FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 33)")))
+            Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE account_id = 33 AND group_id IS NULL")))
+        Finally
+            Sql("DELETE FROM Groupname WHERE group_id = 33; DELETE FROM subscriber WHERE account_id = 33; DELETE FROM panel WHERE panel_id = 33; DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 33; " &
+                "DELETE FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 33")
+        End Try
+    End Sub
+
+    ' Tools > Restore/Purge Mass Download Jobs: the deleted job checked, Purge, OK.
+    Private Shared Sub Purge(ByVal job As String)
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmGDel") = Sub(d)
+                               d.lstJobs.SelectedIndex = d.lstJobs.Items.IndexOf(job)
+                               d.lstJobs.SetItemChecked(d.lstJobs.SelectedIndex, True)
+                               d.cmdPurge.PerformClick()
+                           End Sub
+        steps("frmGDelog") = Sub(d) d.btnOK.PerformClick()
+        MdiTests.RunMdi(Sub(m) MdiTests.Click(m, "mnuMass"), steps)
     End Sub
 
     ' The receiver-accounts that a mass-download grid shows, in its order.
