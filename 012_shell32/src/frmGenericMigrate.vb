@@ -149,7 +149,12 @@ Err_Renamed:
                 ' type. Every other name runs clsSubscriber.Migrate and changes the type only when
                 ' that returns -1.
                 If lPanelName = 1002 Then
+                    cmdok.Enabled = False
+                    cmdcancel.Enabled = False
                     lresult = MigrateToPiranha(newPanelTypeRevId, nPanelRevid)
+                    cmdok.Enabled = True
+                    cmdcancel.Enabled = True
+                    If lresult <> 1 Then GoTo Exit_Renamed
                 ElseIf (lPanelName = 555) Or (lPanelName = 556) Or (lPanelName = 557) Or (lPanelName = 558) Or (lPanelName = 563) Then
                     objDBSubscriber.ChangePanelType(objsubscriber.GetPanelId, newPanelTypeRevId)
                     MsgBox("Migration Completed!", MsgBoxStyle.Information, DOWNLOAD_CAPTION)
@@ -360,6 +365,7 @@ Err_Renamed:
                                 strsql = strsql & "[panel_name_id] = 1002"
                         End Select
                     End If
+                    If strsql.EndsWith("WHERE ") Then strsql = strsql & "1=0"
                     db = New PTDBServerDNET.clsDBProduct
                     rsPnlId = db.Execute(strsql)
                     If (rsPnlId.RecordCount) Then
@@ -461,8 +467,12 @@ Err_Renamed:
                     cmbMigrateToPanelrev.DataSource = dtRevs
                     ' The first remaining revision is preselected, so OK has a value as soon as a
                     ' name is picked.
-                    cmbMigrateToPanelrev.SelectedIndex = 0
+                    If dtRevs.Rows.Count > 0 Then
+                        cmbMigrateToPanelrev.SelectedIndex = 0
+                    End If
                 End If
+            Else
+                cmbMigrateToPanelrev.DataSource = dtRevs
             End If
             mRecpanelDetails.Filter = 0
         Else
@@ -702,7 +712,7 @@ Err_Renamed:
             Case "Portuguese"
                 strXMLEncoding += "'ISO-8859-1'"
             Case "Russian"
-                strXMLEncoding += "'ISO 8859-5'"
+                strXMLEncoding += "'ISO-8859-5'"
             Case Else
                 strXMLEncoding += "'ISO-8859-1'"
         End Select
@@ -829,10 +839,8 @@ Err_Renamed:
                             Temp = 1
                             Dim i2 As Double = 0
                             arrayPart1ByteArray = GetValueGFIDRptCnt(from_ptrid, GFID, SubGFID)
-                            ' Subloop is assigned only while it is below 1.
-                            If Subloop < 1 Then
-                                Subloop = UBound(arrayPart1ByteArray)
-                            End If
+                            ' Subloop is the highest byte index of this node's value.
+                            Subloop = UBound(arrayPart1ByteArray)
                             ' The weight starts at 1 for the lowest-index byte and is multiplied
                             ' by 256 for each later index, so a byte at index 1 counts 256 times
                             ' and one at index 2 counts 65536 times.
@@ -841,7 +849,7 @@ Err_Renamed:
                             i2 = i2 + arrayPart1ByteArray(OldValue)
                             For x = OldValue + 1 To Subloop
                                 Temp = Temp * 256
-                                If (x < Subloop) Then
+                                If (x <= Subloop) Then
                                     i2 = i2 + arrayPart1ByteArray(x) * Temp
                                 End If
                             Next
@@ -1305,6 +1313,7 @@ EndLoop1:
         End If
 
 Exit_Renamed:
+        MigrateToPiranha = retResult
 
         ' Both the success and the failure message come only from here, so every path including
         ' the error handler ends with exactly one result message.
