@@ -119,8 +119,8 @@ ErrLabel:
                         End If
                     End If
                 Else
+                    strName = strName.Replace("(DISABLED)", "")
                     If Not lstNonSupported.Items.Contains(strName) Then
-                        strName = strName.Replace("(DISABLED)", "")
                         lstNonSupported.Items.Add(strName)
                     End If
 
