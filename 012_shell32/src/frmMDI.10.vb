@@ -57,6 +57,7 @@ Partial Friend Class frmMDI
             Tool.SetBounds(VB6.TwipsToPixelsX(((VB6.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width)) - (VB6.PixelsToTwipsX(Tool.Width))) \ 2), VB6.TwipsToPixelsY(((VB6.PixelsToTwipsY(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height)) - (VB6.PixelsToTwipsY(Tool.Height))) \ 2), 0, 0, System.Windows.Forms.BoundsSpecified.X Or System.Windows.Forms.BoundsSpecified.Y)
 
             Tool.ShowDialog()
+            Tool.Dispose()
 
             If nCustomersLoaded = -1 Then
                 Frmcustomer.RefreshMe()
@@ -129,8 +130,12 @@ Partial Friend Class frmMDI
         End If
         Exit Sub
 
-' Any error ends the procedure silently, so the modem button can stay disabled.
+' Any error is reported and the modem button is re-enabled under the same rule as above.
 ErrProcedure:
+        DisplayErrorMsg(Err.Number, Err.Description, "modemProcedure")
+        If g_bLaunch16bitUI = False Then
+            ToolBarModem.Enabled = True
+        End If
     End Sub
 
 #Region "GUI Station: Event handler(s)"
