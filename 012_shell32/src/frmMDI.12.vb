@@ -162,9 +162,11 @@ PROC_ERROR:
                     Resume 200
                 End If
             Case Else
+                MsgBox(Err.Description, MsgBoxStyle.Critical, GLOBAL_Renamed.DOWNLOAD_CAPTION)
+                Exit Function
         End Select
-        ' All other errors, including missing files (52, 53, 55), are ignored and execution goes
-        ' on after the failing statement, so one missing file does not stop the remaining checks.
+        ' Missing files (52, 53, 55) are ignored and execution goes on after the failing
+        ' statement, so one missing file does not stop the remaining checks.
         Resume Next
         MsgBox(Err.Description, MsgBoxStyle.Critical, GLOBAL_Renamed.DOWNLOAD_CAPTION)
     End Function
@@ -465,7 +467,7 @@ ExitNow:
         End If
 
         If (dwProcessId <> 0) Then
-            Call ChildApp.CloseHandle(CInt(dwProcessId))
+            dwProcessId = 0
         End If
 
         If (objSysUtil IsNot Nothing) Then
@@ -623,7 +625,9 @@ ERR_HANDLER:
         End If
         CMDialog1Open.FileName = account_number & ".MDB"
         CMDialog1Save.FileName = account_number & ".MDB"
-        CMDialog1Save.ShowDialog()
+        If CMDialog1Save.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            GoTo Err_Handler_Exit
+        End If
 
         output_file = CMDialog1Save.FileName
         Call LogTraceInfo(0, "Download32.exe->frmMDI.frm->ExportPiranhaFile", "output_file =  " & output_file)
