@@ -51,6 +51,7 @@ Partial Friend Class frmMDI
                     nLocCnt = 0
                     Call LogTraceInfo(nLocCnt, "Download32.exe->frmMDI.frm->mnuToolsExportAccount_Click", " If MsgBox export_array = " & System.Text.Encoding.Unicode.GetString(export_array))
                     filenum = FreeFile()
+                    Kill(filename)
                     FileOpen(filenum, filename, OpenMode.Binary)
                     FilePut(filenum, export_array)
                     FileClose(filenum)
@@ -79,7 +80,9 @@ Partial Friend Class frmMDI
         Exit Sub
 eRR111:
 
-        ' Any error ends the export with only a log entry; no message is shown to the user.
+        ' Any error ends the export; the file is closed, the user is told and the error is logged.
+        If filenum <> 0 Then FileClose(filenum)
+        MsgBox("The account could not be exported." & vbNewLine & Err.Description, MsgBoxStyle.Critical, "Export Account ")
         Call LogTraceError(0, "Download32.exe -> global.bas->setPrinter", Err.Description, Err.Number)
     End Sub
 
@@ -378,6 +381,7 @@ errHandler:
         Frmcustomer.optView_1.Checked = True
         Frmcustomer.optView_0.Checked = False
         Frmcustomer.optView_2.Checked = False
+        ' Cleared again, so that the next press checks it anew and its handler starts the viewer or brings it forward.
         Frmcustomer.optView_1.Checked = False
     End Sub
 

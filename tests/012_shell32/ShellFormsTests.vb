@@ -402,3 +402,19 @@ Public Class CustomerExportTests
         End Try
     End Sub
 End Class
+
+' Export Account onto a file that exists, on a customer form of its own process.
+Public Class CustomerExportReplaceTests
+    ' Export Account of the seeded account 1 onto a longer file of that name, replaced (Yes): the file holds the account
+    ' only, none of the old bytes.
+    <Fact> Public Sub ContextMenuExport_ReplacesALongerFile()
+        Dim file = IO.Path.Combine(NewFolder("shellexport"), "1234.WDL")
+        IO.File.WriteAllBytes(file, Enumerable.Repeat(CByte(&HEE), 1000000).ToArray())
+        Dim msgs = MdiTests.RunMdi(Sub(m)
+                                       ShellFormsTests.SelectCustomer(m, 1)
+                                       MdiTests.Click(m, "mnuExportAccount")
+                                   End Sub, filePath:=file)
+        Assert.Single(msgs)
+        Assert.InRange(New IO.FileInfo(file).Length, 1L, 999999L)
+    End Sub
+End Class
