@@ -163,6 +163,9 @@ NormalExit:
 
 ErrHandler:
         LogTraceError(0, "****ERROR***Download32.exe -> frmMDI.frm->SaveUserCodeUpdationDetails", Err.Description, Err.Number)
+        If index <> 0 Then
+            FileClose(index)
+        End If
         ' 32755 leaves quietly. 70 asks the user to close the file. Any other error is only
         ' logged. None of these paths reaches NormalExit.
         Select Case Err.Number
@@ -394,13 +397,16 @@ ErrHandler:
 
     Private Sub SMSBroadcastProcedure(ByVal exe_String As String)
         On Error GoTo Error_Handler
-        ' The flag is set before the helper starts, and nothing in this form clears it.
+        ' The flag is set before the helper starts. It is cleared here only when the helper fails to start.
         blnModemSetupOpen = True
         ChildApp.StartChildAppSynchronous(exe_String, 11, False)
 done:
         Exit Sub
-' Errors from starting the helper are dropped without logging.
+' Errors from starting the helper are logged and shown to the user.
 Error_Handler:
+        LogTraceError(0, "****ERROR***Download32.exe -> frmMDI.frm->SMSBroadcastProcedure", Err.Description, Err.Number)
+        MsgBox(Err.Description, MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
+        blnModemSetupOpen = False
         GoTo done
     End Sub
 
