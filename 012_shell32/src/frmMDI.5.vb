@@ -246,6 +246,9 @@ ErrorHandlerFunction:
         LogTraceInfo(0, "Download32.exe - > frmMDI ->MDIForm_Activate", "***********ERROR description*********" + Err.Description)
         LogTraceInfo(0, "Download32.exe - > frmMDI ->MDIForm_Activate", "***********ERROR Source*********" + Err.Source)
         LogTraceInfo(0, "Download32.exe - > frmMDI ->MDIForm_Activate", "***********ERROR Number*********" & Err.Number())
+        If Not rsUF Is Nothing Then
+            If rsUF.State = ADODB.ObjectStateEnum.adStateOpen Then rsUF.Close()
+        End If
         GoTo ErrHandler
     End Sub
     ''' <summary>
