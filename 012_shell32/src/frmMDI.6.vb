@@ -97,7 +97,8 @@ Partial Friend Class frmMDI
 
         If xmlConfigNode Is Nothing Then
         Else
-            availablePanelType = xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value
+            availablePanelType = Nothing
+            If Not xmlConfigNode.Attributes.GetNamedItem("HelpTopicID") Is Nothing Then availablePanelType = xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value
 
             If availablePanelType Is Nothing Then
             Else
@@ -430,6 +431,7 @@ Partial Friend Class frmMDI
 				If rsStn.EOF Or rsStn.BOF Then
                     lresult = penPlotter.AddNewStation()
 				End If
+				rsStn.Close()
 			End If
 		End If
 L1:
@@ -490,7 +492,8 @@ L2:
                 If xmlConfigNode Is Nothing Then
                 Else
 
-                    availablePanelType = xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value
+                    availablePanelType = Nothing
+                    If Not xmlConfigNode.Attributes.GetNamedItem("HelpTopicID") Is Nothing Then availablePanelType = xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value
 
                     If availablePanelType Is Nothing Then
                     Else
