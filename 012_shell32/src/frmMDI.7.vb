@@ -164,13 +164,13 @@ ErrorHandler:
             ' Opening the named event by name reaches an event another process created; OpenEvent
             ' returns 0 when no process has created it.
             hAppExit = OpenEvent(EVENT_ALL_ACCESS, 1, "Terminate COMPASS")
-            If Not hAppExit Then
+            If hAppExit <> 0 Then
                 appExit = SetEvent(hAppExit)
                 ChildApp.CloseHandle(hAppExit)
             End If
             If Not mLogging_out Then
                 hAppExit = OpenEvent(EVENT_ALL_ACCESS, 1, "TerminateTraces")
-                If Not hAppExit Then
+                If hAppExit <> 0 Then
                     appExit = SetEvent(hAppExit)
                     ChildApp.CloseHandle(hAppExit)
                 End If
