@@ -151,6 +151,7 @@ ErrorHandler:
             lstrValue = Nothing
             For Each fld In rsOut.Fields
                 originalinstr = fld.Value
+                lstrCurrValue = ""
 
                 'variable to boundchecking out of range values
                 If Not (IsDBNull(originalinstr) Or IsNothing(originalinstr)) Then
@@ -239,7 +240,7 @@ ErrorHandler:
 
 
             'Write only the records that have no null values only.
-            If Trim(lstrValue) <> vbNullString Then
+            If Trim(lstrCurrValue) <> vbNullString Then
                 PrintLine(FileNum, lstrValue)
             End If
         Next I
@@ -285,7 +286,7 @@ ErrorHandler:
 
 
             'Write only the records that have no null values only.
-            If Trim(lstrValue) <> vbNullString Then
+            If Trim(lstrCurrValue) <> vbNullString Then
                 PrintLine(FileNum, lstrValue)
             End If
         Next I
@@ -426,9 +427,10 @@ ExitHere:
         End If
         Exit Sub
 
-' Errors are not reported here. ExitHere still closes the recordset and the file, so an error can
+' Errors are reported here. ExitHere still closes the recordset and the file, so an error can
 ' leave a partly written report.
 ErrorHandler:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, DOWNLOAD_CAPTION)
         GoTo ExitHere
 
     End Sub
@@ -514,6 +516,7 @@ ErrorHandler:
         Form.PurgeEventLogsControl.SetSession(gobjSession)
 
         Form.ShowDialog()
+        Form.Dispose()
 
     End Sub
     'To view all the groups that have been defined
