@@ -217,7 +217,7 @@ Err_Renamed:
         End If
 
         strAccountNumber = ""
-        If Not (IsDBNull(rs.Fields("account_number").Value) And IsNothing(rs.Fields("account_number").Value)) Then
+        If Not (IsDBNull(rs.Fields("account_number").Value) Or IsNothing(rs.Fields("account_number").Value)) Then
             strAccountNumber = rs.Fields("account_number").Value
         End If
         LogTraceInfo(0, "Download32.exe->frmMDI.frm->mnuToolsExportAccount_Click", "account_number = " & strAccountNumber)
@@ -309,8 +309,8 @@ Err_Renamed:
         GoTo Exit_Sub
     End Sub
     Public Sub mnuToolsImportAccount_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuToolsImportAccount.Click
+        Dim StartPath As String
         Try
-            Dim StartPath As String
             Dim strFileName As String
             Dim gFileNumber As Short
             Dim BinBuff() As Byte
@@ -418,6 +418,11 @@ Exit_Sub:
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         Catch ex As Exception
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If StartPath <> "" Then
+                ChDrive(VB.Left(StartPath, 2))
+                ChDir(StartPath)
+            End If
             MessageBox.Show(ex.Message & " in mnuToolImportAccount_Click")
         End Try
     End Sub
