@@ -83,7 +83,7 @@ Partial Friend Class frmMDI
 	''' The A aliases marshal strings as ANSI. OpenMutex and OpenEvent return 0 when no object with
 	''' that name exists. A non-zero handle stays open until it is passed to CloseHandle.
 	''' </summary>
-	Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Long) As Long
+	Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer) As Integer
 	Private Function OpenProcess(ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
 		Return ChildApp.NewHandle(Process.GetProcessById(dwProcessId))
 	End Function
@@ -120,7 +120,7 @@ Partial Friend Class frmMDI
 	''' timer, paint, hotkey, posted or sent message.
 	''' </summary>
 	Private Const QS_ALLINPUT As Integer = (QS_SENDMESSAGE Or QS_PAINT Or QS_TIMER Or QS_POSTMESSAGE Or QS_MOUSEBUTTON Or QS_MOUSEMOVE Or QS_HOTKEY Or QS_KEY)
-	Private Const INFINITE As Integer = &HFFFF
+	Private Const INFINITE As Integer = &HFFFFFFFF
 	''' <summary>
 	''' With PM_REMOVE the message is taken off the queue. Each one fetched must then be handed to
 	''' DispatchMessage or it is never processed.
