@@ -297,7 +297,7 @@ LoadAssignTabErr:
                                     ' Compares by GFID rather than by node text, so a child whose
                                     ' text differs still counts as the same feature when both map
                                     ' to the same GFID.
-                                    innerFeatureGuid = featureWthGFID.Item(innerNode.Text)
+                                    innerFeatureGuid = featureWthGFID.Item(BareFeatureText(innerNode.Text))
                                     If innerFeatureGuid = FeatureGuid Then
                                         flag = 0
                                         Exit For
@@ -346,6 +346,13 @@ LoadAssignTabErr:
             MessageBox.Show(ex.Message)
         End Try
     End Sub
+    Private Function BareFeatureText(ByVal nodeText As String) As String
+        Dim bracketPos As Integer = nodeText.LastIndexOf("[1-")
+        If bracketPos >= 0 AndAlso nodeText.EndsWith("]") Then nodeText = nodeText.Substring(0, bracketPos)
+        Dim underscorePos As Integer = nodeText.IndexOf("_"c)
+        If underscorePos > 0 AndAlso IsNumeric(nodeText.Substring(0, underscorePos)) Then nodeText = nodeText.Substring(underscorePos + 1)
+        Return nodeText
+    End Function
     'Assign grid. Panel list
     ' - Current record displayed.
     'Page #. Prev, forward, first , last rec.
@@ -364,9 +371,8 @@ LoadAssignTabErr:
         Dim Shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim X As Single = VB6.PixelsToTwipsX(e.X)
         Dim Y As Single = VB6.PixelsToTwipsY(e.Y)
-        ' This empties the clipboard on any mouse button, for every application, so a paste from
-        ' the context menu finds nothing.
-        My.Computer.Clipboard.Clear()
+        ' The default context menu is replaced with an empty one, so it offers no paste.
+        If txtPageNumberMDll.ContextMenu Is Nothing Then txtPageNumberMDll.ContextMenu = New ContextMenu()
     End Sub
     Private Sub txtPageNumberMDll_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPageNumberMDll.KeyDown
         Dim KeyCode As Short = e.KeyCode
@@ -379,11 +385,13 @@ LoadAssignTabErr:
         On Error GoTo LocalError
         If KeyCode = System.Windows.Forms.Keys.Insert And Shift = 1 Then
             KeyCode = 0
+            e.SuppressKeyPress = True
         End If
         ' KeyData divided by &H10000 leaves the modifier bits: Shift is 1, Control is 2 and Alt is
         ' 4. The value 2 therefore means Ctrl alone, and with KeyCode 86 (Keys.V) that is Ctrl+V.
         ' Ctrl+Shift+V gives 3 and is not checked.
         If KeyCode = 86 And Shift = 2 Then
+            e.SuppressKeyPress = True
             clipText = My.Computer.Clipboard.GetText()
             If Len(clipText) <> 0 Then
                 For i = 1 To Len(clipText)
@@ -430,8 +438,10 @@ LocalError:
         On Error GoTo LocalError
         If KeyCode = System.Windows.Forms.Keys.Insert And Shift = 1 Then
             KeyCode = 0
+            e.SuppressKeyPress = True
         End If
         If KeyCode = 86 And Shift = 2 Then
+            e.SuppressKeyPress = True
             clipText = My.Computer.Clipboard.GetText()
             If Len(clipText) <> 0 Then
                 For i = 1 To Len(clipText)
@@ -464,7 +474,7 @@ LocalError:
         Dim Shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim X As Single = VB6.PixelsToTwipsX(e.X)
         Dim Y As Single = VB6.PixelsToTwipsY(e.Y)
-        My.Computer.Clipboard.Clear()
+        If _txtPageNumberAM_0.ContextMenu Is Nothing Then _txtPageNumberAM_0.ContextMenu = New ContextMenu()
     End Sub
 
     Private Sub _txtPageNumberAM_1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles _txtPageNumberAM_1.MouseDown
@@ -472,7 +482,7 @@ LocalError:
         Dim Shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim X As Single = VB6.PixelsToTwipsX(e.X)
         Dim Y As Single = VB6.PixelsToTwipsY(e.Y)
-        My.Computer.Clipboard.Clear()
+        If _txtPageNumberAM_1.ContextMenu Is Nothing Then _txtPageNumberAM_1.ContextMenu = New ContextMenu()
     End Sub
 
     Private Sub _txtPageNumberAM_1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _txtPageNumberAM_1.KeyDown
@@ -486,8 +496,10 @@ LocalError:
         On Error GoTo LocalError
         If KeyCode = System.Windows.Forms.Keys.Insert And Shift = 1 Then
             KeyCode = 0
+            e.SuppressKeyPress = True
         End If
         If KeyCode = 86 And Shift = 2 Then
+            e.SuppressKeyPress = True
             clipText = My.Computer.Clipboard.GetText()
             If Len(clipText) <> 0 Then
                 For i = 1 To Len(clipText)

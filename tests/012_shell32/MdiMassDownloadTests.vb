@@ -124,6 +124,19 @@ Public Class MdiMassDownloadTests
         Assert.Equal("JOB1 ( 2 )", shown)
     End Sub
 
+    ' A click in the job window's page box leaves what the clipboard holds.
+    <Fact> Public Sub PageBoxClick_KeepsTheClipboard()
+        Dim held As String = Nothing
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              Clipboard.SetText("1234")
+                              GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(x.txtPageNumberMDll, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                              held = Clipboard.GetText()
+                          End Sub
+        MdiTests.RunMdi(AddressOf OpenJob, steps)
+        Assert.Equal("1234", held)
+    End Sub
+
     ' Job list > Detail: the new name is saved and the job list shows it.
     <Fact> Public Sub Edit_ShowsTheNewNameInTheJobList()
         Dim steps As New Dictionary(Of String, Action(Of Object))
