@@ -141,7 +141,7 @@ Friend Class frmMDLAdd
                             frmCustomer.cmdEdit.Enabled = False
                         End If
                     Else
-                        FRMSUBSCRIBER.CmdEdit.Enabled = False
+                        frmCustomer.cmdEdit.Enabled = False
                     End If
                     If Trim(SUB_ADD_SUBSCRIBER_MDL) <> "" Then
                         If SUB_ADD_SUBSCRIBER_MDL <> 0 Then
@@ -154,6 +154,7 @@ Friend Class frmMDLAdd
                         End If
                     Else
                         frmCustomer.btnMDLAdd.Enabled = False
+                        frmCustomer.cmdmodify.Enabled = False
                     End If
 
                 Else
