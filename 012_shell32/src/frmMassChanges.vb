@@ -147,6 +147,7 @@ Public Class frmMassChanges
             Dim nod As TreeNode
             Dim node As TreeNode
             btnFindPrevious.Visible = False
+            btnFindPreviousClck = False
             selectedFeatureParentNIndx = 0
 
             Dim nodeName As String
@@ -256,6 +257,7 @@ Public Class frmMassChanges
                             ' parent. nodeSearchOver tells Find Previous to step back over that
                             ' jump.
                             If nexttvCI = ndCount Then
+                                lastChildNdFoundIndx = childCI - 1
                                 selectedFeatureParentNIndx = parentCI + 1
                                 selectedFeatureChildIndex = 0
                                 nodeSearchOver = True
@@ -308,6 +310,7 @@ Public Class frmMassChanges
                             nexttvCI = childCI + 1
 
                             If nexttvCI = ndCount Then
+                                pflastChildNdFoundIndx = childCI - 1
                                 panelFeatureParentNIndx = parentCI + 1
                                 panelFeatureChildIndex = 0
                                 pfnodeSearchOver = True
@@ -354,10 +357,11 @@ Public Class frmMassChanges
                 If selectedFeatureParentNIndx >= tvSelectedFeature.Nodes.Count Then
                     selectedFeatureParentNIndx = lastParentNdFoundIndx
                     selectedFeatureChildIndex = lastChildNdFoundIndx
+                    nodeSearchOver = False
                 ElseIf nodeSearchOver Then
                     iJ = selectedFeatureParentNIndx - 1
                     tvPnode = tvSelectedFeature.Nodes(iJ)
-                    selectedFeatureChildIndex = tvPnode.Nodes.Count - 1
+                    selectedFeatureChildIndex = tvPnode.Nodes.Count - 2
                     selectedFeatureParentNIndx -= 1
                     nodeSearchOver = False
                 End If
@@ -374,14 +378,14 @@ Public Class frmMassChanges
                             tvSelectedFeature.SelectedNode = tvSelectedFeature.Nodes(parentCI).Nodes(childCI)
                             tvSelectedFeature.Focus()
                             ' A hit on child 0 leaves nothing before it in this parent, so the
-                            ' cursor moves to the previous parent's last child. On the first
-                            ' parent the cursor is left as is, and another Find Previous lands on
-                            ' the same node.
+                            ' cursor is left at -1 in this parent and the next Find Previous moves
+                            ' to the previous parent's last child. On the first parent the cursor
+                            ' is left as is, and another Find Previous lands on the same node.
                             If childCI = 0 Then
                                 If parentCI <> 0 Then
-                                    selectedFeatureParentNIndx = parentCI - 1
-                                    tvPnode = tvSelectedFeature.Nodes(parentCI - 1)
-                                    selectedFeatureChildIndex = tvPnode.Nodes.Count - 1
+                                    selectedFeatureParentNIndx = parentCI
+                                    tvPnode = tvSelectedFeature.Nodes(parentCI)
+                                    selectedFeatureChildIndex = childCI - 1
                                     Exit Sub
 
                                 Else
@@ -424,10 +428,11 @@ Public Class frmMassChanges
                 If panelFeatureParentNIndx >= tvPanelFeature.Nodes.Count Then
                     panelFeatureParentNIndx = pflastParentNdFoundIndx
                     panelFeatureChildIndex = pflastChildNdFoundIndx
+                    pfnodeSearchOver = False
                 ElseIf pfnodeSearchOver Then
                     lastParentNodIndx1 = panelFeatureParentNIndx - 1
                     tvPnode = tvPanelFeature.Nodes(lastParentNodIndx1)
-                    panelFeatureChildIndex = tvPnode.Nodes.Count - 1
+                    panelFeatureChildIndex = tvPnode.Nodes.Count - 2
                     panelFeatureParentNIndx -= 1
                     pfnodeSearchOver = False
                 End If
@@ -445,9 +450,9 @@ Public Class frmMassChanges
                             tvPanelFeature.Focus()
                             If childCI = 0 Then
                                 If parentCI <> 0 Then
-                                    panelFeatureParentNIndx = parentCI - 1
-                                    tvPnode = tvPanelFeature.Nodes(parentCI - 1)
-                                    panelFeatureChildIndex = tvPnode.Nodes.Count - 1
+                                    panelFeatureParentNIndx = parentCI
+                                    tvPnode = tvPanelFeature.Nodes(parentCI)
+                                    panelFeatureChildIndex = childCI - 1
                                     Exit Sub
                                 Else
                                     Exit Sub
@@ -972,6 +977,8 @@ Public Class frmMassChanges
 
             Next
         Catch ex As Exception
+            strSave = ""
+            Throw
         End Try
     End Sub
 
