@@ -18,6 +18,8 @@ Friend Class frmpassword
         Dim strMessage As String
         Dim ShowAllPanels As Short
         Dim commandline As String
+        Dim bLoggingOut As Boolean = (mLogging_out <> 0)
+        mLogging_out = 0
 
         ' Once the checks below pass, gLoggedIn stays set, so later calls do nothing.
         If gLoggedIn Then Exit Sub
@@ -28,7 +30,7 @@ Friend Class frmpassword
 
         '/DisableSelectHybrid is used by LogOutDlg.vb to disable Hybrid Screen during
         'logout from Compass 2.0 system
-        If (mLogging_out) Then
+        If bLoggingOut Then
             ' For example, an empty Command() with mLogging_out = 0 yields "
             ' /DisableSelectHybrid=0".
             commandline = commandline & DISABLE_HYBRID_SEL & "1"
@@ -195,24 +197,23 @@ LoginErrHandler:
         Me.Visible = False
 
 
-        mLogging_out = True
+        mLogging_out = 0
 
         ' Login runs again each time mLogging_out is nonzero after it returns. The public
         ' Logging_out property can set it during the frmMDI dialog, which turns a logout into a
         ' fresh login.
-        While mLogging_out
+        Do
 
 
-            ' Each pass builds a new ctlLogin. The flag is cleared first, so only a new request
-            ' from outside starts another pass.
+            ' Each pass builds a new ctlLogin. Login reads and clears the flag first, so only a new
+            ' request from outside starts another pass.
             ctlLogin = New LOGIN.ctlLogin
-            mLogging_out = 0
             mStopWatch = Stopwatch.StartNew()
             Login()
             mStopWatch.Stop()
             LogTraceInfo(0, "frmPassword.vb->Load", "Time taken for Login():" + mStopWatch.ElapsedMilliseconds.ToString())
 
-        End While
+        Loop While mLogging_out
 LoadExit:
         Exit Sub
 LoadErrHandler:
