@@ -763,8 +763,9 @@ ErrorHandler:
         End If
         ' The id must start right after a comma or at position 1, and Val must read back the same
         ' number. In "5,12", id 12 is found at 3 after a comma and gives -1. Id 2 is found at 4
-        ' after "1" and gives 0.
+        ' after "1", so the next occurrence is examined; there is none, and it gives 0.
         nPos = InStr(ActiveCompanies, Trim(Str(nCount)))
+CheckNextMatch:
         If nPos = 0 Then
             returnValue = 0
             GoTo Exit_Block
@@ -775,6 +776,8 @@ ErrorHandler:
                 If Mid(ActiveCompanies, nPos - 1, 1) <> "," Then
                     '?It may actually be greater than 10
                     returnValue = 0
+                    nPos = InStr(nPos + 1, ActiveCompanies, Trim(Str(nCount)))
+                    GoTo CheckNextMatch
                 End If
             ElseIf nPos = 1 Then
                 returnValue = -1
@@ -782,7 +785,8 @@ ErrorHandler:
 
             GoTo Exit_Block
         End If
-        returnValue = 0
+        nPos = InStr(nPos + 1, ActiveCompanies, Trim(Str(nCount)))
+        GoTo CheckNextMatch
 Exit_Block:
         IsCompanyActive = returnValue
         Call LogTraceInfo(0, "PTDBServer->clsDBProduct->IsCompanyActive", "Function Exit")
