@@ -56,7 +56,7 @@ Partial Friend Class frmTemplates
 
         Dim sTmpltName As String
         sTmpltName = ""
-        If Not (IsDBNull(rszTmpltRec.Fields("Business").Value) And IsNothing(rszTmpltRec.Fields("Business").Value)) Then
+        If Not (IsDBNull(rszTmpltRec.Fields("Business").Value) Or IsNothing(rszTmpltRec.Fields("Business").Value)) Then
             sTmpltName = rszTmpltRec.Fields("Business").Value
         End If
 
