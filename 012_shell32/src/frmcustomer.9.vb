@@ -317,11 +317,11 @@ VB6CompatibleErrorHandler:
         iniRetrieved = pIniFile.ini_get("Programs", DL_INI_FLDNAME_EXE_PATH, "c:\compass\exe")
 
         ' Example: an ini path of "c:\compass\exe" gives "c:\compass\exe\View.exe /odbc=1 /u=42";
-        ' a path equal to the current folder leaves only "\View.exe".
-        If UCase(iniRetrieved) <> CurDir() & IIf(Strings.Right(CurDir(), 1) <> "\", "\", "") Then
+        ' a path equal to the current folder, in any case, gives ".\View.exe".
+        If UCase(iniRetrieved) <> UCase(CurDir() & IIf(Strings.Right(CurDir(), 1) <> "\", "\", "")) Then
             cmdStr = iniRetrieved
         Else
-            cmdStr = ""
+            cmdStr = "."
         End If
 
         cmdStr = cmdStr & "\View.exe" & " /odbc=" & cmdParForODBC & " /u=" & Trim(Str(gSignonId))
