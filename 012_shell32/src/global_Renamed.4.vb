@@ -643,7 +643,7 @@ Get_Security_AccessErr:
             objMultiUserServ = New DBPanelServerDNET.clsDisconnectedRecordset
             ' Feature 6 is not requested, so at most eight rows come back, which matches the eight
             ' slots (0 to 7) of strFeature_value.
-            strQuery = "SELECT [Feature_Value] from [Global_Feature] WHERE [Feature_ID] in (1,2,3,4,5,7,8,9);"
+            strQuery = "SELECT [Feature_Value] from [Global_Feature] WHERE [Feature_ID] in (1,2,3,4,5,7,8,9) ORDER BY [Feature_ID];"
 
             rs = objMultiUserServ.Execute(strQuery)
             If rs.RecordCount > 0 Then
@@ -653,9 +653,8 @@ Get_Security_AccessErr:
                 nCount = 0
                 Do While Not rs.EOF
                     If Not IsDBNull(rs.Fields("Feature_Value").Value.ToString) Then
-                        ' Slots are filled in row order, and the query has no ORDER BY. A slot's
-                        ' position is therefore its position in the result, not a particular
-                        ' Feature_ID. Slots past the last row stay Nothing.
+                        ' Slots are filled in row order, which is Feature_ID order 1,2,3,4,5,7,8,9.
+                        ' Slots past the last row stay Nothing.
                         strFeature_value(nCount) = rs.Fields("Feature_Value").Value.ToString
                     Else
                         strFeature_value(nCount) = Nothing
