@@ -218,6 +218,7 @@ Module StaminaModule
 			Exit Function
 		Catch myExcept As Exception
 			System.Windows.Forms.MessageBox.Show(myExcept.Message & " in DxBACvi")
+			Throw
 		End Try
 	End Function
 	
@@ -299,6 +300,7 @@ Module StaminaModule
 
             DxBAMidStr = TempArray
         Catch myExcept As Exception
+            Throw
         End Try
 
     End Function
