@@ -1017,7 +1017,7 @@ Trace_Error_No_DLL:
 
             ArrayIndex = 0
             ' NumToExtract 0 yields an empty array. A range past the source or a negative count is
-            ' caught and returns Nothing, which then makes GetString raise in the importers.
+            ' raised to the caller.
             ReDim ReturnArray(NumToExtract - 1)
 
             StopIndex = StartPos + NumToExtract - 1
@@ -1030,6 +1030,7 @@ Trace_Error_No_DLL:
             Return ReturnArray
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Function
