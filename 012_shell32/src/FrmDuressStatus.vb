@@ -746,7 +746,7 @@ TheError:
             nMaxPageNo = NumberOfPages
 
         Catch ex As Exception
-            MessageBox.Show(ex.InnerException.Message())
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
