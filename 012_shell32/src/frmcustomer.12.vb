@@ -596,7 +596,7 @@ ErrHandler:
             ' path that does not throw.
             NavClicked = ""
         Catch ex As Exception
-            MessageBox.Show(ex.InnerException.Message)
+            MessageBox.Show(ex.Message)
         Finally
             Me.Cursor = Cursors.Default
         End Try
