@@ -30,6 +30,7 @@ Partial Public Class frmZoneAlphaMapping
     Private UpperBoundary As Integer = 0
     Private RecordID1 As String = ""
     Private RecordID2 As String = ""
+    Private LastFilter As String = ""
     Public Enum NavButton
         FirstRec
         NextRec
@@ -135,11 +136,13 @@ err_frmZoneAlphaMapping_Load:
 
     ''' <summary>
     ''' Rebuilds the grid for nOptVal, optionally filtered to descriptions starting with strVal. An
-    ''' empty strVal lists every mapping of the selected group.
+    ''' empty strVal lists every mapping of the selected group. The grid shows the current page;
+    ''' the paging buttons call it again with the last filter.
     ''' </summary>
     Public Sub Fill_Data_dgZoneAlphaMap(ByVal strVal As String)
         Dim rs As ADODB.Recordset
         Dim dsPages As DataTable
+        LastFilter = strVal
         rs = New ADODB.Recordset
         dgZoneAlphaMap.DataSource = Nothing
         FillColumnHeader()
@@ -185,6 +188,8 @@ err_frmZoneAlphaMapping_Load:
         ' dt is always a new DataTable, so dsPages is not Nothing when rs was opened.
         dsPages = TryCast(dgZoneAlphaMap.DataSource, DataTable)
         Call DeterminePageBoundaries(dsPages)
+        ' The grid shows only the rows of the current page.
+        If nMaxPageNo > 1 Then dgZoneAlphaMap.DataSource = PageRows(dsPages, LowerBoundary, UpperBoundary)
 
         If nMaxPageNo > 1 Then
             _cmdPrevPage_0.Visible = True
@@ -241,7 +246,7 @@ err_frmZoneAlphaMapping_Load:
         End If
 
         LblTotRecords.Visible = True
-        ' This counts every row of the bound table, not just the rows of the current page.
+        ' This counts every loaded row, not just the rows of the current page.
         LblTotRecords.Text = dsPages.Rows.Count & I18N(588, " Records")
         If Not rs Is Nothing Then
             rs = Nothing
@@ -428,11 +433,10 @@ err_btn_Edit_Click:
             NavClicked = NavButton.Go.ToString()
 
             If IsNumeric(txtPageNumber.Text) Then
-                nPageNo = CInt(txtPageNumber.Text)
+                If CDbl(txtPageNumber.Text) < 32768 Then nPageNo = CInt(txtPageNumber.Text)
 
-                ' MaxLength 9 keeps the text within Integer range for CInt. Any value from 32768
-                ' up falls back to page 1.
-                If CInt(txtPageNumber.Text) >= 32768 Then
+                ' Any value from 32768 up, such as a pasted 1e10, falls back to page 1.
+                If CDbl(txtPageNumber.Text) >= 32768 Then
                     MsgBox(I18N(206, "Invalid Page Number Specified. Displaying the First Page..."), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                     txtPageNumber.Focus()
                     nPageNo = 1
@@ -455,6 +459,7 @@ err_btn_Edit_Click:
                 txtPageNumber.Focus()
             End If
 
+            Fill_Data_dgZoneAlphaMap(LastFilter)
             NavClicked = ""
         End If
 
@@ -464,6 +469,7 @@ err_btn_Edit_Click:
         txtPageNumber.Text = ""
         NavClicked = NavButton.FirstRec.ToString()
         nPageNo = 1
+        Fill_Data_dgZoneAlphaMap(LastFilter)
         NavClicked = ""
 
         If dgZoneAlphaMap.CurrentRow IsNot Nothing Then
@@ -479,6 +485,7 @@ err_btn_Edit_Click:
 
         NavClicked = NavButton.PreviousRec.ToString()
         If nPageNo > 0 Then nPageNo = nPageNo - 1
+        Fill_Data_dgZoneAlphaMap(LastFilter)
         NavClicked = ""
 
         If dgZoneAlphaMap.CurrentRow IsNot Nothing Then
@@ -492,6 +499,7 @@ err_btn_Edit_Click:
 
         NavClicked = NavButton.NextRec.ToString()
         If nPageNo < nMaxPageNo Then nPageNo = nPageNo + 1
+        Fill_Data_dgZoneAlphaMap(LastFilter)
         NavClicked = ""
 
         If Not dgZoneAlphaMap.CurrentRow Is Nothing Then
@@ -505,6 +513,7 @@ err_btn_Edit_Click:
 
         NavClicked = NavButton.LastRec.ToString()
         nPageNo = nMaxPageNo
+        Fill_Data_dgZoneAlphaMap(LastFilter)
         NavClicked = ""
 
         If Not dgZoneAlphaMap.CurrentRow Is Nothing Then
@@ -600,9 +609,10 @@ err_btn_Edit_Click:
                     Else
                         UpperBoundary = nLineCount
                     End If
-                ' With no navigation pending, CurrentPage is kept and only the boundaries are
-                ' recomputed.
+                ' With no navigation pending, CurrentPage is kept (at most the page count) and
+                ' only the boundaries are recomputed.
                 Case Else
+                    If CurrentPage > nPageCount Then CurrentPage = nPageCount
                     LowerBoundary = PAGE_SIZE * CurrentPage - (PAGE_SIZE - 1)
                     If PAGE_SIZE < nLineCount Then
                         UpperBoundary = PAGE_SIZE * CurrentPage
@@ -621,7 +631,7 @@ err_btn_Edit_Click:
             End If
             nMaxPageNo = nPageCount
         Catch exp As Exception
-            MessageBox.Show(exp.InnerException.Message)
+            MessageBox.Show(exp.Message)
         End Try
 
     End Sub
