@@ -1551,6 +1551,7 @@ PROC_ERR:
 PROC_EXIT:
         Exit Function
 PROC_ERR:
+        StringToByteArray = -1
         Resume PROC_EXIT
         Resume
     End Function
