@@ -372,16 +372,16 @@ UserErrHandler:
     End Sub
 
     Private Sub txtPageNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPageNumber.KeyDown
-        ' Ctrl+V pastes only when the clipboard holds nothing but digits.
-        If e.KeyCode = Keys.V And e.Modifiers = Keys.Control Then
+        ' Ctrl+V and Shift+Insert paste only when the clipboard holds nothing but digits.
+        If (e.KeyCode = Keys.V And e.Modifiers = Keys.Control) Or (e.KeyCode = Keys.Insert And e.Modifiers = Keys.Shift) Then
             e.SuppressKeyPress = (My.Computer.Clipboard.GetText Like "*[!0-9]*")
         End If
     End Sub
 
     Private Sub txtPageNumber_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtPageNumber.MouseDown
-        ' As on the customer screen, a click in the box empties the clipboard, so no mouse paste
-        ' brings text in.
-        My.Computer.Clipboard.Clear()
+        ' As on the customer screen, the default context menu is replaced with an empty one, so it
+        ' offers no paste.
+        If txtPageNumber.ContextMenu Is Nothing Then txtPageNumber.ContextMenu = New ContextMenu()
     End Sub
     Private Sub filltgTemplates_dtgBrowse(ByVal dtsTableData As System.Data.DataSet)
         Try
