@@ -460,7 +460,7 @@ ODBC_executeInsert_Err:
                 Else
                     errMsg = Left(error_text, msglen)
                 End If
-                errMsg = "Error in SQL Server"
+                errMsg = "Error in SQL Server" & vbCr & errMsg
 
                 ' Native error 207 is not shown.
                 If error_native <> 207 Then 'this is an application error
@@ -661,7 +661,7 @@ odbc_Connect_Err:
                 to_ = InStr(Mid(Revised_SQL, from + 1), "'")
             End If
 
-            If (to_ + 1) > 255 And from > 0 Then
+            If (to_ - 1) > 255 And from > 0 Then
                 ' Keeps the opening quote, the first 255 characters and everything from the
                 ' closing quote on. A literal of 300 characters keeps its first 255.
                 Revised_SQL = Mid(Revised_SQL, 1, from) & Mid(Revised_SQL, from + 1, 255) & Mid(Revised_SQL, from + to_)
@@ -671,7 +671,7 @@ odbc_Connect_Err:
             End If
             x = (InStr(Mid(Revised_SQL, from + to_ + 1), "'"))
             If x > 0 Then
-                from = from + x + to_ + 1
+                from = from + x + to_
             Else
                 Exit Do
             End If
