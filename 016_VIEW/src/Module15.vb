@@ -73,6 +73,10 @@ Module Module15
 	''' Nonzero after printer error 482, as set in Print_482_error_msg.
 	''' </summary>
 	Public print_482_error_flag As Short
+	''' <summary>
+	''' The one printer that every routine of a print run draws on, so that its scale, font and pages are shared.
+	''' </summary>
+	Private mPrinter As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
 	Public BOLD_ON, BOLD_OFF, ITALIC_ON, ITALIC_OFF, MULTI_ON, MULTI_OFF, UNDERLINE_ON, UNDERLINE_OFF As String
 	
 	''' <summary>
@@ -87,7 +91,7 @@ Module Module15
         Dim space_width As Object
         Dim text_width As Integer
         Dim prev_size As Single
-        Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+        Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
 		On Error GoTo ErrorHandler
 		
@@ -204,7 +208,7 @@ ExitModule:
 	Public Sub cross(ByRef x As Single, ByRef y As Single)
 		
 		Dim Line_Width, line_height, rby1, rbx1 As Single
-		Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+		Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
 		On Error GoTo ErrorHandler
 		
@@ -334,7 +338,7 @@ ExitModule:
         Dim prev_size As Single
         Dim save_oldfontname As String
         Dim save_fontsize As String
-        Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+        Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
 		On Error GoTo ErrorHandler
 		Dim WordKill As New Compatibility.VB6.FixedLengthString(1)
@@ -365,6 +369,7 @@ ExitModule:
 			End If
 		End If
 		
+101:
 		SetFont(FontName, mFont_exists, mFont_exists_count)
 		
 		If Not mGeneric_printer Then
@@ -532,7 +537,7 @@ ExitModule:
 	
 	Public Sub PrintInitialize()
 		
-		Dim printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+		Dim printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
         print_482_error_flag = 0
 		' Sizes are in twips, 1440 per inch, so 12240 by 15840 is 8.5 by 11 inches.
@@ -555,7 +560,8 @@ ExitModule:
 	''' </summary>
 	Public Function PrintInitializeLegal() As Short
 		
-		Dim printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+		Dim printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
+		print_482_error_flag = 0
 		
 		' 20160 twips is 14 inches.
 		If printer.Height <> 20160 Or printer.Width <> 12240 Then
@@ -580,7 +586,7 @@ ExitModule:
 	''' </summary>
 	Public Function PrintInitializeLetter() As Short
 		
-		Dim printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+		Dim printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
 		print_482_error_flag = 0
 		' The ranges accept about 10.67 to 11.69 inches high and 8.26 to 8.56 inches wide, so
@@ -602,7 +608,7 @@ ExitModule:
 	
 	Public Function SetDefaultPrinterOrientation(ByVal hwnd As Integer, ByVal orientation As Short) As Short
 		
-		Dim printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+		Dim printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
 		On Error GoTo ErrorHandler
 		
@@ -633,7 +639,7 @@ ErrorHandler:
         Dim substitution As Short
         Dim beg_match, fontnum, font_exists_flag As Short
 		Dim save_name As String
-        Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+        Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
 		On Error GoTo ErrorHandler
 		
@@ -772,7 +778,7 @@ ExitModule:
         Dim last_size As Short
 		Dim ktr2 As Short
 
-        Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+        Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 
 		On Error GoTo ErrorHandler
 		If print_482_error_flag <> 0 Then
@@ -926,7 +932,7 @@ ExitModule:
 	
 	Function fTextWidth(ByVal sInString As String) As Integer
 
-        Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+        Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
         ' TextWidth() returns truncates the width if > 500
         ' So break into 500 char pieces
         If Len(sInString) > 500 Then
