@@ -259,7 +259,7 @@ ErrHandler:
         ' file alone.
         If topicNode Is Nothing Then
         Else
-            Dim helpTopicID As String = topicNode.Attributes("HelpTopicID").Value
+            Dim helpTopicID As String = If(topicNode.Attributes("HelpTopicID") Is Nothing, Nothing, topicNode.Attributes("HelpTopicID").Value)
             If helpTopicID Is Nothing Then
             Else
                 HelpProvider1.SetHelpKeyword(Me, helpTopicID)
