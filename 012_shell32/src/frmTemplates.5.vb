@@ -76,7 +76,7 @@ Partial Friend Class frmTemplates
 			' No Form level help was defined in XML
 		Else
 			'Read the Default HelpTopicID for the form
-			Dim localStrXMLform As String = xmlnode.Attributes("HelpTopicID").Value
+			Dim localStrXMLform As String = If(xmlnode.Attributes("HelpTopicID") Is Nothing, Nothing, xmlnode.Attributes("HelpTopicID").Value)
 			'Check if the form had a Default HelpTopicID value
 			If localStrXMLform Is Nothing Then
 				'No Form level Topic Id  was defined in XML
