@@ -338,7 +338,7 @@ Error_handler:
             'no help entry for this form
         Else
             Dim TopicID As String
-            TopicID = parentFormNode.Attributes("HelpTopicID").Value
+            TopicID = If(parentFormNode.Attributes("HelpTopicID") Is Nothing, Nothing, parentFormNode.Attributes("HelpTopicID").Value)
             If TopicID Is Nothing Then
                 'to prevent tooltip show in case of no Help TopicID
             Else
@@ -1332,7 +1332,7 @@ err_Renamed:
                 If ctrlNode Is Nothing Then
                     'to prevent invalid childnodes ComboBoX, ColumnHeader, MenuItem,
                 Else
-                    TopicID = ctrlNode.Attributes("HelpTopicID").Value
+                    TopicID = If(ctrlNode.Attributes("HelpTopicID") Is Nothing, Nothing, ctrlNode.Attributes("HelpTopicID").Value)
                     If TopicID Is Nothing Then
                         'to prevent invalid childnodes ComboBoX, ColumnHeader, MenuItem, tooltip will not show
                     Else
