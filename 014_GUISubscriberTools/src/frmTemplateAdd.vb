@@ -307,7 +307,7 @@ ErrorHandler:
         node = Me.xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
 
         If Not node Is Nothing Then
-            HelpTopicID = node.Attributes("HelpTopicID").Value
+            HelpTopicID = If(node.Attributes("HelpTopicID") Is Nothing, Nothing, node.Attributes("HelpTopicID").Value)
             If Not HelpTopicID Is Nothing Then
                 Me.HelpProvider1.SetHelpKeyword(Me, HelpTopicID)
                 Me.HelpProvider1.SetHelpNavigator(Me, Windows.Forms.HelpNavigator.TopicId)
@@ -466,6 +466,7 @@ ErrorHandler:
             Else
                 node = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls(i).Name & "']")
                 If node Is Nothing Then Continue For
+                If node.Attributes("HelpTopicID") Is Nothing Then Continue For
                 HelpTopicID = node.Attributes("HelpTopicID").Value
                 If HelpTopicID Is Nothing Then Continue For
                 Me.HelpProvider1.SetHelpKeyword(ctrl.Controls(i), HelpTopicID)
