@@ -225,7 +225,7 @@ frmBrowseTemplates_Form_Activate_Error:
 
         If Not myElem Is Nothing Then
             'myElem holds the ParentForm Node. Now get the ParentForm's HelpTopicID for the form.
-            strtopicId = myElem.Attributes("HelpTopicID").Value
+            strtopicId = If(myElem.Attributes("HelpTopicID") Is Nothing, Nothing, myElem.Attributes("HelpTopicID").Value)
 
             If Not strtopicId Is Nothing Then
                 Me.HelpProvider1.SetHelpKeyword(Me, strtopicId)
@@ -502,7 +502,7 @@ Label_Template_Pri:
                 If myElem Is Nothing Then
                     Continue For
                 Else
-                    TopicId = myElem.Attributes("HelpTopicID").Value
+                    TopicId = If(myElem.Attributes("HelpTopicID") Is Nothing, Nothing, myElem.Attributes("HelpTopicID").Value)
 
                     If TopicId Is Nothing Then
                         Continue For
