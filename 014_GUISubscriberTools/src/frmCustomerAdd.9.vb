@@ -306,7 +306,7 @@ Crash:
                 If childNode Is Nothing Then
                     Continue For
                 End If
-                HelpIDS = childNode.Attributes("HelpTopicID").Value
+                HelpIDS = If(childNode.Attributes("HelpTopicID") Is Nothing, Nothing, childNode.Attributes("HelpTopicID").Value)
 
                 'apply to child control
                 If HelpIDS Is Nothing Then
