@@ -441,7 +441,7 @@ ErrorHandler:
                 controlNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls.Item(i).Name & "']")
                 If Not controlNode Is Nothing Then
                     Dim HelpTopicID As String
-                    HelpTopicID = controlNode.Attributes("HelpTopicID").Value
+                    HelpTopicID = If(controlNode.Attributes("HelpTopicID") Is Nothing, Nothing, controlNode.Attributes("HelpTopicID").Value)
                     If Not HelpTopicID Is Nothing Then
                         HelpProvider1.SetHelpKeyword(ctrl.Controls.Item(i), HelpTopicID)
                         HelpProvider1.SetHelpNavigator(ctrl.Controls.Item(i), HelpNavigator.TopicId)
