@@ -363,7 +363,7 @@ IsObjectBasedPanel_Error:
                 If (aNode Is Nothing) Then
                     Continue For
                 End If
-                Dim attribvalue As String = aNode.Attributes("HelpTopicID").Value
+                Dim attribvalue As String = If(aNode.Attributes("HelpTopicID") Is Nothing, Nothing, aNode.Attributes("HelpTopicID").Value)
                 If (attribvalue Is Nothing) Then Continue For
                 Me.HelpProvider1.SetHelpKeyword(ctrl.Controls(i), attribvalue)
                 Me.HelpProvider1.SetHelpNavigator(ctrl.Controls(i), HelpNavigator.TopicId)
