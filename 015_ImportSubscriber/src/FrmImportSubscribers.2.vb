@@ -313,7 +313,7 @@ ErrHandler:
 		Dim helpNode As Xml.XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
 		If Not helpNode Is Nothing Then
 			Dim topicID As String
-			topicID = helpNode.Attributes("HelpTopicID").Value
+			topicID = If(helpNode.Attributes("HelpTopicID") Is Nothing, Nothing, helpNode.Attributes("HelpTopicID").Value)
 			If Not topicID Is Nothing Then
 				HelpProvider1.SetHelpKeyword(Me, topicID)
 				HelpProvider1.SetHelpNavigator(Me, Windows.Forms.HelpNavigator.TopicId)
