@@ -172,9 +172,7 @@ Partial Friend Class FrmImportDefinitions
             xmlDoc.Load(strFilePathCSH & "\" & "compass2Help.xml")
             Dim xmlNodeCSH As System.Xml.XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
             If xmlNodeCSH IsNot Nothing Then
-                ' The matching ParentForm node must carry a HelpTopicID attribute. Without it this
-                ' line raises an error, and the rest of Load is skipped.
-                Dim strHelpTopicIDCSH As String = xmlNodeCSH.Attributes("HelpTopicID").Value
+                Dim strHelpTopicIDCSH As String = If(xmlNodeCSH.Attributes("HelpTopicID") Is Nothing, Nothing, xmlNodeCSH.Attributes("HelpTopicID").Value)
                 If strHelpTopicIDCSH IsNot Nothing Then
                     HelpProvider1.SetHelpKeyword(Me, strHelpTopicIDCSH)
                     HelpProvider1.SetHelpNavigator(Me, HelpNavigator.TopicId)
