@@ -200,7 +200,7 @@ Err_trap:
         xmlDoc.Load(mHelpFilePath & "\compass2Help.xml")
         cntrlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         If Not cntrlNode Is Nothing Then
-            mHelpTopicID = cntrlNode.Attributes("HelpTopicID").Value
+            mHelpTopicID = If(cntrlNode.Attributes("HelpTopicID") Is Nothing, Nothing, cntrlNode.Attributes("HelpTopicID").Value)
 
             If Not mHelpTopicID Is Nothing Then
                 Me.HelpProvider1.SetHelpKeyword(Me, mHelpTopicID)
@@ -739,7 +739,7 @@ Err_handle:
                 If cntrlNode Is Nothing Then
                     Continue For
                 End If
-                mHelpTopicID = cntrlNode.Attributes("HelpTopicID").Value
+                mHelpTopicID = If(cntrlNode.Attributes("HelpTopicID") Is Nothing, Nothing, cntrlNode.Attributes("HelpTopicID").Value)
                 If mHelpTopicID Is Nothing Then
                     Continue For
                 End If
