@@ -132,7 +132,7 @@ cmdPrintLog_Click_Error:
         Else
             ' Sets the form's own help topic. ApplyHelpID then does the same for each child
             ' control listed under this form's node.
-            Dim helpID As String = parentFormNode.Attributes("HelpTopicID").Value
+            Dim helpID As String = If(parentFormNode.Attributes("HelpTopicID") Is Nothing, Nothing, parentFormNode.Attributes("HelpTopicID").Value)
             If helpID Is Nothing Then
                 'not found.
             Else
@@ -841,7 +841,7 @@ SetScroller_Error:
                     Continue For 'not found.
                 End If
 
-                Dim helpID As String = controlNode.Attributes("HelpTopicID").Value
+                Dim helpID As String = If(controlNode.Attributes("HelpTopicID") Is Nothing, Nothing, controlNode.Attributes("HelpTopicID").Value)
                 If helpID Is Nothing Then
                     Continue For 'not found.
                 End If
