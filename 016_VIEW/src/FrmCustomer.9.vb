@@ -23,7 +23,7 @@ Partial Public Class FrmCustomer
                 If xmlNode Is Nothing Then
                     Continue For
                 End If
-                Dim helpTopic As String = xmlNode.Attributes("HelpTopicID").Value
+                Dim helpTopic As String = If(xmlNode.Attributes("HelpTopicID") Is Nothing, Nothing, xmlNode.Attributes("HelpTopicID").Value)
                 If helpTopic Is Nothing Then
                     Continue For
                 End If
@@ -244,6 +244,12 @@ erreur:
         GetPartitionConfig = lValueParent
 
 TryExit:
+        If Not rst Is Nothing Then
+            If rst.State = ADODB.ObjectStateEnum.adStateOpen Then
+                rst.Close()
+            End If
+            rst = Nothing
+        End If
         If Not cls Is Nothing Then
             cls = Nothing
         End If
