@@ -87,7 +87,7 @@ Partial Public Class FrmCustomer
 		Else
 			'Get HelpTopicID 
 			
-			HelpId = rootnode.Attributes("HelpTopicID").Value
+			HelpId = If(rootnode.Attributes("HelpTopicID") Is Nothing, Nothing, rootnode.Attributes("HelpTopicID").Value)
 			
 			' The keyword is set only when the node has a HelpTopicID value.
 			If HelpId Is Nothing Then
