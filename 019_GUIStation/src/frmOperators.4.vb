@@ -758,7 +758,7 @@ ErrHandler:
         If ctrlHelpTopic Is Nothing Then
           Continue For
         End If
-        strHelpTopicID = ctrlHelpTopic.Attributes("HelpTopicID").Value
+        strHelpTopicID = If(ctrlHelpTopic.Attributes("HelpTopicID") Is Nothing, Nothing, ctrlHelpTopic.Attributes("HelpTopicID").Value)
         If strHelpTopicID Is Nothing Then
           Continue For
         End If
