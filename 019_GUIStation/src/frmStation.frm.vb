@@ -50,7 +50,7 @@ Partial Friend Class frmStation
     End If
 
     Dim ParentID As String
-    ParentID = xnodeFormID.Attributes("HelpTopicID").Value
+    ParentID = If(xnodeFormID.Attributes("HelpTopicID") Is Nothing, Nothing, xnodeFormID.Attributes("HelpTopicID").Value)
     If ParentID Is Nothing Then
       Exit Sub
     End If
