@@ -409,7 +409,7 @@ InitLanguageStrings_Error:
         parentFormNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         If parentFormNode Is Nothing Then Exit Sub
         Dim HelpTopic As String
-        HelpTopic = parentFormNode.Attributes("HelpTopicID").Value
+        HelpTopic = If(parentFormNode.Attributes("HelpTopicID") Is Nothing, Nothing, parentFormNode.Attributes("HelpTopicID").Value)
         If Not HelpTopic Is Nothing Then
             Me.HelpProvider1.SetHelpKeyword(Me, HelpTopic)
             Me.HelpProvider1.SetHelpNavigator(Me, HelpNavigator.TopicId)
@@ -431,6 +431,7 @@ InitLanguageStrings_Error:
                 Dim controlNode As Xml.XmlNode
                 controlNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls.Item(s).Name & "']")
                 If controlNode Is Nothing Then Continue For
+                If controlNode.Attributes("HelpTopicID") Is Nothing Then Continue For
                 Dim HelpTopic As String
                 HelpTopic = controlNode.Attributes("HelpTopicID").Value
                 If HelpTopic Is Nothing Then Continue For
