@@ -77,7 +77,7 @@ Public Class AddReceiverGroup
         xmNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         If xmNode Is Nothing Then
         Else
-            strHelpTopicID = xmNode.Attributes("HelpTopicID").Value
+            strHelpTopicID = If(xmNode.Attributes("HelpTopicID") Is Nothing, Nothing, xmNode.Attributes("HelpTopicID").Value)
             If strHelpTopicID IsNot Nothing Then
                 HelpProvider1.SetHelpKeyword(Me, strHelpTopicID)
                 HelpProvider1.SetHelpNavigator(Me, HelpNavigator.TopicId)
@@ -128,7 +128,7 @@ Public Class AddReceiverGroup
                 xmNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls(iLoop).Name & "']")
                 If xmNode Is Nothing Then
                 Else
-                    strHelpTopicID = xmNode.Attributes("HelpTopicID").Value
+                    strHelpTopicID = If(xmNode.Attributes("HelpTopicID") Is Nothing, Nothing, xmNode.Attributes("HelpTopicID").Value)
                     If strHelpTopicID IsNot Nothing Then
                         HelpProvider1.SetHelpKeyword(ctrl.Controls(iLoop), strHelpTopicID)
                         HelpProvider1.SetHelpNavigator(ctrl.Controls(iLoop), HelpNavigator.TopicId)
