@@ -111,7 +111,7 @@ Partial Friend Class frmOperators
         Dim helpNode As XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         If helpNode Is Nothing Then
         Else
-            Dim value As String = helpNode.Attributes.GetNamedItem("HelpTopicID").Value
+            Dim value As String = If(helpNode.Attributes.GetNamedItem("HelpTopicID") Is Nothing, Nothing, helpNode.Attributes.GetNamedItem("HelpTopicID").Value)
             If value Is Nothing Then
             Else
                 HelpProvider1.SetHelpKeyword(Me, value)
