@@ -261,7 +261,7 @@ Partial Friend Class frmCustomerAdd
             Dim pFormSpecificHelpAdd As System.Xml.XmlNode
             pFormSpecificHelpAdd = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" + Me.Name + "']")
             If Not (pFormSpecificHelpAdd Is Nothing) Then
-                Dim formHelpIDAdd As String = pFormSpecificHelpAdd.Attributes.ItemOf("HelpTopicID").Value
+                Dim formHelpIDAdd As String = If(pFormSpecificHelpAdd.Attributes.ItemOf("HelpTopicID") Is Nothing, Nothing, pFormSpecificHelpAdd.Attributes.ItemOf("HelpTopicID").Value)
                 If Not (formHelpIDAdd Is Nothing) Then
                     HelpProvider1.SetHelpKeyword(Me, formHelpIDAdd)
                     HelpProvider1.SetHelpNavigator(Me, HelpNavigator.TopicId)
