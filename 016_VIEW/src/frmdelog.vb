@@ -1056,7 +1056,7 @@ ErrHandler_Renamed:
 
         Else
 
-            helpid = parentFormNode.Attributes.ItemOf("HelpTopicID").Value
+            helpid = If(parentFormNode.Attributes.ItemOf("HelpTopicID") Is Nothing, Nothing, parentFormNode.Attributes.ItemOf("HelpTopicID").Value)
             If helpid Is Nothing Then
 
             Else
@@ -1169,7 +1169,7 @@ ErrLine:
                     Continue For
 
                 End If
-                controlHelpID = controlNode.Attributes.ItemOf("HelpTopicID").Value
+                controlHelpID = If(controlNode.Attributes.ItemOf("HelpTopicID") Is Nothing, Nothing, controlNode.Attributes.ItemOf("HelpTopicID").Value)
 
                 If controlHelpID Is Nothing Then
                     Continue For
