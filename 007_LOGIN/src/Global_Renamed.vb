@@ -191,7 +191,7 @@ Module Global_Renamed
         reg = New SystemUtilityDNET.CRegistry()
         connectionString = reg.GetSqlPath(GetDesktopWindow())
 
-        LogTraceInfo(0, "odbc_Connect", "connect_in = " & connectionString)
+        LogTraceInfo(0, "odbc_Connect", "connect_in = " & FrmPassword.MaskConnectionPassword(connectionString))
 
         ' connect_out keeps the full registry string, not the parsed parts.
         connect_out = connectionString
