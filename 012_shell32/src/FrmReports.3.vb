@@ -334,8 +334,6 @@ Partial Public Class FrmReports
 
             End While
             rdrBRARANIX1.Dispose()
-            cmdBRARANIX1.Dispose()
-            ConBRARANIX1.Close()
         Finally
             cmdBRARANIX1.Dispose()
             ConBRARANIX1.Close()
