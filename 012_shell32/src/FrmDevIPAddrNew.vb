@@ -88,8 +88,7 @@ Public Class FrmDevIPAddrNew
         xmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         If xmlNode Is Nothing Then
         Else
-            Dim parentFormHelpId As String = Nothing
-            If xmlNode.Attributes("HelpTopicID") IsNot Nothing Then parentFormHelpId = xmlNode.Attributes("HelpTopicID").Value
+            Dim parentFormHelpId As String = If(xmlNode.Attributes("HelpTopicID") Is Nothing, Nothing, xmlNode.Attributes("HelpTopicID").Value)
             If parentFormHelpId Is Nothing Then
             Else
                 HelpProvider1.SetHelpKeyword(Me, parentFormHelpId)
@@ -154,8 +153,7 @@ Public Class FrmDevIPAddrNew
                 Dim xmlNode As XmlNode = parentFormNode.SelectSingleNode("Control[@Name='" & ctrl.Controls(i).Name & "']")
                 If xmlNode Is Nothing Then
                 Else
-                    Dim helpId As String = Nothing
-                    If xmlNode.Attributes("HelpTopicID") IsNot Nothing Then helpId = xmlNode.Attributes("HelpTopicID").Value
+                    Dim helpId As String = If(xmlNode.Attributes("HelpTopicID") Is Nothing, Nothing, xmlNode.Attributes("HelpTopicID").Value)
                     If helpId Is Nothing Then
                     Else
                         HelpProvider1.SetHelpKeyword(ctrl.Controls(i), helpId)

@@ -97,8 +97,7 @@ Partial Friend Class frmMDI
 
         If xmlConfigNode Is Nothing Then
         Else
-            availablePanelType = Nothing
-            If Not xmlConfigNode.Attributes.GetNamedItem("HelpTopicID") Is Nothing Then availablePanelType = xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value
+            availablePanelType = If(xmlConfigNode.Attributes.GetNamedItem("HelpTopicID") Is Nothing, Nothing, xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value)
 
             If availablePanelType Is Nothing Then
             Else
@@ -492,8 +491,7 @@ L2:
                 If xmlConfigNode Is Nothing Then
                 Else
 
-                    availablePanelType = Nothing
-                    If Not xmlConfigNode.Attributes.GetNamedItem("HelpTopicID") Is Nothing Then availablePanelType = xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value
+                    availablePanelType = If(xmlConfigNode.Attributes.GetNamedItem("HelpTopicID") Is Nothing, Nothing, xmlConfigNode.Attributes.GetNamedItem("HelpTopicID").Value)
 
                     If availablePanelType Is Nothing Then
                     Else
