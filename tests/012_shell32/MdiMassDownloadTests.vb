@@ -54,9 +54,8 @@ Public Class MdiMassDownloadTests
             Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Unattended_Groups WHERE Unattended_GroupID = 1")))
         Finally
             Sql("DELETE FROM Unattended_Groups WHERE Unattended_GroupID = 1")
-            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")
             Sql("INSERT INTO Unattended_Groups (Unattended_GroupID, Group_ID, state, PC_Initiated, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, User_ID) VALUES (1, 1, 0, 0, NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 1)")
-            Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES (4, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1)")
+            RestoreBatch4()
         End Try
     End Sub
 
@@ -80,8 +79,7 @@ Public Class MdiMassDownloadTests
             Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")))
         Finally
             Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 41")
-            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")
-            Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES (4, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1)")
+            RestoreBatch4()
         End Try
     End Sub
 
@@ -237,6 +235,12 @@ Public Class MdiMassDownloadTests
             Sql("DELETE FROM Groupname WHERE group_id = 33; DELETE FROM subscriber WHERE account_id = 33; DELETE FROM panel WHERE panel_id = 33; DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 33; " &
                 "DELETE FROM Unattended_Batch_Commands WHERE Unattended_Batch_ID = 33")
         End Try
+    End Sub
+
+    ' The seed's pending batch 4 of JOB1 (account 1), put back as it was.
+    Private Shared Sub RestoreBatch4()
+        Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID = 4")
+        Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES (4, 1, 1, 1, 0, '5551234', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1)")
     End Sub
 
     ' Tools > Restore/Purge Mass Download Jobs: the deleted job checked, Purge, OK.
