@@ -175,7 +175,7 @@ Public Class frmRFJamming
                         objBinary = New DECODEUTILLib.E2FileManipulate
                         objDEC = New DECODEUTILLib.Decode
                         'Loop for all the Panel IDs
-
+                        Me.Enabled = False
                         For x = 0 To dsSubscriberList.Tables(0).Rows.Count - 1
                             E2Length = 0
                             PanelNameId = 0
@@ -245,8 +245,8 @@ Public Class frmRFJamming
                                             End If
                                         Next
                                     End If
-                                    ' DoEvents lets pending UI events run between panels. Handlers
-                                    ' can fire while this loop is still in progress.
+                                    ' DoEvents lets pending UI events run between panels; the form is
+                                    ' disabled meanwhile, so no click starts a search or configure.
                                     System.Windows.Forms.Application.DoEvents()
                                     objPanelType = New FIXEDDBCACHELib.PanelTypeRevData
                                     objPanelType.GetPanelInfoRecord(PanelTypeRevID, rs_Rev)
@@ -348,39 +348,37 @@ Public Class frmRFJamming
 
                                                 Select Case PanelNameId
                                                     Case 158, 189, 552, 413, 289, 409, 410, 86, 259, 188, 107
-                                                        ' Example: a 40-byte array gives (40 - 18) / 2 = 11.
-                                                        ' CInt rounds a .5 result to the nearest even
-                                                        ' number, so a 41-byte array gives 12.
-                                                        DataStartIndex = CInt((varByteArray.Length - 18) / 2)
+                                                        ' Example: a 40-byte array gives index 22.
+                                                        DataStartIndex = varByteArray.Length - 18
                                                         DataPanel = 5
-                                                        AcctNoStartIndex = CInt((varByteArray.Length - 14) / 2)
+                                                        AcctNoStartIndex = varByteArray.Length - 14
                                                     Case 13, 9
                                                         DataPanel = 5
-                                                        DataStartIndex = CInt((varByteArray.Length - 20) / 2)
-                                                        AcctNoStartIndex = CInt((varByteArray.Length - 16) / 2)
+                                                        DataStartIndex = varByteArray.Length - 20
+                                                        AcctNoStartIndex = varByteArray.Length - 16
                                                     Case 11
                                                         DataPanel = 5
-                                                        DataStartIndex = CInt((varByteArray.Length - 20) / 2)
-                                                        AcctNoStartIndex = CInt((varByteArray.Length - 16) / 2)
+                                                        DataStartIndex = varByteArray.Length - 20
+                                                        AcctNoStartIndex = varByteArray.Length - 16
                                                     Case 553, 545, 235, 408, 540, 237, 428, 121, 435, 79, 267
 
                                                         DataPanel = 19
-                                                        DataStartIndex = CInt((varByteArray.Length - 18) / 2)
-                                                        AcctNoStartIndex = CInt((varByteArray.Length - 14) / 2)
+                                                        DataStartIndex = varByteArray.Length - 18
+                                                        AcctNoStartIndex = varByteArray.Length - 14
                                                     Case 77, 190
                                                         DataPanel = 5
-                                                        DataStartIndex = CInt((varByteArray.Length - 20) / 2)
-                                                        AcctNoStartIndex = CInt((varByteArray.Length - 16) / 2)
+                                                        DataStartIndex = varByteArray.Length - 20
+                                                        AcctNoStartIndex = varByteArray.Length - 16
                                                 End Select
                                                 'Remove the rf jamming settings
                                                 Dim strstart As String = Trim(BitConverter.ToString(varByteArray, DataStartIndex, 1))
-                                                Dim strAcctNo As String = Trim(BitConverter.ToString(varByteArray, DataStartIndex, 1))
+                                                Dim strAcctNo As String = Trim(BitConverter.ToString(varByteArray, AcctNoStartIndex, 1))
                                                 'enabling the RF jamming
-                                                If (CInt(strstart) = 0) Or (CInt(strAcctNo) = 0) Then
-                                                    If (CInt(strstart) = 0) Then
+                                                If (Convert.ToInt32(strstart, 16) = 0) Or (Convert.ToInt32(strAcctNo, 16) = 0) Then
+                                                    If (Convert.ToInt32(strstart, 16) = 0) Then
                                                         Call objMigrateData.UpdateSavedAccNum(PanelId, PanelTypeRevID, 131, DataStartIndex, DataPanel)
                                                     End If
-                                                    If (CInt(strAcctNo) = 0) Then
+                                                    If (Convert.ToInt32(strAcctNo, 16) = 0) Then
                                                         Call objMigrateData.UpdateSavedAccNum(PanelId, PanelTypeRevID, 131, AcctNoStartIndex, DataPanel)
                                                     End If
                                                 End If
@@ -410,6 +408,7 @@ Public Class frmRFJamming
                             objBinary = Nothing
                         End If
 
+                        Me.Enabled = True
                         btnConfigure.Enabled = True
                         MsgBox("RF Jamming Configuration has been updated successfully on the database. Download operation should be initiated to have the changes reflected on the panel", MsgBoxStyle.Information, "Compass 2.0 Windows Downloader")
                     Else
@@ -437,6 +436,7 @@ Public Class frmRFJamming
             End If
 
         Finally
+            Me.Enabled = True
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -658,14 +658,17 @@ errorCatch:
             "panel_e2.e2_new_longbinary FROM CompiranhaView INNER JOIN " & _
             " panel_e2 ON CompiranhaView.panel_ID=panel_e2.panel_ID WHERE (panel_type_rev_id  in (" & strPanelList & ") and subscriber_status = 1) and (panel_e2.e2_new IS NOT NULL OR panel_e2.e2_new_longbinary IS NOT NULL) ORDER BY receiver_group,account_number"
             command.Connection = conn
-            conn.Open()
-            da = New Data.Odbc.OdbcDataAdapter
-            da.SelectCommand = command
+            Try
+                conn.Open()
+                da = New Data.Odbc.OdbcDataAdapter
+                da.SelectCommand = command
 
-            da.Fill(ds)
-            da.Dispose()
-            command.Dispose()
-            conn.Close()
+                da.Fill(ds)
+            Finally
+                If da IsNot Nothing Then da.Dispose()
+                command.Dispose()
+                conn.Close()
+            End Try
         End If
         ' The list is cleared for the same reason as in Button1_Click: it is built with "+".
         strPanelList = ""
@@ -902,7 +905,7 @@ errorCatch:
             objDE = New DECODEUTILLib.Decode
             'get the global feature id value and data from the decode utility
             Select Case PanelNameId
-                Case 3, 17, 76, 103, 104, 120, 149, 151, 154, 168, 170, 176, 177, 178, 184, 185, 186, 187, 196, 218, 220, 223, 224, 225, 226, 238, 240, 241, 242, 249, 252, 263, 264, 265, 270, 278, 279, 280, 286, 287, 297, 299, 300, 301, 307, 309, 317, 318, 319, 320, 325, 326, 327, 328, 338, 340, 343, 346, 347, 351, 352, 387, 389, 390, 391, 392, 395, 396, 397, 398, 399, 401, 402, 403, 406, 414, 415, 416, 419, 422, 423, 424, 425, 427, 436, 437, 438, 539, 543, 544, 546, 551, 555, 556, 557, 558, 559, 560, 561, 562, 563, 564
+                Case 3, 17, 76, 103, 104, 120, 149, 151, 154, 168, 170, 173, 176, 177, 178, 184, 185, 186, 187, 196, 218, 220, 223, 224, 225, 226, 238, 240, 241, 242, 249, 252, 263, 264, 265, 270, 278, 279, 280, 286, 287, 297, 299, 300, 301, 307, 309, 317, 318, 319, 320, 325, 326, 327, 328, 338, 340, 343, 346, 347, 351, 352, 387, 389, 390, 391, 392, 395, 396, 397, 398, 399, 401, 402, 403, 406, 414, 415, 416, 419, 422, 423, 424, 425, 427, 436, 437, 438, 539, 543, 544, 546, 551, 555, 556, 557, 558, 559, 560, 561, 562, 563, 564, 565, 566, 567, 568, 569
                     'vista and lynx type panels
 
                     varByteArray = objDE.GetGlobalFtrWithRepeatCount(ptrid, RFJammingGFID, uncompressedE2, 1)
@@ -942,10 +945,10 @@ errorCatch:
                             AcctNoIndex = varByteArray.Length - 16
                     End Select
                     low_nibble1 = Trim(BitConverter.ToString(varByteArray, DataStartIndex, 1))
-                    low_nibble2 = Trim(BitConverter.ToString(varByteArray, DataStartIndex, 1))
-                    ' nRFJamValue becomes 0 when the byte at DataStartIndex is zero and 1
-                    ' otherwise, so GetRFState sees off or on.
-                    If (CInt(low_nibble1) = 0) Or (CInt(low_nibble2) = 0) Then
+                    low_nibble2 = Trim(BitConverter.ToString(varByteArray, AcctNoIndex, 1))
+                    ' nRFJamValue becomes 0 when the byte at DataStartIndex or AcctNoIndex is zero
+                    ' and 1 otherwise, so GetRFState sees off or on.
+                    If (Convert.ToInt32(low_nibble1, 16) = 0) Or (Convert.ToInt32(low_nibble2, 16) = 0) Then
                         nRFJamValue = 0
                     Else
                         nRFJamValue = 1
@@ -1076,7 +1079,7 @@ errorCatch:
             LblTotRecords.Text = dt_RFJamming.Rows.Count & " Records"
             Dim ffilter As DataView
 
-            ffilter = New DataView(dt_RFJamming)
+            ffilter = New DataView(PageRows(dt_RFJamming, Math.Max(LowerBoundary, 1), UpperBoundary))
 
             DgRFJamming.Rows.Clear()
             DgRFJamming.DataSource = ffilter
@@ -1340,11 +1343,11 @@ errHandle:
 
         NavClicked = FrmRFJamming.NavButton.Go.ToString()
         If IsNumeric(txtPageNumber.Text) Then
-            Me.nPageNo = CInt(txtPageNumber.Text)
+            Me.nPageNo = CInt(Math.Min(CDbl(txtPageNumber.Text), 32768))
 
             'Check to see that Page Number string, if converted to a Long data type, would not cause an overflow.
             'MAX/Integer data type when converted to a Long will not overflow.
-            If CInt(txtPageNumber.Text) >= 32768 Then
+            If CDbl(txtPageNumber.Text) >= 32768 Then
                 MsgBox("Invalid Page Number Specified. Displaying the First Page...", 64, DOWNLOAD_CAPTION)
                 txtPageNumber.Focus()
                 Me.nPageNo = 1 'Reset to first page.
