@@ -73,7 +73,7 @@ ErrorHandler:
         ' Read in Load, so both properties must be set before the form is shown. Walking the list
         ' leaves the caller's recordset at EOF.
         If Not mRecUnattendedServers Is Nothing Then
-            mRecUnattendedServers.MoveFirst()
+            If Not (mRecUnattendedServers.BOF AndAlso mRecUnattendedServers.EOF) Then mRecUnattendedServers.MoveFirst()
             While Not mRecUnattendedServers.EOF
                 nIndex = mRecUnattendedServers.Fields("unattendedServerid").Value
                 strDesc = mRecUnattendedServers.Fields("description").Value
