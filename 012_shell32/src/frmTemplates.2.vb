@@ -136,9 +136,10 @@ ErrorHandler:
 
         Return (True)
 
-' Any error jumps here and returns False, so callers see failure rather than an error.
+' Any error jumps here, is reported, and returns False rather than raising to the caller.
 ' RefreshTemplates binds the grid either way.
 ErrorHandler:
+        DisplayErrorMsg(Err.Number, Err.Description, "SortTemplates")
 
     End Function
 
@@ -182,8 +183,9 @@ ErrorHandler:
 
         Return (True)
 
-' Errors return False, the same as the ADO version.
+' Errors are reported and return False, the same as the ADO version.
 ErrorHandler:
+        DisplayErrorMsg(Err.Number, Err.Description, "SortTemplates_pri")
 
     End Function
     Private Sub new_truegrid_setup_columns()
@@ -318,6 +320,7 @@ ErrorHandler:
         Me.Cursor = Cursors.Default
 
 ExitHandler:
+        Me.Cursor = Cursors.Default
         If Not objSubscriberTools Is Nothing Then objSubscriberTools = Nothing
         Exit Sub
 
