@@ -69,6 +69,7 @@ Partial Friend Class frmTemplates
 ' Any error lands here and the function returns 0, which the callers treat as failure and end the
 ' refresh.
 LoadCurrentPageError: 'the alternative if a crash isn't desired
+        DisplayErrorMsg(Err.Number, Err.Description, "LoadCurrentPage")
 
     End Function
 
@@ -153,7 +154,7 @@ LoadCurrentPageError: 'the alternative if a crash isn't desired
                 ReDim list_id(intCount)
                 For i_32 = 0 To intCount - 1
                     'UPGRADE_WARNING: Couldn't resolve default property of object rs_panels.Fields. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    list_id(i_32) = rs_panels.Fields("panel_type_rev_id").Value
+                    list_id(i_32 + 1) = rs_panels.Fields("panel_type_rev_id").Value
                     rs_panels.MoveNext()
                 Next i_32
             End If
@@ -223,7 +224,7 @@ LoadCurrentPageError: 'the alternative if a crash isn't desired
                 templateMaxPageNo = 1
                 templatePageNo = 1
 
-                If mrecTemplateSubscribers.PageCount > 1 Then
+                If Not mrecTemplateSubscribers Is Nothing AndAlso mrecTemplateSubscribers.PageCount > 1 Then
                     If LoadCurrentPage(mrecTemplateSubscribersCurrent, templatePageNo) = False Then Exit Sub
                 Else
                     templatePageNo = 1
@@ -541,9 +542,9 @@ UserErrHandler:
                 ' Pasted text does not raise KeyPress, so the box can still hold non-digits and is
                 ' checked again here.
                 If IsNumeric(txtPageNumber.Text) Then
-                    CurrentPage = CInt(txtPageNumber.Text)
+                    If CDbl(txtPageNumber.Text) < 32768 Then CurrentPage = CInt(txtPageNumber.Text)
                     ' Numbers from 32768 up are beyond a Short and fall back to page 1.
-                    If CInt(txtPageNumber.Text) >= 32768 Then
+                    If CDbl(txtPageNumber.Text) >= 32768 Then
                         MsgBox(I18N(206, INVALID_PAGE_DISPLAY_FIRST), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                         txtPageNumber.Text = ""
                         txtPageNumber.Focus()
