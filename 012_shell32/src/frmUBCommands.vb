@@ -26,6 +26,7 @@ Partial Friend Class frmUBCommands
 	Dim tabs() As Single
 	Private numLstResultsCount As Integer = 0
 	Private numPageNumber As Integer = 0
+	Private mLogPrinter As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
 	Private IsInitializing As Boolean = True
 	
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
@@ -43,7 +44,7 @@ Partial Friend Class frmUBCommands
 	
 	Private Sub print_result_log_1(ByRef temps() As String)
 		Dim p_abort As Short
-		Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+		Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mLogPrinter
 		Dim p_scale_top As Single
 		
 		On Error GoTo L1
@@ -97,6 +98,7 @@ L1:
 		Dim p_return_code_orientation As Short
 		
 		Dim Printer As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+		mLogPrinter = Printer
 		On Error GoTo L2
 		Dim temps(9) As String
 		
@@ -114,8 +116,8 @@ L1:
 		
 		Printer.DrawWidth = 6
 		
-		p_return_code_default_printer = SetDefaultPrinterOrientation(Me.Handle.ToInt32, 4) 'set the paper source to Auto Select (step 1)
-		If p_return_code_default_printer <> 0 Then 'it worked
+		p_return_code_orientation = SetDefaultPrinterOrientation(Me.Handle.ToInt32, 4) 'set the paper source to Auto Select (step 1)
+		If p_return_code_orientation <> 0 Then 'it worked
 			
 		Else 'error - default printer does not exist
 			MsgBox(I18N(103, "Default Printer does not exist."), MsgBoxStyle.Information, I18N(104, "print_result_log"))
@@ -800,6 +802,11 @@ L5:
 
 		Catch ex As Exception
 
+		Finally
+			FontHeading.Dispose()
+			FontInformation.Dispose()
+			FontRow.Dispose()
+			format.Dispose()
 		End Try
 	End Sub
 End Class
