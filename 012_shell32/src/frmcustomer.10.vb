@@ -49,9 +49,11 @@ Partial Friend Class Frmcustomer
         If rs.State = ADODB.ObjectStateEnum.adStateOpen Then
             rs.Close() 'close it if it already exists
         End If
-        For Each fld In m_rsAllGroup.Fields
-            rs.Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
-        Next fld
+        If rs.Fields.Count = 0 Then
+            For Each fld In m_rsAllGroup.Fields
+                rs.Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
+            Next fld
+        End If
 
         rs.Open()
 
@@ -109,10 +111,12 @@ LoadCurrPageError:
 			rs.Close() 'close it if it already exists
 		End If
 		' The output is a disconnected recordset built from the source's field definitions. It is
-		' closed first so the fields can be appended again.
-		For Each fld In m_rsAllSubscribers.Fields
-			rs.Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
-		Next fld
+		' closed first; the fields, which a close keeps, are appended on the first load only.
+		If rs.Fields.Count = 0 Then
+			For Each fld In m_rsAllSubscribers.Fields
+				rs.Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
+			Next fld
+		End If
 
 		rs.Open()
 
@@ -377,10 +381,10 @@ TB:
     End Function
     Private Function GetExeOptions(ByRef lPanelTypeRevID As Integer) As String
         On Error Resume Next
-        ' The search is for the ID followed by "#" in the option list. The leading space lets the
-        ' result be appended straight to a command line. When nothing matches, the function
-        ' returns Nothing.
-        If InStr(GLOBAL_Renamed.m_strAppendE2fileOption, lPanelTypeRevID & "#") > 0 Then
+        ' The search is for the whole ID between "#" marks in the option list ("A#B#"). The leading
+        ' space lets the result be appended straight to a command line. When nothing matches, the
+        ' function returns Nothing.
+        If InStr("#" & GLOBAL_Renamed.m_strAppendE2fileOption, "#" & lPanelTypeRevID & "#") > 0 Then
             GetExeOptions = " e2file"
         End If
     End Function

@@ -418,3 +418,30 @@ Public Class CustomerExportReplaceTests
         Assert.InRange(New IO.FileInfo(file).Length, 1L, 999999L)
     End Sub
 End Class
+
+' Customers > Modify on a customer form of its own process.
+Public Class CustomerModifyTests
+    ' A 32-bit panel (revision 20) while the e2file option lists revision 120 only: its panel program gets no e2file.
+    <Fact> Public Sub Modify_GivesNoE2fileToARevisionTheListDoesNotHold()
+        Dim id = ShellFormsTests.NewAccount("A00015", 1)
+        Sql("UPDATE panel SET panel_type_rev_id = 20 WHERE panel_id = (SELECT panel_id FROM subscriber WHERE account_id = " & id & ")")
+        Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
+        Dim before = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                Dim c = ShellFormsTests.SelectCustomer(m, id)
+                                MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True).GetField("m_strAppendE2fileOption").SetValue(Nothing, "120#")
+                                MdiTests.Click(c, "cmdPanelModify")
+                                Dim t = Now.AddSeconds(20)
+                                While Now < t AndAlso Not (IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).Length > before)
+                                    Application.DoEvents()
+                                End While
+                            End Sub)
+            Dim line = IO.File.ReadAllText(log).Substring(before)
+            Assert.Contains("PanelEeEditor.exe" & vbTab & id & ";", line)
+            Assert.DoesNotContain("e2file", line)
+        Finally
+            Sql("DELETE FROM subscriber WHERE account_id = " & id)
+        End Try
+    End Sub
+End Class
