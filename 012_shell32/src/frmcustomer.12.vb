@@ -26,6 +26,7 @@ Partial Friend Class Frmcustomer
         Dim lTempVseCompanyID As Integer
         Dim lTempVseParentPanelTypeRevID As Integer
         Dim lVseParentPanelTypeRevID As Integer
+        Dim sTempPanelTypeName As String = ""
 
         Dim vOldFilter As Object
         Dim lAccessLog As Short
@@ -53,6 +54,7 @@ Partial Friend Class Frmcustomer
             lTempVseCompanyID = Products.grecAllProducts("panel_name_id").Value
             lTempVseRevID = Products.grecAllProducts("company_id").Value
             lVseParentPanelTypeRevID = Products.grecAllProducts("parent_panel_type_rev_id").Value
+            If lTempVseCompanyID = MODULE_CONSTANTS.NorvibexCompanyConstants.ADS_MACRO_INTRUDER Then sTempPanelTypeName = Products.grecAllProducts("panel_type_name").Value
         End If
         Products.grecAllProducts.Filter = vOldFilter
 
@@ -75,7 +77,7 @@ Partial Friend Class Frmcustomer
                 Case MODULE_CONSTANTS.NorvibexCompanyConstants.ADS_MACRO_INTRUDER
                     ' This passes at revision 499 or above, or when the panel type name contains
                     ' "XprCR". InStr returns 0 when the text is absent.
-                    If ((lTempVseRevID >= 499) Or (InStr(Products.grecAllProducts("panel_type_name").Value, "XprCR") > 0)) Then
+                    If ((lTempVseRevID >= 499) Or (InStr(sTempPanelTypeName, "XprCR") > 0)) Then
                         cmdMigrate.Enabled = bAllowAccess
                         frmMDI.mnuMigrateAccount.Enabled = bAllowAccess
                     End If
