@@ -268,7 +268,7 @@ ErrHandler:
             Case 2
                 intGoNextLastGp = 3
                 ' A page number above PageCount falls back to page 1.
-                If Val(txtPageNumberMDll.Text) <= m_rsAllGroup.PageCount Then
+                If Val(txtPageNumberMDll.Text) >= 1 And Val(txtPageNumberMDll.Text) <= m_rsAllGroup.PageCount Then
                     g_nPGrpPageNo = CShort(Val(txtPageNumberMDll.Text))
                 Else
                     g_nPGrpPageNo = 1
@@ -326,7 +326,7 @@ ErrHandler:
             End If
         End If
 		
-        If mtGroup_Count < 0 Then
+        If mtGroup_Count <= 0 Then
             MsgBox(I18N(205, "There are no Mass Download Jobs. Add Mass Download Jobs and then proceed. "), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub
@@ -511,7 +511,7 @@ ErrHandler:
 		Select Case nCommand
 			
 			Case 1
-				If g_nPageNo > 0 Then
+				If g_nPageNo > 1 Then
 					g_nPageNo = g_nPageNo - 1
 				End If
 				
