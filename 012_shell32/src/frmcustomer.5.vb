@@ -201,6 +201,7 @@ Err_cmddefault_Click:
         txtPageNumber.Text = ""
         vsePageno.Text = ""
         CurrentPage = 1
+        g_nPageNo = 1
 
         If blnCheckButtonClicked = True Then
             bNotSearch = True
