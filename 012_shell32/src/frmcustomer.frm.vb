@@ -43,7 +43,7 @@ Partial Friend Class Frmcustomer
 
         Call LogTraceInfo(0, "Download32.exe -> frmcustomer.frm-> cmdPanelModify_click", "Function ENTRY")
 
-        If blnHeader Then Exit Sub
+        If blnHeader Then GoTo Done
         exe_file_str = ""
         clsIniFile = New SystemUtilityDNET.clsIniFile
         blnUseExisting = False
@@ -437,8 +437,7 @@ Partial Friend Class Frmcustomer
             mOpenSite = New PanelServer.clsSiteDetails
 
             ' The site path reads the account ID again from the current grid row and
-            ' overwrites mSelectedAccountId. Zero or negative exits with the button still
-            ' disabled.
+            ' overwrites mSelectedAccountId. Zero or negative goes straight to Done.
             mSelectedAccountId = tg_customer.Rows(tg_customer.CurrentRow.Index).Cells("Account_id").Value
             AccountNumber = mSelectedAccountId
             Call LogTraceInfo(0, "Download32.exe ->frmcustomer->cmdPanelModify_click", "Account_ID = " & AccountNumber)
@@ -447,7 +446,7 @@ Partial Friend Class Frmcustomer
                 mOpenSite.Load(gobjSession, AccountNumber, "", "")
             Else
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-                Exit Sub
+                GoTo Done
             End If
 
             Dim rs3 As ADODB.Recordset
@@ -553,6 +552,8 @@ Partial Friend Class Frmcustomer
                     ' The operator name is shown trimmed and upper-cased in the warning.
                     rs3 = mOpenSite.CurrentUseage()
                     WhoIsUsing = CStr(rs3.Fields("operator_name").Value)
+                    If rs3.State = ADODB.ObjectStateEnum.adStateOpen Then rs3.Close()
+                    rs3 = Nothing
                     strResInfo = mobjCompassErrRes.Description(730)
                     DialogAnswer = MsgBox(AcctInfo & vbCr & Trim(UCase(WhoIsUsing)) & vbCr & strResInfo, MsgBoxStyle.OkCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, NETWORK_WARNING)
                     If DialogAnswer = 2 Then 'user hit No
@@ -723,6 +724,12 @@ Done:
                 rs1.Close()
             End If
             rs1 = Nothing
+        End If
+        If rs Is Nothing = False Then
+            If rs.State = ADODB.ObjectStateEnum.adStateOpen Then
+                rs.Close()
+            End If
+            rs = Nothing
         End If
         If clsIniFile Is Nothing = False Then
             clsIniFile = Nothing
