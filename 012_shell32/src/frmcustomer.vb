@@ -15,6 +15,8 @@ Imports DownloadNG.Model
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
 		MyBase.New()
 		Me.SuspendLayout()
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
 		cmdrefresh(0) = cmdrefresh_0
 		cmdrefresh(1) = cmdrefresh_1
 		_CSDate_0 = CSDate_0
@@ -27,8 +29,6 @@ Imports DownloadNG.Model
 		cmdPrevPage(2) = cmdPrevPage_2
 		cmdPrevPage(3) = cmdPrevPage_3
 		cmdPrevPage(4) = cmdPrevPage_4
-		'This call is required by the Windows Form Designer.
-		InitializeComponent()
 		Me.ResumeLayout()
 		' The form opens as a child of the main window (frmMDI's default instance, already shown).
 		' When the flag is set, no MDI parent is assigned here.
