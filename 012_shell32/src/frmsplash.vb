@@ -90,6 +90,10 @@ L1:
     Private Sub frmsplash_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         If gFormSplashLoaded = 2 Then gFormSplashLoaded = 0
         gFormSplashLoaded = 0
+        If Picture1.Image IsNot Nothing Then
+            Picture1.Image.Dispose()
+            Picture1.Image = Nothing
+        End If
         Me.Dispose()
     End Sub
 
