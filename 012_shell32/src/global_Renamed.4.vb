@@ -652,7 +652,7 @@ Get_Security_AccessErr:
                 rs.MoveFirst()
                 nCount = 0
                 Do While Not rs.EOF
-                    If Not IsDBNull(rs.Fields("Feature_Value").Value.ToString) Then
+                    If Not IsDBNull(rs.Fields("Feature_Value").Value) Then
                         ' Slots are filled in row order, which is Feature_ID order 1,2,3,4,5,7,8,9.
                         ' Slots past the last row stay Nothing.
                         strFeature_value(nCount) = rs.Fields("Feature_Value").Value.ToString
