@@ -130,7 +130,7 @@ ErrHandler:
 
             i = 1
             'split the message into lines of at most 80 characters, breaking at a space where possible
-            Do While i < Len(msg)
+            Do While i <= Len(msg)
                 text = Mid(msg, i, 80)
                 If i + 80 > Len(msg) Then
                     len_err = Len(msg)
@@ -161,7 +161,7 @@ ErrHandler:
 
                 i = i + len_err
                 gErrLogArrayIndex = gErrLogArrayIndex + 1
-                If gErrLogArrayIndex < 500 Then ReDim Preserve gErrLogArray(gErrLogArrayIndex)
+                If gErrLogArrayIndex < 500 AndAlso gErrLogArrayIndex > UBound(gErrLogArray) Then ReDim Preserve gErrLogArray(gErrLogArrayIndex)
                 ' The buffer keeps at most 500 entries. After index 499, writing starts again at 0
                 ' and overwrites the oldest lines.
                 If gErrLogArrayIndex >= 499 Then gErrLogArrayIndex = 0 'Reset error array index
@@ -404,6 +404,7 @@ ErrHandler:
         End Select
 
         pseudoMsgBox(Err.Number & Chr(13) & ErrorToString(), MsgBoxStyle.Information, "get_active_companies", UE_RETRY)
+        get_active_companies = ""
     End Function
 
     Function vbFileExists(ByVal pathfilename As String) As Short
@@ -455,6 +456,8 @@ ErrHandler:
 
                     pseudoMsgBox("Another user may have deleted account [" & RTrim(gReceiver_group) & "-" & RTrim(gAccount_Number) & "]", MsgBoxStyle.Information, "PRINT_CUSTOMER_HEADING", UE_RETRY)
                     ' A deleted account skips the heading.
+                    mDownloadRecords.Close()
+                    mDownloadRecords = Nothing
                     GoTo error_note
                 End If
                 mDownloadRecords.MoveFirst()
@@ -517,6 +520,8 @@ ErrHandler:
                         Exit Do
                     Loop
                 End If
+                mDownloadRecords.Close()
+                mDownloadRecords = Nothing
             End If
         End If
 ByPass:
