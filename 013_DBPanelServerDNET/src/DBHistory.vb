@@ -6,7 +6,7 @@ Imports System.Runtime.InteropServices
 Public Class DBHistory
     Private glHistoryID As Integer
 
-    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Long) As Long
+    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer) As Integer
 
     Public Function make_history_recordset() As Recordset
         On Error GoTo Bye
@@ -99,7 +99,7 @@ GetConnection:
 
         bHistoryRecordAffected = False
 
-        Do While iChange_Header_Id < iMax_Change_Header_Id
+        Do While iChange_Header_Id <= iMax_Change_Header_Id
             'Construct the select & delete statements
             sqlString = " WHERE panel_changes_header.change_header_id BETWEEN" & " " & iChange_Header_Id & " AND " & iChange_Header_Id + 99
             sqlString = sqlString & sqlDateString
@@ -209,7 +209,11 @@ err_PurgeAllAccountHistory:
             Case Else
                 iErrorCode = 709
                 Err.Number = iErrorCode
-                Err.Raise(Err.Number, Err.Source, Err.Description)
+                Dim sErrSource As String = Err.Source
+                Dim sErrDescription As String = Err.Description
+                If Not rsHistoryCache Is Nothing AndAlso rsHistoryCache.State = ObjectStateEnum.adStateOpen Then rsHistoryCache.Close()
+                If Not ocDB Is Nothing AndAlso ocDB.State = ObjectStateEnum.adStateOpen Then ocDB.Close()
+                Err.Raise(iErrorCode, sErrSource, sErrDescription)
                 Resume exit_PurgeHistoryRecord
         End Select
         Resume
@@ -310,7 +314,10 @@ err_PurgeAccountHistory:
             Case Else
                 iErrorCode = 709
                 Err.Number = iErrorCode
-                Err.Raise(Err.Number, Err.Source, Err.Description)
+                Dim sErrSource As String = Err.Source
+                Dim sErrDescription As String = Err.Description
+                If Not ocDB Is Nothing AndAlso ocDB.State = ObjectStateEnum.adStateOpen Then ocDB.Close()
+                Err.Raise(iErrorCode, sErrSource, sErrDescription)
                 Resume exit_PurgeHistoryRecord
         End Select
         Resume
@@ -346,8 +353,8 @@ err_PurgeAccountHistory:
                 sqlString = sqlString & " FROM Panel_changes_header INNER JOIN Panel_changes_detail "
                 sqlString = sqlString & "ON panel_changes_header.Change_Header_Id = panel_changes_detail.change_header_id"
                 sqlString = sqlString & " WHERE ((Panel_changes_header.Panel_ID = " & panel_id & ")"
-                sqlString = sqlString & " AND (Panel_changes_header.Date BETWEEN #" & Replace(VB6.Format(date_from, date_format), ".", "/") & Replace(VB6.Format(date_from, " hh:nn:ss"), ".", ":") & "#"
-                sqlString = sqlString & " And #" & Replace(VB6.Format(date_to, date_format), ".", "/") & Replace(VB6.Format(date_to, " hh:nn:ss"), ".", ":") & "#) "
+                sqlString = sqlString & " AND (Panel_changes_header.Date BETWEEN #" & Replace(VB6.Format(date_from, "mm\/dd\/yyyy"), ".", "/") & Replace(VB6.Format(date_from, " hh:nn:ss"), ".", ":") & "#"
+                sqlString = sqlString & " And #" & Replace(VB6.Format(date_to, "mm\/dd\/yyyy"), ".", "/") & Replace(VB6.Format(date_to, " hh:nn:ss"), ".", ":") & "#) "
                 sqlString = sqlString & ")"
                 sqlString = sqlString & " ORDER BY Panel_Changes_header.Date DESC, Panel_Changes_detail.feature_Index"
             End If
@@ -444,7 +451,11 @@ err_PurgeAccountHistory:
         'Save header record
         On Error GoTo err_SaveRec
 
-        sqlString = String.Format("INSERT INTO panel_changes_header ([panel_id], [user_Id], [date_time]) VALUES ('{0}','{1}',{2});", CStr(panel_id), CStr(OperatorId), sqlCurDate)
+        If gODBC Then
+            sqlString = String.Format("INSERT INTO panel_changes_header ([panel_id], [user_Id], [date_time]) VALUES ('{0}','{1}',{2});", CStr(panel_id), CStr(OperatorId), sqlCurDate)
+        Else
+            sqlString = String.Format("INSERT INTO panel_changes_header ([panel_id], [user_Id], [date]) VALUES ('{0}','{1}',{2});", CStr(panel_id), CStr(OperatorId), "#" & VB6.Format(System.DateTime.UtcNow, "mm\/dd\/yyyy hh\:nn\:ss") & "#")
+        End If
 
         ocDB.Execute(sqlString, , CInt(CommandTypeEnum.adCmdText + ExecuteOptionEnum.adExecuteNoRecords)) '129
         sqlString = "SELECT @@Identity"
@@ -495,11 +506,16 @@ exit_SaveRec:
 
 
 err_SaveRec:
+        Dim lErrNumber As Integer = Err.Number
+        Dim sErrSource As String = Err.Source
+        Dim sErrDescription As String = Err.Description
         If Not ocRS Is Nothing Then
+            If ocRS.State = ObjectStateEnum.adStateOpen Then ocRS.Close()
             ocRS = Nothing
         End If
         SaveRec = 719
-        Err.Raise(Err.Number, Err.Source, Err.Description)
+        If ocDB.State = ObjectStateEnum.adStateOpen Then ocDB.Close()
+        Err.Raise(lErrNumber, sErrSource, sErrDescription)
         Resume exit_SaveRec
 
 err_SaveRecover:
@@ -577,6 +593,8 @@ Err_CreateDateString:
         ocDB.Execute(sql, iCode, CInt(CommandTypeEnum.adCmdText + ExecuteOptionEnum.adExecuteNoRecords)) '129
 
         GeneralExecuteQry = iCode
+        ocDB.Close()
+        ocDB = Nothing
 
         Exit Function
 
@@ -590,8 +608,9 @@ err_GeneralExecuteQry:
         Dim lResult As Long
         Dim sFormat As String
 
-        sFormat = "mmm/dd/yyyy"
+        sFormat = New String(Chr(0), 256)
         lResult = GetProfileString("Intl", "sShortDate", "", sFormat, 256)
+        If lResult > 0 Then sFormat = Left(sFormat, CInt(lResult))
 
         If lResult <= 0 Then
             sFormat = "mmm/dd/yyyy"

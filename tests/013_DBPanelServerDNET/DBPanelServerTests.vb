@@ -65,6 +65,14 @@ Public Class DBPanelServerTests
         subscriber.PanelData(1) = rs
     End Sub
 
+    ' Purging all accounts' history older than a date, when the newest header's id is a multiple of 100.
+    <Fact> Public Sub PurgeAllAccountHistory_PurgesTheNewestHeader()
+        Dim id As Integer = (CInt(Sql("SELECT COALESCE(MAX(change_header_id), 0) FROM panel_changes_header")) \ 100 + 1) * 100
+        Sql("INSERT INTO panel_changes_header (change_header_id, panel_id, user_id, date_time) VALUES (" & id & ", 1, 1, '2001-01-01')")
+        Call New DBPanelServerDNET.DBHistory().PurgeAllAccountHistory(New Date(2002, 1, 1).ToOADate())
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel_changes_header WHERE change_header_id = " & id)))
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
