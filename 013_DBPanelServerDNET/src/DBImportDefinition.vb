@@ -155,7 +155,11 @@ PROC_ERR:
                 Resume Next
 
             Case Else
-                Err.Raise(Err.Number, Err.Source, Err.Description)
+                Dim lErrNum As Integer = Err.Number
+                Dim sErrSource As String = Err.Source
+                Dim sErrDesc As String = Err.Description
+                If Not dbconn Is Nothing AndAlso dbconn.State = 1 Then dbconn.Close()
+                Err.Raise(lErrNum, sErrSource, sErrDesc)
                 Resume PROC_EXIT
 
         End Select
@@ -413,7 +417,12 @@ PROC_ERR:
         Select Case Err.Number
 
             Case Else
-                Err.Raise(Err.Number, Err.Source, Err.Description)
+                Dim lErrNum As Integer = Err.Number
+                Dim sErrSource As String = Err.Source
+                Dim sErrDesc As String = Err.Description
+                If Not dbconn Is Nothing AndAlso dbconn.State = 1 Then dbconn.Close()
+                If Not recInsert Is Nothing AndAlso recInsert.State = 1 Then recInsert.Close()
+                Err.Raise(lErrNum, sErrSource, sErrDesc)
                 Resume PROC_EXIT
 
         End Select
@@ -488,6 +497,8 @@ PROC_ERR:
         Dim field_name As String
         Dim field_value
         Dim field_number As Short
+        Dim recTemp As ADODB.Recordset
+        Dim dbConn As ADODB.Connection
 
         ' The recordset is opened when it is not already open before its first record is checked.
         If recDefinition.State <> 1 Then recDefinition.Open()
@@ -501,11 +512,11 @@ PROC_ERR:
             RaiseEvent ValidationError(911, "")
             lResult = 911
         Else
-            Dim recTemp As New ADODB.Recordset
+            recTemp = New ADODB.Recordset
             Dim strsql As String
             strsql = "SELECT * FROM Import_sources WHERE import_source_id = " & _
               CStr(import_source_id)
-            Dim dbConn As New ADODB.Connection
+            dbConn = New ADODB.Connection
             ' Changes go through the write connection string, while the lookups elsewhere in this
             ' class use gStr_connect or clsDisconnectedRecordset.
             dbConn.ConnectionString = gStr_connect_write
@@ -525,7 +536,7 @@ PROC_ERR:
                         field_value = recDefinition.Fields(field_name).Value
                         ' An empty value is stored as NULL rather than as an empty string, so a
                         ' blank field in the definition clears the column.
-                        If CStr(field_value) = "" Then
+                        If IsDBNull(field_value) OrElse CStr(field_value) = "" Then
                             recTemp.Fields(field_name).Value = System.DBNull.Value
                         Else
                             recTemp.Fields(field_name).Value = field_value
@@ -549,6 +560,8 @@ PROC_EXIT:
         Exit Function
 
 PROC_ERR:
+        If Not dbConn Is Nothing AndAlso dbConn.State = 1 Then dbConn.Close()
+        If Not recTemp Is Nothing AndAlso recTemp.State = 1 Then recTemp.Close()
         RaiseEvent ValidationError(913, "")
         lResult = 913
         Resume PROC_EXIT
