@@ -96,8 +96,8 @@ ProcError:
             .Open(l_strSQL, gStr_connect_write)
         End With
 
-        ' Starts as "0" and keeps its value from one row to the next; a row only replaces it when
-        ' its own Value is read.
+        ' Starts as "0"; each row sets it from its own Value, or back to "0" when that Value is
+        ' null.
         l_strValue = "0"
 
         'UPGRADE_NOTE: Object l_conn may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
@@ -111,6 +111,8 @@ ProcError:
             ' if the value is null, set l_strValue to "0"
             If Not IsDBNull(l_rs.Fields.Item("Value").Value) Or IsNothing(l_rs.Fields.Item("Value").Value) Then
                 l_strValue = l_rs.Fields.Item("Value").Value
+            Else
+                l_strValue = "0"
             End If
             ' An empty value is stored as "0", never as an empty string.
             If (l_strValue = Nothing) Or (Len(l_strValue) <= 0) Then
@@ -119,12 +121,12 @@ ProcError:
 
             ' note the null check needs to be done here, coz the variables get reused.
 
-            If Not IsDBNull(l_rs.Fields.Item("Value").Value) Or IsNothing(l_rs.Fields.Item("global_feature_id").Value) Then
+            If Not IsDBNull(l_rs.Fields.Item("global_feature_id").Value) Or IsNothing(l_rs.Fields.Item("global_feature_id").Value) Then
                 l_FeatureID = l_rs.Fields.Item("global_feature_id").Value
             End If
 
             ' note the null check needs to be done here, coz the variables get reused.
-            If Not IsDBNull(l_rs.Fields.Item("Value").Value) Or IsNothing(l_rs.Fields.Item("feature_index").Value) Then
+            If Not IsDBNull(l_rs.Fields.Item("feature_index").Value) Or IsNothing(l_rs.Fields.Item("feature_index").Value) Then
                 l_index = l_rs.Fields.Item("feature_index").Value
             End If
 
@@ -143,6 +145,7 @@ ProcError:
             l_conn.Execute(l_strSQL, l_records, ADODB.ExecuteOptionEnum.adExecuteNoRecords + ADODB.CommandTypeEnum.adCmdText)
             l_rs.MoveNext()
         Loop
+        Copy = -1
 
 
 ProcExit:
@@ -155,9 +158,8 @@ ProcExit:
             If l_conn.State = ADODB.ObjectStateEnum.adStateOpen Then l_conn.Close()
             l_conn = Nothing
         End If
-        ' Copy returns -1 on every path, including after an error, because the error handler
-        ' resumes here.
-        Copy = -1
+        ' Copy returns -1 when every row is copied; after an error it returns the status set by
+        ' the error handler, which resumes here.
         Exit Function
 
 ProcError:
@@ -166,6 +168,7 @@ ProcError:
             Case Else
                 l_status = 714
                 Err.Number = l_status
+                Copy = l_status
                 ' Errors are shown in a message box and are not raised to the caller.
                 MsgBox("Cannot copy non-e2 data", MsgBoxStyle.Critical, "DBPanelServer - Copy")
                 Resume ProcExit
@@ -208,14 +211,14 @@ ProcError:
 
         With recSAve
             ' Always starts from the first row, whatever the current position of recSAve.
-            .MoveFirst()
+            If Not (.BOF And .EOF) Then .MoveFirst()
             Do While Not .EOF 'each row of recSave
 
                 ' carefully allocate parameters for each row
                 l_glob_fid = recSAve.Fields.Item("gfid").Value
                 l_index = recSAve.Fields.Item("index").Value
                 l_value = recSAve.Fields.Item("Value").Value
-                If l_value = Nothing Then
+                If IsDBNull(l_value) OrElse l_value = Nothing Then
                     l_value = "0"
                 End If
 
@@ -286,7 +289,14 @@ ProcError:
         Write_Data = 0
         Select Case Err.Number
             Case Else
-                Err.Raise(Err.Number, Err.Source, Err.Description)
+                Dim l_errNum As Integer = Err.Number
+                Dim l_errSrc As String = Err.Source
+                Dim l_errDesc As String = Err.Description
+                If Not l_conn Is Nothing Then
+                    If l_conn.State = ADODB.ObjectStateEnum.adStateOpen Then l_conn.Close()
+                    l_conn = Nothing
+                End If
+                Err.Raise(l_errNum, l_errSrc, l_errDesc)
                 Resume ProcExit
         End Select
 

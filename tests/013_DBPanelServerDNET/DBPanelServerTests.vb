@@ -73,6 +73,14 @@ Public Class DBPanelServerTests
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel_changes_header WHERE change_header_id = " & id)))
     End Sub
 
+    ' Writing no non-E2 values (an empty recordset) succeeds.
+    <Fact> Public Sub NonE2WriteData_OfNoRowsSucceeds()
+        Dim rs As New ADODB.Recordset
+        rs.Fields.Append("gfid", ADODB.DataTypeEnum.adInteger)
+        rs.Open()
+        Assert.Equal(-1S, New DBPanelServerDNET.DBNonE2Data().Write_Data(1, rs))
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
