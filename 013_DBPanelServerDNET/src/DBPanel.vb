@@ -85,6 +85,8 @@ Imports System.Runtime.InteropServices
 
         If DataSet.EOF Then
             rows = -1
+        Else
+            rows = DataSet.Fields(0).Value
         End If
 
         DataSet.Close()
@@ -167,6 +169,7 @@ L1:
             get_PanelID = DataSet.Fields("panel_id").Value
         End If
 
+        DataSet.Close()
         DataSet = Nothing
 
         If Not ADOConnection Is Nothing Then
@@ -190,6 +193,7 @@ L1:
             get_DBPanelTypeRevision = DataSet.Fields("Panel_Type_rev_id").Value
         End If
 
+        DataSet.Close()
         DataSet = Nothing
         If Not ADOConnection Is Nothing Then
             ADOConnection = Nothing
@@ -215,6 +219,9 @@ L0:
         Exit Function
 err_section:
         temp_err = Err.Number
+        If Not m_cn Is Nothing AndAlso (m_cn.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then
+            m_cn.Close()
+        End If
 
         Rowaffected = 706
         Err.Number = Rowaffected
