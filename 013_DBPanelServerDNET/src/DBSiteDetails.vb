@@ -334,7 +334,7 @@ ExitProc:
 DBErrorHandler: 
         Select Case Err.Number
         End Select
-        RetCode = errCode
+        RetCode = Err.Number
         ' **error -- cleanup and exit
         Err.Number = RetCode
         Err.Raise(Err.Number, Err.Source, Err.Description)
@@ -360,7 +360,7 @@ DBErrorHandler:
     ''' Returns 0 when the receiver group and account number pair is free, or when Site_Details
     ''' holds it only for account_id itself. Returns -1 when the pair belongs to another site, or
     ''' whenever subscriber has the pair at all, even for the same account. Both lookups log their
-    ''' errors and return 0, so a failed lookup counts as "not found" here.
+    ''' errors and raise them, so a failed lookup reaches the caller as an error.
     ''' </summary>
     Function checkForDuplicateAccount(ByVal account_id As Integer, ByVal NewReceiverGroup As String, ByVal NewAccountNUmber As String) As Short
         ' *******************************************************
@@ -413,8 +413,8 @@ ExitProc:
     End Function
     ''' <summary>
     ''' Only rows with Is_Rollback = 0 are searched, while rows marked deleted still match. Returns
-    ''' the first matching AM_Site_ID, or 0 when nothing matches. Errors are logged and also give 0,
-    ''' because they are never raised to the caller.
+    ''' the first matching AM_Site_ID, or 0 when nothing matches. Errors are logged and then raised
+    ''' to the caller.
     ''' </summary>
     Function FindAccountID(ByRef ReceiverGroup As String, ByRef AccountNUmber As String) As Integer
         ' *******************************************************
@@ -455,12 +455,13 @@ ExitProc:
         Exit Function
 DBErrorhandler:
         LogTraceError(0, "DBPanelServer    DBSiteDetails    FindAccountID", Err.Description, Err.Number)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         GoTo ExitProc
     End Function
     ''' <summary>
     ''' The subscriber table holds the receiver group in receiver_group, whereas Site_Details keeps
-    ''' the same value in Site_Name. Returns account_id of the first match, or 0 when there is none
-    ''' or when an error is logged.
+    ''' the same value in Site_Name. Returns account_id of the first match, or 0 when there is none.
+    ''' Errors are logged and then raised to the caller.
     ''' </summary>
     Function FindAccountIDInSubscriber(ByRef ReceiverGroup As String, ByRef AccountNUmber As String) As Integer
         ' *******************************************************
@@ -500,6 +501,7 @@ ExitProc:
         Exit Function
 DBErrorHandler:
         LogTraceError(0, "DBPanelServer    DBSiteDetails    FindAccountID", Err.Description, Err.Number)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         GoTo ExitProc
     End Function
 	''' <summary>
@@ -726,7 +728,7 @@ DBErrorHandler:
 
 	''' <summary>
 	''' Writes both user fields into the Site_User_Fields row that Add creates for the account. That
-	''' row must already exist. Returns -1, and with no error handler, errors reach the caller.
+	''' row must already exist. Returns -1. On error the connection is closed and the error reaches the caller.
 	''' </summary>
 	Function Add_UserFields(ByVal account_id As Integer, ByVal strUserF1 As String, ByVal strUserF2 As String) As Short
 		
@@ -738,6 +740,7 @@ DBErrorHandler:
 		retCode = 0
 		
 		MyRS = New Recordset
+		On Error GoTo ErrorHandler
 		sql = "SELECT * FROM Site_User_Fields WHERE AM_Site_ID = " & account_id
 		
 		
@@ -764,6 +767,12 @@ DBErrorHandler:
 			
 		End If
 		Add_UserFields = -1
+		Exit Function
+ErrorHandler:
+		If Not MyConn Is Nothing Then
+			If MyConn.State = 1 Then MyConn.Close()
+		End If
+		Err.Raise(Err.Number, Err.Source, Err.Description)
 		
 	End Function
 
@@ -835,7 +844,7 @@ ExitProc:
 ErrorHandler:
         Select Case Err.Number
         End Select
-        ret = errCode
+        ret = Err.Number
         ' **error -- cleanup and exit
         Err.Number = ret
         Err.Raise(Err.Number, Err.Source, Err.Description)
@@ -958,7 +967,7 @@ DBErrorhandler:
             ' AccountIdList rebuilds each entry as an integer, so only digits and commas reach the
             ' IN clause. Example: " 12, 7 ,30" becomes "12,7,30". An entry such as "7a", or an
             ' empty entry in "12,,7", throws ArgumentException before any query runs.
-            sql = sql & " WHERE AM_Site_ID IN(" & AccountIdList(strAcctList) & ")"
+            sql = sql & " WHERE Site_Details.AM_Site_ID IN(" & AccountIdList(strAcctList) & ")"
             sql = sql & " " & GetOrderByClause(lIndex)
         Else
             sql = sql & " WHERE Site_Details.AM_Site_ID = " & lIndex
@@ -1074,7 +1083,7 @@ DBErrorhandler:
                 rs_site_details.CursorLocation = CursorLocationEnum.adUseClient
                 ' This query is only there to get an updatable keyset recordset over Site_Details
                 ' for AddNew. The new row is added through it whatever the query itself returns.
-                rs_site_details.Open("SELECT * FROM Site_Details WHERE account_number=-1", new_cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                rs_site_details.Open("SELECT * FROM Site_Details WHERE account_number='-1'", new_cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 'If the recordset supports AddNew
                 If (rs_site_details.Supports(CursorOptionEnum.adAddNew) = True) Then
                         'call the AddNew method and change field values
@@ -1102,6 +1111,20 @@ DBErrorhandler:
                         ' account number and site name further down fills it in.
                         accountID = CInt(rs_site_details.Fields("AM_Site_ID").Value)
                         End If
+                ' Fallback lookup by the pair. When several rows share it, the first row returned
+                ' is used.
+                If accountID <= 0 Then
+                    Dim sql0 As String
+                    sql0 = "Select AM_Site_ID from Site_Details WHERE account_number='" & SqlText(AccountNUmber) & "' AND Site_Name='" & SqlText(ReceiverGroup) & "'" 
+                    If rs_site_details.State = 1 Then rs_site_details.Close()
+                    rs_site_details.Open(sql0, new_cn)
+                    If Not rs_site_details Is Nothing Then
+                                If rs_site_details.RecordCount > 0 Then
+                            rs_site_details.MoveFirst()
+                            accountID = CInt(rs_site_details.Fields("AM_Site_ID").Value)
+                        End If
+                    End If
+                End If
                 rs_site_user.CursorLocation = CursorLocationEnum.adUseClient
                 rs_site_user.Open("SELECT * FROM Site_User_Fields WHERE AM_Site_ID=-1", new_cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 'If the recordset supports AddNew
@@ -1117,20 +1140,6 @@ DBErrorhandler:
                     End With
                             End If
                 If rs_site_user.State = 1 Then rs_site_details.Close()
-                ' Fallback lookup by the pair. When several rows share it, the first row returned
-                ' is used.
-                If accountID <= 0 Then
-                    Dim sql0 As String
-                    sql0 = "Select AM_Site_ID from Site_Details WHERE account_number='" & SqlText(AccountNUmber) & "' AND Site_Name='" & SqlText(ReceiverGroup) & "'" 
-                    If rs_site_details.State = 1 Then rs_site_details.Close()
-                    rs_site_details.Open(sql0, new_cn)
-                    If Not rs_site_details Is Nothing Then
-                                If rs_site_details.RecordCount > 0 Then
-                            rs_site_details.MoveFirst()
-                            accountID = CInt(rs_site_details.Fields("AM_Site_ID").Value)
-                        End If
-                    End If
-                End If
                 End If
             End If
         End If 
@@ -1162,6 +1171,15 @@ DBErrorHandler:
                 RetCode = -10
         End Select
         accountID = 0 'account ID invalid because error
+        If Not new_cn Is Nothing Then
+            If new_cn.State = 1 Then new_cn.Close()
+        End If
+        If Not rs_site_details Is Nothing Then
+            If rs_site_details.State = 1 Then rs_site_details.Close()
+        End If
+        If Not rs_site_user Is Nothing Then
+            If rs_site_user.State = 1 Then rs_site_user.Close()
+        End If
         
         ' **error -- cleanup and exit
         Err.Number = RetCode
@@ -1461,8 +1479,8 @@ DBErrorHandler:
     End Function
 	
 	''' <summary>
-	''' The update runs only when subscriber already has at least one row with new_account_number,
-	''' in any receiver group. When there is none, the result is notFound converted to Short.
+	''' The update runs only when subscriber has no row with new_account_number, in any receiver
+	''' group. When one exists, the result is notFound converted to Short.
 	''' </summary>
 	Function ChangeAccountNumber(ByVal account_id As Integer, ByRef new_account_number As String, ByRef new_receiver_group As String) As Short
 		' *******************************************************
@@ -1481,7 +1499,7 @@ DBErrorHandler:
 		
 		rs = New ADODB.Recordset
 		rs = SiteByAccountNum(new_account_number)
-		If rs.EOF = False Then
+		If rs.EOF = True Then
 			RetCode = UpdateRecvrGrpAcctNum(account_id, new_receiver_group, new_account_number)
 			ChangeAccountNumber = RetCode
 		Else
