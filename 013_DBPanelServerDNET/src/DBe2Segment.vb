@@ -110,7 +110,7 @@ tagError:
 
     Private Function E2_Read_data(ByVal panel_id As Integer, ByVal e2_field As String) As Byte()
 
-        Dim interate As Short 'counter
+        Dim interate As Integer 'counter
         Dim e2Data() As Byte
         Dim compressed As Object
         Dim bytes_to_read As Integer
@@ -157,6 +157,9 @@ tagError:
         strSQLStringHold = strSQLStringHold & " WHERE panel_id = " & panel_id
         rstE2Data = New ADODB.Recordset
         rstE2Data = rsRecordset.Execute(strSQLStringHold)
+        If rstE2Data.EOF Then
+            GoTo NoData
+        End If
 
         ' The short field takes precedence. The long binary column is read only when the short
         ' field is null. If both are null, no data is returned.
@@ -177,7 +180,7 @@ tagError:
                         If interate > 443 Then
                             interate = interate
                         End If
-                        e2Data(interate + 1) = compressed(interate + 1)
+                        e2Data(interate) = compressed(interate)
                     Next
                 Else
                     ReDim e2Data(bytes_to_read)
@@ -195,7 +198,7 @@ tagError:
             ' With gODBC = 0 the short field arrives as a string, and each character is turned
             ' back into its byte with Asc. Otherwise the value is already a byte array.
             If gODBC = 0 Then
-                ReDim e2Data(Len(compressed))
+                ReDim e2Data(Len(compressed) - 1)
                 For lngCtDelayLoop = 0 To Len(compressed) - 1
                     e2Data(lngCtDelayLoop) = Asc(Mid(compressed, lngCtDelayLoop + 1, 1))
                 Next
@@ -264,7 +267,7 @@ tagError:
         Dim substring As String
         Dim rstE2Data As ADODB.Recordset
         Dim iCtLoop2, iCtLoop As Integer
-        Dim intCtLoop2 As Short
+        Dim intCtLoop2 As Integer
         Dim lngCtDelayLoop As Short
         Dim dblEndTime As Double
         Dim cnE2Write As ADODB.Connection
@@ -273,7 +276,7 @@ tagError:
 
         On Error GoTo tagError
 
-        Dim intCompressedSize As Short
+        Dim intCompressedSize As Integer
 
         If panel_id = 0 Then
             Exit Function
@@ -282,7 +285,7 @@ tagError:
         If StrComp(e2_field, "e2_new", CompareMethod.Text) = 0 Then
         End If
 
-        Dim intStoreSize As Short
+        Dim intStoreSize As Integer
         Dim intCompressedBytes As Short
         Dim numBytesToWrite As Integer
         Dim strSQLString As String
@@ -319,7 +322,7 @@ tagError:
 
 
         'Case is there is no changes at all. Set all to null.
-        If intCompressedSize = 0 Then
+        If intCompressedSize < 0 Then
             rstE2Data.Fields(e2_field).Value = DBNull.Value
             If Not IsDBNull(rstE2Data.Fields(e2_field & "_longbinary").Value) Then
                 rstE2Data.Fields(e2_field & "_longbinary").Value = DBNull.Value
@@ -361,13 +364,13 @@ tagError:
         End If
 
         If StrComp(e2_field, "eventLog", CompareMethod.Text) = 0 Then
-            rstE2Data.Fields("eventLog_DateTime").Value = strSQLString = strSQLString & ", Operator_date = " & ODBC_DateToSQL(Date.UtcNow)
+            rstE2Data.Fields("eventLog_DateTime").Value = Date.UtcNow
         End If
 
         ' An upload is also mirrored into e2_current, using the same null, short and long
         ' split as the main field.
         If StrComp(e2_field, "e2_upload", CompareMethod.Text) = 0 Then
-            If intCompressedSize = 0 Then
+            If intCompressedSize < 0 Then
                 rstE2Data.Fields("e2_current").Value = DBNull.Value
                 If Not IsDBNull(rstE2Data.Fields("e2_current_longbinary").Value) Then
                     rstE2Data.Fields("e2_current_longbinary").Value = DBNull.Value
@@ -389,7 +392,9 @@ tagError:
         'line 1002. To find out the last line number before a crash,
         'add Erl to cmbErrorData.AddItem
 
-        intRetVal = -1
+        If intRetVal <> ERR_COPYING_E2_NEW Then
+            intRetVal = -1
+        End If
 
         If Len(strSQLStringDelete) <> 0 Then
         End If
@@ -417,9 +422,9 @@ tagError:
         Select Case Err.Number
             Case 9  'Inner Error when uploading e2_new with a null value
                 ' UBound on an empty or unassigned array raises error 9 at label 100. The size
-                ' is then taken as 0, so both fields are written as null.
+                ' is then taken as -1 (empty), so both fields are written as null.
                 If Erl() = 100 Then
-                    intCompressedSize = 0
+                    intCompressedSize = -1
                     Resume Next
                 End If
             Case 3018 'happens at copy of e2 when converting panels.
@@ -446,6 +451,12 @@ tagError:
                 End While
                 Resume
             Case Else
+                If Not cnE2Write Is Nothing Then
+                    If cnE2Write.State = ADODB.ObjectStateEnum.adStateOpen Then
+                        cnE2Write.Close()
+                    End If
+                    cnE2Write = Nothing
+                End If
                 Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
         Resume tagExit
@@ -483,13 +494,14 @@ tagError:
         Dim strSql As String
         If Not rstE2Data Is Nothing Then
             ' Two SQL forms do the same copy of e2_new from one panel to another: a subquery
-            ' when gODBC is nonzero, and a joined update otherwise. Only e2_new is copied, not
-            ' its long binary column.
+            ' when gODBC is nonzero, and a joined update otherwise. Both e2_new and its long
+            ' binary column are copied.
             If gODBC <> 0 Then
                 strSql = "Update panel_e2 SET E2_new = (SELECT e2_new From panel_e2 WHERE panel_id = " & lFromPanelID & ")"
+                strSql = strSql & ", e2_new_longbinary = (SELECT e2_new_longbinary From panel_e2 WHERE panel_id = " & lFromPanelID & ")"
                 strSql = strSql & " Where panel_id = " & lToPanelID
             Else
-                strSql = "Update panel_e2  as A,  panel_e2 as B Set A.E2_new=B.E2_new "
+                strSql = "Update panel_e2  as A,  panel_e2 as B Set A.E2_new=B.E2_new, A.e2_new_longbinary=B.e2_new_longbinary "
                 strSql = strSql & " Where A.panel_id = " & lToPanelID & " And B.panel_id = " & lFromPanelID
             End If
             rstE2Data = rsRecordset.Execute(strSql)

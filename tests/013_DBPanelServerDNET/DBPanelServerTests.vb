@@ -81,6 +81,12 @@ Public Class DBPanelServerTests
         Assert.Equal(-1S, New DBPanelServerDNET.DBNonE2Data().Write_Data(1, rs))
     End Sub
 
+    ' A panel with no stored image reads as no data.
+    <Fact> Public Sub E2Image_OfAPanelWithNoRowIsNothing()
+        Dim segment As New DBPanelServerDNET.DBe2Segment()
+        Assert.Null(segment(999999, "e2_new"))
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
