@@ -165,6 +165,7 @@ ErrHandler:
 ErrHandler: 
         LogTraceError(0, "DBPanelServer   Operator.bas   setOptionValue", "************************ERROR*****************", Err.Number)
         LogTraceError(0, "DBPanelServer   Operator.bas   setOptionValue", Err.Description, Err.Number)
+		setOptionValue = Err.Number
 	End Function
 	
 	''' <summary>
@@ -284,7 +285,7 @@ ErrHandler:
         LogTraceInfo(0, "DBPanelServer   Operator.bas   Map_SecurityOptions_to_Str", "Function Entry")
 		num_entries = UBound(SecurityOptions)
         For rc = 1 To num_entries
-                SecurityOptionPass.Buffer = LSet(SecurityOptions(rc).ToString, SecurityOptions(rc).ToString.Length)
+                SecurityOptionPass.Buffer = PackSecurityOption(SecurityOptions(rc))
                 str_SecurityOptions = str_SecurityOptions & SecurityOptionPass.Buffer
         Next rc
 		Map_SecurityOptions_to_Str = True
@@ -298,6 +299,14 @@ ErrHandler:
 			Case Else
 				Map_SecurityOptions_to_Str = Err.Number
 		End Select
+	End Function
+	
+	Private Function PackSecurityOption(ByRef Props As SecurityOptionProps) As String
+		Dim id_part As String = ""
+		Dim value_part As String = ""
+		ByteArrayToString(BitConverter.GetBytes(Props.option_id), id_part)
+		ByteArrayToString(BitConverter.GetBytes(Props.Value), value_part)
+		PackSecurityOption = id_part & value_part
 	End Function
 	
 	''' <summary>
