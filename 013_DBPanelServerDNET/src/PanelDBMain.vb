@@ -235,7 +235,7 @@ l_ErrorHandler:
         Else
             FullE2Path = mCompassPath & e2_file
             Dim tempRegObj As CRegistry = New CRegistry()
-            tempRegObj.key = REGPATH_CONN_STRING
+            regObj.key = REGPATH_CONN_STRING
             gStr_connect_E2_write = regObj.GetSqlPath(GetDesktopWindow)
             gStr_connect_E2 = regObj.GetSqlPath(GetDesktopWindow)
             gBool_gStr_connect_E2 = True
@@ -289,7 +289,7 @@ l_ErrorHandler:
         recStation.Open(sql, cnn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         LogTraceInfo(0, "DBPanelServer   PanelDBMain.bas  create_new_e2_db", "sql = " + sql)
-        LogTraceInfo(0, "DBPanelServer   PanelDBMain.bas  create_new_e2_db", "gStr_connect_write = " + gStr_connect_write)
+        LogTraceInfo(0, "DBPanelServer   PanelDBMain.bas  create_new_e2_db", "gStr_connect_write = " + ReplacePasswordWithStarInConnString(gStr_connect_write))
         LogTraceInfo(0, "DBPanelServer   PanelDBMain.bas  create_new_e2_db", "b4 calling recStation.Open sql, gStr_connect_write")
 
         '''''''''' ACCESS ''''''''''
@@ -403,6 +403,17 @@ l_ErrorHandler:
         Case -2147217805
         Case Else
             new_e2_file_name = ""
+            If (recStation IsNot Nothing) Then
+                If recStation.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                    If recStation.EditMode <> ADODB.EditModeEnum.adEditNone Then recStation.CancelUpdate()
+                    recStation.Close()
+                End If
+                recStation = Nothing
+            End If
+            If (cnn IsNot Nothing) Then
+                If cnn.State <> ADODB.ObjectStateEnum.adStateClosed Then cnn.Close()
+                cnn = Nothing
+            End If
             Err.Raise(517, "DBPanelServer, ERR_CANNOT_CREATE_NEW_E2_DATABASE")
         End Select
         Resume l_ExitFunction

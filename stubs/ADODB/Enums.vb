@@ -40,6 +40,12 @@ Public Enum ObjectStateEnum
     adStateOpen = 1
 End Enum
 
+Public Enum EditModeEnum
+    adEditNone = 0
+    adEditInProgress = 1
+    adEditAdd = 2
+End Enum
+
 Public Enum FilterGroupEnum
     adFilterNone = 0
 End Enum

@@ -444,6 +444,21 @@ Public Class Recordset
         row.AcceptChanges()
     End Sub
 
+    Public ReadOnly Property EditMode As EditModeEnum
+        Get
+            If mEdit Is Nothing Then Return EditModeEnum.adEditNone
+            Return If(mEdit.RowState = DataRowState.Added, EditModeEnum.adEditAdd, EditModeEnum.adEditInProgress)
+        End Get
+    End Property
+
+    ' Drops the new or changed current row's edits.
+    Public Sub CancelUpdate()
+        If mEdit Is Nothing Then Return
+        If mEdit.RowState = DataRowState.Added Then mRows.Remove(mEdit) : mPos = mRows.Count
+        mEdit.RejectChanges()
+        mEdit = Nothing
+    End Sub
+
     ' ADO saves an edited row when the cursor leaves it.
     Private Sub Flush()
         If mEdit IsNot Nothing Then Update()
