@@ -538,7 +538,7 @@ ErrorHandler:
         End If
         Exit Function
 ErrorHandler:
-        Err.Raise(Err.Description, Err.Source, Err.Number)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
     ''' <summary>
     ''' Reverses AppendSpecialCharactersAtTheEnd: "12FF", 4, "F" gives "12". Trailing characters are
@@ -580,7 +580,7 @@ ErrorHandler:
         End If
         Exit Function
 ErrorHandler:
-        Err.Raise(Err.Description, Err.Source, Err.Number)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
     ''' <summary>
     ''' Moves the subscriber identified by receiver group and account number into a download group.
