@@ -107,7 +107,7 @@ Err_CmdCancel_Click_Renamed:
             rsselectedTemplateData = .Detail
             ' The template's last_name value serves as the template name, both in the prompt and
             ' in the history entry.
-            mOldreciever = rsselectedTemplateData.Fields("last_name").Value
+            mOldreciever = If(IsDBNull(rsselectedTemplateData.Fields("last_name").Value), "", CStr(rsselectedTemplateData.Fields("last_name").Value))
             Call Sprintf(mStrprompt, I18N(2, "Do you want to update Panel data from the Template- %s"), mOldreciever)
             mStrprompt = mStrprompt & vbCrLf
             mStrprompt = mStrprompt & I18N(3, "(Existing data will be replaced.)")
@@ -219,9 +219,11 @@ frmBrowseTemplates_Form_Activate_Error:
 
         ' With no resolver, the help XML cannot pull in external DTDs or entities while loading.
         xmlDoc.XmlResolver = Nothing
-        xmlDoc.Load(strhelpfilePath & "\compass2Help.xml")
-        'Try to get the ParentForm Node based on the forms name.
-        myElem = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
+        If System.IO.File.Exists(strhelpfilePath & "\compass2Help.xml") Then
+            xmlDoc.Load(strhelpfilePath & "\compass2Help.xml")
+            'Try to get the ParentForm Node based on the forms name.
+            myElem = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
+        End If
 
         If Not myElem Is Nothing Then
             'myElem holds the ParentForm Node. Now get the ParentForm's HelpTopicID for the form.
@@ -478,9 +480,9 @@ Label_Template_Pri:
         Exit Function
     End Function
     Private Sub tgTemplates_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles tgTemplates.RowEnter
-        ' Assumes a grid row index equals the row's position in Tables(0). Any sort or filter
-        ' applied to the grid would break that mapping.
-        mselectedTemplateAccountId = CInt(mrecTemplateSubscribers_pri.Tables(0).Rows(e.RowIndex).Item("Account_ID"))
+        ' Reads the account id from the data row bound to the grid row, so a sort or filter
+        ' applied to the grid keeps the mapping.
+        mselectedTemplateAccountId = CInt(CType(tgTemplates.Rows(e.RowIndex).DataBoundItem, DataRowView).Item("Account_ID"))
     End Sub
 
     'Assigning help topic id to the form controls(buttnons, textbox and comboboxes) for context senstive help

@@ -85,4 +85,26 @@ Public Class TemplateTests
             Drop(account, id)
         End Try
     End Sub
+
+    ' The grid sorted by its header, as a user clicks it: the template chosen is the one copied.
+    <Fact> Public Sub UpdateFromTemplate_CopiesTheTemplateChosenInTheSortedGrid()
+        Dim account = SubscriberToolsTests.AddAccount(SubscriberToolsTests.Rcvr("U"))
+        Dim a = AddTemplate(SubscriberToolsTests.Rcvr("TPLA")), b = AddTemplate(SubscriberToolsTests.Rcvr("TPLB"))
+        Sql("UPDATE panel_e2 SET e2_new = 0x0A0B0C WHERE panel_id = (SELECT panel_id FROM subscriber WHERE account_id = " & b & ")")
+        Dim sess = AdminSession()
+        Try
+            ModalForm.Run("frmBrowseTemplates", Sub() Call New GUISubscriberTools.clsSubscriberTools().ShowBrowseTemplateForm(sess, account, "Panel One-Rev 1"),
+                          Sub(f)
+                              Dim grid = CType(CType(f, Form).Controls.Find("tgTemplates", True)(0), DataGridView)
+                              grid.Sort(grid.Columns(0), System.ComponentModel.ListSortDirection.Descending)
+                              For Each r As DataGridViewRow In grid.Rows
+                                  If CStr(r.Cells(0).Value) = CStr(Sql("SELECT business FROM subscriber WHERE account_id = " & b)) Then grid.CurrentCell = r.Cells(0)
+                              Next
+                              f.cmdok.PerformClick()
+                          End Sub)
+            Assert.Equal(New Byte() {10, 11, 12}, CType(Sql("SELECT e.e2_new FROM panel_e2 e JOIN subscriber s ON s.panel_id = e.panel_id WHERE s.account_id = " & account), Byte()))
+        Finally
+            Drop(account, a, b)
+        End Try
+    End Sub
 End Class
