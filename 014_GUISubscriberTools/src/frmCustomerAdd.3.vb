@@ -336,8 +336,8 @@ Partial Friend Class frmCustomerAdd
                 End If
 
                 If mCustomerAction = Acustomeradd Then
-                    ' -8 and -10 are hard stops that cannot be overridden; any other result lets
-                    ' the add continue.
+                    ' -8, -10 and -1 (the check failed) are hard stops that cannot be overridden; any
+                    ' other result lets the add continue.
                     lngResult = Check_Account_Dups(strAccount, strReceiverTemp, panel_rev)
 
                     'IF the results indicate they are duplicates, then indicate error to user, this is a hard error, they can not continue until they enter a unique ID combination.
@@ -350,6 +350,8 @@ Partial Friend Class frmCustomerAdd
                         GoTo btnmodifyok_Exit
                     ElseIf lngResult = -10 Then
                         MsgBox(strReceiverTemp & " - " & strAccount & Chr(13) & I18N(24, "There is a deleted panel to be purged that is already using the selected Receiver group and Account number combination.") & ControlChars.CrLf & I18N(25, "Please re-enter a valid combination or purge the deleted account !"), MsgBoxStyle.Exclamation, DOWNLOAD_CAPTION)
+                        GoTo btnmodifyok_Exit
+                    ElseIf lngResult = -1 Then
                         GoTo btnmodifyok_Exit
                     End If
                     'Modification added following IF condition block to check whether total account phone number  is already exist in subscriber table to avoid database error

@@ -100,6 +100,7 @@ Handle_Error:
                 GoTo ResumeNext
             Case Else
                 DisplayErrorMsg(Err.Number, Err.Description, "Check_Account_Dups")
+                Check_Account_Dups = -1
         End Select
 ResumeNext:
     End Function
@@ -253,6 +254,7 @@ Handle_Error:
             UpdateControlsForPiranha(False)
         End If
 
+        lTempRev = Me.ctlPanelsList1.panel_type_rev_id
         If (SUB_READ_ONLY <> 0) Then
             lTempRev = Me.ctlPanelsList1.panel_type_rev_id
             If (m_rsRecordset.RecordCount > 0) Then
@@ -271,7 +273,7 @@ Handle_Error:
         End If
 
         UpdateControls(bPiranha, mCustomerAction)
-        ' lTempRev is assigned only in the SUB_READ_ONLY branch, so otherwise this stores 0.
+        ' lTempRev holds the selected revision in both branches.
         New_PTD_ID = lTempRev
 	End Sub
 
