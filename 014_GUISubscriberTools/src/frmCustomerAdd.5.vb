@@ -12,7 +12,7 @@ Partial Friend Class frmCustomerAdd
         AddHandler PrintDocument1.PrintPage, AddressOf Customer_PrintInformation
 
         Dim rs As ADODB.Recordset
-        Dim LB_SETHORIZONTALEXTENT As Object
+        Dim LB_SETHORIZONTALEXTENT As Integer = &H194
 
         ToolTip1.SetToolTip(Me.txtReceiver, Internationalization.I18N("frmCustomerAdd.txtReceiver.Tooltip", "Enter subscriber receiver group number. Up to 6 characters.")) 'Of Tooltip.
         If g_IsPAC = True Then
@@ -67,7 +67,7 @@ Partial Friend Class frmCustomerAdd
         cmbMACAddr.Items.Add(TCPIP_MAC_ADDR_HI)
         cmbMACAddr.Items.Add(TCPIP_MAC_ADDR_HI2) 'MAC address support in multiple formats
         nClassIndex = -1
-        If Not mobjErrorhandler Is Nothing Then
+        If mobjErrorhandler Is Nothing Then
             mobjErrorhandler = New CompassErrorsDNET.clsAppError
         End If
 
@@ -347,7 +347,7 @@ Partial Friend Class frmCustomerAdd
         ' The initial selection is recorded in intmdlllistindex.
         intmdlllistindex = Index
         cmbgroup.SelectedIndex = Index
-        If rsTemp.State = Nothing Then
+        If rsTemp.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rsTemp.Close()
         End If
         rsTemp = Nothing
