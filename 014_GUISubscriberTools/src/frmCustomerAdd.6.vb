@@ -74,10 +74,9 @@ ErrorHandler:
                 Else
                     cmbclass.Items.Add(rsTemp.Fields("class_text").Value)
                 End If
+                ' class_id is attached to the item just added for the current row.
+                VB6.SetItemData(cmbclass, cmbclass.Items.Count() - 1, rsTemp.Fields("class_id").Value)
             End If
-            ' class_id is attached to the item last added. This assumes an item was added for the
-            ' current row.
-            VB6.SetItemData(cmbclass, cmbclass.Items.Count() - 1, rsTemp.Fields("class_id").Value)
             rsTemp.MoveNext()
         Loop
         DropDownWidthFromContents(cmbclass, -1)
@@ -276,7 +275,7 @@ txtnotes_GotFocus_Error:
             cmbMACAddr.SelectedIndex = 1
         ElseIf stMacAddr = "" And cmbMACAddr.Text = TCPIP_MAC_ADDR_HI_INTL Then
             cmbMACAddr.SelectedIndex = 2
-        ElseIf cmbMACAddr.Text.Length < 0 Then
+        ElseIf cmbMACAddr.Text.Length = 0 Then
             If IsIntl Then
                 cmbMACAddr.SelectedIndex = 2
             Else
@@ -313,6 +312,8 @@ txtnotes_GotFocus_Error:
         ' Shift is the modifier bits shifted right by 16, so 2 means Ctrl alone. Ctrl+Shift+V
         ' gives 3 and is not checked here.
         If KeyCode = System.Windows.Forms.Keys.V And Shift = 2 Then
+            eventArgs.Handled = True
+            eventArgs.SuppressKeyPress = True
             stInput = My.Computer.Clipboard.GetText()
             If Len(stInput) Then
                 For i = 1 To Len(stInput)
@@ -455,11 +456,17 @@ Write_E2_New_ID_Error:
             If rstPrintlog.State() = 1 Then rstPrintlog.Close()
             rstPrintlog = Nothing
         End If
-        ' This flag is cleared only after a preview without errors. On error the handler exits
-        ' silently and the flag keeps its value.
+        ' This flag is cleared after the preview. On error the handler reports it, releases the
+        ' recordset and clears the flag as well.
         g_PrintFormOpened = False
         Exit Sub
 ErrorHandler:
+        DisplayErrorMsg(Err.Number, Err.Description, "GetPrintReport")
+        If Not rstPrintlog Is Nothing Then
+            If rstPrintlog.State() = 1 Then rstPrintlog.Close()
+            rstPrintlog = Nothing
+        End If
+        g_PrintFormOpened = False
 	End Sub
 
 
