@@ -338,8 +338,8 @@ SubCreateRecordSetErr:
 			strCallerIDName = MrecSubscriberDetail.Fields("CallerID_Name").Value
 		End If
 		
-		If Not IsDBNull(MrecSubscriberDetail.Fields("CallerID_Name").Value) Then
-			strCallerIDNotes = MrecSubscriberDetail.Fields("CallerID_Name").Value
+		If Not IsDBNull(MrecSubscriberDetail.Fields("CallerID_Phone").Value) Then
+			strCallerIDNotes = MrecSubscriberDetail.Fields("CallerID_Phone").Value
 		End If
 		
 		If Not IsDBNull(MrecSubscriberDetail.Fields("PanelRevision").Value) Then

@@ -89,6 +89,12 @@ Public Class SubscriberToolsTests
         Assert.Equal("CHANGED", CStr(Sql("SELECT last_name FROM subscriber WHERE account_id = " & id)))
     End Sub
 
+    <Fact> Public Sub Detail_ShowsTheCallerIDNameAndNumber()
+        Dim id = AddAccount(Rcvr("C"))
+        Sql("UPDATE panel p JOIN subscriber s ON s.panel_id = p.panel_id SET p.CallerID_Name = 'CALLER', p.CallerID_Phone = '5551234' WHERE s.account_id = " & id)
+        Detail(id, Sub(f) Assert.Equal("CALLER" & vbCrLf & "5551234", CType(f, Form).Controls.Find("txtCallerID", True)(0).Text))
+    End Sub
+
     <Fact> Public Sub AddAndModify_AssignTheMassDownloadJob()
         Dim r = Rcvr("J")
         Dim messages As New List(Of String)
