@@ -163,9 +163,10 @@ Partial Friend Class frmCustomerAdd
                 btnmodifyok.Text = I18N(38, "&OK")
                 btnmodifyok.Tag = "|" & I18N(40, "Select to Add subscriber information.") & "|"
 		End Select
-		' This runs after the Select, so its settings win. vseCustomerData always ends enabled,
-		' even in view mode 0.
+		' This runs after the Select, so its settings win. View mode 0 disables vseCustomerData
+		' again afterwards.
 		UpdateControlsForPiranha(IsPiranha)
+		If CustomerAction = 0 Then vseCustomerData.Enabled = False
 		
         Exit Sub
 UpdateControls_Err:
@@ -290,7 +291,8 @@ ShowEthernetIPAddrCntl_Err:
             mSiteIPAddress.IPAddrDisplay3 = Convert.ToInt32(IPAddr(2))
             mSiteIPAddress.IPAddrDisplay4 = Convert.ToInt32(IPAddr(3))
 
-            If mSiteIPAddress.IPAddrDisplay1 > 255 Or mSiteIPAddress.IPAddrDisplay2 > 255 Or mSiteIPAddress.IPAddrDisplay3 > 255 Or mSiteIPAddress.IPAddrDisplay4 > 255 Then
+            ' The first octet may not be 0 or 127; 0.0.0.0, which a site without an address stores, stays valid.
+            If (mSiteIPAddress.IPAddrDisplay1 = 0 And CInt(mSiteIPAddress.IPAddrDisplay2) + CInt(mSiteIPAddress.IPAddrDisplay3) + CInt(mSiteIPAddress.IPAddrDisplay4) > 0) Or mSiteIPAddress.IPAddrDisplay1 = 127 Or mSiteIPAddress.IPAddrDisplay1 > 255 Or mSiteIPAddress.IPAddrDisplay2 > 255 Or mSiteIPAddress.IPAddrDisplay3 > 255 Or mSiteIPAddress.IPAddrDisplay4 > 255 Then
                 MsgBox(I18N(133, "Invalid IP Address. ") & vbCr & I18N(134, "Valid range for 1st digit = 1-126, 128-255. "), MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
                 mSiteIPAddress.IPAddrDisplay1 = 0
                 mSiteIPAddress.IPAddrDisplay2 = 0
