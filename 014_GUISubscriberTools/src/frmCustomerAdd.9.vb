@@ -81,11 +81,15 @@ Partial Friend Class frmCustomerAdd
             g.DrawRectangle(pen2Black, 5, 30, 800, 250)
             ' A white stroke over the frame's top edge leaves a gap, so the section title drawn
             ' just above sits in the border line.
-            g.DrawLine(New Pen(Color.White, 2), 270, 30, 450, 30)
+            Using penGap As New Pen(Color.White, 2)
+                g.DrawLine(penGap, 270, 30, 450, 30)
+            End Using
             g.DrawString(Label9.Text.ToUpper().ToString, fontHeader, brushBlack, 300, 20)
             g.DrawRectangle(pen2Black, 5, 300, 800, 300)
             ' Same gap in the border for the second section's title.
-            g.DrawLine(New Pen(Color.White, 2), 270, 300, 450, 300)
+            Using penGap As New Pen(Color.White, 2)
+                g.DrawLine(penGap, 270, 300, 450, 300)
+            End Using
             g.DrawString(Label2.Text.ToUpper().ToString, fontHeader, brushBlack, 350, 290)
             e.Graphics.DrawString("- Customer Detail Page -", fontHeader, brushBlack, 350, 1000)
             e.Graphics.DrawString(txtReceiver.Text.ToString & " - " & txtAccount.Text.ToString, fontHeader, brushBlack, 650, 1000)
@@ -215,6 +219,11 @@ Partial Friend Class frmCustomerAdd
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Information")
+        Finally
+            fontHeader.Dispose()
+            fontData.Dispose()
+            pen2Black.Dispose()
+            penWhite.Dispose()
         End Try
     End Sub
 
@@ -363,6 +372,7 @@ Crash:
         ' field accepts any input.
         If g_IsPAC Then
             If KeyCode = System.Windows.Forms.Keys.V And Shift = vbCtrlMask Then
+                eventArgs.SuppressKeyPress = True
                 strClipboardData = My.Computer.Clipboard.GetText()
                 ' An empty result, including a clipboard that holds no text, leaves the field
                 ' unchanged.
@@ -410,6 +420,7 @@ ErrtxtptKeyDown:
 
         If g_IsPAC Then
             If KeyCode = System.Windows.Forms.Keys.V And Shift = vbCtrlMask Then
+                eventArgs.SuppressKeyPress = True
                 strClipboardData = My.Computer.Clipboard.GetText()
                 If Len(strClipboardData) = 0 Then Exit Sub
                 For i = 1 To Len(strClipboardData)
