@@ -517,6 +517,8 @@ HandleError:
         ' Owning the test form keeps it tied to this form while it is shown modally.
         AddOwnedForm(frmtd)
         frmtd.ShowDialog()
+        RemoveOwnedForm(frmtd)
+        frmtd.Dispose()
 HandleExit:
         Call LogTraceInfo(iProcessTraceMode, "frmims->BtnTest_Click", "Function EXIT")
         Exit Sub
