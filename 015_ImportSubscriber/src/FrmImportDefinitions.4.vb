@@ -127,6 +127,7 @@ Err_Renamed:
 		rs = objDisRs.Execute(lSQL)
 
 		Field_count = rs.Fields("Field_Count").Value
+		rs.Close()
 		
 		If Field_count > 0 Then
 			If gIS(element).Description = "" Then
@@ -210,7 +211,7 @@ Err_Renamed:
 			'-pick out delimiter string for import source
 			delim.Value = gIS(Element).Delimiters
 			
-			If Len(delim.Value) = 0 Then
+			If Len(gIS(Element).Delimiters) = 0 Then
 				delim.Value = ","
 			End If
 			
