@@ -456,6 +456,12 @@ ErrorHandler:
 ' always run.
 NormalExit:
 
+		If Not RS Is Nothing Then
+			Dim rsOpen As ADODB.Recordset = RS
+			RS = Nothing
+			If rsOpen.State = ADODB.ObjectStateEnum.adStateOpen Then rsOpen.Close()
+		End If
+
 		If LstImportFields.Items.Count > LENGTHOF_EMPTY Then LstImportFields.SelectedIndex = 0
 
 
@@ -539,6 +545,8 @@ ErrorHandler:
 
 	'************************************************************
 	Private Sub lstImpSources_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstImpSources.SelectedIndexChanged
+		On Error GoTo ErrorHandler
+
 		Dim Import_Source_ID As Integer
 		Dim Index, i As Short
 		Dim sImportDescription As String
