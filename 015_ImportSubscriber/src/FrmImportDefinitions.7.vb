@@ -41,7 +41,7 @@ ErrHandler:
 				If lngSelectionLen = 0 Then
 					' The new value is built as the text would look after the key. Example: text
 					' "123" with "2" selected (start 1, length 1) and "9" typed gives "193".
-					tmpString = TxtAsciiValue.Text & Chr(KeyAscii)
+					tmpString = Microsoft.VisualBasic.Left(TxtAsciiValue.Text, lngCursorLoc) & Chr(KeyAscii) & Mid(TxtAsciiValue.Text, lngCursorLoc + 1)
 				Else
 					'the user has selected some of the
 					'existing text- account for this
@@ -389,7 +389,7 @@ ErrHandler:
 		If iscRS Is Nothing Then Exit Sub
 		' ADO can report -1 when the count is unknown, so such a recordset is treated as empty and
 		' nothing is loaded.
-		If iscRS.RecordCount <= 0 Then Exit Sub
+		If iscRS.RecordCount <= 0 Then GoTo ExitPoint
 		
 		iscRS.MoveFirst()
 		
@@ -422,6 +422,9 @@ ErrHandler:
 		If gISCount <> 0 Then ReDim Preserve gIS(gISCount - 1)
 		
 ExitPoint:
+		If Not iscRS Is Nothing Then
+			If (iscRS.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then iscRS.Close()
+		End If
 		Exit Sub
 		
 ErrorHandler: 
