@@ -194,7 +194,7 @@ ErrHandler:
 				GoTo Finished
 			Case Else
 				MsgBox(Err.Number & vbCr & ErrorToString(), MsgBoxStyle.Critical, "BtnImport_Click")
-				Exit Sub
+				Resume Finished
 		End Select
 	End Sub
 
