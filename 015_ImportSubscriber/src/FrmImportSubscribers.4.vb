@@ -423,7 +423,7 @@ Partial Friend Class FrmImportSubscribers
                                 strPanel_or_Panel_Rev = Replace(strPanel_or_Panel_Rev, "v", "-")
                             End If
 
-                            SQL_Stmt = "SELECT panel_type_rev_id, panel_rev_text FROM Panel_Type_Revision Where Panel_Type_Revision.panel_rev>0 and panel_rev_text like '%" & Replace(strPanelRevText, "'", "''") & "%' ORDER BY Panel_Type_Revision.panel_type_rev_id DESC"
+                            SQL_Stmt = "SELECT panel_type_rev_id, panel_rev_text FROM Panel_Type_Revision Where Panel_Type_Revision.panel_rev>0 and panel_rev_text like '%" & Replace(strPanel_or_Panel_Rev, "'", "''") & "%' ORDER BY Panel_Type_Revision.panel_type_rev_id DESC"
                             If (GetFixedRecords(SQL_Stmt, rs) = 0) Then
                                 GoTo Next_Panel
                             End If
@@ -690,6 +690,7 @@ SLPanelRevTextFnd:
                                                     MobjSiteDetail.Load(mCurrentSession, lAcctId)
                                                     LogTraceInfo(0, "DBPanelServer   frmimpor    StartAddingTodatabase", "b4 Call UpdateTheSiteDatabase(0)")
                                                     Call UpdateTheSiteDatabase(0)
+                                                    LblUpdated.Text = CStr(Val(LblUpdated.Text) + 1)
                                                 End If
                                             Else
                                                 lAcctId = objDbSub.FindAccountID(strSalesCode, strAcct)
@@ -707,7 +708,6 @@ SLPanelRevTextFnd:
                                                 End If
                                                 LogTraceInfo(0, "DBPanelServer   frmimpor    StartAddingTodatabase", "LblUpdated =" & LblUpdated.Text)
                                             End If
-                                            LblUpdated.Text = CStr(Val(LblUpdated.Text) + 1)
                                             LogTraceInfo(0, "DBPanelServer   frmimpor    StartAddingTodatabase", "LblUpdated =" & LblUpdated.Text)
                                             bRecordsProcessed = True
                                             GoTo Next_RecordSM
@@ -822,6 +822,8 @@ Next_RecordSM:
                     Dim brushProgress As System.Drawing.Brush = System.Drawing.Brushes.Black
                     startPoint = New System.Drawing.PointF((ImportProgressBar.Width / 2 - 10), (ImportProgressBar.Height / 2) - 7)
                     grProgress.DrawString(strProgress, fontProgress, brushProgress, startPoint)
+                    fontProgress.Dispose()
+                    grProgress.Dispose()
                 End If
                 ' Cancel is honoured only after the current record has been fully handled. The
                 ' button label returns to Close.
@@ -863,10 +865,12 @@ Exit_Processing:
             objDbSite = Nothing
         End If
         Exit Sub
-' Errors skip the Done message and the release of the lookup objects. Only the processing flag is
-' reset, and the button text keeps its Cancel label.
+' Errors skip the Done message and the release of the lookup objects. The error is shown, the
+' processing flag is reset, and the button text returns to Close.
 Err_Renamed:
         LogTraceError(0, "StartAddingToDatabase", Err.Description, Err.Number)
         blnIsProcessing = False
+        BtnClose.Text = I18N(14, "Close")
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, DOWNLOAD_CAPTION)
     End Sub
 End Class

@@ -80,6 +80,13 @@ Public Class ImportTests
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE receiver_group = '" & r & "'")))
     End Sub
 
+    ' A revision that the database lacks: the record takes a revision of the panel named before the dash.
+    <Fact> Public Sub Import_UnknownRevisionTakesThePanelsRevision()
+        Dim r = SubscriberToolsTests.Rcvr("R")
+        Import(NewSource(0, ","), TempFile(r & ",1234,Panel One-Rev 9,NINE"))
+        Assert.Equal("NINE", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
+    End Sub
+
     <Fact> Public Sub Import_SpreadsheetAddsTheSubscriber()
         Dim r = SubscriberToolsTests.Rcvr("W")
         ' A spreadsheet source (type 101) reads the tab-separated sheet that the export writes.
