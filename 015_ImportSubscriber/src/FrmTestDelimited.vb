@@ -265,7 +265,7 @@ LocalError:
         ' '0' to '9' and Backspace.
         If (KeyAscii >= System.Windows.Forms.Keys.D0 And KeyAscii <= System.Windows.Forms.Keys.D9) Or KeyAscii = System.Windows.Forms.Keys.Back Then
         Else
-            KeyAscii = 5
+            KeyAscii = 0
         End If
         eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then
@@ -598,7 +598,9 @@ Cleanup:
         If Not xlwbook Is Nothing Then
             xlwbook.Close()
             xlwbook = Nothing
+        End If
 
+        If Not xl Is Nothing Then
             xl.Application.Quit()
             xl = Nothing
         End If
