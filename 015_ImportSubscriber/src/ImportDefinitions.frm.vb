@@ -351,9 +351,9 @@ ErrHandler:
             End If
         End If
 
-        If lstImpSources.SelectedIndex > 0 Then
+        If l_import_source_index >= 0 Then
             'If the Default extension was null, assign a extension extension
-            If Trim(gIS(lstImpSources.SelectedIndex).Default_file_extension) = vbNullString Then
+            If Trim(gIS(l_import_source_index).Default_file_extension) = vbNullString Then
                 TxtDefaultExtension.Text = extension
             End If
         End If
@@ -440,7 +440,7 @@ ErrHandler:
             Case 101
                 _optFormat_2.Checked = True
                 If Trim(TxtDefaultExtension.Text) = vbNullString Then TxtDefaultExtension.Text = "xls"
-            Case EXPORT_FORMAT_DELIMITED, CShort(Me.Text)
+            Case EXPORT_FORMAT_DELIMITED, CShort(IIf(IsNumeric(Me.Text), Me.Text, EXPORT_FORMAT_DELIMITED))
                 _optFormat_0.Checked = True
                 FraFieldDelimiter.Visible = True
 
