@@ -13,6 +13,7 @@ Imports SessionServer.clsSession
         Dim oSubscriber As New FrmImportDefinitions
         oSubscriber.SetIsPAC = bISPAC
         oSubscriber.ShowDialog()
+        oSubscriber.Dispose()
 
 	End Sub
 
@@ -29,7 +30,7 @@ Imports SessionServer.clsSession
         If rsSubscribers Is Nothing Then
             MsgBox(Internationalization.I18N(1, "There are no Customers to Export!") & vbCrLf & Internationalization.I18N(2, "Please Add new Customers or, Search with different Criteria !"), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
             GoTo CleanUp
-        ElseIf rsSubscribers.RecordCount <= 0 Or rsSubscribers.State = ADODB.ObjectStateEnum.adStateClosed Then
+        ElseIf rsSubscribers.State = ADODB.ObjectStateEnum.adStateClosed OrElse rsSubscribers.RecordCount <= 0 Then
             MsgBox(Internationalization.I18N(1, "There are no Customers to Export!") & vbCrLf & Internationalization.I18N(2, "Please Add new Customers or, Search with different Criteria !"), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
             GoTo CleanUp
         End If
@@ -59,6 +60,7 @@ CleanUp:
         ' including rejected checks and errors.
         rsAllProducts = Nothing
         rsSubscribers = Nothing
+        If Not oSubscriber Is Nothing Then oSubscriber.Dispose()
         oSubscriber = Nothing
         Exit Function
 ' Any error goes to the same cleanup, so no error reaches the caller.
