@@ -135,6 +135,11 @@ Partial Friend Class FrmImportSubscribers
                     Case 19 ' MACNetwork address
                         rc = MobjSubscriber.UpdateMACNetworkAddr(CStr(tmp))
                         LogTraceInfo(0, "frmimpor.frm -> UpdateTheDatabase", "Case 1  ::MACNetworkAddr " & tmp)
+                        If rc <> -1 Then
+                            errmsg = mobjCompassErrRes.Description(rc)
+                            MsgBox(errmsg & vbCr & rc, MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
+                            GoTo L0
+                        End If
                     Case 20 ' class id
                         MrecSubscriberDetail.Fields("class_ID").Value = Convert.ToInt32(tmp)
                 End Select
@@ -177,6 +182,7 @@ L1:
                 Resume Next
         End Select
 
+        rc = 0
         MrecSubscriberDetail = Nothing
 
     End Sub
@@ -458,12 +464,16 @@ L1:
 
             mFields = rs1.RecordCount
             ' When there are no fields, the previous import_fields and rsImport stay in place.
-            If mFields = 0 Then Exit Sub
+            If mFields = 0 Then
+                rs1.Close()
+                Exit Sub
+            End If
 
             ' ReDim gives mFields + 1 slots, indexed 0 to mFields.
             ReDim import_fields(mFields)
             FillRecToDat(rs1, import_fields)
             CreateRecordSet(rsImport, import_fields, blnCr)
+            rs1.Close()
 
         End If
 
