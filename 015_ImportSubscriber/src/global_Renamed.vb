@@ -638,7 +638,7 @@ ErrorHandler_Renamed:
         Call LogTraceError(0, "DeleteSiteAccount", Err.Description, Err.Number)
 
         ' Error 75 shows a message and resumes at the statement after the failing one. Any other
-        ' error number falls to End Sub, skipping the cleanup and the EXIT trace.
+        ' error number shows a message and resumes at the cleanup and the EXIT trace.
         Select Case Err.Number
 
             Case 73 'Entry without matching exit
@@ -647,6 +647,10 @@ ErrorHandler_Renamed:
             Case 75  'Access denied
                 MsgBox(Err.Number & vbCr & ErrorToString, MsgBoxStyle.Critical, "DeleteSiteAccount")
                 Resume Next
+
+            Case Else
+                MsgBox(Err.Number & vbCr & ErrorToString, MsgBoxStyle.Critical, "DeleteSiteAccount")
+                Resume ErrorHandler
         End Select
 
     End Sub
@@ -707,6 +711,10 @@ ErrorHandler_Renamed:
             Case 75  'Access denied
                 MsgBox(Err.Number & vbCr & ErrorToString, MsgBoxStyle.Critical, "DeleteAccount")
                 Resume Next
+
+            Case Else
+                MsgBox(Err.Number & vbCr & ErrorToString, MsgBoxStyle.Critical, "DeleteAccount")
+                Resume ErrorHandler
         End Select
 
     End Sub
