@@ -509,9 +509,8 @@ Err_section:
         Dim CurrentZone As TimeZone = TimeZone.CurrentTimeZone
         Dim DateText As String
         Dim OffsetParts() As String
-        ' One offset, read at the current moment, is applied to both ends of the range, whatever
-        ' dates they fall on.
-        Dim OffsetText As String = CurrentZone.GetUtcOffset(Now).ToString()
+        ' Each end of the range is converted with the offset in effect on its own local date.
+        Dim OffsetText As String = CurrentZone.GetUtcOffset(Start_date.Date.AddSeconds(1)).ToString()
         ' The offset text has the form "hh:mm:ss", with a leading "-" west of UTC. Cutting at the
         ' last colon and splitting gives hours and minutes. For example "-03:30:00" gives "-03"
         ' and "30", and "05:30:00" gives "05" and "30".
@@ -535,6 +534,9 @@ Err_section:
         DateParts(2) = End_Date.ToString("d")
         DateParts(3) = "11:59:59 PM"
         DateText = DateParts(2) & " " & DateParts(3)
+        OffsetText = CurrentZone.GetUtcOffset(DateTime.Parse(DateText)).ToString()
+        OffsetHours = OffsetText.Substring(0, OffsetText.LastIndexOf(":")).Replace(":", ".")
+        OffsetParts = OffsetHours.Split("."c)
         If Double.Parse(OffsetParts(0)) < 0 Then
             End_Date = DateTime.Parse(DateText).AddHours(Double.Parse(OffsetParts(1)) / 60 - Double.Parse(OffsetParts(0)))
         Else
