@@ -318,6 +318,10 @@ ErrHandler:
 		Else
 			g_nMaxPageNo = 1
 			g_nPageNo = 1
+			gSubscriberPanelCount = 0
+			intRow = 0
+			Panel3.Visible = False
+			Return True
 		End If
 
 		nRecordCount = m_rsAllSubscribers.RecordCount
@@ -413,7 +417,7 @@ ErrHandler:
 					If Not IsDBNull(m_rsAllSubscribers.Fields("PCInitiate").Value) Then
 						gSubscriberPanel(nIndex).PC_Initiated = m_rsAllSubscribers.Fields("PCInitiate").Value
 					End If
-				ElseIf include_Unattended_Batches = 0 Then
+				ElseIf include_Unattended_Batches = 0 And Not IsDBNull(m_rsAllSubscribers.Fields("panel_ID").Value) Then
 					strPanelID = m_rsAllSubscribers.Fields("panel_ID").Value
 					' gSubscriberPanelCount equals nIndex here, so this reads the Date_Time just
 					' stored for this row. The log lookup uses a window of one second either side
