@@ -231,15 +231,19 @@ Err_Renamed:
                 mdsSubscriberList.Tables(0).Rows(i).Item("Account_Created") = accountcreated
                 mdsSubscriberList.Tables(0).Rows(i).Item("Communication_Mode") = communication_mode
                 communication_time_temp = New Date
-                ' Start and end times are written without the DateTime.MinValue check used below,
-                ' so a missing time is converted as well. The target columns are String, so each
+                ' Start and end times use the same DateTime.MinValue check as below, so a missing
+                ' time keeps the "DISABLED" default. The target columns are String, so each
                 ' cell holds the converted date as text.
-                communication_time_temp = gSubscriberPanel(i).Start_DateTime1
-                ' Unless a value's Kind is Local, ToLocalTime treats it as UTC, so every converted
-                ' time assumes the stored value is UTC.
-                mdsSubscriberList.Tables(0).Rows(i).Item("Start_Date_Time") = communication_time_temp.ToLocalTime
-                communication_time_temp = gSubscriberPanel(i).End_DateTime1
-                mdsSubscriberList.Tables(0).Rows(i).Item("End_Date_Time") = communication_time_temp.ToLocalTime
+                If gSubscriberPanel(i).Start_DateTime1.CompareTo(DateTime.MinValue) <> 0 Then
+                    communication_time_temp = gSubscriberPanel(i).Start_DateTime1
+                    ' Unless a value's Kind is Local, ToLocalTime treats it as UTC, so every converted
+                    ' time assumes the stored value is UTC.
+                    mdsSubscriberList.Tables(0).Rows(i).Item("Start_Date_Time") = communication_time_temp.ToLocalTime
+                End If
+                If gSubscriberPanel(i).End_DateTime1.CompareTo(DateTime.MinValue) <> 0 Then
+                    communication_time_temp = gSubscriberPanel(i).End_DateTime1
+                    mdsSubscriberList.Tables(0).Rows(i).Item("End_Date_Time") = communication_time_temp.ToLocalTime
+                End If
 
                 ' DateTime.MinValue marks a DBNull that SetUpCustGrid skipped, so such cells keep
                 ' their null instead of a converted minimum date. In non-unattended mode
@@ -278,7 +282,7 @@ Err_Renamed:
 
             ' RecordID2 is the lower bound and RecordID1 the upper bound, both inclusive, and both
             ' are inserted into the filter as numbers.
-            If RecordID2 <> "" Or RecordID1 <> "" Then
+            If RecordID2 <> "" And RecordID1 <> "" Then
                 SetFilter = "Account_id >= " & RecordID2 & " and Account_id <= " & RecordID1
                 dvDownload.RowFilter = SetFilter
             End If
@@ -409,7 +413,7 @@ Err_Renamed:
                     End If
                 Case Else
                     MinRecno = (PAGE_SIZE * CurrentPage) - (PAGE_SIZE - 1)
-                    If PAGE_SIZE < MaxRows Then
+                    If PAGE_SIZE < MaxRows And CurrentPage <> MaxPageNo Then
                         MaxRecno = PAGE_SIZE * CurrentPage
                     Else
                         MaxRecno = MaxRows
