@@ -27,13 +27,14 @@ Partial Public Class FrmCustomer
                 g_nPageNo = g_nMaxPageNo
             Case 4
                 If IsNumeric(txtPageNumber.Text) Then
-                    If CInt(txtPageNumber.Text) >= 32768 Then
+                    If CDbl(txtPageNumber.Text) >= 32768 Then
                         MsgBox(INVALID_PAGE_DISPLAY_FIRST, MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                         txtPageNumber.Focus()
+                        g_nPageNo = 1
+                    Else
+                        ' g_nPageNo is a Short, so text at or above 32768 shows the first page instead.
+                        g_nPageNo = CShort(txtPageNumber.Text)
                     End If
-                    ' g_nPageNo is a Short, so text at or above 32768 raises an overflow here and
-                    ' ErrHandler ends the handler without refreshing the grid.
-                    g_nPageNo = CShort(txtPageNumber.Text)
                 Else
                     frmMDI.Pnlstatusbar.Text = INVALID_PAGE_DISPLAY_FIRST
                     MsgBox(INVALID_PAGE_DISPLAY_FIRST, MsgBoxStyle.Information, DOWNLOAD_CAPTION)
@@ -62,7 +63,8 @@ Partial Public Class FrmCustomer
 
         Exit Sub
 ErrHandler:
-        ' Any error, including the conversion above, is dropped silently.
+        ' Any error, including the conversion above, is reported to the user.
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, DOWNLOAD_CAPTION)
         Exit Sub
     End Sub
 
