@@ -196,6 +196,9 @@ Partial Public Class FrmCustomer
             ' Resets every field so a DBNull column leaves it empty rather than holding the
             ' previous row's value.
             mstruct_subscriber = Nothing
+            sz_Panel = ""
+            watchRcvr = ""
+            global_Status = ""
 
             With mstruct_subscriber
                 '-------------------------------------------------
@@ -390,6 +393,9 @@ cmdgenrpt_Error1:
                 MessageBox.Show(Err.Description, "Viewer Generate Report Error")
 
         End Select
+
+        If intFreeNumber <> 0 Then FileClose(intFreeNumber)
+        Cursor.Current = Cursors.Default
 
     End Sub
 End Class

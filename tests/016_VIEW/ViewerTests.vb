@@ -117,6 +117,24 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    ' A logged call whose New_Panel is null gets a blank Account Created column, not the Yes or No of the row before.
+    <Fact>
+    Public Sub ReportLeavesAccountCreatedBlankForNullNewPanel()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "view-report", "NullNewPanel.xls")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(file))
+        IO.File.Delete(file)
+        Sql("INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) VALUES (2, NOW(), NULL)")
+        Try
+            RunViewer(Sub(cust)
+                          Search(cust, 0)
+                          cust.GetType().GetMethod("BtnGenRpt_Click", Flags).Invoke(cust, {Nothing, EventArgs.Empty})
+                      End Sub, file)
+            Assert.Contains(vbTab & vbTab & "Jones" & vbTab, IO.File.ReadAllText(file))
+        Finally
+            Sql("DELETE FROM Unattended_Log WHERE Panel_ID = 2")
+        End Try
+    End Sub
+
     ' With Option > Save & Use Layout on, closing the job screen stores the option and the receiver searched for.
     <Fact>
     Public Sub SaveAndUseLayoutStoresSearchOnClose()
