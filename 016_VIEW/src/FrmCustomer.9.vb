@@ -5,8 +5,6 @@ Imports DBPanelServerDNET
 Partial Public Class FrmCustomer
 	Inherits System.Windows.Forms.Form
 
-    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Long) As Long
-
     ''' <summary>
     ''' Walks the control tree recursively; only controls with no child controls get a help topic,
     ''' and containers are only searched.
@@ -178,6 +176,7 @@ Partial Public Class FrmCustomer
 
         GetCurrentSystemFormat = "mmm/dd/yyyy"
         nSize = 256
+        GetCurrentSystemFormat = Space(nSize)
         lpAppName = "Intl"
         lpKeyName = "sShortDate"
         lpDefault = ""
@@ -187,6 +186,8 @@ Partial Public Class FrmCustomer
         ' format is used.
         If RetVal <= 0 Then
             GetCurrentSystemFormat = "mmm/dd/yyyy"
+        Else
+            GetCurrentSystemFormat = GetCurrentSystemFormat.Substring(0, CInt(RetVal))
         End If
         Exit Function
 erreur:
