@@ -25,8 +25,8 @@ Partial Public Class FrmCustomer
         Select Case index
             Case 0
                 Label2.Text = I18N(99, "Acct # Begins with")
-                ' The tag grows by one pipe-delimited entry each time index 0 is chosen.
-                txtbegin.Tag = txtbegin.Tag & "|" & I18N(100, "Enter the start of an Acct # to search for.") & "|"
+                ' The tag is set to one pipe-delimited entry each time index 0 is chosen.
+                txtbegin.Tag = "|" & I18N(100, "Enter the start of an Acct # to search for.") & "|"
                 _cmdrefresh_0.Tag = "|" & I18N(101, "Begins search using Receiver group and Acct # criteria. ") & "|"
             Case Else
                 If (g_IsTemplateID) Then
@@ -189,6 +189,7 @@ cmbsort_change_error:
     Private Sub CmdCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCopy.Click
 
         If tg_customer.CurrentRow Is Nothing Then
+            Exit Sub
         Else
             GetAccountDetails()
         End If
@@ -468,7 +469,7 @@ cmdrefresh_Click_Error:
         End If
 
         tg_customer.Columns(7).Name = muser_field1
-        tg_customer.Columns(8).Name = muser_field1
+        tg_customer.Columns(8).Name = muser_field2
         tg_customer.Refresh()
 
 
