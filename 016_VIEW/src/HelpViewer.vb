@@ -178,13 +178,14 @@ Errorhandler:    'Error trapping code.
             strInstance = objControl.Tag
 
             Select Case LCase(strControl)
-                Case "commandbutton", "listview", "form", "frame", "vscrollbar", "listbox", "panel", "tdbgrid"
+                Case "commandbutton", "listview", "form", "frame", "vscrollbar", "listbox", "panel", "tdbgrid", "button", "groupbox"
                     ' Every matched control starts with keyword "0", so one without a usable tag
                     ' id ends up with no real topic.
                     objHelpProvider.SetHelpKeyword(objControl, CStr(0))
 
                     If strInstance <> vbNullString Then
-                        If ParseTag(strInstance, strCtrlId) = -1 Then
+                        strCtrlId = vbNullString
+                        If ParseTag(strInstance, strCtrlId) = -1 And strCtrlId <> vbNullString Then
 							' strDefault holds the form's id here, so a control key missing from
 							' the mapping file resolves to the form's topic.
 							nHelpId = GetHelpIdFromText(strCtrlId, strDefault, strModule)
