@@ -89,7 +89,7 @@ Module Module11
 	Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
 	Public Declare Function GlobalUnlock Lib "kernel32" (ByVal hMem As Integer) As Integer
 	Public Declare Function GlobalFree Lib "kernel32" (ByVal hMem As Integer) As Integer
-	Public Declare Function WriteFile Lib "kernel32"  Alias "WriteFile"(ByVal hFile As Integer, ByRef lpBuffer As Object, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
+	Public Declare Function WriteFile Lib "kernel32"  Alias "WriteFile"(ByVal hFile As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.AsAny)> ByVal lpBuffer As Object, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
 	''' <summary>
 	''' CreateFileA is the ANSI entry point, so the port name is passed as an ANSI string.
 	''' </summary>
@@ -99,7 +99,7 @@ Module Module11
 	Public Declare Function SetCommTimeouts Lib "kernel32" (ByVal hFile As Integer, ByRef lpCommTimeouts As COMMTIMEOUTS) As Integer
 	Public Declare Function EscapeCommFunction Lib "kernel32" (ByVal nCid As Integer, ByVal nFunc As Integer) As Integer
 	Public Declare Function PurgeComm Lib "kernel32" (ByVal hFile As Integer, ByVal dwFlags As Integer) As Integer
-	Public Declare Function GetCommMask Lib "kernel32" (ByVal hFile As Integer, ByVal dwEvtMask As Integer) As Integer
+	Public Declare Function GetCommMask Lib "kernel32" (ByVal hFile As Integer, ByRef dwEvtMask As Integer) As Integer
 	Public Declare Function GetTickCount Lib "kernel32" () As Integer
 	Public Declare Function SetCommBreak Lib "kernel32" (ByVal nCid As Integer) As Integer
 	''' <summary>
@@ -730,7 +730,7 @@ ERROR_HANDLER:
             If Oper_user_id = UNATTENDED_SERVER_USER Then
                 'Note: Unattended Server Can Hog This Panel for 1 hour
                 If Not IsDBNull(oper_date) Then
-                    If Now > oper_date + TimeSerial(1, 0, 0) Then
+                    If Now > OperDateToDate(oper_date).AddHours(1) Then
                         Oper_user_id = System.DBNull.Value
                         oper_date = System.DBNull.Value
                         GoTo Exit_Sub
@@ -740,10 +740,10 @@ ERROR_HANDLER:
                 oper_user_name = "Unattended Server"
             Else
                 If Not IsDBNull(oper_date) Then
-                    ' Adding 1 to an OLE date adds one day, so any other operator's hold lapses 24
+                    ' One day is added to operator_date, so any other operator's hold lapses 24
                     ' hours after operator_date (a hold from 09:00 today is free after 09:00
                     ' tomorrow). On lapse, oper_user_name is left as the caller passed it.
-                    If Now > oper_date + 1 Then
+                    If Now > OperDateToDate(oper_date).AddDays(1) Then
                         Oper_user_id = System.DBNull.Value
                         oper_date = System.DBNull.Value
                         GoTo Exit_Sub
@@ -826,5 +826,13 @@ ERROR_HANDLER:
             Resume Exit_Sub
         End If
         Resume
+    End Function
+
+    ' oper_date holds a Date from ADO or an OLE date Double from ODBC.
+    Private Function OperDateToDate(ByVal oper_date As Object) As Date
+        If TypeOf oper_date Is Date Then
+            Return CDate(oper_date)
+        End If
+        Return Date.FromOADate(CDbl(oper_date))
     End Function
 End Module
