@@ -73,8 +73,8 @@ Module Module14
         Else
             ' This is the position of the first null. If there is none, InStr gives 0, Left gets
             ' -1 and raises an error, and the handler reports it.
-            length = InStr(System.Text.Encoding.Unicode.GetString(status.szPathName), vbNullChar)
-            GetFullPath = Left(System.Text.Encoding.Unicode.GetString(status.szPathName), length - 1)
+            length = InStr(System.Text.Encoding.Default.GetString(status.szPathName), vbNullChar)
+            GetFullPath = Left(System.Text.Encoding.Default.GetString(status.szPathName), length - 1)
         End If
 FULL_NORMAL_EXIT:
         Exit Function
@@ -177,8 +177,8 @@ init_ERR_HANDLER:
         If retval = FILE_NOT_FOUND Then
             path = ""
         Else
-            length = InStr(System.Text.Encoding.Unicode.GetString(status.szPathName), vbNullChar)  ' CURRENT FULL PATH INCLUDES NAME
-            path = Left(System.Text.Encoding.Unicode.GetString(status.szPathName), length - 1)  ' EXTRACT THE PATH FROM THE NAME
+            length = InStr(System.Text.Encoding.Default.GetString(status.szPathName), vbNullChar)  ' CURRENT FULL PATH INCLUDES NAME
+            path = Left(System.Text.Encoding.Default.GetString(status.szPathName), length - 1)  ' EXTRACT THE PATH FROM THE NAME
         End If
         If Len(path) <> 0 Then
             ' Finds the last "\" in the path. For "C:\A\FIXEDOS.DLL", path_start ends at 5 and
