@@ -324,8 +324,8 @@ xtra_description_Error:
     Public Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
     Public Declare Function GetWindowTextLength Lib "user32" Alias "GetWindowTextLengthA" (ByVal hwnd As Integer) As Integer
     Public Declare Function GetWindowThreadProcessId Lib "user32" Alias "GetWindowThreadProcessId" (ByVal hwnd As Integer, ByRef lpdwprocessid As Integer) As Integer
-    Public Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Short, ByVal idAttachTo As Short, ByVal fAttach As Short) As Byte
+    Public Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Integer, ByVal idAttachTo As Integer, ByVal fAttach As Integer) As Byte
     Public Const CB_FINDSTRINGEXACT As Integer = &H158
-    Public Const CB_FINDSTRING As Integer = &H40C
+    Public Const CB_FINDSTRING As Integer = &H14C
     Public Declare Function SendMessageByString Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
 End Module
