@@ -286,8 +286,8 @@ Module Module3
     Public Declare Function getversion Lib "kernel32" Alias "GetVersion" () As Integer
 
     ''' <summary>
-    ''' Decodes the bytes as UTF-16, two bytes per character, and keeps the text before the first
-    ''' null character. For example, bytes 41 00 42 00 00 00 give "AB". The text must contain a null
+    ''' Decodes the bytes in the system's ANSI code page, one byte per character, and keeps the text
+    ''' before the first null character. For example, bytes 41 42 00 give "AB". The text must contain a null
     ''' character, because without one the length given to Left is -1.
     ''' </summary>
     Public Function BytesToString(ByRef byte_array() As Byte) As String
@@ -295,7 +295,7 @@ Module Module3
         Dim temp_char As String
         Dim stept As String
 
-        tempstr = System.Text.Encoding.Unicode.GetString(byte_array)
+        tempstr = System.Text.Encoding.Default.GetString(byte_array)
         temp_char = Chr(0)
         stept = InStr(tempstr, temp_char) - 1
         BytesToString = Left(tempstr, CInt(stept))
@@ -548,6 +548,7 @@ Module Module3
         End If
 
         db_error_Renamed = mysqlFreeStmt(statement_handle, 1)
+        statement_handle = 0
 
 
 DoneError:
@@ -583,9 +584,15 @@ ErrorHandler:
         If Len(Trim(ActiveCompanies)) = 0 Then
             is_company_active = 0
         Else
-            ' Only the first occurrence of the digits of i is checked. Val then reads the number
-            ' that starts there and stops at the first non-numeric character.
+            ' Each occurrence of the digits of i that does not follow a digit is checked. Val then
+            ' reads the number that starts there and stops at the first non-numeric character.
             retval = InStr(ActiveCompanies, Trim(Str(i)))
+            Do While retval > 0
+                If retval = 1 OrElse Not IsNumeric(Mid(ActiveCompanies, retval - 1, 1)) Then
+                    If Val(Mid(ActiveCompanies, retval)) = i Then Exit Do
+                End If
+                retval = InStr(retval + 1, ActiveCompanies, Trim(Str(i)))
+            Loop
             If retval = 0 Then
                 is_company_active = 0
             ElseIf Val(Mid(ActiveCompanies, retval)) = i Then
@@ -643,6 +650,9 @@ ErrorHandler:
             ' When no active company has a substitute row, control falls through to
             ' SKIP_PROCESSING and the standard name is used.
             If Not tbl_temp.EOF Then
+
+                dummy = g_strActiveCompanies
+                acrounym = dummy
 
                 name_conflict = 0
                 ' A name conflict exists only when both company 2 and company 1 are active.
@@ -769,8 +779,9 @@ SKIP_PROCESSING:
             End If
 
             If find_panel_name Then
-                ' Find searches from the current row toward the end. A miss leaves EOF set and
+                ' Find searches from the first row toward the end. A miss leaves EOF set and
                 ' produces the placeholder text below.
+                tbl_panel_names.MoveFirst()
                 tbl_panel_names.Find("panel_name_id=" & panel_name_id, , ADODB.SearchDirectionEnum.adSearchForward)
             End If
 
@@ -870,6 +881,8 @@ ErrorHandler:
         Else
             panel_name_used_with_rev = "Panel Type Rev ID" & " - " & panel_type_rev_id
         End If
+        tbl_temp.Close()
+        tbl_temp = Nothing
 
 DoneError:
         error_count = 0
