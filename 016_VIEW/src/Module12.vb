@@ -434,7 +434,8 @@ ODBC_executeInsert_Err:
         Dim diag As Short
         Dim error_text As String
         Dim error_sql_state As String
-        Dim error_native, msglen, SQLReturnCode As Short
+        Dim error_native As Integer
+        Dim msglen, SQLReturnCode As Short
 
         '*** Assume that if a message display is good. be careful about I18N Key numbers ***
         On Error GoTo ShowError_Err

@@ -350,7 +350,7 @@ PROC_ERR:
         Dim szsqlstate As String
         Dim iresults As Short
         Dim msg As String
-        Dim pcbdm As Short
+        Dim pcbdm As Integer
         Dim pcbsqlstate As Short
         Dim NewErrtextstring As String
         Dim newPhonenoString As String

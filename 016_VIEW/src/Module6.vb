@@ -18,13 +18,13 @@ Module Module6
 '  Statement Attribute Functions
 '-------------------------------------------------------------------------
 
-    Declare Function SQLSetStmtAttr Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal fOption As Short, ByRef vParam As Short, ByVal StringLength As Short) As Short
+    Declare Function SQLSetStmtAttr Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal fOption As Short, ByVal vParam As Short, ByVal StringLength As Short) As Short
 
 '-------------------------------------------------------------------------
 '  Diagnostic functions
 '-------------------------------------------------------------------------
 
-    Declare Function SQLGetDiagRec Lib "odbc32.dll" (ByVal HandleType As Short, ByVal handle As Integer, ByVal RecNumber As Short, ByVal Sqlstate As String, ByRef NativeErrorPtr As Short, ByVal MessageText As String, ByVal BufferLength As Short, ByRef TextLengthPtr As Short) As Short
+    Declare Function SQLGetDiagRec Lib "odbc32.dll" (ByVal HandleType As Short, ByVal handle As Integer, ByVal RecNumber As Short, ByVal Sqlstate As String, ByRef NativeErrorPtr As Integer, ByVal MessageText As String, ByVal BufferLength As Short, ByRef TextLengthPtr As Short) As Short
 
 '-------------------------------------------------------------------------
 '  Transaction Functions
@@ -53,7 +53,7 @@ Module Module6
 '-------------------------------------------------------------------------
 '  Connection Attributes functions
 '-------------------------------------------------------------------------
-    Declare Function SQLSetConnectAttr Lib "odbc32.dll" (ByVal hConnectionHandle As Integer, ByVal fAttr As Short, ByRef vParam As Short, ByVal StringLength As Short) As Short
+    Declare Function SQLSetConnectAttr Lib "odbc32.dll" (ByVal hConnectionHandle As Integer, ByVal fAttr As Short, ByVal vParam As Short, ByVal StringLength As Short) As Short
 
 '-------------------------------------------------------------------------
 '  Positioning functions
@@ -336,7 +336,7 @@ Module Module6
     '----- values for SQL_USE_BOOKMARKS
     Public Const SQL_UB_OFF As Short = &H0
     Public Const SQL_UB_ON As Short = &H1
-    Public Const SQL_UB_DEFAULT As Short = SQL_UB_ON
+    Public Const SQL_UB_DEFAULT As Short = SQL_UB_OFF
     '--------------------------------------
     '  Utility enumerations
     '--------------------------------------
@@ -425,32 +425,32 @@ Module Module6
     Declare Function SQLDriverConnect Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal WindowHandle As Integer, ByVal InConnectionString As String, ByVal StringLength1 As Short, ByVal OutConnectionString As String, ByVal BufferLength As Short, ByRef StringLength2Ptr As Short, ByVal DriverCompletion As Short) As Short
     Public Declare Function SQLCancel Lib "odbc32.dll" (ByVal hstmt As Integer) As Short
 
-    Public Declare Function SQLGetConnectAttr Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Short) As Short
+    Public Declare Function SQLGetConnectAttr Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Integer) As Short
 
     ''' <summary>
     ''' Same native entry point as SQLGetConnectAttr with the same signature; only the name differs.
     ''' </summary>
-    Public Declare Function SQLGetConnectOptionString Lib "odbc32.dll" Alias "SQLGetConnectAttr" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Short) As Short
+    Public Declare Function SQLGetConnectOptionString Lib "odbc32.dll" Alias "SQLGetConnectAttr" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Integer) As Short
 
     ''' <summary>
     ''' Column numbers start at 1; column 0 is the bookmark. The indicator can come back as
     ''' SQL_NULL_DATA or SQL_NO_TOTAL.
     ''' </summary>
-    Public Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Short) As Short
+    Public Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Integer) As Short
 
     ''' <summary>
     ''' Same native entry point as SQLGetData with the same signature; only the name differs.
     ''' </summary>
-    Public Declare Function SQLGetStringData Lib "odbc32.dll" Alias "SQLGetData" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Short) As Short
+    Public Declare Function SQLGetStringData Lib "odbc32.dll" Alias "SQLGetData" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Integer) As Short
 
     ''' <summary>
     ''' Same native entry point as SQLGetData with the same signature; only the name differs.
     ''' </summary>
-    Public Declare Function SQLGetNumericData Lib "odbc32.dll" Alias "SQLGetData" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Short) As Short
+    Public Declare Function SQLGetNumericData Lib "odbc32.dll" Alias "SQLGetData" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Integer) As Short
 
     Public Declare Function SQLGetInfo Lib "odbc32.dll" (ByVal hdbc As Integer, ByVal fInfoType As Short, ByRef rgbInfoValue As Object, ByVal cbInfoMax As Short, ByRef cbInfoOut As Short) As Short
 
-    Public Declare Function SQLGetStmtAttr Lib "odbc32.dll" (ByVal hStatementHandle As Integer, ByVal fAttr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Short) As Short
+    Public Declare Function SQLGetStmtAttr Lib "odbc32.dll" (ByVal hStatementHandle As Integer, ByVal fAttr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Integer) As Short
 
     ''' <summary>
     ''' After SQL_NEED_DATA, this names the next parameter to send with SQLPutData.
