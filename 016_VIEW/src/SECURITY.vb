@@ -73,10 +73,10 @@ Module SECURITY
 		' Reloads only when the user changes, so a new user replaces the cached rows.
 		If sql_user_id <> user_id Then
 			user_options = (Nothing)
-			sql_user_id = user_id
+			sql_user_id = 0
             user_options_count = 0
 			sql = "select global_option_id, value from User_Security_Options"
-			sql = sql & " WHERE user_id = " & sql_user_id
+			sql = sql & " WHERE user_id = " & user_id
 			
 			rs = GLOBAL_Renamed.GetDownloadRecords(sql)
 			Do While Not rs.EOF
@@ -103,6 +103,7 @@ Module SECURITY
 			
 			rs.Close()
 			rs = Nothing
+			sql_user_id = user_id
 			' Trims to the exact row count; with no rows the array stays empty and the search loop
 			' below does nothing.
 			If user_options_count Then
@@ -144,6 +145,11 @@ Module SECURITY
 		End If
 CLEAN_UP: 
 		If connection_handle Then ret_code = mysqlFreeStmt(connection_handle, 1)
+		On Error Resume Next
+		If Not rs Is Nothing Then
+			If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
+			rs = Nothing
+		End If
 		
         Exit Function
 		
