@@ -669,7 +669,7 @@ Partial Public Class FrmCustomer
                         If gODBC Then
                             local_order_by = " ORDER BY Subscriber_status, case when Unattended_Batches.State = 0 " _
                             & " then '" & unatt_pending & "' when Unattended_Batches.State = 1 " _
-                            & " then '" & unatt_editing & "' when Unattended_Batches.State = 2 " _
+                            & " then '" & unatt_rescheduling & "' when Unattended_Batches.State = 2 " _
                             & " then '" & unatt_processing & "' when Unattended_Batches.State = 3 " _
                             & " then '" & unatt_finished & "' when Unattended_Batches.State = 4 " _
                             & " then '" & unatt_failed & "' when Unattended_Batches.State = 5 " _
@@ -680,7 +680,7 @@ Partial Public Class FrmCustomer
                             & " then '" & unatt_retry & "' end"
                         Else
                             local_order_by = " ORDER BY Subscriber_status, choose(Unattended_Batches.State+1, " & "'" & unatt_pending & "', " _
-                            & "'" & unatt_editing & "', " _
+                            & "'" & unatt_rescheduling & "', " _
                             & "'" & unatt_processing & "', " _
                             & "'" & unatt_finished & "', " _
                             & "'" & unatt_failed & "', " _
@@ -761,10 +761,10 @@ Partial Public Class FrmCustomer
             ' first spelling found wins. If none is found, the position stays 0 and the whole
             ' string is used. The position is held in a Short, so a value above 32767 overflows
             ' and goes to ERROR_REPORT.
-            If select_string_count.Contains("from") Then
-                selectString_pos = select_string_count.IndexOf("from")
-            ElseIf select_string_count.Contains("FROM") Then
+            If select_string_count.Contains("FROM") Then
                 selectString_pos = select_string_count.IndexOf("FROM")
+            ElseIf select_string_count.Contains("from") Then
+                selectString_pos = select_string_count.IndexOf("from")
             ElseIf select_string_count.Contains("From") Then
                 selectString_pos = select_string_count.IndexOf("From")
             End If

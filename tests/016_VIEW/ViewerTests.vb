@@ -56,6 +56,25 @@ Public Class ViewerTests
         Assert.Equal({"A01001-1600", "A01001-1700"}, found.OrderBy(Function(r) r))
     End Sub
 
+    ' A last-name search typed in lower case, "fromm" for Fromm, lists that customer's jobs only.
+    <Fact>
+    Public Sub SearchByLastNameBeginningWithFromListsItsJob()
+        Dim found As List(Of String) = Nothing
+        Sql("UPDATE subscriber SET last_name = 'Fromm' WHERE account_id = 2")
+        Try
+            RunViewer(Sub(cust)
+                          CType(Ctl(cust, "cmbBatchStatus"), ComboBox).SelectedIndex = 1
+                          CType(Ctl(cust, "cmbsort"), ComboBox).SelectedIndex = 1
+                          Ctl(cust, "txtbegin").Text = "fromm"
+                          CType(Ctl(cust, "_cmdrefresh_0"), Button).PerformClick()
+                          found = Rows(cust)
+                      End Sub)
+        Finally
+            Sql("UPDATE subscriber SET last_name = 'Jones' WHERE account_id = 2")
+        End Try
+        Assert.Equal({"A01001-5678"}, found.Distinct())
+    End Sub
+
     ' Delete > Delete Current Unattended Job marks the selected job deleted (state 10) by the signed-on user.
     <Fact>
     Public Sub DeleteMarksTheSelectedJobDeleted()
