@@ -58,10 +58,10 @@ ErrHandler:
 	Public Sub mnuoptionsave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuoptionsave.Click
 		On Error GoTo ErrHandler1
 		
-		' The tick is flipped before it is saved, so if saving fails the menu stays flipped while
-		' the saved preference does not.
+		' The new value is saved before the tick is flipped, so if saving fails the menu keeps
+		' matching the saved preference.
+		set_user_preferences(5, SECURITY.signon_id, Not (mnuoptionsave.Checked))
 		mnuoptionsave.Checked = Not (mnuoptionsave.Checked)
-		set_user_preferences(5, SECURITY.signon_id, mnuoptionsave.Checked)
 ErrHandler: 
 		
 		Exit Sub
@@ -154,8 +154,8 @@ ErrHandler1:
 
         temp = False
         'can not close if user has panels displayed
-        If Panel_Open And (UnloadMode = CloseReason.None Or UnloadMode = CloseReason.WindowsShutDown) Then
-            ' The three checks below run only when the close reason is None or WindowsShutDown;
+        If Panel_Open And (UnloadMode = CloseReason.None Or UnloadMode = CloseReason.UserClosing Or UnloadMode = CloseReason.WindowsShutDown) Then
+            ' The three checks below run only when the close reason is None, UserClosing or WindowsShutDown;
             ' any other reason skips them. All three run, so the user may see several messages
             ' before the close is cancelled.
             MsgBox(I18N(195, "Cannot close this application while a customer's panel is in use!"), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
@@ -163,14 +163,14 @@ ErrHandler1:
             temp = True
         End If
         'can not close if user has templates displayed
-        If template_open And (UnloadMode = CloseReason.None Or UnloadMode = CloseReason.WindowsShutDown) Then
+        If template_open And (UnloadMode = CloseReason.None Or UnloadMode = CloseReason.UserClosing Or UnloadMode = CloseReason.WindowsShutDown) Then
             MsgBox(I18N(196, "Cannot close this application while a Template is in use!"), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
             cancel = True
             temp = True
         End If
 
         'can not close if scheduler is active
-        If IsSch32UIActive() And (UnloadMode = CloseReason.None Or UnloadMode = CloseReason.WindowsShutDown) Then
+        If IsSch32UIActive() And (UnloadMode = CloseReason.None Or UnloadMode = CloseReason.UserClosing Or UnloadMode = CloseReason.WindowsShutDown) Then
             MsgBox(I18N(197, "Cannot close the application while Scheduler Screen is in use"), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
             cancel = True
             temp = True
