@@ -204,8 +204,8 @@ L2:
             Case 5 'Method, string not updated
         End Select
         MsgBox(CStr(Err.Number) & vbCr & ErrorToString(), MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "Check_Account_Dups")
-        Resume
         Resume L1
+        Resume
     End Function
 
 	''' <summary>
@@ -361,15 +361,21 @@ L1:
 			End If
 		Else
 			' Without ODBC, the shared rstPanel is filtered instead. A match is accepted only when
-			' the first filtered row is this panel.
-			rstPanel.Filter = "panel_phone=" & phone_number
+			' every filtered row is this panel.
+			rstPanel.Filter = "panel_phone='" & Replace(phone_number, "'", "''") & "'"
 			If rstPanel.EOF Then
 				Check_Duplicate_Phone_number = False
 			Else
-				If rstPanel.Fields("panel_id").Value = mPanel_Id Then
-					Check_Duplicate_Phone_number = False
-				End If
+				Check_Duplicate_Phone_number = False
+				Do While Not rstPanel.EOF
+					If rstPanel.Fields("panel_id").Value <> mPanel_Id Then
+						Check_Duplicate_Phone_number = True
+						Exit Do
+					End If
+					rstPanel.MoveNext()
+				Loop
 			End If
+			rstPanel.Filter = ADODB.FilterGroupEnum.adFilterNone
 		End If
 L0:
 		' The statement handle is freed here for every exit, including the error path through L0.
