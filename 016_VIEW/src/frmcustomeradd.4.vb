@@ -26,15 +26,15 @@ Partial Friend Class frmcustomeradd
         i = VB6.GetItemData(cscombopanel, cscombopanel.SelectedIndex)
         ' ADO Find starts at the current record and leaves EOF set when nothing matches. The check
         ' below relies on that.
-        tbl_panel_names.Find("panel_name_id=" & i, , ADODB.SearchDirectionEnum.adSearchForward)
-        tbl_panel_type_revision.Find("panel_name_id=" & i, , ADODB.SearchDirectionEnum.adSearchForward)
+        tbl_panel_names.Find("panel_name_id=" & i, , ADODB.SearchDirectionEnum.adSearchForward, ADODB.BookmarkEnum.adBookmarkFirst)
+        tbl_panel_type_revision.Find("panel_name_id=" & i, , ADODB.SearchDirectionEnum.adSearchForward, ADODB.BookmarkEnum.adBookmarkFirst)
 
         If tbl_panel_type_revision.EOF Then
             'this shuldn't happen unless there is a dataconsistency error
             MsgBox(I18N(208, "Internal downloader error - nomatch") & vbCr & I18N(209, "panel name id not found in panel type revision table") & vbCr & I18N(210, "panel_name_id: ") & i & vbCr & I18N(211, "resetting original panel type"))
             ' This puts back the last committed selection after a failed lookup.
             cscombopanel.SelectedIndex = cscombopanel_changed
-            tbl_panel_type_revision.Find("panel_type_rev_id=" & VB6.GetItemData(cscombopanel, cscombopanel.SelectedIndex), , ADODB.SearchDirectionEnum.adSearchForward)
+            tbl_panel_type_revision.Find("panel_name_id=" & VB6.GetItemData(cscombopanel, cscombopanel.SelectedIndex), , ADODB.SearchDirectionEnum.adSearchForward, ADODB.BookmarkEnum.adBookmarkFirst)
 
         Else
             setup_csComborev(i)
@@ -113,13 +113,13 @@ CSCombopanel_KeyDown_Error:
                 temp = temp & Chr(KeyAscii)
                 ' calls sendmessage to seek the next item that begins
                 ' with the characters that have been collected thus far
-                x = SendMessageByString(cscombopanel.Handle.ToInt32(), 1036, -1, temp)
+                x = SendMessageByString(cscombopanel.Handle.ToInt32(), &H14C, -1, temp)
                 ' 8-20-98 changed from listindex to new process
                 If x <> -1 Then
                     cscombopanel.SelectedIndex = x
                 End If
-                ' sets the time of the last keypress
-                Increment = Now.ToOADate
+                ' sets the expire time for the next keypress
+                Increment = Now.AddMilliseconds(System.Windows.Forms.SystemInformation.DoubleClickTime).ToOADate
                 ' A zero key is written back at the exit and marked handled, so the combo does not
                 ' also run its own search on the typed character.
                 KeyAscii = 0
@@ -255,13 +255,13 @@ CSComborev_KeyDown_Error:
                 temp = temp & Chr(KeyAscii)
                 ' calls sendmessage to seek the next item that begins
                 ' with the characters that have been collected thus far
-                x = SendMessageByString(cscomborev.Handle.ToInt32(), 1036, -1, temp)
+                x = SendMessageByString(cscomborev.Handle.ToInt32(), &H14C, -1, temp)
                 ' 8-20-98 changed from listindex to new process
                 If x <> -1 Then
                     cscomborev.SelectedIndex = x
                 End If
-                ' sets the time of the last keypress
-                Increment = Now.ToOADate
+                ' sets the expire time for the next keypress
+                Increment = Now.AddMilliseconds(System.Windows.Forms.SystemInformation.DoubleClickTime).ToOADate
                 KeyAscii = 0
         End Select
 CSComborev_KeyPress_End:
