@@ -217,6 +217,8 @@ Partial Friend Class frmcustomeradd
 					MsgBox(I18N(213, "No active panels found! Please check the database !"), MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
 					' Skips filling the fields and building the tag texts, but the form is still
 					' centered.
+					rst2.Close()
+					rst2 = Nothing
 					GoTo Continue_Renamed
 				End If
 				
@@ -249,6 +251,8 @@ Partial Friend Class frmcustomeradd
 				If rst3.RecordCount <= 0 Then
 					MsgBox(I18N(19, "Another user deleted has this account!") & vbCr & I18N(20, "Refresh the screen with the Search button"), MsgBoxStyle.Critical, DOWNLOAD_CAPTION)
 					mUnloadInActivate = True
+					rst3.Close()
+					rst3 = Nothing
 					Exit Sub
 				End If
 				
@@ -488,6 +492,11 @@ Partial Friend Class frmcustomeradd
 		r = SendMessageByNum(txtCallerID.Handle.ToInt32, 1055, 1, 0)
 Continue_Renamed: 
 		
+		If Not rst3 Is Nothing Then
+			If rst3.State = ADODB.ObjectStateEnum.adStateOpen Then rst3.Close()
+			rst3 = Nothing
+		End If
+		
 		Centerform(CType(Me, System.Windows.Forms.Form))
 		
 		Exit Sub
@@ -503,7 +512,7 @@ Form_Load_Error:
 				' After five quiet retries the user chooses. Retry restarts the count at 1, and
 				' Cancel skips the rest of the load but still centers the form.
 				If NumRetries > 5 Then
-					r = CInt(MsgBox(ErrorToString(), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Nothing))
+					r = CInt(MsgBox(ErrorToString(), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Critical, Nothing))
 					If r = MsgBoxResult.Retry Then
 						NumRetries = 1
 					Else
