@@ -38,7 +38,7 @@ ErrHandler:
         If tbl_panel_type_revision.Index.ToString <> "PrimaryKey" Then
             tbl_panel_type_revision.Index = "PrimaryKey"
         End If
-        tbl_panel_type_revision.Find("Panel_Type_Rev_ID=" & CStr(PanelTypeRevID), 0, SearchDirectionEnum.adSearchForward)
+        tbl_panel_type_revision.Find("Panel_Type_Rev_ID=" & CStr(PanelTypeRevID), 0, SearchDirectionEnum.adSearchForward, BookmarkEnum.adBookmarkFirst)
 
 
         ' After Find, EOF means no row matched the ID.
@@ -53,7 +53,7 @@ ErrHandler:
         End If
         ' This key comes from the revision row found above, so that row must still be current
         ' here.
-        tbl_panel_names.Find("panel_name_id=" & tbl_panel_type_revision.Fields("panel_name_id").Value, 0, SearchDirectionEnum.adSearchForward)
+        tbl_panel_names.Find("panel_name_id=" & tbl_panel_type_revision.Fields("panel_name_id").Value, 0, SearchDirectionEnum.adSearchForward, BookmarkEnum.adBookmarkFirst)
 
         If tbl_panel_names.EOF Then
             MsgBox(I18N(243, "Invalid panel name id"))
@@ -99,6 +99,10 @@ ErrHandler:
         temprs = Nothing
 
 ExitHere:
+        If Not temprs Is Nothing Then
+            If temprs.State <> ObjectStateEnum.adStateClosed Then temprs.Close()
+            temprs = Nothing
+        End If
         If hStmt <> 0 Then
             Cleanup = mysqlFreeStmt(hStmt, 1)
         End If
