@@ -306,7 +306,7 @@ Partial Friend Class frmcustomeradd
         If l1 <> 0 Then
             ' Starts two characters after the first vbCr, so it skips the vbCr and the character
             ' after it.
-            text_data_to_print(1) = Mid(txtCallerID.Text, l + 2, l1 - l)
+            text_data_to_print(1) = Mid(txtCallerID.Text, l + 2, l1 - l - 2)
             Module15.CenterPrint(text_data_to_print(1), j + 1, position(2), position(3), " ", 0, "", "")
         Else
             Module15.CenterPrint("", j + 1, position(2), position(3), " ", 0, "", "")
@@ -357,17 +357,17 @@ Partial Friend Class frmcustomeradd
             l1 = -1
             text_data_to_print(1) = ""
 
-            ' l5 counts words, not printed lines. A page break happens after the 13th word and
-            ' then every 55 words (68, 123, 178, 233, 288). After the 288th word no further break
+            ' l5 counts printed lines. A page break happens after the 13th line and
+            ' then every 55 lines (68, 123, 178, 233, 288). After the 288th line no further break
             ' is made.
             While l <> 0
-                l5 = l5 + 1
                 text_data_to_print(1) = text_data_to_print(1) & Mid(z1500_check_menu_renrevel, l4, l - l4 + 1)
 
                 l2 = fTextWidth(text_data_to_print(1))
                 ' A line is printed only once its width passes 100. The word that crossed the
                 ' limit stays on that line, so words are never split.
                 If l2 > 100 Then
+                    l5 = l5 + 1
                     ' l1 starts at -1, so the first printed line takes the 8-point form. l1 is
                     ' then set to 0, and all later lines use the other PrintData form.
                     If l1 <> 0 Then
@@ -388,7 +388,8 @@ Partial Friend Class frmcustomeradd
 
                 'check if page has ended
 
-                If l5 = 13 Then
+                If l2 <= 100 Then
+                ElseIf l5 = 13 Then
                     ' The footer sits two text heights above the page bottom (ScaleTop + 55 - 2 *
                     ' TextHeight("A")). Receiver and account follow at x = 78.
                     Module15.CenterPrint(I18N(261, "Customer Detail Page 1"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
