@@ -29,6 +29,7 @@ Partial Friend Class frmcustomeradd
         g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
         Dim pn As New Pen(System.Drawing.Color.Black, 2.0F)
         Dim pn2 As New Pen(System.Drawing.Color.Black, 1.0F)
+        Dim pnWhite As New Pen(System.Drawing.Color.White, 2.0F)
         Dim br As Brush = Brushes.Black
         Dim brGray As Brush = Brushes.LightGray
         Dim sf As New StringFormat
@@ -44,11 +45,11 @@ Partial Friend Class frmcustomeradd
             ' Overdraws the top border between x 270 and 450 in white so the section heading drawn
             ' at y 20 sits in a gap in the frame rather than over a line. The 450 end must clear
             ' the longest heading text.
-            g.DrawLine(New System.Drawing.Pen(System.Drawing.Color.White, 2.0F), 270, 30, 450, 30)
+            g.DrawLine(pnWhite, 270, 30, 450, 30)
             g.DrawString(Label3.Text.ToUpper.ToString, fontBig, br, 300, 20)
 
             g.DrawRectangle(pn, 5, 300, 800, 300)
-            g.DrawLine(New System.Drawing.Pen(System.Drawing.Color.White, 2.0F), 270, 300, 450, 300)
+            g.DrawLine(pnWhite, 270, 300, 450, 300)
             g.DrawString(Label4.Text.ToUpper.ToString, fontBig, br, 350, 290)
 
 
@@ -176,6 +177,13 @@ Partial Friend Class frmcustomeradd
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Information")
+        Finally
+            fontBig.Dispose()
+            font.Dispose()
+            pn.Dispose()
+            pn2.Dispose()
+            pnWhite.Dispose()
+            sf.Dispose()
         End Try
     End Sub
 
@@ -188,7 +196,7 @@ Partial Friend Class frmcustomeradd
         ' A failure here is logged, not raised, so callers only ever see a string.
         On Error GoTo err_Renamed
 
-        GetCurrentSystemFormat = ""
+        GetCurrentSystemFormat = New String(" "c, 256)
         Dim a As Long, Section As String, Key As String
         Section = "Intl"
         Key = "sShortDate"
@@ -197,11 +205,14 @@ Partial Friend Class frmcustomeradd
         a = GetProfileString(Section, Key, "", GetCurrentSystemFormat, Len(GetCurrentSystemFormat))
         If a <= 0 Then
             GetCurrentSystemFormat = ""
+        Else
+            GetCurrentSystemFormat = GetCurrentSystemFormat.Substring(0, CInt(a))
         End If
         Exit Function
 
 err_Renamed:
         Call LogTraceInfo(0, "GetCurrentSystemFormat:", Err.Description)
+        GetCurrentSystemFormat = ""
 
     End Function
 
