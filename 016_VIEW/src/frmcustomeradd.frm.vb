@@ -108,7 +108,7 @@ ERROR_HANDLER:
 		' the database.
 		If rs.RecordCount <= 0 Then
             MsgBox(I18N(269, "No active panels found ! Please check the database !"), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
-			Exit Sub
+			GoTo PROC_EXIT
 		End If
         rs.MoveFirst()
         While Not rs.EOF
@@ -133,7 +133,9 @@ FILL_FROM_GLOBAL:
         End While
 		
 PROC_EXIT: 
-		
+		On Error Resume Next
+		If Not rs Is Nothing Then rs.Close()
+		rs = Nothing
 		Exit Sub
 		
 ERROR_HANDLER: 
