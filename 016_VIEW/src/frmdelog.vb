@@ -165,7 +165,7 @@ Friend Class frmdelog
                                 Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
                                 '//....delete the unattended log for the currently
                                 '//....selected unattended jobs.
-                                intRecordCount = FrmCustomer.tg_customer.CurrentRow.Index
+                                intRecordCount = gSubscriberPanelCount
                                 DeleteRecords(intRecordCount)
                                 '// now pointer to the default state
                                 Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -477,6 +477,7 @@ ErrLine:
             Receiver_Group = gSubscriberPanel(listselectedIndex).Receiver_Group
             strColName = gSubscriberPanel(listselectedIndex).First_name
             strSortName = gSubscriberPanel(listselectedIndex).last_name
+            strBusiness = gSubscriberPanel(listselectedIndex).Business
             OpPanel_Type_REV_ID = gSubscriberPanel(listselectedIndex).panel_type_rev_id
             OperatorID = gSubscriberPanel(listselectedIndex).Account_ID
             lDeleteUnattendedJobs = gSubscriberPanel(listselectedIndex).Unattended_Batch_ID
@@ -652,6 +653,7 @@ DeleteOk:
                 gSubscriberPanel(j).Last_Download = gSubscriberPanel(j + 1).Last_Download
                 gSubscriberPanel(j).panel_phone = gSubscriberPanel(j + 1).panel_phone
                 gSubscriberPanel(j).Date_Time = gSubscriberPanel(j + 1).Date_Time
+                gSubscriberPanel(j).Unattended_Batch_ID = gSubscriberPanel(j + 1).Unattended_Batch_ID
             Next j
             gSubscriberPanelCount = gSubscriberPanelCount - 1
             ' When the last account is removed the count reaches 0, and the array keeps its single
@@ -757,7 +759,7 @@ ErrLine:
 
         On Error GoTo ErrHandler_Renamed
 
-        lSourceGroup = FrmCustomer.tg_customer.CurrentRow.Index
+        If Not FrmCustomer.tg_customer.CurrentRow Is Nothing Then lSourceGroup = FrmCustomer.tg_customer.CurrentRow.Index
 
         JobIsThere = False
 
@@ -933,6 +935,8 @@ ErrLine:
                 ID_Cnt = ID_Cnt + 1
 
             End If
+
+            If ID_Cnt = 0 Then GoTo DelSelectedRow_EXIT
 
             GGet_JobDetails1 = "DELETE FROM Unattended_Log"
 
