@@ -187,7 +187,8 @@ error_handler:
         e2_props_source = Source.AllData
         If e2_props_destination.length = e2_props_source.length And e2_props_destination.length > 0 Then
             'with byte_copy will work whether the variant is defined as a string(0) or a byte() array
-            return_code = byte_copy(e2_props_destination.Data, e2_props_source.Data)
+            return_code = byte_copy(e2_props_source.Data, e2_props_destination.Data)
+            If return_code Then destination.AllData = e2_props_destination
         Else
             MsgBox("error - cannot copy. Length incorrect")
         End If
