@@ -70,7 +70,7 @@ Imports System.Runtime.InteropServices
 
                 ' Rewind first, because VoicedWords may already have walked this shared source
                 ' recordset to EOF.
-                p_objRecDBAlphaWords.MoveFirst()
+                If Not (p_objRecDBAlphaWords.BOF And p_objRecDBAlphaWords.EOF) Then p_objRecDBAlphaWords.MoveFirst()
 
                 With mRecNorvibexWords
                     ' Open with no source turns the appended field list into a disconnected
@@ -122,7 +122,7 @@ Imports System.Runtime.InteropServices
                 p_objRecDBAlphaWords = New ADODB.Recordset
                 p_objRecDBAlphaWords = DBAlphaWords(word_group_id)
 
-                p_objRecDBAlphaWords.MoveFirst()
+                If Not (p_objRecDBAlphaWords.BOF And p_objRecDBAlphaWords.EOF) Then p_objRecDBAlphaWords.MoveFirst()
 
                 With mRecVoicedWords
                     .Open()
