@@ -100,6 +100,7 @@ Imports PTDBServerDNET
     Public ReadOnly Property MaxUsers() As Short
         Get
             ' Read from PF on every call; the stored field only keeps the last value read.
+            load_PanelFeatures()
             mMaxusers = PF.MaxRepeat(2)
             MaxUsers = mMaxusers
             Exit Property
@@ -109,6 +110,7 @@ Imports PTDBServerDNET
     Public ReadOnly Property MaxZones() As Short
         Get
             ' Read from PF on every call; the stored field only keeps the last value read.
+            load_PanelFeatures()
             mMaxZones = PF.MaxRepeat(131)
             MaxZones = mMaxZones
             Exit Property
@@ -499,6 +501,7 @@ EH:
         If Me.PF Is Nothing Then
             Me.PF = New clsPanelFeatures
         End If
+        Dim rsFeatures As ADODB.Recordset = Me.PF.AllFeaturesRec(Me)
         Dim Step_Renamed As Integer
         Dim StrFunc As String
         Dim StrMsg As String
