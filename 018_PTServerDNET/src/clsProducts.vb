@@ -83,8 +83,8 @@ EH:
                 mrecDBProducts = Me.get_ProductsList(lSessionId)
             End If
 
-            ' Returns "" when the list has no current row or no row matches.
-            If Not mrecDBProducts.EOF Then
+            ' Returns "" when the list is empty or no row matches.
+            If Not (mrecDBProducts.EOF And mrecDBProducts.BOF) Then
                 With mrecDBProducts
                     .Filter = 0
                     sFilter = "Panel_type_rev_id=" & panel_Type_rev_id
@@ -116,7 +116,7 @@ EH:
                     .Filter = 0
                     ' The name is compared as a quoted string. Trim drops padding, so " X100 "
                     ' matches "X100".
-                    sFilter = "panel_name_used='" & Trim(panel_rev_text) & "'"
+                    sFilter = "panel_name_used='" & Replace(Trim(panel_rev_text), "'", "''") & "'"
                     .Find(sFilter, 0, ADODB.SearchDirectionEnum.adSearchForward)
                     If Not .EOF Then
                         ' 0 means no panel revision has this name.

@@ -14,6 +14,13 @@ Public Class PTServerTests
         Assert.Equal("Panel2.exe", products.ExeFileName(20))
     End Sub
 
+    ' A revision's name is found after a lookup that found none.
+    <Fact> Public Sub PanelRevText_FindsANameAfterAMiss()
+        Dim products As New PTServerDNET.clsProducts()
+        Assert.Equal("", products.PanelRevText(999))
+        Assert.Equal("Panel Two-Rev 1", products.PanelRevText(20))
+    End Sub
+
     ' All revisions of a revision's panel name, newest first (the default property).
     <Fact> Public Sub PanelTypeAllRevs_GivesTheNameRevisionsNewestFirst()
         Dim products As New PTServerDNET.clsProducts()
