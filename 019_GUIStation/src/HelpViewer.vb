@@ -209,6 +209,7 @@ ErrHndlr:
                     If strFormToolTipText = vbNullString Then
 
                     Else
+                        strCtrlId = vbNullString
                         If ParseTag(strFormToolTipText, strCtrlId) Then
                             nHelpId = GetHelpIdFromText(strCtrlId, strDefaultHelpId, strModuleCaption)
                             objHelpProvider.SetHelpKeyword(objControl, CStr(nHelpId))
