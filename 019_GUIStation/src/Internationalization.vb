@@ -697,7 +697,7 @@ Errhandler:
 
         ' I18N reads m_strModuleName and m_strSpecificSection, so they are switched to
         ' "INI"/"Common" for this lookup and restored afterwards. The early exits and the error
-        ' path return before the restore, which leaves "INI"/"Common" in place.
+        ' path also pass through the restore.
         m_strModuleName = "INI"
         m_strSpecificSection = "Common"
 
@@ -707,13 +707,13 @@ Errhandler:
         If m_objCompassUtil Is Nothing Then
             m_objCompassUtil = New CompassUtil.CommonClass
             If m_objCompassUtil Is Nothing Then
-                Exit Function
+                GoTo Leave
             End If
         End If
 
         If m_objLocalizer Is Nothing Then
             If InitLocalizer() = 0 Then
-                Exit Function
+                GoTo Leave
             End If
         End If
 
@@ -726,12 +726,12 @@ Errhandler:
 
         ' Retrieve the data from the section
         i18N_INI_Get = I18N(strKey, strDefault)
-        ' Restore the original modulename and specificsection variables.
-        m_strModuleName = strOriginalModule
-        m_strSpecificSection = strOriginalSpecificSection
 
 
 Leave:
+        ' Restore the original modulename and specificsection variables.
+        m_strModuleName = strOriginalModule
+        m_strSpecificSection = strOriginalSpecificSection
         Exit Function
 
 Errhandler:
@@ -1158,7 +1158,7 @@ Errhandler:
                 If Len(CStr(vCurrentValue)) > iVar Then
                     iVar = Len(CStr(vCurrentValue))
                 End If
-                sFormat = New String(Chr(CInt(cFillChar.Value)), Len(CStr(vCurrentValue))) & _
+                sFormat = New String(CChar(cFillChar.Value), Len(CStr(vCurrentValue))) & _
                     New String(" ", iVar - Len(CStr(vCurrentValue)))
             End If
         Else
@@ -1176,11 +1176,14 @@ Errhandler:
             ' For float types adjust the format to include decimals
             Select Case nDataType
                 Case INTEGERTYPE, LONGTYPE, HEXTYPE
-                    sFormat = Microsoft.VisualBasic.Right(VB6.Format(" ", New String(Chr(CInt(cFillChar.Value)), iVar - iLenBeforeDot)) _
+                    sFormat = Microsoft.VisualBasic.Right(VB6.Format(" ", New String(CChar(cFillChar.Value), iVar - iLenBeforeDot)) _
                         & New String("0", iLenBeforeDot), iVar)
                 Case FLOATTYPE
                     ' iLenBeforeDot holds the precision here. Example: "%08.3f" gives width 8 and
                     ' precision 3, so the pattern becomes "###0.000" (8 - 3 - 2 = 3 leading '#').
+                    If iVar < iLenBeforeDot + 2 Then
+                        iVar = Len(VB6.Format(vCurrentValue, "0." & New String("0", iLenBeforeDot)))
+                    End If
                     sFormat = New String("#", iVar - iLenBeforeDot - 2) & "0." & New String("0", iLenBeforeDot)
                 Case Else
             End Select
