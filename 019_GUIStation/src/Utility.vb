@@ -70,7 +70,7 @@ Module UTILITY
         If l < 500 Then ReDim Preserve gErrLogArray(l)
 
         i = 1
-        Do While i < Len(msg)
+        Do While i <= Len(msg)
             posBuffer = Mid(msg, i, 80)
             If i + 80 > Len(msg) Then
                 j = Len(msg)
@@ -97,7 +97,7 @@ Module UTILITY
             i = i + j
             gErrLogArrayIndex = gErrLogArrayIndex + 1
 
-            If gErrLogArrayIndex < 500 Then ReDim Preserve gErrLogArray(gErrLogArrayIndex)
+            If gErrLogArrayIndex < 500 AndAlso gErrLogArrayIndex > UBound(gErrLogArray) Then ReDim Preserve gErrLogArray(gErrLogArrayIndex)
 
             ' The index wraps only after the array has grown, so slot 499 exists before writing
             ' restarts at 0.
@@ -215,6 +215,10 @@ ErrorHandler:
         get_active_companies = return_string
 
 CleanExit:
+        On Error Resume Next
+        If Not tmp_companies Is Nothing Then
+            If tmp_companies.State <> ADODB.ObjectStateEnum.adStateClosed Then tmp_companies.Close()
+        End If
         Exit Function
 
 
