@@ -33,6 +33,7 @@ Public Class clsGUIStation
 		'move the location of form
 		objForm.SetBounds(50, 200, objForm.Width, objForm.Height)
         objForm.ShowDialog()
+        objForm.Dispose()
 		Exit Sub
 CleanUp:
 		Exit Sub
@@ -64,6 +65,7 @@ ErrorHandler:
 		
 		objFrmOperators.SetComponent(CurrentSession)
 		objFrmOperators.ShowDialog()
+		objFrmOperators.Dispose()
 		Exit Sub
 CleanUp:
 		Exit Sub
