@@ -96,9 +96,11 @@ Partial Friend Class frmOperators
 			btndelete.Tag = "|" & I18N(4, "Select to add a new operator.") & "|"
 			btnclose.Tag = "|" & I18N(5, "Select to cancel changes.") & "|"
 			
-			' Enter triggers btndelete (OK), and Escape is mapped to btnclose.
+			' Enter triggers btndelete (OK), and Escape is mapped to btnCancel.
 			VB6.SetDefault((btndelete), True)
-			VB6.SetCancel((btnclose), True)
+			VB6.SetCancel((btnCancel), True)
+			' The form's cancel button would otherwise close the whole form.
+			btnCancel.DialogResult = System.Windows.Forms.DialogResult.None
 			
 			txtnewuser.Focus()
 		Else

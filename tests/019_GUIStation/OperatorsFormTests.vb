@@ -87,6 +87,17 @@ Public Class OperatorsFormTests
         Assert.Equal(0, Users("OPNEW"))
     End Sub
 
+    ' Escape (the form's cancel button) leaves the add screen and keeps the form open.
+    <Fact> Public Sub Add_EscapeCancelsTheAdd()
+        WithOperatorsForm(Sub(f)
+                              f.btnAdd.PerformClick()
+                              CType(f, Form).CancelButton.PerformClick()
+                              Settle()
+                              Assert.False(f.vseAdd.Visible)
+                              Assert.Equal(DialogResult.None, CType(f, Form).DialogResult)
+                          End Sub)
+    End Sub
+
     <Fact> Public Sub Update_SavesTheNameAndPrivileges()
         SeedOperator("OPEDIT")
         DropOperator("OPEDITED")
