@@ -87,7 +87,7 @@ cmbgroups_fill_Error:
                 ' KeyHitDate starts at 0, so the first key always starts a new string.
                 If Now > Date.FromOADate(KeyHitDate + 0) Then KeyString = vbNullString
                 KeyString = KeyString & Chr(Keyascii)
-                Dim i As Short = mobjGUI.GUISendMessagebyString(cmbgroups.Handle.ToInt32, 399, -1, KeyString)
+                Dim i As Short = mobjGUI.GUISendMessagebyString(cmbgroups.Handle.ToInt32, &H14C, -1, KeyString)
                 ' -1 means no entry matched, and the current selection stays.
                 If i <> -1 Then cmbgroups.SelectedIndex = i
                 KeyHitDate = Now.ToOADate
@@ -115,13 +115,14 @@ SetKey:
 
 	''' <summary>
 	''' Tests a name by creating the file in the current directory and deleting it again. An
-	''' existing file with that name is emptied and then removed. Any error on the way returns True.
+	''' existing file with that name is taken as a good name and left untouched. Any error on the way returns True.
 	''' </summary>
 	Private Function IsBadFileName(ByRef strFileName As String) As Boolean
         Dim FileNum As Integer
 
         On Error GoTo Err_Handler
 
+        If System.IO.File.Exists(strFileName) Then Return False
         FileNum = FreeFile()
         FileOpen(FileNum, strFileName, OpenMode.Output)
         FileClose(FileNum)
@@ -199,6 +200,7 @@ GoTo_Cancel:
                     End If
                 End If
                 bytFileData = mDisplayOperator.ExportFile(User_id)
+                If Dir(ExportFileName) <> "" Then Kill(ExportFileName)
                 FielNum = FreeFile()
                 FileOpen(FielNum, ExportFileName, OpenMode.Binary)
                 FilePut(FielNum, bytFileData)
@@ -214,6 +216,7 @@ End_Lable:
 CmdExport_Click_Exit:
         Exit Sub
 CmdExport_Click_Error: 
+        If FielNum <> 0 Then FileClose(FielNum) : FielNum = 0
         Select Case Err.Number
             Case 32755 'Cancel Choosing
             Case 20477
@@ -267,14 +270,14 @@ CmdExport_Click_Error:
             End Using
             mObjOperator = New CompassStationServer.clsOperator
             Dim ReturnValue As Integer = mObjOperator.ImportFile(mobjSession, bytFileData)
-            ' 724 means an invalid file format. Any value other than 724 or 0 is taken as the
+            ' 724 means an invalid file format. Any value other than 724, 723 or 0 is taken as the
             ' imported operator's id.
             Select Case ReturnValue
                 Case 724
                     strResInfo = I18N(107, "Invalid Import Operator File Format")
                     MsgBox(strResInfo, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
                     GoTo ExitOut
-                Case 0
+                Case 0, 723
                     Select Case ReturnValue
                         Case 723
                             strResInfo = mobjCompassErrRes.Description(751)

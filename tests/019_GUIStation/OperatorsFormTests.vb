@@ -161,6 +161,19 @@ Public Class OperatorsFormTests
         Assert.Equal(1, Users("ADMIN"))
     End Sub
 
+    ' Exporting over a longer file leaves only the export in it.
+    <Fact> Public Sub Export_ReplacesALongerFile()
+        SeedOperator("OPEXP")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "OPEXP.WDL")
+        IO.File.WriteAllBytes(file, New Byte(99999) {})
+        WithOperatorsForm(Sub(f)
+                              SelectOperator(f, "OPEXP")
+                              f.CmdExport.PerformClick()
+                          End Sub, file)
+        Assert.InRange(New IO.FileInfo(file).Length, 1, 99999)
+        DropOperator("OPEXP")
+    End Sub
+
     <Fact> Public Sub ExportThenImport_BringsTheOperatorBack()
         SeedOperator("OPEXP")
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "OPEXP.WDL")
