@@ -402,7 +402,7 @@ ErrorHandler:
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
-        If ret = 608 Then
+        If ret = 606 Then
             MsgBox(Internationalization.I18N(28, "Operator name already in use, please enter a unique operator name!"), MsgBoxStyle.Critical, MY_CAPTION)
             TxtName.Focus()
             Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -98,6 +98,21 @@ Public Class OperatorsFormTests
                           End Sub)
     End Sub
 
+    ' Renaming to a name in use is refused with a message and saves nothing.
+    <Fact> Public Sub Update_RefusesANameInUse()
+        SeedOperator("OPONE")
+        SeedOperator("OPTWO")
+        Dim messages = WithOperatorsForm(Sub(f)
+                                             SelectOperator(f, "OPONE")
+                                             f.TxtName.Text = "OPTWO"
+                                             f.btnupdate.PerformClick()
+                                         End Sub)
+        Assert.Contains("already in use", messages(0))
+        Assert.Equal(1, Users("OPONE"))
+        DropOperator("OPONE")
+        DropOperator("OPTWO")
+    End Sub
+
     <Fact> Public Sub Update_SavesTheNameAndPrivileges()
         SeedOperator("OPEDIT")
         DropOperator("OPEDITED")
