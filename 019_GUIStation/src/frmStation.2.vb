@@ -56,10 +56,13 @@ Partial Friend Class frmStation
 				VseCorpCSID.AutoSize = False
 			Case 1 'For Telephone Numbers
 				If _cmdAddCSID_1.Text = strEdit Then
+					If lstCSID.SelectedIndex < 0 Then
+						vseCSID.AutoSize = True
+						Exit Sub
+					End If
 					'Disable all the other controls
 					EnableStationCntls(False)
 
-					If lstCSID.SelectedIndex < 0 Then Exit Sub
 					EnableCSIDn(- 1)
 					strCurCSID = txtCSIDn.Text
 					
@@ -196,10 +199,13 @@ Partial Friend Class frmStation
 				_cmdAddCSID_5.Enabled = True
 			Case 4 'For Telephone Numbers
 				If _cmdAddCSID_4.Text = strEdit Then
+					If lstCorpCSID.SelectedIndex < 0 Then
+						vseCSID.AutoSize = True
+						Exit Sub
+					End If
 					'Disable all the other controls
 					EnableStationCntls(False)
 					
-					If lstCorpCSID.SelectedIndex < 0 Then Exit Sub
 					EnableCorpCSIDn(- 1)
 					lstCorpCSID.Enabled = False
 					strCurCSID = txtCorpCSIDn.Text

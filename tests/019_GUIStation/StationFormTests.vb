@@ -46,6 +46,15 @@ Public Class StationFormTests
         Assert.Equal("00000000", CStr(Sql("SELECT CSID FROM station WHERE Station_ID = 1")))
     End Sub
 
+    ' Edit with no corporate CSID chosen (the panel that company 95 shows) leaves the form usable.
+    <Fact> Public Sub EditCsid_WithNoneChosenLeavesTheFormUsable()
+        WithStationForm(Sub(f)
+                            f._cmdAddCSID_4.Parent.Visible = True
+                            f._cmdAddCSID_4.PerformClick()
+                            Assert.True(f.VSEclass.Enabled)
+                        End Sub)
+    End Sub
+
     <Fact> Public Sub AddClass_WritesTheClass()
         Dim name = "GOLD"
         Sql("DELETE FROM Class WHERE Class_text = 'GOLD'")
