@@ -246,7 +246,7 @@ ErrorRoutine:
 
 
 	Private Sub CmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdok.Click
-        ' Errors from here on go to ErrorRoutine1. It only logs them, shows no message, and the
+        ' Errors from here on go to ErrorRoutine1. It logs them, shows the error message, and the
         ' form stays open.
         On Error GoTo ErrorRoutine1
         Dim returncode As Integer
@@ -315,7 +315,7 @@ ErrorRoutine:
         'WITHE INFORMATION FROM THIS CORPORATE RECORD
 
         ' REL.3.0 - Release 3 AddNew & Edit
-        mRecStationCorp.Fields("CSID").Value = txtcsid.Text
+        mRecStationCorp.Fields("CSID").Value = Trim(txtcsid.Text)
         mRecStationCorp.Fields("user_field1_caption").Value = Trim(field1)
         mRecStationCorp.Fields("user_field2_caption").Value = Trim(field2)
         mRecStationCorp.Fields("long_dist_access").Value = Trim(TxtLongDistAccess.Text)
@@ -352,7 +352,7 @@ ErrorRoutine:
         returncode = mobjStation.UpdateDetail_Corp(mRecStationCorp)
 
         ' REL.3.0 - Release 3 AddNew & Edit
-        mRecStation.Fields("CSID").Value = txtcsid.Text
+        mRecStation.Fields("CSID").Value = Trim(txtcsid.Text)
         mRecStation.Fields("user_field1_caption").Value = Trim(field1)
         mRecStation.Fields("user_field2_caption").Value = Trim(field2)
         mRecStation.Fields("long_dist_access").Value = Trim(TxtLongDistAccess.Text)
@@ -419,6 +419,7 @@ ExitRoutine:
         Exit Sub
 ErrorRoutine1:
         Call LogTraceError(0, "GUIStationData->frmStation->cmdOK_Click", Err.Description, Err.Number)
+        DisplayErrorMsg(Err.Number, Err.Description, "cmdok_click")
         GoTo ExitRoutine
 ErrorRoutine:
         DisplayErrorMsg(Err.Number, Err.Description, "cmdok_click")
