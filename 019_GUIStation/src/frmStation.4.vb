@@ -395,7 +395,7 @@ TextChg_err:
 
         For i As Short = 0 To objList.Items.Count - 1
             'UPGRADE_WARNING: Couldn't resolve default property of object objList.List(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            lItemWidth = 10 + VB6.TwipsToPixelsX(CDbl(VB6.GetItemString(objList, i)))
+            lItemWidth = 10 + TextRenderer.MeasureText(VB6.GetItemString(objList, i), objList.Font).Width
             If lListWidth < lItemWidth Then lListWidth = lItemWidth
         Next
         Call SendMessage(objList.Handle.ToInt32, LB_SETHORIZONTALEXTENT, lListWidth, CObj(0))
@@ -512,7 +512,7 @@ TxNoErr:
 
         'Refer to the class collection to find non-None class
 
-        For i As Short = 0 To lstclass.Items.Count - 1
+        For i As Short = lstclass.Items.Count - 1 To 0 Step -1
             'UPGRADE_WARNING: Couldn't resolve default property of object GetItemString(lstclass, i). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             If UCase(VB6.GetItemString(lstclass, i)) = UCase(strNone) Then
                 lstclass.Items.RemoveAt(i)
