@@ -44,19 +44,19 @@ Partial Friend Class frmStation
     Dim xnodeFormID As Xml.XmlNode
     xnodeFormID = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
     If xnodeFormID Is Nothing Then
-      ' A missing help entry ends the load here, before any station data is shown and before
-      ' form_loading is set.
-      Exit Sub
+      ' A missing help entry skips only the help setup; the station data still loads.
+      GoTo HelpDone
     End If
 
     Dim ParentID As String
     ParentID = If(xnodeFormID.Attributes("HelpTopicID") Is Nothing, Nothing, xnodeFormID.Attributes("HelpTopicID").Value)
     If ParentID Is Nothing Then
-      Exit Sub
+      GoTo HelpDone
     End If
     Call HelpProvider1.SetHelpKeyword(Me, ParentID)
     Call HelpProvider1.SetHelpNavigator(Me, HelpNavigator.TopicId)
     ApplyHelpID(CType(xnodeFormID, System.Xml.XmlElement), Me)
+HelpDone:
 
     ' sNA marks an empty alternate CSID slot. Every later test compares against it, so a stored
     ' CSID equal to this text would be treated as empty.
@@ -242,8 +242,8 @@ Partial Friend Class frmStation
     Call Display_Mode()
 
     ' Each help text is added after the control's existing Tag, between pipe separators.
-    chkUnsolicited.Tag = chkUnsolicited.Tag & "|" & I18N(86, "Allow operators to turn on Panel initiated Unattended mode") & "|"
-    chkUnattended.Tag = chkUnattended.Tag & "|" & I18N(87, "Allow operators to schedule unattended commands for a specific account") & "|"
+    chkUnattended.Tag = chkUnattended.Tag & "|" & I18N(86, "Allow operators to turn on Panel initiated Unattended mode") & "|"
+    chkUnsolicited.Tag = chkUnsolicited.Tag & "|" & I18N(87, "Allow operators to schedule unattended commands for a specific account") & "|"
     lstclass.Tag = lstclass.Tag & "|" & I18N(88, "Add or Edit a type of class that a customer can belong to.  To change Classes click on the Detail button on the Customer Screen.") & "|"
     cmdAddClass.Tag = cmdAddClass.Tag & "|" & I18N(89, "Enables addition of a new class.") & "|"
     cmdEditClass.Tag = cmdEditClass.Tag & "|" & I18N(90, "Select to edit the current class.") & "|"
