@@ -169,8 +169,8 @@ Module ImportExportReceiverGroup
         K += USER_CONNECTED
 
         sKey = Trim(ReceiverGroup.Receiver_Group)
-        ' K advances by character count, which matches the UTF-8 byte count only for ASCII text.
-        USER_CONNECTED = Len(sKey)
+        ' K advances by the UTF-8 byte count of the text.
+        USER_CONNECTED = objUTF8.GetByteCount(sKey)
         DxBAPutI(sMsg, K, USER_CONNECTED)
         K = K + Len(USER_CONNECTED)
         utfdata = objUTF8.GetBytes(sKey)
@@ -178,7 +178,7 @@ Module ImportExportReceiverGroup
         K += USER_CONNECTED
 
         sKey = Trim(ReceiverGroup.CS_Phone)
-        USER_CONNECTED = Len(sKey)
+        USER_CONNECTED = objUTF8.GetByteCount(sKey)
         DxBAPutI(sMsg, K, USER_CONNECTED)
         K = K + Len(USER_CONNECTED)
         sData = objUTF8.GetBytes(sKey)
@@ -188,7 +188,7 @@ Module ImportExportReceiverGroup
         ' at all. Importers detect the field by the remaining length.
         If ReceiverGroup.CS_Phone_Sec <> "" Then
             sKey = Trim(ReceiverGroup.CS_Phone_Sec)
-            USER_CONNECTED = Len(sKey)
+            USER_CONNECTED = objUTF8.GetByteCount(sKey)
             DxBAPutI(sMsg, K, USER_CONNECTED)
             K = K + Len(USER_CONNECTED)
             utfdata = objUTF8.GetBytes(sKey)
@@ -539,17 +539,20 @@ ErrorHandler:
 
         Dim my_SrcLen As Integer
         Dim my_DestCopy() As Byte
+        Dim srcHandle As GCHandle
+        Dim destHandle As GCHandle
 
 
         Do
             ' An input whose UBound already equals expected_length is taken as uncompressed. The
-            ' result is expected_length, and e2_segment keeps the array sized above without
-            ' sCompressed being copied into it.
+            ' result is expected_length, and sCompressed is copied into e2_segment as it is.
             If array_length(sCompressed) <> expected_length Then
                 ReDim my_DestCopy(expected_length)
 
                 ' Source and destination start at element 1, matching the 1-based buffers. SrcLen
                 ' is UBound, which covers bytes 1 to UBound.
+                srcHandle = GCHandle.Alloc(sCompressed, GCHandleType.Pinned)
+                destHandle = GCHandle.Alloc(my_DestCopy, GCHandleType.Pinned)
                 my_SrcPtr = VarSegPtr(sCompressed(1))
 
                 my_SrcLen = UBound(sCompressed)
@@ -560,6 +563,8 @@ ErrorHandler:
 
 
                 my_result = EtUnCompress32(my_SrcPtr, my_SrcLen, my_DestPtr, my_DestLen)
+                srcHandle.Free()
+                destHandle.Free()
 
                 decompress = my_result
 
@@ -633,6 +638,7 @@ ErrorHandler:
                     Exit Do
                 End If
             Else
+                e2_segment = VB6.CopyArray(sCompressed)
                 decompress = expected_length
 
                 Exit Do
@@ -646,6 +652,8 @@ ExitDecompress:
 ErrorHandler:
         ' The error is re-raised, so callers get an exception rather than this negative value.
         decompress = Math.Abs(Err.Number) * -1
+        If srcHandle.IsAllocated Then srcHandle.Free()
+        If destHandle.IsAllocated Then destHandle.Free()
 
         Select Case Err.Number
 
@@ -796,7 +804,7 @@ ErrorHandler:
 
         ' Input length is capped at expected_length. Shorter input is compressed at its own
         ' length.
-        length_of_array = UBound(e2_segment) - LBound(e2_segment) + 1
+        length_of_array = UBound(e2_segment)
 
         If length_of_array > expected_length Then
             length_of_array = expected_length
@@ -824,8 +832,9 @@ ErrorHandler:
 
 
         If my_temp < 6 Then
-            ' Inputs under six bytes skip compression. What comes back is the zero-filled buffer
-            ' of length_of_array + 1 bytes, not the input.
+            ' Inputs under six bytes skip compression. What comes back is the input, copied into
+            ' a buffer of length_of_array + 1 bytes.
+            Array.Copy(e2_segment, Bytearray, length_of_array + 1)
             compress = VB6.CopyArray(Bytearray)
 
 
