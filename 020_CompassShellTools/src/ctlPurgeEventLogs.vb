@@ -187,6 +187,8 @@ ExitSub:
 
         mCancel = 0
         frmReceiverAccount.Enabled = True
+        Me.cmdPurgeEventLogs.Enabled = True
+        Me.frmDateRange.Enabled = True
 
         If Not objSubscriber Is Nothing Then
             objSubscriber = Nothing
@@ -260,8 +262,8 @@ ErrHandler:
 	
 	Private Sub txtReceiver_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtReceiver.Enter
 		Me.txtReceiver.SelectionStart = 0
-		' Only the first 6 characters are selected, even when g_IsPAC allows 11.
-		Me.txtReceiver.SelectionLength = 6
+		' The whole value is selected, up to the current limit of 6 or 11 characters.
+		Me.txtReceiver.SelectionLength = Me.txtReceiver.MaxLength
 	End Sub
 	
 	Private Sub txtReceiver_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtReceiver.KeyPress
