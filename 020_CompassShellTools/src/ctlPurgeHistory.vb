@@ -189,6 +189,8 @@ Exit_Handler:
 		pnlStatus.ForeColor = System.Drawing.ColorTranslator.FromOle(0)
 		mCancel = 0
 		frmReceiverAccount.Enabled = True
+		cmdPurgeHistory.Enabled = True
+		frmDateRange.Enabled = True
 		Exit Sub
 		
 Err_Handler: 
