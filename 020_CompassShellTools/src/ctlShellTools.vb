@@ -23,6 +23,7 @@ Public Class ctlShellTools
     Public Function RenameReceiverGroup()
         Dim frmRenameGroup As New frmRenameReceiver
         frmRenameGroup.ShowDialog()
+        frmRenameGroup.Dispose()
 
     End Function
     Function resize_Renamed()
