@@ -61,16 +61,19 @@ Friend Class frmReceiverGroups
 
         On Error GoTo ErrHandler
         If Not mrecReceiverGroups Is Nothing Then
-            ' An empty recordset is at EOF, so sorting it is skipped.
-            If Not mrecReceiverGroups.EOF Then
+            ' An empty recordset is not sorted. (After the grid is filled the recordset stands at EOF.)
+            If mrecReceiverGroups.RecordCount > 0 Then
                 Select Case cmbOrderBy.SelectedIndex
 
                     Case 0 'Receiver Group
-                        mrecReceiverGroups.Sort = "Receiver_Group ASC"
+                        mrecReceiverGroups.Sort = "[Receiver Group] ASC"
 
                     Case 1 'CS Phone number
-                        mrecReceiverGroups.Sort = "CS_Phone ASC"
+                        mrecReceiverGroups.Sort = "[Primary Phone Number] ASC"
                 End Select
+                tg_Receiver.DataSource = ctlReceiverGroups.ConvertRecordsetToDataset(mrecReceiverGroups).Tables(0)
+                SetGridColumnWidth()
+                tg_Receiver.Refresh()
             End If
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default

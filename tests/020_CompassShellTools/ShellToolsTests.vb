@@ -158,4 +158,15 @@ Public Class ShellToolsFormTests
         Assert.Contains("RGF001", messages(0))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGF001'")))
     End Sub
+
+    <Fact> Public Sub ReceiverGroupsForm_ShowsTheOrderChosen()
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGF003' OR CS_Phone = '0000000'")
+        Sql("INSERT INTO Receiver_CS_Phones (Receiver_Group, CS_Phone) VALUES ('RGF003', '0000000')")
+        WithToolForm("frmReceiverGroups", Sub(t) t.ReceiverGroups(0),
+                     Sub(f)
+                         ShellToolsTests.Part(f, "cmbOrderBy").SelectedIndex = 1
+                         Assert.Equal("RGF003", CStr(CType(ShellToolsTests.Part(f, "tg_Receiver"), DataGridView)("Receiver Group", 0).Value))
+                     End Sub)
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGF003'")
+    End Sub
 End Class
