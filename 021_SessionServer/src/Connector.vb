@@ -9,13 +9,17 @@ Option Explicit On
         End Get
     End Property
 
+    Private Shared ReadOnly mobjUseLock As New Object
+
     Private Sub Class_Initialize_Renamed()
         ' All Connector instances share one manager, and only the first one creates it.
-        If gSessionManager Is Nothing Then
-            gSessionManager = New clsSessionManager
-        End If
+        SyncLock mobjUseLock
+            If gSessionManager Is Nothing Then
+                gSessionManager = New clsSessionManager
+            End If
 
-        glngUseCount = glngUseCount + 1
+            glngUseCount = glngUseCount + 1
+        End SyncLock
     End Sub
     Public Sub New()
         MyBase.New()
@@ -25,8 +29,10 @@ Option Explicit On
     Private Sub Class_Terminate_Renamed()
         ' When the last Connector is finalized, the shared manager is released. The next Connector
         ' then starts a new one with empty counts.
-        glngUseCount = glngUseCount - 1
-        If glngUseCount = 0 Then gSessionManager = Nothing
+        SyncLock mobjUseLock
+            glngUseCount = glngUseCount - 1
+            If glngUseCount = 0 Then gSessionManager = Nothing
+        End SyncLock
     End Sub
     Protected Overrides Sub Finalize()
         Class_Terminate_Renamed()
