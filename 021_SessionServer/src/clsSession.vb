@@ -34,6 +34,7 @@ Imports SystemUtilityDNET
 		Private mNoVersionChecking As Boolean
 		Private mnewer_dll_msg As Boolean
 		Private mlogoutOption As Short
+		Private mlogoutOptionSet As Boolean
 		
 		Private mLocalOptions As clsLocalOptions
 		
@@ -70,18 +71,18 @@ Imports SystemUtilityDNET
             Else
                 mnoINI = False
             End If
-            If InStr(1, mCommandLIne, "exepath", CompareMethod.Text) Then
+            If InStr(1, mCommandLIne, "/NOINI", CompareMethod.Text) Or InStr(1, mCommandLIne, "exepath", CompareMethod.Text) Then
                 ' mnoINI is a Short, so True is stored as -1 and noINI returns -1 or 0.
                 mnoINI = True
             Else
                 mnoINI = False
             End If
-            If InStr(1, Command, "/NOVER", CompareMethod.Text) Then
+            If InStr(1, mCommandLIne, "/NOVER", CompareMethod.Text) Then
                 mNoVersionChecking = True
             Else
                 mNoVersionChecking = False
             End If
-            If InStr(1, Command, "/NEWER_DLL", CompareMethod.Text) Then
+            If InStr(1, mCommandLIne, "/NEWER_DLL", CompareMethod.Text) Then
                 mnewer_dll_msg = True
             Else
                 mnewer_dll_msg = False
@@ -241,7 +242,7 @@ Imports SystemUtilityDNET
 	
 	Public ReadOnly Property EXEpath() As String
         Get
-            If mDevelop Or InStr(1, "workdir", My.Application.Info.DirectoryPath, CompareMethod.Text) Then
+            If mDevelop Or InStr(1, My.Application.Info.DirectoryPath, "workdir", CompareMethod.Text) Then
                 mCurrentExePath = CType(SessionMain.get_command_line_option("programs", "exepath", My.Application.Info.DirectoryPath & "\", "\", Me), String)
             Else
                 mCurrentExePath = My.Application.Info.DirectoryPath & "\..\exe\"
@@ -270,6 +271,10 @@ Imports SystemUtilityDNET
             ' Script user to BRARANIX options default:
             ' BRARANIX is the only unattended vendor that logs
             ' out all the lines by default.
+            If mlogoutOptionSet Then
+                LogoutOption = mlogoutOption
+                Exit Property
+            End If
             Dim defaultStr As String
 
             ' Touching LocalOptions creates it on first use and may fetch the company list.
@@ -299,6 +304,7 @@ Imports SystemUtilityDNET
 
         Set(ByVal Value As Short)
             mlogoutOption = Value
+            mlogoutOptionSet = True
         End Set
 
     End Property
