@@ -1278,7 +1278,7 @@ ErrHnd:
             If Len(CStr(vCurrentValue)) > nStrLen Then
                nStrLen = Len(CStr(vCurrentValue))
             End If
-            sFormat = New String(CStr(Chr(CInt(VB6FILLCHAR.Value))), Len(CStr(vCurrentValue))) & New String(" ", nStrLen - Len(CStr(vCurrentValue)))
+            sFormat = New String(sFill, Len(CStr(vCurrentValue))) & New String(" ", nStrLen - Len(CStr(vCurrentValue)))
          End If
       Else
          sHold = "0"
@@ -1297,11 +1297,12 @@ ErrHnd:
                'Use the maximum nStrLen from the left of the decimal point plus one for
                'the decimal point itselt and the nFraction digits to the right of the
                'decimal point.
-               sFormat = Right(VB6.Format(" ", New String(Chr(CInt(VB6FILLCHAR.Value)), nStrLen - nFraction)) & New String("0", nFraction), nStrLen)
+               sFormat = Right(VB6.Format(" ", New String(CChar(VB6FILLCHAR.Value), nStrLen - nFraction)) & New String("0", nFraction), nStrLen)
             Case FLOATTYPE
                ' Worked number for "%8.3f": width 8 and 3 decimals give 8 - 3 - 2 = 3 leading "#",
                ' so the pattern is "###0.000". The value 3.14159 formats as "3.142" and is later
                ' padded to "   3.142".
+               If nStrLen < nFraction + 2 Then nStrLen = Len(VB6.Format(vCurrentValue, "0." & New String("0", nFraction)))
                sFormat = New String("#", nStrLen - nFraction - 2) & "0." & New String("0", nFraction)
          End Select
       End If
@@ -1323,7 +1324,7 @@ ErrHnd:
       End If
 
       'Get the case translation.
-      If STRINGTYPE <> nDataType Then
+      If STRINGTYPE <> nDataType Or bUpperCase Then
          If bUpperCase Then
             vHex = UCase(vHex)
          Else

@@ -14,4 +14,11 @@ Public Class AppErrorTests
     <Fact> Public Sub GetLanguageString_NamesTheCurrentLanguage()
         Assert.Equal("English", CompassErrorsDNET.Internationalization.GetLanguageString())
     End Sub
+
+    ' A float with a precision and no width keeps its value, a left-justified number is padded after it, %S uppercases.
+    <Fact> Public Sub Sprintf_FormatsAFloatWithoutWidthAndALeftJustifiedNumber()
+        Dim s As String = Nothing
+        CompassErrorsDNET.Internationalization.Sprintf(s, "[%.2f] [%-4d] [%S]", 123.456, 42, "ab")
+        Assert.Equal("[123.46] [42  ] [AB]", s)
+    End Sub
 End Class
