@@ -569,11 +569,13 @@ Err_Renamed:
                 .Close()
             End If
 
-            ' rsOut is rebuilt with the same field names, types, sizes and attributes as the
-            ' source, so the value copy below can look each field up by name.
-            For Each fld In m_rsAllGroup.Fields
-                .Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
-            Next fld
+            ' rsOut gets the same field names, types, sizes and attributes as the source, so the
+            ' value copy below can look each field up by name. A close keeps them.
+            If .Fields.Count = 0 Then
+                For Each fld In m_rsAllGroup.Fields
+                    .Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
+                Next fld
+            End If
 
             .Open()
 
@@ -636,9 +638,11 @@ Err_Renamed:
                 .Close()
             End If
 
-            For Each fld In m_rsAllGroup1.Fields
-                .Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
-            Next fld
+            If .Fields.Count = 0 Then
+                For Each fld In m_rsAllGroup1.Fields
+                    .Fields.Append(fld.Name, fld.Type, fld.DefinedSize, fld.Attributes)
+                Next fld
+            End If
 
             .Open()
 
