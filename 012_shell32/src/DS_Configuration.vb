@@ -211,7 +211,7 @@ Public Class DS_Configuration
             Dim i As Integer
             i = 0
             Do While Not rs.EOF
-                If Not IsDBNull(rs.Fields("Feature_Value").Value.ToString) Then
+                If Not IsDBNull(rs.Fields("Feature_Value").Value) Then
                     Values(i) = rs.Fields("Feature_Value").Value.ToString
 
                 Else
