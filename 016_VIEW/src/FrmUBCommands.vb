@@ -211,9 +211,9 @@ cmdPrintLog_Click_Error:
             End If
             If Hour(i_StartDate) = 0 And Minute(i_StartDate) = 0 And Second(i_StartDate) = 0 Then
             Else
-                i_StartDate = DateAdd(Microsoft.VisualBasic.DateInterval.Hour, 0, i_StartDate)
-                i_StartDate = DateAdd(Microsoft.VisualBasic.DateInterval.Minute, 0, i_StartDate)
-                i_StartDate = DateAdd(Microsoft.VisualBasic.DateInterval.Second, 0, i_StartDate)
+                i_StartDate = DateAdd(Microsoft.VisualBasic.DateInterval.Hour, -Hour(i_StartDate), i_StartDate)
+                i_StartDate = DateAdd(Microsoft.VisualBasic.DateInterval.Minute, -Minute(i_StartDate), i_StartDate)
+                i_StartDate = DateAdd(Microsoft.VisualBasic.DateInterval.Second, -Second(i_StartDate), i_StartDate)
             End If
             k_EndDate = FrmCustomer.EndDate
             If Math.Abs(Year(Now) - Year(k_EndDate)) > 50 Then
@@ -241,7 +241,9 @@ cmdPrintLog_Click_Error:
             End If
 
             Dim ds As New System.Data.DataSet
-            panelNameId = Panel_type_Rev_Text(gSubscriberDetails.panel_type_rev_id).panel_name_id
+            If gSubscriberDetails.panel_type_rev_id <= UBound(Panel_type_Rev_Text) Then
+                panelNameId = Panel_type_Rev_Text(gSubscriberDetails.panel_type_rev_id).panel_name_id
+            End If
             ' Panels in this list read from the Download_* tables. All others read from
             ' Unattended_Batch_Commands.
             Select Case panelNameId
@@ -496,6 +498,7 @@ ignoreerrorcount:
                 merror_print_text(nCount) = temp_str
                 nCount = nCount + 1
             Next lCount
+            Call SetListboxScrollbar(lstResults)
             If SUB_PRINT Then
                 cmdPrintLog.Enabled = (merror_count <> 0)
             Else
@@ -512,7 +515,7 @@ select_first_item:
             '--------- cleanup code ------------
 return_from_error:
             If aRecordSet IsNot Nothing Then
-                If aRecordSet.State <> ADODB.ObjectStateEnum.adStateOpen Then
+                If aRecordSet.State = ADODB.ObjectStateEnum.adStateOpen Then
                     aRecordSet.Close()
                 End If
             End If
@@ -749,7 +752,7 @@ print_result_log_Error:
         Dim nSize As Short
         For nSize = 0 To objList.Items.Count - 1
             Dim nStringWidth As Integer
-            nStringWidth = 10 + VB6.TwipsToPixelsX(VB6.GetItemString(objList, nSize))
+            nStringWidth = 10 + TextRenderer.MeasureText(VB6.GetItemString(objList, nSize), objList.Font).Width
             If nWidth < nStringWidth Then nWidth = nStringWidth
         Next nSize
         SendMessage(objList.Handle.ToInt32, LB_SETHORIZONTALEXTENT, nWidth, 0)
@@ -824,6 +827,11 @@ SetScroller_Error:
                 Loop
             End If
         Catch ex As Exception
+        Finally
+            fontTitle.Dispose()
+            fontValue.Dispose()
+            fontRow.Dispose()
+            myStringFormat.Dispose()
         End Try
     End Sub
 
