@@ -89,7 +89,7 @@ Module Module15
 		Dim save_oldfontname As String
         Dim save_fontsize As String
         Dim space_width As Object
-        Dim text_width As Integer
+        Dim text_width As Single
         Dim prev_size As Single
         Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
 		
@@ -159,6 +159,7 @@ Module Module15
                     If Printer.FontSize = prev_size Then
                         Exit Do
                     End If
+                    text_width = fTextWidth(CStr(text))
                 Loop
             End If
 
@@ -334,7 +335,7 @@ ExitModule:
 	Public Sub PrintData(ByVal text As Object, ByRef x As Single, ByRef y As Single, ByRef absolute_x As Short, ByRef absolute_y As Short, ByRef attributes As String, ByRef FontSize As Double, ByRef FontName As String, ByRef MaxWidth As Single, ByRef Condensed_Font As String)
 		
         Dim I, reverse As Short
-        Dim text_width As Integer
+        Dim text_width As Single
         Dim prev_size As Single
         Dim save_oldfontname As String
         Dim save_fontsize As String
@@ -435,6 +436,7 @@ ExitModule:
                     If Printer.FontSize = prev_size Then
                         Exit Do
                     End If
+                    text_width = fTextWidth(CStr(text))
                 Loop
             End If
 		End If
@@ -770,7 +772,8 @@ ExitModule:
 	Sub Boxes(ByVal xLeft As Single, ByVal yTop As Single, ByVal xWidth As Single, ByVal yHeight As Single, ByRef LineDrawWidth As Short, ByRef quantity As Short, ByRef BoxSpacing As Single, ByVal PD As Short, ByVal Value As String, ByRef develop As Short)
 		
 		Dim circle As Object
-        Dim Atomic_boxes, I, Len_Value, font_bold, font_italic, font_underline, font_point_size As Short
+        Dim Atomic_boxes, I, Len_Value, font_bold, font_italic, font_underline As Short
+        Dim font_point_size As Single
         Dim basic As String
 		Dim a_value As String
         Dim xleft_iter As Single
@@ -930,7 +933,7 @@ ExitModule:
 		
 	End Sub
 	
-	Function fTextWidth(ByVal sInString As String) As Integer
+	Function fTextWidth(ByVal sInString As String) As Single
 
         Dim Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer = mPrinter
         ' TextWidth() returns truncates the width if > 500
