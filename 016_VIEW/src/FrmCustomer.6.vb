@@ -377,7 +377,7 @@ Err_Renamed:
                     If IsNumeric(txtPageNumber.Text) Then
                         ' CShort below cannot hold more than 32767, so larger numbers fall back to
                         ' page 1 before any conversion.
-                        If CInt(txtPageNumber.Text) >= 32768 Then
+                        If CDbl(txtPageNumber.Text) >= 32768 Then
                             MsgBox(INVALID_PAGE_DISPLAY_FIRST, MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                             txtPageNumber.Text = ""
                             txtPageNumber.Focus()
