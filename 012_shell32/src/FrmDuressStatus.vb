@@ -117,8 +117,8 @@ TheError:
         End If
         NavClicked = NavButton.Go.ToString
         If IsNumeric(txtPageNumber.Text) Then
-            nPageNo = CShort(txtPageNumber.Text)
-            If CInt(txtPageNumber.Text) >= 32768 Then
+            If CDbl(txtPageNumber.Text) < 32768 Then nPageNo = CShort(txtPageNumber.Text)
+            If CDbl(txtPageNumber.Text) >= 32768 Then
                 MsgBox("Invalid Page Number Specified. Displaying the First Page...", vbInformation, DOWNLOAD_CAPTION)
                 txtPageNumber.Focus()
                 nPageNo = 1
