@@ -172,7 +172,7 @@ Partial Friend Class Frmcustomer
                     ' Anything at or above 32768 is rejected here so that the CShort below cannot
                     ' overflow. Zero and negative numbers are left for the range check further
                     ' down.
-                    If CInt(txtPageNumber.Text) >= 32768 Then
+                    If CDbl(txtPageNumber.Text) >= 32768 Then
                         MsgBox(I18N(206, INVALID_PAGE_DISPLAY_FIRST), MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                         txtPageNumber.Text = ""
                         txtPageNumber.Focus()
