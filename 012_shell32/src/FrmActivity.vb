@@ -218,7 +218,7 @@ L0:
                         If IsNumeric(Me.txtPageNumber.Text) Then
                             ' CShort below overflows above 32767, so larger numbers are turned
                             ' back to page 1 here.
-                            If CInt(Me.txtPageNumber.Text) >= 32768 Then
+                            If CDbl(Me.txtPageNumber.Text) >= 32768 Then
                                 MsgBox("Invalid Page Number Specified. Displaying the First Page...", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, DOWNLOAD_CAPTION)
                                 Me.txtPageNumber.Text = ""
                                 Me.txtPageNumber.Focus()
