@@ -506,7 +506,7 @@ ODBC_GetData_Error:
 		Dim errormessage_long As String
 		Dim rc As Short
 		Dim record As Short
-		Dim nativeError As Short
+		Dim nativeError As Integer
         Dim state As String
 		Dim headlen As Short
 		
@@ -672,8 +672,8 @@ Err_Cksl:
     Declare Function SQLExecDirect Lib "odbc32.dll" (ByVal StatementHandle As Integer, ByVal StatementText As String, ByVal TextLength As Short) As Short
     Declare Function SQLFetch Lib "odbc32.dll" (ByVal StatementHandle As Integer) As Short
     Declare Function SQLFreeHandle Lib "odbc32.dll" (ByVal HandleType As Short, ByVal hdbc As Integer) As Short
-    Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Short) As Short
-    Declare Function SQLGetDiagRec Lib "odbc32.dll" (ByVal HandleType As Short, ByVal handle As Integer, ByVal RecNumber As Short, ByVal Sqlstate As String, ByRef NativeErrorPtr As Short, ByVal MessageText As String, ByVal BufferLength As Short, ByRef TextLengthPtr As Short) As Short
+    Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Integer) As Short
+    Declare Function SQLGetDiagRec Lib "odbc32.dll" (ByVal HandleType As Short, ByVal handle As Integer, ByVal RecNumber As Short, ByVal Sqlstate As String, ByRef NativeErrorPtr As Integer, ByVal MessageText As String, ByVal BufferLength As Short, ByRef TextLengthPtr As Short) As Short
     Declare Function SQLDisconnect Lib "odbc32.dll" (ByVal hdbc As Integer) As Short
     Declare Function SQLMoreResults Lib "odbc32.dll" (ByVal hstmt As Integer) As Short
     Declare Function SQLRowCount Lib "odbc32.dll" (ByVal hstmt As Integer, ByRef pcrow As Integer) As Short
