@@ -169,12 +169,12 @@ Module Global_Renamed
 
     Declare Function SQLColumns Lib "odbc32.dll" (ByVal StatementHandle As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.AnsiBStr)> ByRef CatalogName As String, ByVal NameLength1 As Short, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.AnsiBStr)> ByRef SchemaName As String, ByVal NameLength2 As Short, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.AnsiBStr)> ByRef TableName As String, ByVal NameLength3 As Short, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.AnsiBStr)> ByRef ColumnName As String, ByVal NameLength4 As Short) As Short
     Declare Function SQLDriverConnect Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal WindowHandle As Integer, ByVal InConnectionString As String, ByVal StringLength1 As Short, ByVal OutConnectionString As String, ByVal BufferLength As Short, ByRef StringLength2Ptr As Short, ByVal DriverCompletion As Short) As Short
-    Declare Function SQLGetConnectAttr Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Short) As Short
+    Declare Function SQLGetConnectAttr Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Integer) As Short
 
-    Declare Function SQLGetConnectOptionString Lib "odbc32.dll" Alias "SQLGetConnectAttr" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Short) As Short
+    Declare Function SQLGetConnectOptionString Lib "odbc32.dll" Alias "SQLGetConnectAttr" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Integer) As Short
 
 
-    Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Short) As Short
+    Declare Function SQLGetData Lib "odbc32.dll" (ByVal hstmt As Integer, ByVal iColumnNumber As Short, ByVal TargetType As Short, ByRef TargetValuePtr As Object, ByVal BufferLength As Integer, ByRef StrLen_or_IndPtr As Integer) As Short
 
     Public Function odbc_Connect(ByRef bNewDSN As Boolean) As Short
         On Error GoTo odbcE
