@@ -78,8 +78,8 @@ Module Global_Login
     Public Declare Function ReadFileByte Lib "kernel32" Alias "ReadFile" (ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
 
     ' ODBC stuff
-    Public Declare Function SQLGetConnectAttr Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Short) As Short
-    Public Declare Function SQLGetConnectOptionString Lib "odbc32.dll" Alias "SQLGetConnectAttr" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Short) As Short
+    Public Declare Function SQLGetConnectAttr Lib "odbc32.dll" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Integer) As Short
+    Public Declare Function SQLGetConnectOptionString Lib "odbc32.dll" Alias "SQLGetConnectAttr" (ByVal ConnectionHandle As Integer, ByVal Attr As Short, ByRef ValuePtr As Object, ByVal BufferLength As Short, ByRef StringLengthPtr As Integer) As Short
 
     '-------------------------------------------------------------------------
     ' Declaration - PROCESSENTRY32 data type
