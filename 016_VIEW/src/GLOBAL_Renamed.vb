@@ -622,7 +622,7 @@ ErrorHandler:
             Case 3186, 3260
                 nRetry = nRetry + 1
                 If nRetry > 5 Then
-                    nAnswer = MsgBox(Internationalization.I18N(12, "Database busy, could not save, try again?"), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "CloseFixedDatabase")
+                    nAnswer = MsgBox(Internationalization.I18N(12, "Database busy, could not save, try again?"), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Critical, "CloseFixedDatabase")
                     ' MsgBox returns a MsgBoxResult whose Retry value is 4, the same as iDRETRY.
                     If nAnswer = iDRETRY Then
                         nRetry = 1
@@ -1265,7 +1265,7 @@ ErrorHandler:
             Case 3186, 3260
                 nRetry = nRetry + 1
                 If nRetry > 5 Then
-                    nAnswer = MsgBox(Internationalization.I18N(12, "Database busy, could not save, try again?"), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "CloseDLDatabase")
+                    nAnswer = MsgBox(Internationalization.I18N(12, "Database busy, could not save, try again?"), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Critical, "CloseDLDatabase")
                     If nAnswer = iDRETRY Then
                         nRetry = 1
                     Else
