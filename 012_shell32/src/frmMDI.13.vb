@@ -106,7 +106,7 @@ eRR111:
         panel_in_use = 0
 
         ' The customer's panel application is only listed for UnloadMode 0, 1, 3 or 4; the
-        ' template and scheduler entries only for 0 and 1.
+        ' template and scheduler entries only for 0, 1 and 3.
         If (UnloadMode = 0 Or UnloadMode = 1 Or UnloadMode = 4 Or UnloadMode = 3) Then
             'Check for Child application in running
             If gPanelExeOpen <> 0 And (Not (g_blnIsPA32) Or g_bLaunch16bitUI) Then
@@ -120,7 +120,7 @@ eRR111:
         ' With g_IsEvdario set, the template is never listed here.
         If g_IsEvdario Then
             'No need
-        ElseIf (gTemplateExeOpen And (UnloadMode = 0 Or UnloadMode = 1)) Then
+        ElseIf (gTemplateExeOpen And (UnloadMode = 0 Or UnloadMode = 1 Or UnloadMode = 3)) Then
 
             strResInfo = mobjCompassErrRes.Description(744)
             ReDim Preserve AppListName(nCount)
@@ -238,7 +238,7 @@ eRR111:
             nCount = nCount + 1
         End If
         'Check for Child application in running
-        If blnSchedulerOpen And (UnloadMode = 0 Or UnloadMode = 1) Then
+        If blnSchedulerOpen And (UnloadMode = 0 Or UnloadMode = 1 Or UnloadMode = 3) Then
             ReDim Preserve AppListName(nCount)
             AppListName(nCount) = I18N(482, "Scheduler Screen")
             nCount = nCount + 1
