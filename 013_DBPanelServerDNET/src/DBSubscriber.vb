@@ -556,8 +556,9 @@ L0:
         End If
         Exit Function
 L1:
-        ' Errors are logged and return 0, the same result as not found.
+        ' Errors are logged and then raised to the caller.
         Call LogTraceError(0, "DBPanelServer    DBSubScriber    FindAccountID", Err.Description, Err.Number)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         GoTo L0
 
 
@@ -574,7 +575,7 @@ L1:
         sql = sql & " WHERE Site_Name = '" & SqlText(ReceiverGroup) & "'"
         sql = sql & " AND account_number = '" & SqlText(AccountNUmber) & "'"
         ' Rows flagged Is_Rollback are ignored. Returns AM_Site_ID, or 0 when there is no
-        ' match or on error.
+        ' match; errors are raised.
         sql = sql & " AND Is_Rollback = 0"
 
 
@@ -601,6 +602,7 @@ L0:
         Exit Function
 L1:
         Call LogTraceError(0, "DBPanelServer    DBSubScriber    FindAccountID", Err.Description, Err.Number)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         GoTo L0
 
 
