@@ -599,6 +599,7 @@ Err_CreateDateString:
         Exit Function
 
 err_GeneralExecuteQry:
+        If Not ocDB Is Nothing AndAlso ocDB.State = ObjectStateEnum.adStateOpen Then ocDB.Close()
         Err.Raise(Err.Number, "GeneralExecuteQry_DBHistory", Err.Description)
     End Function
 
