@@ -180,7 +180,7 @@ GetOdbc_Error:
         ' The result keeps the id prefix. For example, with Choices "3:ABC;12:XYZ" and id 12,
         ' InStr finds position 7, there is no later semicolon so the end is 13, and Mid gives
         ' "12:XYZ".
-        lNewPhLen = InStr(1, strProducts, CStr(lPhFeatureId) & ":")
+        lNewPhLen = InStr(1, ";" & strProducts, ";" & CStr(lPhFeatureId) & ":")
         If lNewPhLen > 0 Then
             Dim lSemicolon As Integer = InStr(lNewPhLen, strProducts, ";")
             If lSemicolon <= 0 Then
@@ -245,6 +245,7 @@ ArrayEmpty_Error:
         Next i
         Exit Function
 GetNonZeroFields_Error:
+        GetNonZeroFields = 0
     End Function
     'This function is used to check if a Selected file name is valid
     'bIsBadFileName returns True if filename is in wrong format
@@ -253,12 +254,13 @@ GetNonZeroFields_Error:
 
         Dim iFileHandle As Integer
         iFileHandle = FreeFile()
-        ' Opening for Output creates or truncates the file, and Kill then deletes it, so a file
-        ' already at this path does not survive the check. Any error, such as a bad path or no
+        ' Opening for Append creates the file if needed without truncating it, and Kill deletes it
+        ' only when it did not exist before the check. Any error, such as a bad path or no
         ' access, reports the name as bad.
-        FileOpen(iFileHandle, strFileName, OpenMode.Output)
+        Dim bExisted As Boolean = System.IO.File.Exists(strFileName)
+        FileOpen(iFileHandle, strFileName, OpenMode.Append)
         FileClose(iFileHandle)
-        Kill(strFileName)
+        If Not bExisted Then Kill(strFileName)
         IsBadFileName = False
         Exit Function
 IsBadFileName_Error:
