@@ -95,7 +95,7 @@ Partial Friend Class FrmImportSubscribers
 
         ' When the low part is full, the high part goes up by one and the low part restarts at
         ' "0000000".
-        If lDec < 0 Or (lDec > 0 And lDec + 1 <= 0) Then
+        If lDec < 0 Or lDec >= &HFFFFFFF Then
             'Lower Hex limit reached on this decimal place!
             'Which is why we are in the first function, This should never happen
             lCurrentDec = lCurrentDec + 1
@@ -110,9 +110,9 @@ Partial Friend Class FrmImportSubscribers
             'Just Increment the digit and return it
             lDec = lDec + 1
             If lCurrentDec > 0 Then strTemp = Hex(lCurrentDec) 'Set to 1
-            ' The high part is written in hex ahead of the incremented low part, which uses a
-            ' 7-digit format pattern.
-            Increment = strTemp & Microsoft.VisualBasic.Compatibility.VB6.Format(Hex(lDec), "0000000")
+            ' The high part is written in hex ahead of the incremented low part, which is
+            ' zero-padded to 7 hex digits.
+            Increment = strTemp & Microsoft.VisualBasic.Right("0000000" & Hex(lDec), 7)
         End If
        
         Exit Function
@@ -205,7 +205,7 @@ ErrorHandler:
         For l = 1 To xlUsgRng.Rows.Count
             For col = 1 To xlUsgRng.Columns.Count
                 ' Any error in this loop jumps to ErrorHandler, so the result stays False.
-                strCell = xlUsgRng.Cells(l, col).Value.ToString
+                strCell = System.Convert.ToString(xlUsgRng.Cells(l, col).Value)
                 lIndex = import_Fields(col).Field_order
                 fillDataToRecSet(lIndex, l, strCell)
             Next col
@@ -336,6 +336,7 @@ Error_Default:
             stream.TextFieldType = FieldType.Delimited
             stream.Delimiters = New String() {mDelimiter}
             stream.HasFieldsEnclosedInQuotes = True
+            stream.TrimWhiteSpace = False
             While stream.EndOfData = False
                 ' The header line is skipped once and the flag is cleared, so later scans read
                 ' every line unless the flag is set again.
@@ -344,8 +345,9 @@ Error_Default:
                     stream.ReadLine()
                     LogTraceInfo(0, "ImportSubscriber.dll->frmimpor.frm -> ScanFile", "blnFirstRecord_Ignore = true reset to false :- First Record Ignored")
                 End If
-                data = stream.ReadLine()
-                fields = data.Split(mDelimiter)
+                fields = stream.ReadFields()
+                If fields Is Nothing Then GoTo CONTINUE_LOOP
+                data = String.Join(mDelimiter, fields)
 
                 LogTraceInfo(0, "frmimpor.frm -> ScanFile", "strFileLineValue = " & data)
 
@@ -485,7 +487,7 @@ ErrorHandler:
 
         ' check if 1st char == UCS = A-Z
         w = Asc(UCase(Microsoft.VisualBasic.Left(strReceiverGroupOld, 1))) - Asc("A")
-        If w < 0 Or w > 90 Then
+        If w < 0 Or w > 25 Then
             iErrCnt = iErrCnt + 1
             strMsg = strMsg & iErrCnt & ". " & "First Character = UCS should range from A-Z" & ";" & vbCr
         End If
