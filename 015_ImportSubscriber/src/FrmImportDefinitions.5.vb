@@ -119,7 +119,9 @@ Partial Friend Class FrmImportDefinitions
                                                            "helpfilepath", _
                                                            "c:\compass")
             Me.HelpProvider1.HelpNamespace = strFilePath & "\" & "Compass20Help.chm"
+            On Error Resume Next
             xmlDoc.Load(strFilePath & "\" & "compass2Help.xml")
+            On Error GoTo eh
             ' The form name is placed inside single quotes in the XPath, so it must not contain an
             ' apostrophe.
             Dim xmlNode As System.Xml.XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
@@ -169,7 +171,9 @@ Partial Friend Class FrmImportDefinitions
                                                            "helpfilepath", _
                                                            "c:\compass")
             Me.HelpProvider1.HelpNamespace = strFilePathCSH & "\" & "Compass20Help.chm"
+            On Error Resume Next
             xmlDoc.Load(strFilePathCSH & "\" & "compass2Help.xml")
+            On Error GoTo eh
             Dim xmlNodeCSH As System.Xml.XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
             If xmlNodeCSH IsNot Nothing Then
                 Dim strHelpTopicIDCSH As String = If(xmlNodeCSH.Attributes("HelpTopicID") Is Nothing, Nothing, xmlNodeCSH.Attributes("HelpTopicID").Value)
