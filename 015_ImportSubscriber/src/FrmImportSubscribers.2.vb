@@ -308,7 +308,9 @@ ErrHandler:
 		' With no resolver, loading cannot fetch external DTDs or entities referenced by the
 		' help XML.
 		xmlDoc.XmlResolver = Nothing
+		On Error Resume Next
 		xmlDoc.Load(path & "\compass2Help.xml")
+		On Error GoTo ErrHandler
 		' Looks up the help entry by this form's Name, so renaming the form breaks the lookup.
 		Dim helpNode As Xml.XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
 		If Not helpNode Is Nothing Then
