@@ -195,9 +195,10 @@ Err_trap:
         ' Nothing stops XmlDocument.Load from fetching external entities or DTDs referenced by the
         ' help file.
         xmlDoc.XmlResolver = Nothing
-        ' If the help XML cannot be loaded, Load jumps to LocalError and the setup below is
-        ' skipped, leaving no recordset, limit or grid columns.
+        ' If the help XML cannot be loaded, no help topics are set and the setup below still runs.
+        On Error Resume Next
         xmlDoc.Load(mHelpFilePath & "\compass2Help.xml")
+        On Error GoTo LocalError
         cntrlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         If Not cntrlNode Is Nothing Then
             mHelpTopicID = If(cntrlNode.Attributes("HelpTopicID") Is Nothing, Nothing, cntrlNode.Attributes("HelpTopicID").Value)
