@@ -1399,7 +1399,7 @@ ErrSection:
             End If
 
             receiver_group_first_letter = Asc(UCase(Left(receiver_group, 1))) - Asc("A")
-            If receiver_group_first_letter < 0 Or receiver_group_first_letter > 90 Then
+            If receiver_group_first_letter < 0 Or receiver_group_first_letter > 25 Then
                 rcvr_grp_err_cnt = rcvr_grp_err_cnt + 1
                 err_msg = err_msg & CStr(rcvr_grp_err_cnt) & ". " & I18N(5, "First Character = UCS should range from A-Z;") & vbCr
             End If
