@@ -705,7 +705,7 @@ Error_Handler:
             'First character is a 'Universal Customer Set'(UCS)
             'An uppercase letter in the range of A - Z
             first_chr = Asc(UCase(Left(account_number, 1))) - &H41
-            If first_chr < 0 Or first_chr > &H5A Then
+            If first_chr < 0 Or first_chr > 25 Then
                 cnt1 = cnt1 + 1
 
                 str_mesg = str_mesg & CStr(cnt1) & ". " & I18N(5, _
