@@ -94,6 +94,13 @@ Public Class ImportTests
         Assert.Equal("SHEET", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
     End Sub
 
+    ' A quoted field holds the delimiter.
+    <Fact> Public Sub Import_QuotedFieldKeepsTheDelimiter()
+        Dim r = SubscriberToolsTests.Rcvr("Q")
+        Import(NewSource(0, ","), TempFile(r & ",1234,Panel One-Rev 1,""SMITH, JO"""))
+        Assert.Equal("SMITH, JO", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "'")))
+    End Sub
+
     <Fact> Public Sub Import_UpdateOnlyLeavesOutNewAccounts()
         Dim r = SubscriberToolsTests.Rcvr("O")
         Dim source = NewSource(0, ",")
