@@ -616,9 +616,8 @@ err_handle:
     End Function
 
     ''' <summary>
-    ''' ReadLine returns the raw line, so fields come from String.Split and quote characters stay in
-    ''' the values. In .NET Framework 4.5 Split takes characters, so only the first character of
-    ''' mDelimiter is used.
+    ''' ReadFields parses each line, so a quoted field may hold the delimiter and its quotes are
+    ''' dropped.
     ''' </summary>
     Private Sub ScanPreviewFile(ByVal strpa As String, ByVal mDelimiter As String)
 
@@ -638,11 +637,13 @@ err_handle:
             awk_file.TextFieldType = FileIO.FieldType.Delimited
             awk_file.Delimiters = New String() {mDelimiter}
             awk_file.HasFieldsEnclosedInQuotes = True
+            awk_file.TrimWhiteSpace = False
 
             Do Until awk_file.EndOfData
                 Dim awk_fields() As String
-                strSingleLine = awk_file.ReadLine()
-                awk_fields = strSingleLine.Split(mDelimiter)
+                awk_fields = awk_file.ReadFields()
+                If awk_fields Is Nothing Then GoTo Read_Next_Line
+                strSingleLine = String.Join(mDelimiter, awk_fields)
 
                 If strSingleLine = "" Then
                     GoTo Read_Next_Line
