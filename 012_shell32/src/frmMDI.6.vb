@@ -88,7 +88,7 @@ Partial Friend Class frmMDI
 
         ' The help file and the help XML are both read from the INI help path, which defaults to
         ' c:\compass.
-        xmlDoc.Load(strDBPath & "\compass2Help.xml")
+        If System.IO.File.Exists(strDBPath & "\compass2Help.xml") Then xmlDoc.Load(strDBPath & "\compass2Help.xml")
 
 
         ' The form's own node is looked up by form name. Controls are then matched under it by
