@@ -252,7 +252,7 @@ ErrHandler:
         ' topic map.
         Dim helpfilepath As String = initFile.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
         Me.HelpProvider1.HelpNamespace = helpfilepath & "\Compass20Help.chm"
-        xmlDoc.Load(helpfilepath & "\compass2Help.xml")
+        If System.IO.File.Exists(helpfilepath & "\compass2Help.xml") Then xmlDoc.Load(helpfilepath & "\compass2Help.xml")
         ' The help topic is looked up by the form's Name, so renaming the form breaks the match.
         Dim topicNode As XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
         ' With no entry for this form, the form gets no help keyword and falls back to the help
