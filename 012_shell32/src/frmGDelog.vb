@@ -487,7 +487,7 @@ ProcError:
         ' With no resolver, DTDs and external entities referenced by the help XML are not
         ' fetched.
         xmlDoc.XmlResolver = Nothing
-        xmlDoc.Load(helpFilePath & "\compass2Help.xml")
+        If System.IO.File.Exists(helpFilePath & "\compass2Help.xml") Then xmlDoc.Load(helpFilePath & "\compass2Help.xml")
 
         Dim parentFormNode As System.Xml.XmlNode
         ' Form and control names go straight into the XPath; this works only while names
