@@ -233,9 +233,9 @@ Form_Activate_Error:
 		' With no resolver, external DTDs and entities referenced by the help XML are not fetched
 		' while it loads.
 		xmlDoc.XmlResolver = Nothing
-		' This load and the icon file below run before the Try, so a missing help XML or icon
-		' throws out of Load uncaught, with layout still suspended.
-		xmlDoc.Load(pFullPath & "\compass2Help.xml")
+		' The icon file below is read before the Try, so a missing icon throws out of Load
+		' uncaught, with layout still suspended. A missing help XML is passed over.
+		If System.IO.File.Exists(pFullPath & "\compass2Help.xml") Then xmlDoc.Load(pFullPath & "\compass2Help.xml")
 		' Selects the entry whose Name equals this form's Name; Nothing when the help file has
 		' none, and then no F1 topic is set.
 		Dim xmlnode As XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
