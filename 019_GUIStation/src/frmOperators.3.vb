@@ -68,12 +68,12 @@ Partial Friend Class frmOperators
         ToolTip1.SetToolTip(chkuser_code_modify, Internationalization.I18N("frmOperators.chkuser_code_modify.Tooltip", "Allows selected operator to update/delete panel user information. View User Code has to be enabled in order to enable this option."))
         ToolTip1.SetToolTip(chkuser_code_add, Internationalization.I18N("frmOperators.chkuser_code_add.Tooltip", "Allows selected operator to add panel users information."))
         ToolTip1.SetToolTip(chkuser_code_add_modify_without_view, Internationalization.I18N("frmOperators.chkuser_code_add_modify_without_view.Tooltip", "Allows selected operator to add/update/delete panel users information.(Without View User Code)"))
-        ToolTip1.SetToolTip(_chkSubAccess_0, Internationalization.I18N("frmOperators._chkOtherAccess_0.Tooltip", "Allows selected operator to add new customer information."))
-        ToolTip1.SetToolTip(_chkSubAccess_3, Internationalization.I18N("frmOperators._chkOtherAccess_3.Tooltip", "Allsows selected operator to access panel information."))
-        ToolTip1.SetToolTip(_chkSubAccess_1, Internationalization.I18N("frmOperators._chkOtherAccess_1.Tooltip", "Allows selected operator to edit customer information."))
-        ToolTip1.SetToolTip(_chkSubAccess_5, Internationalization.I18N("frmOperators._chkOtherAccess_5.Tooltip", "Allows selected operator to Import/Export panel data."))
-        ToolTip1.SetToolTip(_chkSubAccess_2, Internationalization.I18N("frmOperators._chkOtherAccess_2.Tooltip", "Allows selected operator to delete customer account."))
-        ToolTip1.SetToolTip(_chkSubAccess_4, Internationalization.I18N("frmOperators._chkOtherAccess_4.Tooltip", "Allows selected operator to migrate customer account."))
+        ToolTip1.SetToolTip(_chkSubAccess_0, Internationalization.I18N("frmOperators._chkSubAccess_0.Tooltip", "Allows selected operator to add new customer information."))
+        ToolTip1.SetToolTip(_chkSubAccess_3, Internationalization.I18N("frmOperators._chkSubAccess_3.Tooltip", "Allsows selected operator to access panel information."))
+        ToolTip1.SetToolTip(_chkSubAccess_1, Internationalization.I18N("frmOperators._chkSubAccess_1.Tooltip", "Allows selected operator to edit customer information."))
+        ToolTip1.SetToolTip(_chkSubAccess_5, Internationalization.I18N("frmOperators._chkSubAccess_5.Tooltip", "Allows selected operator to Import/Export panel data."))
+        ToolTip1.SetToolTip(_chkSubAccess_2, Internationalization.I18N("frmOperators._chkSubAccess_2.Tooltip", "Allows selected operator to delete customer account."))
+        ToolTip1.SetToolTip(_chkSubAccess_4, Internationalization.I18N("frmOperators._chkSubAccess_4.Tooltip", "Allows selected operator to migrate customer account."))
         ToolTip1.SetToolTip(_chkOtherAccess_0, Internationalization.I18N("frmOperators._chkOtherAccess_0.Tooltip", "Allows selected operator to have administrative privileges (add/update/delete operators)."))
         ToolTip1.SetToolTip(_chkOtherAccess_2, Internationalization.I18N("frmOperators._chkOtherAccess_2.Tooltip", "Allows selected operator to restore / delete customer information marked for deletion."))
         ToolTip1.SetToolTip(_chkOtherAccess_3, Internationalization.I18N("frmOperators._chkOtherAccess_3.Tooltip", "Allows selected operator to print a customer's data."))
@@ -98,6 +98,7 @@ Partial Friend Class frmOperators
         ToolTip1.SetToolTip(txtnewuserpassword2, Internationalization.I18N("frmOperators.txtnewuserpassword2.Tooltip", "Retype new password for validation."))
         ToolTip1.SetToolTip(CmbBxUserType, Internationalization.I18N("frmOperators.CmbBxUserType.Tooltip", "Select a new User type for the current operator."))
 
+        On Error Resume Next
         Dim objSystemUtilityDNET As SystemUtilityDNET.clsIniFile = New SystemUtilityDNET.clsIniFile
         ' The help folder comes from the ini file, falling back to c:\compass. Both the .chm and
         ' the help XML are taken from that folder.
@@ -123,8 +124,8 @@ Partial Friend Class frmOperators
         End If
 
 
-        ' Errors from here on go to Form_Load_err. Errors in the release check, tooltips and help
-        ' XML loading above are not routed there.
+        ' Errors from here on go to Form_Load_err. Errors in the release check and tooltips above
+        ' are not routed there; the help XML loading above skips its errors.
         On Error GoTo Form_Load_err
 
         Me.btnCancel.Visible = False

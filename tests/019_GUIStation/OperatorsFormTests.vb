@@ -40,6 +40,18 @@ Public Class OperatorsFormTests
         Return CInt(Sql("SELECT Value FROM user_security_options o JOIN users u ON u.user_id = o.user_id WHERE u.name = '" & name & "' AND o.Global_Option_Id = " & optionId))
     End Function
 
+    ' Without the help file the form still lists the operators.
+    <Fact> Public Sub Open_ListsTheOperatorsWithoutTheHelpFile()
+        Dim ini As New SystemUtilityDNET.clsIniFile
+        Dim help = ini.ini_get("helpfileinfo", "helpfilepath", "")
+        ini.ini_write("helpfileinfo", "helpfilepath", "/nonexistent")
+        Try
+            WithOperatorsForm(Sub(f) Assert.NotEqual(-1, CType(f.lstOperators, ListBox).FindStringExact("ADMIN")))
+        Finally
+            ini.ini_write("helpfileinfo", "helpfilepath", help)
+        End Try
+    End Sub
+
     <Fact> Public Sub Add_WritesTheNewOperator()
         DropOperator("OPNEW")
         WithOperatorsForm(Sub(f)
