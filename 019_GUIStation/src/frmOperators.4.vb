@@ -657,7 +657,7 @@ ErrHandler:
 	End Sub
 
 	Private Sub _chkOtherAccess_4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _chkOtherAccess_4.CheckedChanged
-		Call checkOtherAccess(40, CInt(_chkOtherAccess_4.Checked))
+		Call checkOtherAccess(4, CInt(_chkOtherAccess_4.Checked))
 	End Sub
 
 	Private Sub _chkOtherAccess_5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _chkOtherAccess_5.CheckedChanged
