@@ -37,8 +37,10 @@ Partial Friend Class frmStation
     Dim HelpDirectory As String = inifile.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
     Me.HelpProvider1.HelpNamespace = HelpDirectory & "\Compass20Help.chm"
 
-    'load in current XML document
+    'load in current XML document; a missing or unreadable file skips only the help setup
+    On Error Resume Next
     xmlDoc.Load(HelpDirectory & "\compass2Help.xml")
+    On Error GoTo LoadErr
 
     'Get the Parent ID
     Dim xnodeFormID As Xml.XmlNode

@@ -35,6 +35,18 @@ Public Class StationFormTests
         End Try
     End Sub
 
+    ' Without the help file only the help setup is skipped: the station data is still shown.
+    <Fact> Public Sub Open_ShowsTheStationWithoutTheHelpFile()
+        Dim ini As New SystemUtilityDNET.clsIniFile
+        Dim help = ini.ini_get("helpfileinfo", "helpfilepath", "")
+        ini.ini_write("helpfileinfo", "helpfilepath", "/nonexistent")
+        Try
+            WithStationForm(Sub(f) Assert.Equal("00000000", f.txtcsid.Text))
+        Finally
+            ini.ini_write("helpfileinfo", "helpfilepath", help)
+        End Try
+    End Sub
+
     <Fact> Public Sub Ok_RefusesACsidThatIsNotEightCharacters()
         Dim messages As New List(Of String)
         WithStationForm(Sub(f)
