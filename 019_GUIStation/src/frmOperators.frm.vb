@@ -353,7 +353,9 @@ ErrorHandler:
         btnclose.Tag = "|" & Internationalization.I18N(25, "Select to cancel password changes.") & "|"
         ' Enter now triggers OK.
         VB6.SetDefault(Me.btndelete, True)
-        VB6.SetCancel(Me.btnclose, True)
+        VB6.SetCancel(Me.btnCancel, True)
+        ' The form's cancel button would otherwise close the whole form.
+        btnCancel.DialogResult = System.Windows.Forms.DialogResult.None
 
 Proc_Exit:
         Exit Sub
