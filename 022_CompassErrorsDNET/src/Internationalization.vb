@@ -768,8 +768,8 @@ ErrHnd:
       Dim strOldSpecificSection As String
       Dim strNewSection As String
       Dim nLanguage As Integer
-      ' Module and section are switched to "INI" and "Common" for the I18N call and restored after
-      ' it. Exits before that call return strDefault.
+      ' Module and section are switched to "INI" and "Common" for the I18N call and restored at
+      ' Clean_Exit, on every exit. Exits before that call return strDefault.
       strOldModule = m_strModuleName
       strOldSpecificSection = m_strSpecificSection
       m_strModuleName = "INI"
@@ -781,14 +781,14 @@ ErrHnd:
       If m_objCompassUtil Is Nothing Then
          m_objCompassUtil = New CompassUtil.Common
          If m_objCompassUtil Is Nothing Then
-            Exit Function
+            GoTo Clean_Exit
          End If
       End If
 
       'Create icompassutil object if it hasn't been created yet
       If m_objLocalizer Is Nothing Then
          If InitLocalizer() = 0 Then
-            Exit Function
+            GoTo Clean_Exit
          End If
       End If
 
@@ -804,14 +804,14 @@ ErrHnd:
       ' I18N prefixes the key, so the lookup is "I18N_" & strKey, or "R" & strKey when strDefault
       ' is "_R".
       i18N_INI_Get = I18N(strKey, strDefault)
-      m_strModuleName = strOldModule
-      m_strSpecificSection = strOldSpecificSection
 
 Clean_Exit:
+      m_strModuleName = strOldModule
+      m_strSpecificSection = strOldSpecificSection
       Exit Function
 
 ErrHnd:
-      Exit Function
+      Resume Clean_Exit
    End Function
 
    '**********************************************************************************
