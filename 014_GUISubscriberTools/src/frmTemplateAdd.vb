@@ -236,10 +236,6 @@ ExitLine:
 ErrorHandler:
 
         Select Case Err.Number
-            ' Error 5 resumes at the next statement, so such a failure is skipped and the click
-            ' goes on with the values it has.
-            Case 5
-                Resume Next
             Case Else
                 Call DisplayErrorMsg(Err.Number, Err.Description, "cmdok_Click")
         End Select
