@@ -268,6 +268,7 @@ cmdCheckConflicts_Error:
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor 'Show the mouse pointer as busy
         err_code = Me.mStation.GloballyRenameReceiverGroup(old_receiver, new_receiver)
+        If err_code <> 0 Then Err.Raise(err_code)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default 'Reset the mouse pointer
 
         Internationalization.Sprintf(temp, Internationalization.I18N(80, "Receiver Group %s changed to %s"), old_receiver, new_receiver)
