@@ -247,6 +247,7 @@ cmdCheckConflicts_Click_Err:
         End If
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         rc = mDBStation.GloballyRenameReceiverGroup(old_receiver, new_receiver)
+        If rc <> 0 Then Err.Raise(rc)
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
         tmp = I18N(80, "Receiver Group %s changed to %s")
