@@ -986,7 +986,7 @@ Error_Handler_Renamed:
 
     Private Sub txtFROMReceiver_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TxtFROMReceiver.Enter
         TxtFROMReceiver.SelectionStart = 0
-        TxtFROMReceiver.SelectionLength = 6
+        TxtFROMReceiver.SelectionLength = TxtFROMReceiver.MaxLength
     End Sub
 
     Private Sub txtFROMReceiver_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles TxtFROMReceiver.KeyPress
