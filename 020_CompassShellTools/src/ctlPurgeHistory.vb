@@ -254,7 +254,7 @@ Err_Handler:
 
     Private Sub txtReceiver_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtReceiver.Enter
         txtReceiver.SelectionStart = 0
-        txtReceiver.SelectionLength = 6
+        txtReceiver.SelectionLength = txtReceiver.MaxLength
     End Sub
 
     Private Sub txtReceiver_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtReceiver.KeyPress
