@@ -525,9 +525,10 @@ EndSub:
         Else
             '------------PDAConversion
             If Not mRecSubscriberList_pri Is Nothing Then
-                ' The grid's current row index is used as the row index in the first table; with
-                ' no current row the error ends the sub and the old bookmark stays.
-                strOldCriteria = "account_id = " & mRecSubscriberList_pri.Tables(0).Rows(tg_customer.CurrentRow.Index)("account_id")
+                ' The account is read from the data row bound to the grid's current row, so a page,
+                ' filter or sort keeps it; with no current row the error ends the sub and the old
+                ' bookmark stays.
+                strOldCriteria = "account_id = " & CType(tg_customer.CurrentRow.DataBoundItem, DataRowView)("account_id")
 
             End If
         End If
