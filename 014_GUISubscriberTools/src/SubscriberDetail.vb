@@ -2094,7 +2094,7 @@ L0:
 
 L1:
         ' Display error information
-        Err.Raise(Err.Description, Err.Number, Err.Source)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         GoTo L0
     End Sub
 
