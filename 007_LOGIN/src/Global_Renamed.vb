@@ -497,7 +497,7 @@ odbc_disconnect_error:
 ReturnSuccess:
         Exit Sub
 ErrorHandler:   'RETURN ERROR TO CLIENT
-        Err.Raise(Err.Description, Err.Number, Err.Source)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
         GoTo ReturnSuccess
 
