@@ -334,7 +334,7 @@ End Structure
 
 MainERROR:
         ' Any error in Main is raised again to the caller instead of being swallowed.
-        Err.Raise(Err.Description, Err.Number, Err.Source)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     ' getCopyRightFromDownload32INI
