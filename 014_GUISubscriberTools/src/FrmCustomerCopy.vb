@@ -323,9 +323,8 @@ Error_handler:
 
         'Load the xml file
         xmlDoc.XmlResolver = Nothing
-        ' If this file is missing, the error handler ends Load here, so the subscriber is never
-        ' loaded and the dialog stays blank.
-        xmlDoc.Load(strHelpPath & "\compass2Help.xml")
+        ' A missing file is skipped: the dialog then gets no help topics.
+        If System.IO.File.Exists(strHelpPath & "\compass2Help.xml") Then xmlDoc.Load(strHelpPath & "\compass2Help.xml")
         Dim parentFormNode As Xml.XmlNode
 
         ' The XPath is built from the form's Name. A name containing a quote would break the
