@@ -197,12 +197,11 @@ Partial Friend Class frmCustomerAdd
 
             ToolTip1.SetToolTip(btnmodifyok, Internationalization.I18N("frmCustomerAdd.btnmodifyokEdit.Tooltip", "Select to update current subscriber information."))
             objSystemUtil = New SystemUtilityDNET.clsIniFile
-            ' The CHM and the XML must sit in the same folder, which defaults to c:\compass. If
-            ' the XML is missing, Load raises, and the handler jumps past the job list and telco
-            ' steps.
+            ' The CHM and the XML must sit in the same folder, which defaults to c:\compass. A
+            ' missing XML is skipped, and the form then gets no help topics.
             xmlFileName = objSystemUtil.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
             Me.HelpProvider1.HelpNamespace = xmlFileName & "\Compass20Help.chm"
-            xmlDoc.Load(xmlFileName & "\compass2Help.xml")
+            If System.IO.File.Exists(xmlFileName & "\compass2Help.xml") Then xmlDoc.Load(xmlFileName & "\compass2Help.xml")
             ' Me.Name is pasted into the XPath inside single quotes, so the form name must not
             ' contain an apostrophe.
             pFormSpecificHelp = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" + Me.Name + "']")
@@ -257,7 +256,7 @@ Partial Friend Class frmCustomerAdd
             Dim objSystemUtilAdd As New SystemUtilityDNET.clsIniFile
             Dim xmlFileNameAdd As String = objSystemUtilAdd.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
             Me.HelpProvider1.HelpNamespace = xmlFileNameAdd & "\Compass20Help.chm"
-            xmlDoc.Load(xmlFileNameAdd & "\compass2Help.xml")
+            If System.IO.File.Exists(xmlFileNameAdd & "\compass2Help.xml") Then xmlDoc.Load(xmlFileNameAdd & "\compass2Help.xml")
             Dim pFormSpecificHelpAdd As System.Xml.XmlNode
             pFormSpecificHelpAdd = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" + Me.Name + "']")
             If Not (pFormSpecificHelpAdd Is Nothing) Then
