@@ -298,7 +298,7 @@ ErrorHandler:
         default_path = tmpHelpFile.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
 
         Me.HelpProvider1.HelpNamespace = default_path & "\Compass20Help.chm"
-        Me.xmlDoc.Load(default_path & "\compass2Help.xml")
+        If System.IO.File.Exists(default_path & "\compass2Help.xml") Then Me.xmlDoc.Load(default_path & "\compass2Help.xml")
 
         node = Me.xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
 
