@@ -69,9 +69,8 @@ Public Class AddReceiverGroup
         Dim SysUtilObj As SystemUtilityDNET.clsIniFile = New SystemUtilityDNET.clsIniFile
         sHelpFilePath = SysUtilObj.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
         HelpProvider1.HelpNamespace = sHelpFilePath & "\" & "Compass20Help.chm"
-        ' This throws if the XML file is missing from the configured help folder, and nothing here
-        ' catches it.
-        xmlDoc.Load(sHelpFilePath & "\" & "compass2Help.xml")
+        ' An XML file missing from the configured help folder is skipped.
+        If System.IO.File.Exists(sHelpFilePath & "\" & "compass2Help.xml") Then xmlDoc.Load(sHelpFilePath & "\" & "compass2Help.xml")
         ' Me.Name is built into the XPath literal, so the entry must match the form's Name
         ' exactly.
         xmNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
