@@ -344,7 +344,7 @@ ErrHandler:
 
         ' With no resolver, Load does not fetch external entities or DTDs named in the help file.
         xmlDoc.XmlResolver = Nothing
-        xmlDoc.Load(strHelpFilePath & "\compass2Help.xml")
+        If System.IO.File.Exists(strHelpFilePath & "\compass2Help.xml") Then xmlDoc.Load(strHelpFilePath & "\compass2Help.xml")
 
         ' The control's Name is placed into the XPath, so the help XML must use that exact name.
         xmlParentNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" & Me.Name & "']")
