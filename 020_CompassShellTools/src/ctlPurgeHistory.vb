@@ -314,9 +314,9 @@ Err_Handler:
         Me.HelpProvider1.HelpNamespace = strHelpFilePath + "\Compass20Help.chm"
         ' With no resolver, the load never fetches external DTDs or entities.
         xmlDoc.XmlResolver = Nothing
-        ' This runs from the constructor, so a missing or malformed help XML raises while the
-        ' control is being created.
-        xmlDoc.Load(strHelpFilePath + "\compass2Help.xml")
+        ' This runs from the constructor, so a malformed help XML raises while the control is
+        ' being created; a missing one is skipped.
+        If System.IO.File.Exists(strHelpFilePath + "\compass2Help.xml") Then xmlDoc.Load(strHelpFilePath + "\compass2Help.xml")
         Dim parentFormNode As XmlNode = xmlDoc.SelectSingleNode("Compass2Help/ParentForm[@Name='" + Me.Name + "']")
         ' Without a ParentForm entry, no help is attached at all, not even per control.
         If (parentFormNode Is Nothing) Then
