@@ -395,13 +395,13 @@ InitLanguageStrings_Error:
 
         '   set up help file
         Dim osystem As New SystemUtilityDNET.clsIniFile
-        ' The chm and xml help files are both expected in this folder. A missing xml file makes
-        ' Load throw out of the constructor.
+        ' The chm and xml help files are both expected in this folder. A missing xml file is
+        ' skipped.
         Dim lpath As String = osystem.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
         Me.HelpProvider1.HelpNamespace = lpath & "\Compass20Help.chm"
 
         ' Load the document.
-        xmlDoc.Load(lpath & "\compass2Help.xml")
+        If System.IO.File.Exists(lpath & "\compass2Help.xml") Then xmlDoc.Load(lpath & "\compass2Help.xml")
 
         'set the help id for each control
         Dim parentFormNode As Xml.XmlNode
