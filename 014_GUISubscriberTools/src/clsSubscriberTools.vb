@@ -52,6 +52,7 @@ Option Explicit On
         If (frmBrowse.IsTemplateExists() = -1) Then
             frmBrowse.ShowDialog()
         End If
+        frmBrowse.Dispose()
 
         Exit Sub
 ShowBrowseTemplateForm_Exit:
