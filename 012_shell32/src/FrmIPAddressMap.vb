@@ -118,6 +118,7 @@ Public Class FrmIPAddressMap
 
             ' blocks invalid insertions
             If KeyCode = System.Windows.Forms.Keys.V And Shift = 2 Then
+                e.SuppressKeyPress = True
                 ' The clipboard text replaces the selection only if every character is a digit or
                 ' backspace; a single other character rejects the whole paste.
                 strPhoneNEwTemp = My.Computer.Clipboard.GetText()
