@@ -67,7 +67,7 @@ Partial Friend Class frmTemplates
         With CMDialog1Save
             .DefaultExt = "WDL"
             .Title = "Save Exported Template As"
-            .Filter = "WDL Account (*.WDL)|WDL"
+            .Filter = "WDL Account (*.WDL)|*.WDL"
             ' The built-in overwrite prompt is off because the Dir check after the dialog asks its
             ' own question.
             .OverwritePrompt = False
@@ -96,6 +96,7 @@ Partial Friend Class frmTemplates
 
         ' open output file
         m_iFile = FreeFile()
+        If Dir(sFilePath) <> "" Then Kill(sFilePath)
         FileOpen(m_iFile, sFilePath, OpenMode.Binary)
 
         ' write file
