@@ -33,6 +33,21 @@ Public Class TemplatesFormTests
         End Try
     End Sub
 
+    ' Export over a larger file, replacing it: the file holds the template's export and nothing of the old file.
+    <Fact> Public Sub Export_OverALargerFile_WritesOnlyTheTemplate()
+        Dim id = TemplateTests.AddTemplate(SubscriberToolsTests.Rcvr("TPL"))
+        Dim file = IO.Path.Combine(NewFolder("templates"), "t.WDL")
+        IO.File.WriteAllBytes(file, New Byte(99999) {})
+        Try
+            Assert.Contains("replace", Assert.Single(OnTemplate(id, Sub(t) t.CmdExport.PerformClick(), filePath:=file)))
+            Dim s As New PanelServer.clsSubscriber
+            s.Load(AdminSession(), id, "", "")
+            Assert.Equal(s.ExportFile(), IO.File.ReadAllBytes(file))
+        Finally
+            TemplateTests.Drop(id)
+        End Try
+    End Sub
+
     <Fact> Public Sub Import_AddsTheTemplateOfTheWdlFile()
         Dim name = SubscriberToolsTests.Rcvr("TPL")
         Dim id = TemplateTests.AddTemplate(name)
