@@ -372,6 +372,11 @@ UserErrHandler:
         lblrecodpos.Text = I18N(115, "Record ") & tg_templates.CurrentRow.Index + LowerBoundary & I18N(113, " of ") & UpperBoundary
     End Sub
 
+    Private Sub txtPageNumber_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPageNumber.Enter
+        ' Enter in the box goes to the page, as its KeyPress does, instead of the form's default button.
+        VB6.Support.SetDefault(cmdPrevPage_4, True)
+    End Sub
+
     Private Sub txtPageNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPageNumber.KeyDown
         ' Ctrl+V and Shift+Insert paste only when the clipboard holds nothing but digits.
         If (e.KeyCode = Keys.V And e.Modifiers = Keys.Control) Or (e.KeyCode = Keys.Insert And e.Modifiers = Keys.Shift) Then
