@@ -247,7 +247,7 @@ Module StaminaModule
 		'--------------------------------------------------------------------------------
 		
 		Try
-			DxBACvl = BitConverter.ToSingle(ByteArray, index)
+			DxBACvl = BitConverter.ToInt32(ByteArray, index)
 			Exit Function
 		Catch myExcept As Exception
 			System.Windows.Forms.MessageBox.Show(myExcept.Message & " in DxBACvl")
