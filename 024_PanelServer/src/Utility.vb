@@ -148,7 +148,7 @@ array_length_error:
 		
 		file_stream2 = New System.IO.FileStream(output_file, System.IO.FileMode.Append, System.IO.FileAccess.Write)
 		write_stream2 = New System.IO.StreamWriter(file_stream2)
-		write_stream2.Write(log_string, System.Diagnostics.TraceEventType.Information)
+		write_stream2.WriteLine(log_string)
 		write_stream2.Close()
 		file_stream2.Close()
 		
@@ -156,6 +156,7 @@ array_length_error:
 		Exit Sub
 error_case: 
 		' Every error is raised again to the caller.
+		If Not file_stream2 Is Nothing Then file_stream2.Close()
 		Select Case Err.Number
 			Case Else
 				Err.Raise(Err.Number, Err.Source, Err.Description)
