@@ -716,6 +716,8 @@ Next_intYear:
                                             rsE2.Find("index = " & intYear)
                                             intTargetIndex = source_value.Value
                                             If intTargetIndex = 0 Then
+                                                rsE2.Filter = FilterGroupEnum.adFilterNone
+                                                rsE2.Filter = "gfid = " & CStr(intLen)
                                                 GoTo Next_intYear2
                                             End If
                                             If intLen = 760 Then
@@ -2019,9 +2021,9 @@ Next_relay:
                                                             If target_pnl_type.panel_name_id = 553 Then
                                                                 zone_status.Value = 13
                                                                 zone_type = "13 - Remote P/S"
-                                                                zone_type = "0 - Disabled"
                                                             Else
                                                                 zone_status.Value = 0
+                                                                zone_type = "0 - Disabled"
                                                             End If
                                                         Case 49
                                                             zone_spoken = "WF - Waterflow Input"
