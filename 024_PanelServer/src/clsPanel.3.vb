@@ -158,9 +158,12 @@ Partial Public Class clsPanel
                             Case 605
                                 If Not Dependent_RS Is Nothing Then
                                     Dependent_RS.Find("index = " & CType(rep2, String))
+                                    If Dependent_RS.EOF Then
+                                        Dependent_RS.Find("index = " & CType(rep2, String), , ADODB.SearchDirectionEnum.adSearchBackward)
+                                    End If
                                     ' A 605 value is kept only when the matching dependent row is
-                                    ' non-blank.
-                                    If Dependent_RS.Fields("value").Value.ToString.Trim.Length > 0 Then
+                                    ' there and non-blank.
+                                    If Not Dependent_RS.BOF AndAlso Dependent_RS.Fields("value").Value.ToString.Trim.Length > 0 Then
                                         AddthisValuetoe2Data = True
                                     Else
                                         AddthisValuetoe2Data = False
@@ -470,7 +473,9 @@ errHandler:
         If Not mflgEditing Then
             Err.Raise(806)
         End If
-        mE2_current.AllData = mtemp_currentE2.AllData
+        If Not mE2_current Is Nothing AndAlso Not mtemp_currentE2 Is Nothing Then
+            mE2_current.AllData = mtemp_currentE2.AllData
+        End If
         mflgEditing = False
 
     End Sub
@@ -572,7 +577,7 @@ errHandler:
             error_return = db_subscriber.Update(mAccountId, recsubscriber)
             If error_return Then RaiseEvent validationError()
             'UPGRADE_WARNING: Couldn't resolve default property of object recsubscriber.Fields(account_number).Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            Dim AccountNumber As String = recsubscriber.Fields("account_number").Value
+            Dim AccountNumber As String = "" & recsubscriber.Fields("account_number").Value
             If OriginalAccountNumber <> AccountNumber Then
                 error_return = objPanelValues.LetValue(recPanelvalues, 875, 1, AccountNumber)
                 objPanelValues = Nothing
