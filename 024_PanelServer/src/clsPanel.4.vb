@@ -356,8 +356,9 @@ check_for_e2_changes_err:
 
         Do
             ' Input whose length already equals expected_length is taken as uncompressed. The
-            ' function returns expected_length and leaves e2_segment as it is.
+            ' function copies it into e2_segment and returns expected_length.
             If sCompressed.Length = expected_length Then
+                sCompressed.CopyTo(e2_segment, 0)
                 decompress = expected_length
                 Exit Function
             End If
@@ -483,8 +484,9 @@ decompress_error:
                     ' decompress takes the buffer ByRef and may ReDim it, so the field can end up
                     ' with a different length than this allocation.
                     ReDim new_compressed(PT.E2_Length)
-                    E2Props.Data = new_compressed
-                    decompress(DBE2Data, E2Props.Data, PT.E2_Length)
+                    If decompress(DBE2Data, new_compressed, PT.E2_Length) > 0 Then
+                        E2Props.Data = new_compressed
+                    End If
                 End If
 
                 If action = 1 Then

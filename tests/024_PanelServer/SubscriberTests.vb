@@ -45,5 +45,9 @@ Public Class SubscriberTests
         Dim e2(300) As Byte
         Assert.Equal(301, New PanelServer.clsPanel().decompress(packed, e2, 300))
         Assert.Equal(image, e2.Take(300).ToArray())
+        ' An image stored unpacked (packing made it no shorter) is already at that length.
+        Dim raw(300) As Byte
+        Assert.Equal(300, New PanelServer.clsPanel().decompress(image, raw, 300))
+        Assert.Equal(image, raw.Take(300).ToArray())
     End Sub
 End Class
