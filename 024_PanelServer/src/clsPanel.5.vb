@@ -121,14 +121,15 @@ Partial Public Class clsPanel
 
         FieldNames = ""
         FieldNames = "gfid = " & GlobalFeatureID
-        If rsGUIPanelFeatures IsNot Nothing Then
+        Feature_Name = gfid_value
+        If rsGUIPanelFeatures IsNot Nothing AndAlso Not (rsGUIPanelFeatures.BOF And rsGUIPanelFeatures.EOF) Then
             With rsGUIPanelFeatures
                 ' Find searches from the current record, so the recordset is rewound first.
-                ' MoveFirst on an empty recordset raises, and the error goes to PROC_ERR.
+                ' An empty recordset is skipped above, and the raw value is returned.
                 .MoveFirst()
                 .Find(FieldNames, , ADODB.SearchDirectionEnum.adSearchForward)
-                ' If the feature is not found, Feature_Name is never assigned and the function
-                ' returns Nothing.
+                ' If the feature is not found, Feature_Name keeps the raw value set above and
+                ' that value is returned.
                 If Not (.EOF Or .BOF) Then
                     DecodeRoutineID = .Fields("decode_routine_id").Value
                     ' The decode routine from the table can be replaced per panel by PTSpecific,
@@ -267,7 +268,7 @@ Err_Renamed:
             Case 94
                 If i = 2 Then Resume Next
             Case Else
-                Err.Raise(Err.Number, Err.Description, Err.Source)
+                Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
     End Function
     ''' <summary>
@@ -323,7 +324,7 @@ Err_Renamed:
         Exit Function
 Err_Renamed:
         ' Errors are raised again to the caller.
-        Err.Raise(Err.Number, Err.Description, Err.Source)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
     ''' <summary>
