@@ -190,7 +190,7 @@ ErrHandler:
 	Private Function ExpandPanelValuesRecordset() As ADODB.Recordset
 		Dim results As New ADODB.Recordset
 		With results
-			.Fields.Append("gfid", DataTypeEnum.adGUID)
+			.Fields.Append("gfid", DataTypeEnum.adInteger)
 			.Fields.Append("repeat count", DataTypeEnum.adInteger)
 			.Fields.Append("UI_value", DataTypeEnum.adBSTR)
 		End With
@@ -314,7 +314,7 @@ ErrHandler:
 		End If
 		
 		If Not recChange Is Nothing Then
-			recChange.MoveFirst()
+			If Not (recChange.BOF And recChange.EOF) Then recChange.MoveFirst()
 			Do While Not recChange.EOF
 				searchString = ""
 				searchString = "Global_Feature_ID = " & recChange.Fields("global_feature_id").Value
@@ -556,7 +556,7 @@ ErrHandler:
 		If Not result Is Nothing Then
 			TranslatedChange(result, recPanelvalues)
 			' The cursor is moved to the first row, so callers start reading at the top.
-			result.MoveFirst()
+			If Not (result.BOF And result.EOF) Then result.MoveFirst()
 		End If
 		ViewChangesADO = result
 		result = Nothing
