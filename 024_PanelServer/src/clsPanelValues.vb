@@ -99,6 +99,10 @@ ErrorHandler:
                     searchstr = "index=" & CInt(repeat)
                     .MoveFirst()
                     .Find(searchstr, , , bm)
+                    Do While Not .EOF
+                        If .Fields("gfid").Value = CInt(gfid) Then Exit Do
+                        .Find(searchstr, 1)
+                    Loop
                     If .EOF Then
                         Exit Function
                     End If
@@ -156,6 +160,10 @@ ErrorHandler:
                     searchstr = "index=" & CInt(repeat)
                     .MoveFirst()
                     .Find(searchstr, , , bm)
+                    Do While Not .EOF
+                        If .Fields("gfid").Value = CInt(gfid) Then Exit Do
+                        .Find(searchstr, 1)
+                    Loop
                     If .EOF Then
                         Exit Function
                     End If
@@ -220,7 +228,7 @@ Error_Resume_Next:
         Dim newPanelValues As New ADODB.Recordset
 
         With newPanelValues
-            .Fields.Append("gfid", ADODB.DataTypeEnum.adGUID)
+            .Fields.Append("gfid", ADODB.DataTypeEnum.adInteger)
             .Fields.Append("repeat count", ADODB.DataTypeEnum.adInteger)
             .Fields.Append("UI_value", ADODB.DataTypeEnum.adBSTR)
         End With
@@ -243,10 +251,11 @@ Error_Resume_Next:
 
                 .AddNew()
                 .Fields("gfid").Value = PF.Collection_PanelFeatures(pf_index).Global_Feature_ID
-                .Fields("repeat").Value = PF.Collection_PanelFeatures(pf_index).repeat_count
+                .Fields("repeat count").Value = PF.Collection_PanelFeatures(pf_index).repeat_count
                 .Update()
             Next
         End With
+        get_PanelValues = newPanelValues
     End Function
     ''' <summary>
     ''' Builds an empty record set with the gfid, index and value columns that the Get and Let
