@@ -399,7 +399,7 @@ ExitHere:
         Exit Sub
 ' Err.Raise passes the error on to the caller, so the lines below it do not run.
 RefreshSubscribers_Err:
-        Err.Raise(Err.Number, Err.Description, Err.Source)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         Select Case Err.Number
             Case Else
                 Call DisplayErrorMsg(Err.Number, Err.Description, "cmdrefresh_Click")
