@@ -627,7 +627,7 @@ ErrorHandle:
                 End If
             Case Else
 
-                Err.Raise(Err.Number, Err.Description)
+                Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
     End Function
 
@@ -659,7 +659,7 @@ ErrorHandle:
                 End If
             Case Else
 
-                Err.Raise(Err.Number, Err.Description)
+                Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
     End Function
 
@@ -717,7 +717,7 @@ ErrorHandle:
                 End If
             Case Else
 
-                Err.Raise(Err.Number, Err.Description)
+                Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
     End Function
 
@@ -780,7 +780,7 @@ ErrorHandle:
                 End If
             Case Else
 
-                Err.Raise(Err.Number, Err.Description)
+                Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
         Resume BailOut
         Resume
