@@ -208,6 +208,7 @@ array_length_error:
 debug_log_exit:
         Exit Sub
 debug_log_error:
+        If Not fs Is Nothing Then fs.Close()
         Select Case Err.Number
             Case Else
                 MsgBox(Err.Number & Chr(13) & ErrorToString(), MsgBoxStyle.Critical, "debug_log")
