@@ -655,7 +655,8 @@ ErrorHandler:
     ''' <summary>
     ''' Loads by account_id when it is above 0, otherwise by receiver group and account number.
     ''' Returns the subscriber status; 0 means not found or failed. The panel id and panel type are
-    ''' filled only when the status is above 0. The session is connected only once per object.
+    ''' filled only when the status is above 0. The session is connected again only when it is not
+    ''' loaded or the DB object was released.
     ''' </summary>
     Public Function Load(ByRef Session As Object, ByVal account_id As Integer, Optional ByVal Receiver_Group As String = "", Optional ByVal account_number As String = "") As Integer
 
@@ -672,7 +673,7 @@ ErrorHandler:
 		'      and AccountId indicates that the account must be determined
 		'      by Receiver_Group and account_number
 		
-		If mSessionLoaded = 0 Then
+		If mSessionLoaded = 0 Or mobjDBSubscriber Is Nothing Then
             lngResult = LoadDBSession(Session)
 		End If
 		
@@ -1091,11 +1092,13 @@ Errhand:
 ErrTrapExit:
         Exit Function
 Errhand:
-        ' Error 3021 ends the call quietly, returning Nothing.
+        ' Error 3021 ends the call quietly, returning Nothing; any other error is raised.
         Select Case Err.Number
             Case 3021
                 ' this occurs during some error handing in the sub application
                 Resume ErrTrapExit
+            Case Else
+                Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
     End Function
 
@@ -1312,9 +1315,10 @@ ErrSection:
 
     End Function
     ''' <summary>
-    ''' Returns -1 when, for one of the listed panel ids, the current revision id is at or above the
-    ''' threshold and the new one is below it. Example: for panel id 121, going from 325 to 320
-    ''' returns -1, while going to 330 returns 0. Any other panel id returns 0.
+    ''' Returns -1 when, for one of the listed panel name ids (of the current revision), the current
+    ''' revision id is at or above the threshold and the new one is below it. Example: for panel name
+    ''' id 121, going from 325 to 320 returns -1, while going to 330 returns 0. Any other panel name id
+    ''' returns 0.
     ''' </summary>
     Private Function check_default_norvibex(ByRef new_panel_type_rev_id As Integer) As Short
 
@@ -1323,7 +1327,7 @@ ErrSection:
 
         check_default_norvibex = 0
 
-        Select Case mPanelId
+        Select Case GetNewPanelId(mpanel_type_rev_id)
             Case 79
                 '7000 series
                 If mpanel_type_rev_id >= 331 And new_panel_type_rev_id < 331 Then
@@ -1702,7 +1706,7 @@ ErrSection:
 
                         ' Cancel returns True, the same value as a successful change, so a caller
                         ' cannot tell the two apart from the result.
-                        If MsgBox(msg, vbQuestion & vbOKCancel, DOWNLOAD_CAPTION) = MsgBoxResult.Cancel Then
+                        If MsgBox(msg, vbQuestion Or vbOKCancel, DOWNLOAD_CAPTION) = MsgBoxResult.Cancel Then
                             ChangePanelType = True
                             Exit Function
                         End If
