@@ -378,7 +378,7 @@ Error_Handler:
 
     ''' <summary>
     ''' Returns the SiteStatus value of the account, narrowed to Short, or 0 when the lookup finds
-    ''' nothing. A database session is set up only while none is loaded.
+    ''' nothing. A database session is set up while none is loaded or the data object was released.
     ''' </summary>
     Public Function Load(ByRef Session As Object, ByVal account_id As Integer, Optional ByVal Receiver_Group As String = "", Optional ByVal account_number As String = "") As Integer
         Dim lngReturn As Integer
@@ -386,7 +386,7 @@ Error_Handler:
 
         On Error GoTo Error_Handler
 
-        If Not mSessionLoaded Then
+        If Not mSessionLoaded OrElse mobjDBSiteDetails Is Nothing Then
             lngReturn = LoadDBSession(Session)
         End If
         If mSessionLoaded Then
@@ -696,7 +696,8 @@ Error_Handler:
 
             cnt1 = 0
             str_mesg = ""
-            'Validate Account
+            account_number = Trim(mSiteName)
+            'Validate the site name, the site's receiver group (see receiverGroup)
             If Len(account_number) <> 6 Then
                 cnt1 = cnt1 + 1
                 str_mesg = str_mesg & CStr(cnt1) & I18N(4, ". Length is not equal to 6;") & vbCr
