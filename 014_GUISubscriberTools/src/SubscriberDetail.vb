@@ -1127,7 +1127,7 @@ L2:
         '2 digit subsystem id
         '3 digit GG
         Chrx = Asc(UCase(VB.Left(strReceiverGroup, 1))) - 65 'Store first character of subscriber in chrx
-        If Chrx < 0 Or Chrx > 90 Then
+        If Chrx < 0 Or Chrx > 25 Then
             Errors = Errors + 1
             AllErrors = AllErrors & Errors & ". First Character = UCS should range from A-Z;" & vbCr
         End If
