@@ -144,8 +144,8 @@ Partial Public Class clsPanel
                                         Dependent_RS.Find("index = " & CType(rep2, String), , ADODB.SearchDirectionEnum.adSearchBackward)
                                     End If
                                     ' An address is kept only when the matching dependent row
-                                    ' holds a value above zero.
-                                    If Dependent_RS.Fields("value").Value > 0 Then
+                                    ' is there and holds a value above zero.
+                                    If Not Dependent_RS.BOF AndAlso Dependent_RS.Fields("value").Value > 0 Then
                                         AddthisValuetoe2Data = True
                                     Else
                                         AddthisValuetoe2Data = False
