@@ -566,6 +566,7 @@ PROC_ERR:
 PROC_ERR:
         ' error is once you are reach account limit, it is OK
         MsgBox("Unable to Export Site Detail Account. By Alex", MsgBoxStyle.Information, "Export/Import")
+        If index > 0 Then FileClose(index)
 
     End Function
     ''' <summary>
@@ -580,7 +581,7 @@ PROC_ERR:
         Dim length1, length As Short, tmp_array() As Byte, kk, mm As Integer, file_length As String
         Dim export_mem_array() As Byte
 
-        Dim i, closest_zip_index As Short
+        Dim i As Integer, closest_zip_index As Short
 
         Dim non_e2() As Non_e2_import_export_Structure
         Dim e2_new() As Byte
@@ -712,8 +713,8 @@ PROC_ERR:
         For j = 0 To non_e2_length - 1
 
             i = UBound(export_mem_array)          'Check array length
-            If i <= (kk + (LEN_LONG_DATA_TYPE + LEN_INT_DATA_TYPE + LEN_INT_DATA_TYPE)) Then
-                ReDim Preserve export_mem_array(i + 4999)
+            If i <= (kk + (LEN_LONG_DATA_TYPE + LEN_INT_DATA_TYPE + LEN_INT_DATA_TYPE) + non_e2(j).Value_length) Then
+                ReDim Preserve export_mem_array(i + 4999 + non_e2(j).Value_length)
             End If
 
             DxBAPutL(export_mem_array, kk, non_e2(j).Global_Feature_ID)
@@ -757,7 +758,7 @@ PROC_ERR:
 
         i = UBound(export_mem_array)          'Check array length
         If i <= (kk + length1 + LEN_INT_DATA_TYPE) Then
-            ReDim Preserve export_mem_array(i + 4999)
+            ReDim Preserve export_mem_array(i + 4999 + length1)
         End If
 
         ' The cursor moves two bytes, the Int16 length that ParseImportArray reads back with
@@ -771,7 +772,7 @@ PROC_ERR:
         file_length = file_length & " " & length1
         i = UBound(export_mem_array)          'Check array length
         If i <= (kk + length1 + LEN_INT_DATA_TYPE) Then
-            ReDim Preserve export_mem_array(i + 4999)
+            ReDim Preserve export_mem_array(i + 4999 + length1)
         End If
 
         DxBAPutL(export_mem_array, kk, length1)
@@ -783,7 +784,7 @@ PROC_ERR:
         file_length = file_length & " " & length1
         i = UBound(export_mem_array)          'Check array length
         If i <= (kk + length1 + LEN_INT_DATA_TYPE) Then
-            ReDim Preserve export_mem_array(i + 4999)
+            ReDim Preserve export_mem_array(i + 4999 + length1)
         End If
 
         DxBAPutL(export_mem_array, kk, length1)
@@ -795,7 +796,7 @@ PROC_ERR:
         file_length = file_length & " " & length1
         i = UBound(export_mem_array)
         If i <= (kk + length1 + LEN_INT_DATA_TYPE) Then
-            ReDim Preserve export_mem_array(i + 4999)
+            ReDim Preserve export_mem_array(i + 4999 + length1)
         End If
         DxBAPutL(export_mem_array, kk, length1)
         kk = kk + LEN_INT_DATA_TYPE
@@ -857,16 +858,16 @@ PROC_ERR:
     ''' panel_type_rev_id Int32 at 0, FBI_Version_ID Int32 at 4, panel_phone 20 bytes at 8,
     ''' Last_Download double at 28, Last_Upload double at 36, e2_seq_number Int16 at 44,
     ''' NetworkDeviceMACAddr 12 bytes at 46, ending at 58. Returns True (-1) when a row was
-    ''' packed. Returns 0 for Nothing, for an empty recordset, or after showing the message of
-    ''' any exception.
+    ''' packed. Returns 0 for Nothing or for an empty recordset. Any exception is shown in a
+    ''' message and then raised again to the caller.
     ''' </summary>
     Private Function populate_panel_structure(ByRef recPanel As ADODB.Recordset, ByRef P As Panel_import_export_Structure, ByRef panelData As PanelDataPassB) As Integer
 
         Dim i As Short
         Dim ArraySize As Integer
+        Dim file As System.IO.StreamWriter = Nothing
         Try
             Dim pointer As StaminaModule.Stamina32_Dx32Type
-            Dim file As System.IO.StreamWriter
             Dim retint As Integer
             Dim uData As String
             Dim uData_len As Short
@@ -912,7 +913,7 @@ PROC_ERR:
                     uData = "" & recPanel.Fields("panel_phone").Value
                     uData_len = Len(uData)
                     ' A phone longer than 20 characters raises IndexOutOfRangeException. The
-                    ' Catch turns it into a message box and a return of 0.
+                    ' Catch shows it in a message box and raises it again to the caller.
                     For i = 0 To uData_len - 1
                         ' Getting wrong data due to custom controller
                         P.panel_phone(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i + 1, 1))(0)
@@ -971,6 +972,9 @@ PROC_ERR:
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            Throw
+        Finally
+            If file IsNot Nothing Then file.Close()
         End Try
     End Function
     Private Function populate_sitedetail_recordset(ByVal recsitedetail As ADODB.Recordset, ByRef s As sitedetail_import_export_structure, ByRef SubByte As SiteDetailPassB) As Integer
@@ -1019,7 +1023,7 @@ PROC_ERR:
             .Fields("zip_ext").Value = Trim(ASCIIEncoding.Ascii.GetString(s.zip_ext))
             .Fields("phone_voice").Value = Trim(ASCIIEncoding.Ascii.GetString(s.phone_voice))
             .Fields("phone_fax").Value = Trim(ASCIIEncoding.Ascii.GetString(s.phone_fax))
-            .Fields("msg_enable").Value = DxBACvi(SubByte.Buffer, 234)
+            .Fields("msg_enable").Value = s.msg_enable
             ' Dates are converted with FromOADate even when zero. A null date exported as 0
             ' therefore comes back as the OADate zero value, unlike the panel dates, which are
             ' left empty.
@@ -1038,7 +1042,7 @@ PROC_ERR:
             End If
             ' Notes are written only when a notes buffer was produced.
             If array_length(notes) > 0 Then
-                .Fields("notes").Value = Trim(ASCIIEncoding.Ascii.GetString(notes))
+                .Fields("notes").Value = Trim(Encoding.GetEncoding("iso-8859-1").GetString(notes))
             End If
             .Update()
         End With
@@ -1054,7 +1058,7 @@ PROC_ERR:
     End Function
     ''' <summary>
     ''' Adds one subscriber row for the 16-bit layout, which has no Renvenor variant. The user
-    ''' fields are read from the raw buffer at 252 and 302.
+    ''' fields are read from the raw buffer at 251 and 301.
     ''' </summary>
     Private Function populate_subscriber_recordset16Bit(ByVal recsubscriber As ADODB.Recordset, ByRef s As subscriber_import_export_structure _
                                                         , ByRef notes() As Byte, ByRef SubByte As SubscriberPassB16Bit) As Integer
@@ -1076,14 +1080,14 @@ PROC_ERR:
             .Fields("zip_ext").Value = Trim(ASCIIEncoding.Ascii.GetString(s.zip_ext))
             .Fields("phone_voice").Value = Trim(ASCIIEncoding.Ascii.GetString(s.phone_voice))
             .Fields("phone_fax").Value = Trim(ASCIIEncoding.Ascii.GetString(s.phone_fax))
-            .Fields("msg_enable").Value = DxBACvi(SubByte.Buffer, 234)
+            .Fields("msg_enable").Value = s.msg_enable
             .Fields("date_entered").Value = Date.FromOADate(s.date_entered)
             .Fields("date_modify").Value = Date.FromOADate(s.date_modify)
             'Need to check in order to populate database columns
-            .Fields("User_field1").Value = Trim(ASCIIEncoding.Ascii.GetString(DxBAMidStr(SubByte.Buffer, 252, 50))) & ""
-            .Fields("User_field2").Value = Trim(ASCIIEncoding.Ascii.GetString(DxBAMidStr(SubByte.Buffer, 302, 50))) & ""
+            .Fields("User_field1").Value = Trim(ASCIIEncoding.Ascii.GetString(DxBAMidStr(SubByte.Buffer, 251, 50))) & ""
+            .Fields("User_field2").Value = Trim(ASCIIEncoding.Ascii.GetString(DxBAMidStr(SubByte.Buffer, 301, 50))) & ""
             If array_length(notes) > 0 Then
-                .Fields("notes").Value = Trim(ASCIIEncoding.Ascii.GetString(notes))
+                .Fields("notes").Value = Trim(Encoding.GetEncoding("iso-8859-1").GetString(notes))
             End If
             .Update()
         End With
@@ -1104,16 +1108,16 @@ PROC_ERR:
     ''' 68, address1 35 at 88, address2 35 at 123, city 22 at 158, state 2 at 180, zip 7 at 182,
     ''' zip_ext 4 at 189, phone_voice 20 at 193, phone_fax 20 at 213, msg_enable Int16 at 233,
     ''' date_entered double at 235, date_modify double at 243, User_field1 50 at 251,
-    ''' User_field2 50 at 301. Returns True (-1) when a row was packed. Returns 0 for Nothing,
-    ''' for an empty recordset, or after the message of any exception.
+    ''' User_field2 50 at 301. Returns True (-1) when a row was packed. Returns 0 for Nothing
+    ''' or for an empty recordset. Any exception is shown and then raised again to the caller.
     ''' </summary>
     Private Function populate_subscriber_structure(ByVal recsubscriber As ADODB.Recordset, ByRef s As subscriber_import_export_structure, ByRef notes As String, ByRef SubByte As SubscriberPassB, ByVal b_IsRenvenor As Boolean) As Integer
 
         Dim i As Short
         Dim ArraySize As Integer
+        Dim file As System.IO.StreamWriter = Nothing
         Try
             Dim pointer As StaminaModule.Stamina32_Dx32Type
-            Dim file As System.IO.StreamWriter
             Dim retint As Integer
             Dim uData As String
             Dim uData_len As Short
@@ -1341,8 +1345,8 @@ PROC_ERR:
                     file.WriteLine("total_length = " & total_length)
 
                     file.WriteLine("msg_enable = ")
-                    s.msg_enable = IIf(IsDBNull(recsubscriber.Fields("msg_enable").Value), 0, 0)
-                    SubByte.Buffer(total_length) = s.msg_enable
+                    s.msg_enable = IIf(IsDBNull(recsubscriber.Fields("msg_enable").Value), 0, recsubscriber.Fields("msg_enable").Value)
+                    SubByte.Buffer(total_length) = s.msg_enable And &HFF
                     DxBAPutI(SubByte.Buffer, total_length, s.msg_enable)
                     total_length = total_length + LEN_INT_DATA_TYPE
                     file.WriteLine("total_length = " & total_length)
@@ -1416,6 +1420,9 @@ PROC_ERR:
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            Throw
+        Finally
+            If file IsNot Nothing Then file.Close()
         End Try
     End Function
     ''' <summary>
@@ -1429,6 +1436,8 @@ PROC_ERR:
         Dim ArraySize As Integer
         Dim pointer As StaminaModule.Stamina32_Dx32Type
         pointer.FirstElement = 1
+        s.Initialize()
+        SubByte.Initialize()
         pointer.LastElement = UBound(s.account_number)
         pointer.Gen1 = 32
         pointer.Gen2 = 0
@@ -1451,7 +1460,7 @@ PROC_ERR:
                 uData = "" & recsubscriber.Fields("account_number").Value
                 uData_len = Len(uData)
                 For i = 1 To uData_len
-                    s.account_number(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i + 1, 1))(0)
+                    s.account_number(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i, 1))(0)
                 Next
                 DxBAPutMid(SubByte.Buffer, s.account_number, total_length)
                 total_length = total_length + ArraySize
@@ -1462,7 +1471,7 @@ PROC_ERR:
                 uData = "" & recsubscriber.Fields("Site_Name").Value
                 uData_len = Len(uData)
                 For i = 1 To uData_len
-                    s.Site_Name(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i + 1, 1))(0)
+                    s.Site_Name(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i, 1))(0)
                 Next
                 DxBAPutMid(SubByte.Buffer, s.Site_Name, total_length)
                 total_length = total_length + ArraySize
@@ -1474,7 +1483,7 @@ PROC_ERR:
                 uData = "" & recsubscriber.Fields("Contact_Name").Value
                 uData_len = Len(uData)
                 For i = 1 To uData_len
-                    s.Contact_Name(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i + 1, 1))(0)
+                    s.Contact_Name(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i, 1))(0)
                 Next
                 DxBAPutMid(SubByte.Buffer, s.Contact_Name, total_length)
                 total_length = total_length + ArraySize
@@ -1485,7 +1494,7 @@ PROC_ERR:
                 uData = "" & recsubscriber.Fields("Post_Code").Value
                 uData_len = Len(uData)
                 For i = 1 To uData_len
-                    s.Post_Code(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i + 1, 1))(0)
+                    s.Post_Code(i) = System.Text.ASCIIEncoding.Unicode.GetBytes(Mid(uData, i, 1))(0)
                 Next
                 DxBAPutMid(SubByte.Buffer, s.Post_Code, total_length)
                 total_length = total_length + ArraySize
