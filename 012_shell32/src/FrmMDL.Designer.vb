@@ -7,7 +7,7 @@ Option Explicit On
 ''' swapped by the code) and Mass Changes. Controls that share a place are shown one at a time by the code.
 ''' </summary>
 Partial Friend Class FrmMDL
-    ' Used only by enable_customer_controls (FrmMDL.4.vb, a copy of the customer form's); not placed on the form.
+    ' Used only by enable_customer_controls (FrmMDL.MoreInfoStatusPaging.vb, a copy of the customer form's); not placed on the form.
     Friend fraViewButtons As System.Windows.Forms.Panel
     Friend fraCustomers As System.Windows.Forms.Panel
     Friend cmdOrder As System.Windows.Forms.Button
