@@ -18,7 +18,7 @@ place() { # place FOLDER NAME...
   done
 }
 
-# The exe folder ([Programs] exepath): 012 frmMDI.10/.12/.7, frmPassword, global_Renamed.4, Frmmdi.11,
+# The exe folder ([Programs] exepath): 012 frmMDI.GUIStationEvents/.EventLogViewer/.ToolbarSetupClosing, frmPassword, global_Renamed.4, frmMDI.ToolbarButtons,
 # Subscribers, frmcustomer.frm/.9, Frmcustomer.7, frmTemplates.3, FrmCustomerSL; 016 frmCustomer.4; 007 and
 # 012 ODBC20; 004 msinfo32; from PATH: 025 regsvr32/regtlib, 001 explorer. INI entries [EventViewer]
 # exepath/LogViewerExe/ComServerExe, [SchedulerUI] AppFilePath, [Viewer] exepath, [PanelSupported]
@@ -27,7 +27,7 @@ place exe modemsetup.exe ExportPanelUsage.exe CompassDiagnostics.exe FUtility.ex
   convert.exe View.exe Schedule.exe SCHEDULE.exe CLIENT.exe Client_16.exe comm_16.exe comsrvr.exe \
   HoldDB.exe CommServer.exe EventViewer.exe LogViewer.exe SchedulerUI.exe AppLauncher.exe PanelEeEditor.exe \
   F200.exe ODBC20.exe msinfo32.exe regsvr32.exe regtlib.exe explorer.exe
-# <InstalledPath>\Dll32: 012 frmMDI.14.
+# <InstalledPath>\Dll32: 012 frmMDI.UserCodeExport.
 place Dll32 SMSBroadcast.exe EvdarioJobReader.exe
 # Per-panel programs and schedulers named in the product rows.
 names=$(cat "$ROOT"/db/*.sql 2>/dev/null | grep -oiE "'[A-Za-z0-9_~.-]+\.exe'" | tr -d "'" | sort -u)

@@ -1,4 +1,4 @@
-' Templates (frmMDI toolbar > frmTemplates, FrmMDI.4.vb TemplateProcedure): each job runs through the form's own button
+' Templates (frmMDI toolbar > frmTemplates, frmMDI.ToolbarProcedures.vb TemplateProcedure): each job runs through the form's own button
 ' on the template's row; the rows a test adds are dropped again.
 Public Class TemplatesFormTests
 

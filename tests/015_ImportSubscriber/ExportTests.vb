@@ -1,5 +1,5 @@
 
-' Tools > Export Subscribers (012 frmMDI.9.vb:292 -> clsImportSubscriber.ShowExportSubscribers): the customers of the
+' Tools > Export Subscribers (012 frmMDI.ToolsMenu.vb:292 -> clsImportSubscriber.ShowExportSubscribers): the customers of the
 ' customer screen are written to the file chosen, in the format of the source picked on the definitions screen.
 Public Class ExportTests
 

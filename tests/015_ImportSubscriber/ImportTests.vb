@@ -1,5 +1,5 @@
 
-' Tools > Define Import Sources through clsImportSubscriber.ShowSubscriber (012 frmMDI.9.vb:136): import a file.
+' Tools > Define Import Sources through clsImportSubscriber.ShowSubscriber (012 frmMDI.ToolsMenu.vb:136): import a file.
 Public Class ImportTests
 
     ' An import source of its own: receiver group, account, panel name, last name (and MAC address); type 0 delimited, 1 fixed length.
