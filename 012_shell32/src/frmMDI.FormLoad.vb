@@ -17,7 +17,7 @@ Partial Friend Class frmMDI
 		Dim ostmp As Short
         Dim logOutOption As Short
         Dim osclass As SystemUtilityDNET.CRegistry
-        Dim penPlotterFile, penPlotterDirectory As SystemUtilityDNET.clsIniFile
+        Dim helpIniFile, iniFile As SystemUtilityDNET.clsIniFile
 
 
 		Dim xmlConfigNode As System.Xml.XmlNode
@@ -81,9 +81,9 @@ Partial Friend Class frmMDI
 
 		mnuMigrateAccount.Text = I18N(553, "Migrate Account")
 
-        penPlotterFile = New SystemUtilityDNET.clsIniFile
+        helpIniFile = New SystemUtilityDNET.clsIniFile
 
-        strDBPath = penPlotterFile.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
+        strDBPath = helpIniFile.ini_get("helpfileinfo", "helpfilepath", "c:\compass")
         HelpProvider1.HelpNamespace = strDBPath + "\Compass20Help.chm"
 
         ' The help file and the help XML are both read from the INI help path, which defaults to
@@ -130,7 +130,7 @@ Partial Friend Class frmMDI
 			mnuZoneAlphaMapping.Visible = True
 		End If
 
-        penPlotterDirectory = New SystemUtilityDNET.clsIniFile
+        iniFile = New SystemUtilityDNET.clsIniFile
 
 		' When 16-bit apps are not supported, the flag is forced off and saved, so a stale INI
 		' setting cannot re-enable it.
@@ -139,12 +139,12 @@ Partial Friend Class frmMDI
 			' hide this option to user
 			g_bLaunch16bitUI = False
 			' CInt(True) is -1 in VB, so Abs writes "1" for True and "0" for False.
-			penPlotterDirectory.ini_write("Download32", "Show16bitUI", System.Math.Abs(CInt(g_bLaunch16bitUI)))
+			iniFile.ini_write("Download32", "Show16bitUI", System.Math.Abs(CInt(g_bLaunch16bitUI)))
 			mnuLaunch16bit.Checked = False
 			mnuLaunch16bit.Enabled = False
 		Else
 			' read INI
-			g_bLaunch16bitUI = CBool(penPlotterDirectory.ini_get("Download32", "Show16bitUI", CStr(System.Math.Abs(CInt(g_bLaunch16bitUI)))))
+			g_bLaunch16bitUI = CBool(iniFile.ini_get("Download32", "Show16bitUI", CStr(System.Math.Abs(CInt(g_bLaunch16bitUI)))))
 			mnuLaunch16bit.Enabled = True
 
 			' While the 16-bit UI is selected, the modem toolbar button stays disabled.
@@ -203,13 +203,13 @@ Partial Friend Class frmMDI
 
 		blnEventOperatorCalled = False
 
-        ostmp = penPlotterDirectory.ini_get("General", "TimeZone", "1")
+        ostmp = iniFile.ini_get("General", "TimeZone", "1")
 		LogTraceInfo(0, "Download32.exe - > frmMDI ->MDIForm_Load", "TimeZoneOption =  " & CStr(ostmp))
 		'Similar changes need to be added in the function set_setup(ByVal val As Long)
 
 		If ostmp < 1 Or ostmp > 4 Then
 			ostmp = 1
-            penPlotterDirectory.ini_write("General", "TimeZone", CStr(1))
+            iniFile.ini_write("General", "TimeZone", CStr(1))
 		End If
 		Select Case ostmp
 			Case 1
@@ -250,7 +250,7 @@ Partial Friend Class frmMDI
 					strDBVersion = m_objFixedRecSet.Fields("Release_Revision").Value
 					' An empty revision leaves the stored DataBaseVersion unchanged.
 					If Not strDBVersion = vbNullString Then
-                        penPlotterDirectory.ini_write("AboutBox", "DataBaseVersion", CStr(strDBVersion))
+                        iniFile.ini_write("AboutBox", "DataBaseVersion", CStr(strDBVersion))
 					End If
 				End If
 			End If
@@ -275,16 +275,16 @@ Partial Friend Class frmMDI
                 End If
 			End With
 
-			Dim logPenPlotter As String
+			Dim strLaunch16BitPA As String
 
 			Const cLaunch16BitPAAppName As String = "Launch16BitPA"
 			Const cLaunch16BitPAKeyName As String = "Enable"
 
-			logPenPlotter = penPlotterDirectory.ini_get(cLaunch16BitPAAppName, cLaunch16BitPAKeyName, "No")
+			strLaunch16BitPA = iniFile.ini_get(cLaunch16BitPAAppName, cLaunch16BitPAKeyName, "No")
 
             ' Only the exact value "Yes" sets the flag. Any other value leaves gLaunch16BitPA as
             ' it was and does not clear it.
-            If logPenPlotter = "Yes" Then
+            If strLaunch16BitPA = "Yes" Then
                 gLaunch16BitPA = True
             End If
 
@@ -324,7 +324,7 @@ Partial Friend Class frmMDI
             mnuMigrate.Enabled = (SUB_MIGRATE_ACC <> 0)
 
 
-            logOutOption = penPlotterDirectory.ini_get("General", "Logout_Option", "0")
+            logOutOption = iniFile.ini_get("General", "Logout_Option", "0")
             ' 0 checks action 0, 1 checks action 1, and any other number checks action 2. A
             ' non-numeric INI value fails the conversion to Short and goes to the error handler.
             If logOutOption = 0 Then
@@ -383,7 +383,7 @@ Partial Friend Class frmMDI
             ' The value is a '#'-delimited list, with "#84" used when the key is missing. "#84#"
             ' loses its first and last '#' to give "84", and "#84" gives "84" as well. Any '#'
             ' left between entries becomes a comma.
-            strTmp = penPlotterDirectory.ini_get("PanelSupported", "1", "#84")
+            strTmp = iniFile.ini_get("PanelSupported", "1", "#84")
             LogTraceInfo(0, "Download32.exe - > frmMDI ->MDIForm_Load", "strTmp =    " & strTmp)
 
             ' Remove the first #
@@ -414,21 +414,21 @@ Partial Friend Class frmMDI
 
 			'   Create All tables to save Default Settings
 			Dim rsStn As ADODB.Recordset
-            Dim penPlotter As CompassStationServer.clsStation
+            Dim objStation As CompassStationServer.clsStation
 			Dim lresult As Integer
 
 
 			rsStn = New ADODB.Recordset
-            penPlotter = New CompassStationServer.clsStation()
+            objStation = New CompassStationServer.clsStation()
 
             ' A station is added only when Detail_Corp returns an empty recordset. A Nothing
             ' result adds nothing.
-            rsStn = penPlotter.Detail_Corp
+            rsStn = objStation.Detail_Corp
 			'Guard against NOTHING for the Recordset
 			If Not rsStn Is Nothing Then
 				'Guard against EOF and BOF
 				If rsStn.EOF Or rsStn.BOF Then
-                    lresult = penPlotter.AddNewStation()
+                    lresult = objStation.AddNewStation()
 				End If
 				rsStn.Close()
 			End If
