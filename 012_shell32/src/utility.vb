@@ -187,7 +187,7 @@ errHandler:
         End If
 
         Dim errcount As Short
-        Dim sqrt As Short
+        Dim userChoice As Short
         Dim strsql As String
         Dim Subscriber2 As DBPanelServerDNET.DBSubscriber
 
@@ -262,9 +262,9 @@ ErrHandler:
                 ' restarts the count at 1.
                 errcount = errcount + 1
                 If errcount > 5 Then
-                    sqrt = CheckUserInput()
+                    userChoice = CheckUserInput()
 
-                    If sqrt = 1 Then
+                    If userChoice = 1 Then
                         errcount = 1
                     Else
                         Exit Sub
