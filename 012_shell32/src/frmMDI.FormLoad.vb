@@ -250,7 +250,7 @@ Partial Friend Class frmMDI
 					strDBVersion = m_objFixedRecSet.Fields("Release_Revision").Value
 					' An empty revision leaves the stored DataBaseVersion unchanged.
 					If Not strDBVersion = vbNullString Then
-                        iniFile.ini_write("AboutBox", "DataBaseVersion", CStr(strDBVersion))
+                        iniFile.ini_write("AboutBox", "DataBaseVersion", strDBVersion)
 					End If
 				End If
 			End If
