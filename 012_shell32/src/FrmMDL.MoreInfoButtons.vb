@@ -459,7 +459,7 @@ Handler:
 			gbDelAllRec = False
 			frmstatusdelete.ShowDialog()
 			If gbDelAllRec = True Then
-				If Not CStr(txtPageNumberMDll.Text) = "" Then
+				If Not txtPageNumberMDll.Text = "" Then
 					' Deleting steps the page back by one. Text "3" gives lngPage 2, a window of
 					' 500 to 1000, and shows "2". Text "2" or "1" resets to the first window, 0
 					' to 500. Non-numeric text makes CShort raise an error, so nothing is
