@@ -1195,7 +1195,7 @@ errorCatch:
                 Case "Go"
 
                     'User clicked on the show Go Page Number control
-                    CurrentPage = CInt(nPageNo)
+                    CurrentPage = nPageNo
                     LowerBoundary = ((PAGE_SIZE * CurrentPage) - (PAGE_SIZE - 1))
 
                     If PAGE_SIZE < nTotalRec And CurrentPage <> nTotPgsAtSize Then
