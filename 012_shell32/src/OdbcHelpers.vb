@@ -4,7 +4,7 @@ Option Explicit On
 
 Imports Microsoft.VisualBasic.Compatibility
 
-Module Module12
+Module OdbcHelpers
 
     '*****************************************************************************
     'Module:   MODULE12.BAS
