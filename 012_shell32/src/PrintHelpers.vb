@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 
-Module Module15
+Module PrintHelpers
 
 	'This function provides the ability to center getPrint text
 	' between two given X axis points.
