@@ -243,9 +243,9 @@ Handle_Error:
 
             ' Actions 1 and 2 both show the Ethernet IP control. Any other action leaves it as it
             ' was.
-            If mCustomerAction = 2 Then
+            If mCustomerAction = COMPASS_ADD Then
                 ShowEthernetIPAddrCntl(True)
-            ElseIf mCustomerAction = 1 Then
+            ElseIf mCustomerAction = COMPASS_EDIT Then
                 ShowEthernetIPAddrCntl(True)
             End If
 

@@ -88,7 +88,7 @@ Partial Friend Class frmCustomerAdd
 
         Load_Class()
 
-        If mCustomerAction = 2 Then
+        If mCustomerAction = COMPASS_ADD Then
             ' Load_Class must run first. Setting SelectedIndex 0 on an empty combo raises an
             ' error.
             If g_IsPAC Then cmbclass.SelectedIndex = 0 Else cmbclass.SelectedIndex = -1

@@ -23,7 +23,7 @@ Partial Friend Class frmCustomerAdd
         ' id means modify mode (0).
         If Account_ID <= 0 Then
             MobjSubscriber = New PanelServer.clsSubscriber
-            mCustomerAction = 2
+            mCustomerAction = COMPASS_ADD
         Else
             ' A subscriber passed in is used only in modify mode; in add mode it is ignored.
             If Not CurrentSubscriber Is Nothing Then
@@ -31,7 +31,7 @@ Partial Friend Class frmCustomerAdd
             Else
                 MobjSubscriber = New PanelServer.clsSubscriber
             End If
-            mCustomerAction = 0
+            mCustomerAction = COMPASS_UNKNOWN
 
         End If
         ' Runs after the subscriber record has been chosen.
@@ -51,7 +51,7 @@ Partial Friend Class frmCustomerAdd
 
             If account_id <= 0 Then
                 MobjSiteDetails = New PanelServer.clsSiteDetails
-                mCustomerAction = 2
+                mCustomerAction = COMPASS_ADD
             Else
                 ' Without a passed record, modify mode works on an empty site record for this
                 ' account id.
@@ -60,7 +60,7 @@ Partial Friend Class frmCustomerAdd
                 Else
                     MobjSiteDetails = New PanelServer.clsSiteDetails
                 End If
-                mCustomerAction = 0
+                mCustomerAction = COMPASS_UNKNOWN
             End If
         End If
         SubscriberDetail.LoadUIValues()
