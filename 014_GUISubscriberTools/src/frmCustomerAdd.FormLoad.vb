@@ -311,8 +311,7 @@ Partial Friend Class frmCustomerAdd
 
         ' This snapshot holds the MAC prefix joined to the trimmed address, plus the panel phone,
         ' as they stand after loading.
-        Dim prevMACAddr As String = cmbMACAddr.Text & Trim(txtMACAddr.Text)
-        tempMACAddress = prevMACAddr
+        tempMACAddress = cmbMACAddr.Text & Trim(txtMACAddr.Text)
         tempPhoneNumber = txtpanelphone.Text
 
         ' Only groups with status 1 are listed, in alphabetical order.
