@@ -9,7 +9,6 @@ Partial Friend Class FrmImportDefinitions
     Private Sub BtnImport_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BtnImport.Click
 
         On Error GoTo HandleErrors
-        Dim Success As Boolean
         Dim nImportSourceIndex As Short
         Dim lImportSourceID As Integer
         Dim iRet As Short
@@ -81,8 +80,7 @@ Partial Friend Class FrmImportDefinitions
                 End If
             End If
             If FilePath <> vbNullString Then
-                Success = IsBadFileName(FilePath)
-                If Success Then
+                If IsBadFileName(FilePath) Then
                     MsgBox(I18N(80, "Invalid FileName or Path"), MsgBoxStyle.OkOnly, DOWNLOAD_CAPTION)
                     GoTo HandleExit
                 End If
