@@ -73,7 +73,6 @@ ErrHandler:
 		Dim result As Integer
 		Dim sFileData(,) As String
 		Dim sDialogFilter As String
-		Dim objResult As System.Windows.Forms.DialogResult
 		Dim objIniFile As SystemUtilityDNET.clsIniFile
 
 		On Error GoTo ErrHandler
@@ -108,8 +107,7 @@ ErrHandler:
 		CMDialog1Open.InitialDirectory = Initial_directory
 		Windows.Forms.Cursor.Current = Cursors.Default
 
-		objResult = CMDialog1Open.ShowDialog
-		If objResult = System.Windows.Forms.DialogResult.Cancel Then
+		If CMDialog1Open.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then
 			GoTo Finished
 		End If
 		sFiletoImport = CMDialog1Open.FileName
