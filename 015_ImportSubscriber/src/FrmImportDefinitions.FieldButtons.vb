@@ -14,7 +14,7 @@ Partial Friend Class FrmImportDefinitions
         Dim iRet As Short
         Dim i As Short
         Dim sImportSourceName As String
-        Dim frminm As FrmImportSubscribers
+        Dim frmImport As FrmImportSubscribers
         Dim FilePath As String
         Dim sMsgBoxText As String
 
@@ -101,13 +101,13 @@ Partial Friend Class FrmImportDefinitions
             ' FormDelimiter is called before m_strDelimiter is handed to the import form, the same
             ' order BtnTest_Click uses.
             FormDelimiter()
-            frminm = New FrmImportSubscribers
-            frminm.SetDelimiter = m_strDelimiter
-            frminm.SetImportSourceId = lImportSourceID
-            frminm.ImpSrcName = gIS(nImportSourceIndex).Description
-            frminm.SetFileExtension = gIS(nImportSourceIndex).Default_file_extension
-            frminm.SetIsPAC = m_bIsPAC
-            frminm.ShowDialog()
+            frmImport = New FrmImportSubscribers
+            frmImport.SetDelimiter = m_strDelimiter
+            frmImport.SetImportSourceId = lImportSourceID
+            frmImport.ImpSrcName = gIS(nImportSourceIndex).Description
+            frmImport.SetFileExtension = gIS(nImportSourceIndex).Default_file_extension
+            frmImport.SetIsPAC = m_bIsPAC
+            frmImport.ShowDialog()
         End If
 
 HandleExit:
@@ -460,7 +460,7 @@ HandleError:
         Dim nImportSourceIndex As Short
         Dim lImportSourceID As Integer
         Dim i As Short
-        Dim frmtd As FrmTestDelimited
+        Dim frmTest As FrmTestDelimited
         Dim FileType As Short
         Dim sImportSourceName As String
 
@@ -503,20 +503,20 @@ HandleError:
         End If
 
         FormDelimiter()
-        frmtd = New FrmTestDelimited
+        frmTest = New FrmTestDelimited
 
-        frmtd.SetDelimeter = m_strDelimiter
-        frmtd.SetFileExtension = gIS(nImportSourceIndex).Default_file_extension
+        frmTest.SetDelimeter = m_strDelimiter
+        frmTest.SetFileExtension = gIS(nImportSourceIndex).Default_file_extension
 
-        frmtd.SetFileType = FileType
-        frmtd.SetImportSourceId = gIS(nImportSourceIndex).Import_Source_ID
-        frmtd.ImpSrcName = gIS(nImportSourceIndex).Description
-        frmtd.SetIsPAC = m_bIsPAC
+        frmTest.SetFileType = FileType
+        frmTest.SetImportSourceId = gIS(nImportSourceIndex).Import_Source_ID
+        frmTest.ImpSrcName = gIS(nImportSourceIndex).Description
+        frmTest.SetIsPAC = m_bIsPAC
         ' Owning the test form keeps it tied to this form while it is shown modally.
-        AddOwnedForm(frmtd)
-        frmtd.ShowDialog()
-        RemoveOwnedForm(frmtd)
-        frmtd.Dispose()
+        AddOwnedForm(frmTest)
+        frmTest.ShowDialog()
+        RemoveOwnedForm(frmTest)
+        frmTest.Dispose()
 HandleExit:
         Call LogTraceInfo(iProcessTraceMode, "frmims->BtnTest_Click", "Function EXIT")
         Exit Sub
