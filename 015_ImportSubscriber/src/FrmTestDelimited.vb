@@ -67,14 +67,14 @@ Friend Class FrmTestDelimited
         Dim ret As System.Windows.Forms.DialogResult
         On Error GoTo Err_trap
 
-        Dim clxIniFile As New SystemUtilityDNET.clsIniFile
+        Dim objIniFile As New SystemUtilityDNET.clsIniFile
         ' -1 makes the first field written add a new row.
         tempRec = -1
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         ' recCount is both the next record index and the count compared with the limit.
         recCount = 0
-        Initial_directory = clxIniFile.ini_get("Import Subscribers", "Source Directory", "C:\DOWNLOAD")
+        Initial_directory = objIniFile.ini_get("Import Subscribers", "Source Directory", "C:\DOWNLOAD")
 
         'SCR 7810:Set the dialog title with the name of the import source
         CMDialog1Open.Title = Internationalization.I18N(146, "Test field definitions for ") + mFrmTitle
@@ -101,7 +101,7 @@ Friend Class FrmTestDelimited
         mFileName = Tmp
 
         ' Update ini file with new directory
-        clxIniFile.ini_write("Import Subscribers", "Source Directory", ImportSubscriber.FilePath(Tmp))
+        objIniFile.ini_write("Import Subscribers", "Source Directory", ImportSubscriber.FilePath(Tmp))
 
         ' rsImport is set to Nothing at the end of every click, so each preview starts with a new
         ' recordset.
@@ -148,8 +148,8 @@ Finish:
             rsImport = Nothing
         End If
 
-        If Not clxIniFile Is Nothing Then
-            clxIniFile = Nothing
+        If Not objIniFile Is Nothing Then
+            objIniFile = Nothing
         End If
         Exit Sub
 
@@ -619,7 +619,7 @@ err_handle:
     ''' ReadFields parses each line, so a quoted field may hold the delimiter and its quotes are
     ''' dropped.
     ''' </summary>
-    Private Sub ScanPreviewFile(ByVal strpa As String, ByVal mDelimiter As String)
+    Private Sub ScanPreviewFile(ByVal strPath As String, ByVal mDelimiter As String)
 
         On Error GoTo Err_handle
 
@@ -631,7 +631,7 @@ err_handle:
         Dim msg As String
         Dim i As Short
         Dim x As Short
-        Dim awk_file As New Microsoft.VisualBasic.FileIO.TextFieldParser(strpa)
+        Dim awk_file As New Microsoft.VisualBasic.FileIO.TextFieldParser(strPath)
         Using awk_file
 
             awk_file.TextFieldType = FileIO.FieldType.Delimited
