@@ -290,7 +290,7 @@ Error_Default:
     '       4/18/2003: Code derived from FrmServerList::ScanFile.
     '                  Used to check that the no. of fields in file are correct.
     '
-    Private Sub ScanFile(ByVal strpa As String, ByVal mDelimiter As String)
+    Private Sub ScanFile(ByVal strPath As String, ByVal mDelimiter As String)
 
         Dim l As Short
         Dim View As Hashtable
@@ -332,7 +332,7 @@ Error_Default:
         'which is different from simple splitting since in previous case fields which should be taken as 
         'together are taken as separate
 
-        Using stream As New TextFieldParser(strpa)
+        Using stream As New TextFieldParser(strPath)
             stream.TextFieldType = FieldType.Delimited
             stream.Delimiters = New String() {mDelimiter}
             stream.HasFieldsEnclosedInQuotes = True
