@@ -378,7 +378,7 @@ ErrorHandler:
 		Dim i As Short
 		Dim J As Integer
 		Dim RS As ADODB.Recordset
-		Dim rsr As Short
+		Dim bAvailable As Short
 		Dim lIndex As Integer
 
 		' Both lists are cleared first. For Import_Source_ID 0 only the available-fields list is
@@ -425,28 +425,28 @@ ErrorHandler:
 
 		For Index = LBound(import_fields) + 1 To UBound(import_fields)
 			'30863 - get the list of fields that has not been selected
-			rsr = -1
+			bAvailable = -1
 
 			' A linear scan per field, so the cost grows with available fields times selected
 			' fields.
 			For i = 0 To LstSelectedFields.Items.Count - 1
 				If import_fields(Index).Field_ID = VB6.GetItemData(LstSelectedFields, i) Then
-					rsr = False
+					bAvailable = False
 					Exit For
 				End If
 			Next i
 			' 32793 If Receiver Group has static value, hide it from the import source
-			If rsr Then
+			If bAvailable Then
 				' This depends on TxtReceiverGroup.Text at call time, so the receiver group text
 				' must be filled before this sub runs.
 				If import_fields(Index).Field_ID = 15 Then
-					If Len(TxtReceiverGroup.Text) > LENGTHOF_EMPTY Then rsr = False
+					If Len(TxtReceiverGroup.Text) > LENGTHOF_EMPTY Then bAvailable = False
 				End If
 			End If
 			' 32703 - Hide the Customer Number from the list for PAC subscribers.
-			If m_bIsPAC And (import_fields(Index).Field_ID = 9 Or import_fields(Index).Field_ID = 11) Then rsr = False
+			If m_bIsPAC And (import_fields(Index).Field_ID = 9 Or import_fields(Index).Field_ID = 11) Then bAvailable = False
 
-			If rsr Then
+			If bAvailable Then
 				J = LstImportFields.Items.Add(import_fields(Index).Description)
 				VB6.SetItemData(LstImportFields, J, import_fields(Index).Field_ID)
 			End If
