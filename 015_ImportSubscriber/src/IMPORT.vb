@@ -382,16 +382,16 @@ err_Renamed:
 	''' ends: " A B" &amp; vbTab gives "AB".
 	''' </summary>
 	Public Function strip(ByRef s As String) As String
-		Dim abc, strg As String
+		Dim ch, strg As String
         Dim i As Short
 		
 		On Error GoTo err_Renamed
 		
 		strg = ""
 		For i = 1 To CShort(Len(s))
-			abc = Mid(s, i, 1)
-            If InStr(1, vbNullChar & vbCr & vbLf & vbBack & vbTab & Chr(32), abc) = 0 Then
-                strg = strg & abc
+			ch = Mid(s, i, 1)
+            If InStr(1, vbNullChar & vbCr & vbLf & vbBack & vbTab & Chr(32), ch) = 0 Then
+                strg = strg & ch
             End If
 		Next 
 		strip = strg
