@@ -1022,7 +1022,6 @@ Error_Handler_Renamed:
         Dim Decode_OBJ As DECODEUTILLib.Decode
         Dim E2FileManipulate_OBJ As DECODEUTILLib.E2FileManipulate
 
-        Dim strFromDirectint As String
         Dim intTelco() As Byte
         Dim byteTelcoVal() As Byte
 
@@ -1041,8 +1040,7 @@ Error_Handler_Renamed:
 
         Dim strBuffer As String = objIniFile.ini_get("InstallationInfo", "InstalledPath", "c:\compass")
 
-        strFromDirectint = strBuffer & "\Storage\" & "\" & "Shell_" & account_id & ".e2"
-        strE2File = strFromDirectint
+        strE2File = strBuffer & "\Storage\" & "\" & "Shell_" & account_id & ".e2"
         Call E2FileManipulate_OBJ.CreateE2file(account_id, strE2File, Imagei)
 
         ' The array is sized to the whole file so that FileGet reads every byte in one call.
