@@ -248,7 +248,7 @@ Partial Friend Class frmCustomerAdd
                 'Modification added following IF block to check whether DB account size is equal to account number length
                 'This block of IF block is added in AddnewCustomer() fuction,so added the same logic in ModifyCustomer() function
                 'To allow Partial Programming account size can be 10 for DealerWare
-                If mCustomerAction = Amodifycustomer And gNew_company_id = 65 Then
+                If mCustomerAction = Amodifycustomer And gNew_company_id = CMSISERVICE Then
 
                     ' A dealer cannot change the account number of a company 65 panel on modify.
                     ' The stored number is put back before returning.
