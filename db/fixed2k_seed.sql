@@ -66,7 +66,7 @@ INSERT INTO UI_Features VALUES (60030, 20, 1);
 INSERT INTO Global_Security_Options (Global_Options_Id, Description, [Default])
   SELECT seq, CONCAT('Security option ', seq), 0 FROM seq_1_to_29 WHERE seq <> 12;
 -- The viewer (016): a panel name with a dash and two revisions. Its search by panel type with All revs takes every
--- revision whose list text shares the text up to the dash (016 frmCustomer.3.vb:148).
+-- revision whose list text shares the text up to the dash (016 FrmCustomer.SearchQuery.vb:148).
 INSERT INTO panel_names VALUES (16, 'Panel-Three', 1, 16, 'Panel3.exe', 512, NULL, 256);
 INSERT INTO Panel_type_revision VALUES (160, 16, NULL, 1, 0, 'Panel-Three-Rev 1', 1, NULL, NULL, NULL),
   (161, 16, 160, 2, 0, 'Panel-Three-Rev 2', 1, NULL, NULL, NULL);
