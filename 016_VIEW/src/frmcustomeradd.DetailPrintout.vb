@@ -42,7 +42,7 @@ Partial Friend Class frmcustomeradd
         ' The filled grey band is 76 wide and 1 high. Line leaves CurrentY at the band's lower
         ' corner, so CurrentY - 0.9 places the title inside the band.
         x.Line(False, position(1), x.CurrentY + 1, True, position(2) - position(1), 1, &HE0E0E0, True, True)
-        Module15.CenterPrint("CUSTOMER DETAIL", CSng(x.CurrentY - 0.9), position(1), position(2), "B", 10, "Arial", "Arial")
+        PrintHelpers.CenterPrint("CUSTOMER DETAIL", CSng(x.CurrentY - 0.9), position(1), position(2), "B", 10, "Arial", "Arial")
         x.CurrentY = x.CurrentY + 3
 
 
@@ -50,7 +50,7 @@ Partial Friend Class frmcustomeradd
         ' the box's top border.
         position(3) = x.CurrentY ' save starting position of the middle boxes
         x.ForeColor = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Black)
-        Module15.Boxes(position(1), CSng(x.CurrentY - 0.1), position(2) - position(1), 17, 6, 1, 0, 0, " ", develop)
+        PrintHelpers.Boxes(position(1), CSng(x.CurrentY - 0.1), position(2) - position(1), 17, 6, 1, 0, 0, " ", develop)
 
         'Print "Subscriber Data" at top of box
         '19/4/2006
@@ -59,7 +59,7 @@ Partial Friend Class frmcustomeradd
         ' per character, so "SUBSCRIBER DATA" (15 characters) spans 32.5 to 47.5.
         x.Line(False, CSng(position(1) + (position(2) - position(1)) / 2 - Len(text_data_to_print(1)) / 2), position(3) - 0.2, True, Len(text_data_to_print(1)), 0.8, &HFFFFFF, True, True)
 
-        Module15.CenterPrint(text_data_to_print(1), position(3) - 0.5, position(1), position(2), "B", 10, "Arial", "Arial")
+        PrintHelpers.CenterPrint(text_data_to_print(1), position(3) - 0.5, position(1), position(2), "B", 10, "Arial", "Arial")
 
         ' Column edges for the first row are 6, 14, 17, 25, 41, 56, 59 and 74. Each label starts
         ' at an even index and its box runs to the next index: Receiver 6-14, Account 17-25, Last
@@ -82,15 +82,15 @@ Partial Friend Class frmcustomeradd
 
             If (i + 1) Mod 2 <> 0 Then
                 text_data_to_print(1) = CStr(Choose(i \ 2, I18N(244, "Receiver"), I18N(245, "Account"), I18N(110, "Last Name"), I18N(111, "First Name")))
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, txtReceiver, txtAccount, txtLastName, txtfirstName))
 
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
                 ' Printing moves CurrentY down. Setting it back to j - 1, the row's starting Y,
                 ' keeps every field of a row on the same line.
                 x.CurrentY = j - 1
@@ -112,16 +112,16 @@ Partial Friend Class frmcustomeradd
 
             If (i + 1) Mod 2 <> 0 Then
                 text_data_to_print(1) = CStr(Choose(i \ 2, I18N(113, "Business"), I18N(246, "Voice Phone"), I18N(247, "Fax")))
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, txtBusiness, txtVoicePhone, txtFax))
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
 
                 x.CurrentY = j - 1
             End If
@@ -136,14 +136,14 @@ Partial Friend Class frmcustomeradd
         For i = 2 To 4 Step 2
             If (i + 1) Mod 2 <> 0 Then
                 text_data_to_print(1) = CStr(Choose(i \ 2, I18N(248, "Address 1"), I18N(249, "Address 2")))
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, txtAddr1, txtAddr2))
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
 
                 x.CurrentY = j - 1
             End If
@@ -166,14 +166,14 @@ Partial Friend Class frmcustomeradd
         For i = 2 To 8 Step 2
             If (i + 1) Mod 2 <> 0 Then
                 text_data_to_print(1) = CStr(Choose(i \ 2, I18N(250, "City"), I18N(251, "State"), I18N(112, "Zip Code"), I18N(252, "Zip Ext.")))
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, txtCity, txtState, txtZip, txtZip_Ext))
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
                 x.CurrentY = j - 1
             End If
         Next i
@@ -196,15 +196,15 @@ Partial Friend Class frmcustomeradd
 
                 text_data_to_print(1) = CStr(Choose(i \ 2, Strings.Left(CStr(txtUDF1.Tag), l - 1), Strings.Left(CStr(txtUDF2.Tag), l - 1)))
 
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, txtUDF1, txtUDF2))
 
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
                 x.CurrentY = j - 1
             End If
 
@@ -217,14 +217,14 @@ Partial Friend Class frmcustomeradd
         x.CurrentY = x.CurrentY + 6
         j = x.CurrentY
 
-        Module15.Boxes(position(1), CSng(x.CurrentY - 0.1), position(2) - position(1), 13, 6, 1, 0, 0, " ", develop)
+        PrintHelpers.Boxes(position(1), CSng(x.CurrentY - 0.1), position(2) - position(1), 13, 6, 1, 0, 0, " ", develop)
 
         'Print "Panel data" at top of box
         '19/4/2006
         text_data_to_print(1) = (I18N(253, "PANEL DATA"))
         x.Line(False, CSng(position(1) + (position(2) - position(1)) / 2 - Len(text_data_to_print(1)) / 2), j - 0.2, True, Len(text_data_to_print(1)), 0.8, &HFFFFFF, True, True)
 
-        Module15.CenterPrint(text_data_to_print(1), j - 0.5, position(1), position(2), "B", 10, "Arial", "Arial")
+        PrintHelpers.CenterPrint(text_data_to_print(1), j - 0.5, position(1), position(2), "B", 10, "Arial", "Arial")
         ' Panel columns are 6-23 and 41-58. position(4) keeps 41 from the UDF row.
         position(2) = position(1) + 4
         position(3) = position(2) + 17
@@ -237,14 +237,14 @@ Partial Friend Class frmcustomeradd
 
                 text_data_to_print(1) = CStr(Choose(i \ 2, I18N(254, "Panel"), I18N(255, "Revision")))
 
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, cscombopanel.Text, cscomborev.Text))
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
 
                 x.CurrentY = j - 1
             End If
@@ -258,14 +258,14 @@ Partial Friend Class frmcustomeradd
             If (i + 1) Mod 2 <> 0 Then
                 text_data_to_print(1) = CStr(Choose(i \ 2, I18N(256, "Class"), I18N(257, "Panel Phone Number")))
 
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, cmbclass.Text, txtpanelphone))
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
 
                 x.CurrentY = j - 1
             End If
@@ -278,14 +278,14 @@ Partial Friend Class frmcustomeradd
             If (i + 1) Mod 2 <> 0 Then
                 text_data_to_print(1) = CStr(Choose(i \ 2, I18N(258, "Caller ID"), "IP Communication Device MAC address"))
 
-                Module15.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
+                PrintHelpers.PrintData(text_data_to_print(1), position(i), 0, -1, 0, "B", 8, "", 0, "")
 
                 'Draw the box to print the text into - make the lenght equal to the next control in less the current control.
-                Module15.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
+                PrintHelpers.Boxes(position(i), x.CurrentY + 0.8, position(i + 1) - position(i), 1, 6, 1, 0, 0, " ", develop)
 
                 'Print the text into the box above
                 text_data_to_print(1) = CStr(Choose(i \ 2, txtCallerID, txtMACAddr))
-                Module15.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
+                PrintHelpers.CenterPrint(text_data_to_print(1), j, position(i), position(i + 1), " ", 0, "", "")
 
                 x.CurrentY = j - 1
             End If
@@ -297,9 +297,9 @@ Partial Friend Class frmcustomeradd
         l = InStr(txtCallerID.Text, vbCr)
 
         If l <> 0 Then
-            Module15.CenterPrint(Strings.Left(txtCallerID.Text, l - 1), j, position(2), position(3), " ", 0, "", "")
+            PrintHelpers.CenterPrint(Strings.Left(txtCallerID.Text, l - 1), j, position(2), position(3), " ", 0, "", "")
         Else
-            Module15.CenterPrint("", j, position(2), position(3), " ", 0, "", "")
+            PrintHelpers.CenterPrint("", j, position(2), position(3), " ", 0, "", "")
         End If
 
         l1 = InStr(l + 1, txtCallerID.Text, vbCr)
@@ -307,16 +307,16 @@ Partial Friend Class frmcustomeradd
             ' Starts two characters after the first vbCr, so it skips the vbCr and the character
             ' after it.
             text_data_to_print(1) = Mid(txtCallerID.Text, l + 2, l1 - l - 2)
-            Module15.CenterPrint(text_data_to_print(1), j + 1, position(2), position(3), " ", 0, "", "")
+            PrintHelpers.CenterPrint(text_data_to_print(1), j + 1, position(2), position(3), " ", 0, "", "")
         Else
-            Module15.CenterPrint("", j + 1, position(2), position(3), " ", 0, "", "")
+            PrintHelpers.CenterPrint("", j + 1, position(2), position(3), " ", 0, "", "")
         End If
 
         If Len(txtCallerID.Text) <> 0 Then
             text_data_to_print(1) = Strings.Right(txtCallerID.Text, Len(txtCallerID.Text) - l1)
-            Module15.CenterPrint(text_data_to_print(1), j + 2, position(2), position(3), " ", 0, "", "")
+            PrintHelpers.CenterPrint(text_data_to_print(1), j + 2, position(2), position(3), " ", 0, "", "")
         Else
-            Module15.CenterPrint("", j + 2, position(2), position(3), " ", 0, "", "")
+            PrintHelpers.CenterPrint("", j + 2, position(2), position(3), " ", 0, "", "")
         End If
 
 
@@ -325,14 +325,14 @@ Partial Friend Class frmcustomeradd
 
         x.CurrentY = x.CurrentY + 4
         j = x.CurrentY
-        Module15.Boxes(position(1), CSng(x.CurrentY - 0.1), position(2) - position(1), 15, 6, 1, 0, 0, " ", develop)
+        PrintHelpers.Boxes(position(1), CSng(x.CurrentY - 0.1), position(2) - position(1), 15, 6, 1, 0, 0, " ", develop)
 
         'Print "NOTES" at top of box
         '19/4/2006
         text_data_to_print(1) = (I18N(260, "NOTES"))
         x.Line(False, CSng(position(1) + (position(2) - position(1)) / 2 - Len(text_data_to_print(1)) / 2), j - 0.2, True, Len(text_data_to_print(1)), 0.8, &HFFFFFF, True, True)
 
-        Module15.CenterPrint(text_data_to_print(1), j - 0.5, position(1), position(2), "B", 10, "Arial", "Arial")
+        PrintHelpers.CenterPrint(text_data_to_print(1), j - 0.5, position(1), position(2), "B", 10, "Arial", "Arial")
         x.CurrentY = x.CurrentY + 1
         position(2) = position(1) + 4
 
@@ -374,10 +374,10 @@ Partial Friend Class frmcustomeradd
 
                         'Print the string to up until the last word break to avoid the word
                         'being broken in two lines.
-                        Module15.PrintData(text_data_to_print(1), position(2), 0, -1, 0, " ", 8, "", 0, "")
+                        PrintHelpers.PrintData(text_data_to_print(1), position(2), 0, -1, 0, " ", 8, "", 0, "")
                         l1 = 0
                     Else
-                        Module15.PrintData(text_data_to_print(1), position(2), 1, -1, 0, " ", 0, "", 0, "")
+                        PrintHelpers.PrintData(text_data_to_print(1), position(2), 1, -1, 0, " ", 0, "", 0, "")
                     End If
                     text_data_to_print(1) = ""
                 End If ' end of if line bigger than 1st block
@@ -392,33 +392,33 @@ Partial Friend Class frmcustomeradd
                 ElseIf l5 = 13 Then
                     ' The footer sits two text heights above the page bottom (ScaleTop + 55 - 2 *
                     ' TextHeight("A")). Receiver and account follow at x = 78.
-                    Module15.CenterPrint(I18N(261, "Customer Detail Page 1"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
-                    Module15.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
+                    PrintHelpers.CenterPrint(I18N(261, "Customer Detail Page 1"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
+                    PrintHelpers.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
                     x.NewPage()
                     Print_Customer_Detail_page1(position)
                 ElseIf l5 = 68 Then
-                    Module15.CenterPrint(I18N(262, "Customer Detail Page 2"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
-                    Module15.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
+                    PrintHelpers.CenterPrint(I18N(262, "Customer Detail Page 2"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
+                    PrintHelpers.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
                     x.NewPage()
                     Print_Customer_Detail_page1(position)
                 ElseIf l5 = 123 Then
-                    Module15.CenterPrint(I18N(263, "Customer Detail Page 3"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
-                    Module15.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
+                    PrintHelpers.CenterPrint(I18N(263, "Customer Detail Page 3"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
+                    PrintHelpers.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
                     x.NewPage()
                     Print_Customer_Detail_page1(position)
                 ElseIf l5 = 178 Then
-                    Module15.CenterPrint(I18N(264, "Customer Detail Page 4"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
-                    Module15.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
+                    PrintHelpers.CenterPrint(I18N(264, "Customer Detail Page 4"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
+                    PrintHelpers.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
                     x.NewPage()
                     Print_Customer_Detail_page1(position)
                 ElseIf l5 = 233 Then
-                    Module15.CenterPrint(I18N(265, "Customer Detail Page 5"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
-                    Module15.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
+                    PrintHelpers.CenterPrint(I18N(265, "Customer Detail Page 5"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
+                    PrintHelpers.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
                     x.NewPage()
                     Print_Customer_Detail_page1(position)
                 ElseIf l5 = 288 Then
-                    Module15.CenterPrint(I18N(266, "Customer Detail Page 6"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
-                    Module15.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
+                    PrintHelpers.CenterPrint(I18N(266, "Customer Detail Page 6"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
+                    PrintHelpers.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
                     x.NewPage()
                     Print_Customer_Detail_page1(position)
                 End If
@@ -428,17 +428,17 @@ Partial Friend Class frmcustomeradd
             'Make sure the last word gets into the string to be printed at the end of the string
             text_data_to_print(1) = text_data_to_print(1) & Mid(z1500_check_menu_renrevel, l4)
 
-            Module15.PrintData(text_data_to_print(1), position(2), 1, -1, 0, " ", 0, "", 0, "")
+            PrintHelpers.PrintData(text_data_to_print(1), position(2), 1, -1, 0, " ", 0, "", 0, "")
         Else
             ' Notes without a space are printed as one piece, with no wrapping and no page break.
-            Module15.PrintData(z1500_check_menu_renrevel, position(2), 0, -1, 0, " ", 0, "", 0, "")
+            PrintHelpers.PrintData(z1500_check_menu_renrevel, position(2), 0, -1, 0, " ", 0, "", 0, "")
         End If
 
         ' The unnumbered footer is printed only when no page break happened. Otherwise the
         ' numbered footers inside the loop are the only ones.
         If l5 < 13 Then
-            Module15.CenterPrint(I18N(267, "Customer Detail Page"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
-            Module15.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
+            PrintHelpers.CenterPrint(I18N(267, "Customer Detail Page"), x.ScaleTop + x.ScaleHeight - 2 * x.TextHeight("A"), 0, 80, "B", 10, "", "")
+            PrintHelpers.PrintData(txtReceiver.Text & " - " & txtAccount.Text, 78, 0, -1, 0, "R", 0, "", 0, "")
         End If
 L0:
 

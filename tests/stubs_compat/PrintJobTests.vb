@@ -11,12 +11,12 @@ Public Class PrintJobTests
     <Fact> Public Sub PrintJob_LaysOutItsPages()
         Dim bbox = PrintedText(Sub()
                                    Dim printer As New Printer
-                                   Assert.Equal(CShort(-1), CallModule("Module15", "PrintInitializeLetter"))
+                                   Assert.Equal(CShort(-1), CallModule("PrintHelpers", "PrintInitializeLetter"))
                                    printer.ScaleTop = -3
                                    CallModule("Module3", "Print_Heading_Data", "001-1234", "John Smith", "Acme Alarms")
                                    printer.NewPage()
                                    printer.CurrentY = 10
-                                   CallModule("Module15", "Boxes", 2.0F, 0.0F, 20.0F, 2.0F, CShort(6), CShort(3), 25.0F, CShort(-1), "ABC", CShort(0))
+                                   CallModule("PrintHelpers", "Boxes", 2.0F, 0.0F, 20.0F, 2.0F, CShort(6), CShort(3), 25.0F, CShort(-1), "ABC", CShort(0))
                                    printer.EndDoc()
                                End Sub, "-bbox")
         ' Each page's words and their tops, in points from the page's top.

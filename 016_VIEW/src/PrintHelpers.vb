@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
-Module Module15
+Module PrintHelpers
 	
 	''' <summary>
 	''' Fields follow the leading fields of the Windows DEVMODE structure and must keep this order
