@@ -1006,8 +1006,8 @@ ErrorHandler:
         If Module3.gODBC Then
             strSql = "select subscriber.panel_id,panel.panel_type_rev_id,panel.panel_phone from subscriber,panel where subscriber.panel_id = panel.panel_id and subscriber.account_id =" & Module4.lAccountID
             nResult = Module4.mySQLAllocStmt(Module12.hdbc, hStmt)
-            nResult = Module6.SQLExecDirect(hStmt, strSql, Len(strSql))
-            nResult = Module6.SQLFetch(hStmt)
+            nResult = OdbcApi.SQLExecDirect(hStmt, strSql, Len(strSql))
+            nResult = OdbcApi.SQLFetch(hStmt)
             ' SQLFetch results 0 and 1 mean success and success with info. Any other result,
             ' including 100 for no row, skips to CleanUp and leaves the globals unchanged. Only
             ' the first matching row is read.
@@ -1020,8 +1020,8 @@ ErrorHandler:
             nResult = Module4.mysqlFreeStmt(hStmt, 1)
             strSql = "SELECT csid FROM station WHERE station_id = 1"
             nResult = Module4.mySQLAllocStmt(Module12.hdbc, hStmt)
-            nResult = Module6.SQLExecDirect(hStmt, strSql, Len(strSql))
-            nResult = Module6.SQLFetch(hStmt)
+            nResult = OdbcApi.SQLExecDirect(hStmt, strSql, Len(strSql))
+            nResult = OdbcApi.SQLFetch(hStmt)
             If nResult <> 0 And nResult <> 1 Then
                 GoTo CleanUp
             End If

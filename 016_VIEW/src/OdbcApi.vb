@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-Module Module6
+Module OdbcApi
 '-------------------------------------------------------------------------
 '  Environment and connection handle functions
 '-------------------------------------------------------------------------
