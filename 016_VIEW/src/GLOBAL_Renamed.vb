@@ -673,7 +673,7 @@ ErrorHandler:
         ' The custom modem table from an earlier call is closed before reconnecting.
         CloseDLDatabase()
         If Module3.gODBC Then
-            nResult = Module12.odbc_Connect()
+            nResult = OdbcHelpers.odbc_Connect()
         Else
 6005:
 6006:
@@ -1005,7 +1005,7 @@ ErrorHandler:
         Dim rsParent As ADODB.Recordset
         If Module3.gODBC Then
             strSql = "select subscriber.panel_id,panel.panel_type_rev_id,panel.panel_phone from subscriber,panel where subscriber.panel_id = panel.panel_id and subscriber.account_id =" & Module4.lAccountID
-            nResult = Module4.mySQLAllocStmt(Module12.hdbc, hStmt)
+            nResult = Module4.mySQLAllocStmt(OdbcHelpers.hdbc, hStmt)
             nResult = OdbcApi.SQLExecDirect(hStmt, strSql, Len(strSql))
             nResult = OdbcApi.SQLFetch(hStmt)
             ' SQLFetch results 0 and 1 mean success and success with info. Any other result,
@@ -1014,18 +1014,18 @@ ErrorHandler:
             If nResult <> 0 And nResult <> 1 Then
                 GoTo CleanUp
             End If
-            nResult = Module12.ODBC_GetData(hStmt, 1, Module11.lPanel_Id, nIndicator)
-            nResult = Module12.ODBC_GetData(hStmt, 2, Module4.lpPanelInfo.nPanelTypeRevID, nIndicator)
-            nResult = Module12.ODBC_GetData(hStmt, 3, WDL_COMM.lpPanelPhone, nIndicator)
+            nResult = OdbcHelpers.ODBC_GetData(hStmt, 1, Module11.lPanel_Id, nIndicator)
+            nResult = OdbcHelpers.ODBC_GetData(hStmt, 2, Module4.lpPanelInfo.nPanelTypeRevID, nIndicator)
+            nResult = OdbcHelpers.ODBC_GetData(hStmt, 3, WDL_COMM.lpPanelPhone, nIndicator)
             nResult = Module4.mysqlFreeStmt(hStmt, 1)
             strSql = "SELECT csid FROM station WHERE station_id = 1"
-            nResult = Module4.mySQLAllocStmt(Module12.hdbc, hStmt)
+            nResult = Module4.mySQLAllocStmt(OdbcHelpers.hdbc, hStmt)
             nResult = OdbcApi.SQLExecDirect(hStmt, strSql, Len(strSql))
             nResult = OdbcApi.SQLFetch(hStmt)
             If nResult <> 0 And nResult <> 1 Then
                 GoTo CleanUp
             End If
-            nResult = Module12.ODBC_GetData(hStmt, 1, Module3.gStationCSID, nIndicator)
+            nResult = OdbcHelpers.ODBC_GetData(hStmt, 1, Module3.gStationCSID, nIndicator)
             nResult = Module4.mysqlFreeStmt(hStmt, 1)
         Else
             strSql = "select subscriber.panel_id,panel.panel_type_rev_id,panel.panel_phone from subscriber,panel where subscriber.panel_id = panel.panel_id and subscriber.account_id =" & Module4.lAccountID
@@ -1390,7 +1390,7 @@ RetryPrepare:
             strSql = "SELECT value FROM user_preferences"
             strSql &= " WHERE user_id = ?"
             strSql &= " AND preference_id = ?"
-            Dim cmdPreference As New System.Data.Odbc.OdbcCommand(strSql, Module12.gOdbcConn)
+            Dim cmdPreference As New System.Data.Odbc.OdbcCommand(strSql, OdbcHelpers.gOdbcConn)
             cmdPreference.Parameters.AddWithValue("user_id", user_id)
             cmdPreference.Parameters.AddWithValue("preference_id", preference_id)
             Dim objValue As Object = cmdPreference.ExecuteScalar()
@@ -1486,8 +1486,8 @@ ErrorHandler:
                 If Module3.tbl_Preferences.EOF Then
                 ElseIf Module3.tbl_Preferences.Fields("preference_default").Value <> Value Or (IsDBNull(Module3.tbl_Preferences.Fields("preference_default").Value) And Value <> "") Then
                     strOdbcSql = "INSERT INTO user_preferences (user_id, preference_id, value)"
-                    strOdbcSql = strOdbcSql & " VALUES (" & user_id & ", " & preference_id & "," & Module12.FormatString4Sql(Value) & ")"
-                    nResult = Module12.ODBC_Execute(Module12.hdbc, strOdbcSql, "INSERT INTO user_preferences", lRowCount)
+                    strOdbcSql = strOdbcSql & " VALUES (" & user_id & ", " & preference_id & "," & OdbcHelpers.FormatString4Sql(Value) & ")"
+                    nResult = OdbcHelpers.ODBC_Execute(OdbcHelpers.hdbc, strOdbcSql, "INSERT INTO user_preferences", lRowCount)
                 End If
             Else
                 Module3.tbl_Preferences.MoveFirst() : Module3.tbl_Preferences.Find("preference_id=" & preference_id)
@@ -1499,12 +1499,12 @@ ErrorHandler:
                         strOdbcSql = "DELETE FROM user_preferences"
                         strOdbcSql = strOdbcSql & " WHERE user_id = " & user_id
                         strOdbcSql = strOdbcSql & " AND preference_id = " & preference_id
-                        nResult = Module12.ODBC_Execute(Module12.hdbc, strOdbcSql, "DELETE FROM user_preferences because user has default value", lRowCount)
+                        nResult = OdbcHelpers.ODBC_Execute(OdbcHelpers.hdbc, strOdbcSql, "DELETE FROM user_preferences because user has default value", lRowCount)
                     ElseIf strCurrent <> Value Then
-                        strOdbcSql = "UPDATE user_preferences SET value = " & Module12.FormatString4Sql(Value)
+                        strOdbcSql = "UPDATE user_preferences SET value = " & OdbcHelpers.FormatString4Sql(Value)
                         strOdbcSql = strOdbcSql & " WHERE user_id = " & user_id
                         strOdbcSql = strOdbcSql & " AND preference_id = " & preference_id
-                        nResult = Module12.ODBC_Execute(Module12.hdbc, strOdbcSql, "UPDATE user_preferences SET value", lRowCount)
+                        nResult = OdbcHelpers.ODBC_Execute(OdbcHelpers.hdbc, strOdbcSql, "UPDATE user_preferences SET value", lRowCount)
                     End If
                 End If
             End If

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports SystemUtilityDNET
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
-Module Module12
+Module OdbcHelpers
 
     'UPGRADE_NOTE: GetTickCount was upgraded to GetTickCount_ODBC. Click for more: 'ms-help://MS.VSCC.v80/dv_commoner/local/redirect.htm?keyword="4B30D1B8-5262-475B-B6FA-59BDFC901A35"'
     'NOTE: The following API and Constant are specific to SOS and are used instead of the ones above to prevent name conflicts with fixed os
