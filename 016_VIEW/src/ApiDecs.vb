@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 ''' <summary>
-''' The kernel32 OpenFile record and flags that Module4 and Module14 name.
+''' The kernel32 OpenFile record and flags that Module4 and DllVersionCheck name.
 ''' </summary>
 Module ApiDecs
     Public Const FALSE_Renamed As Short = 0

@@ -1192,8 +1192,8 @@ ErrorHandler:
             End If
             gMultiple_CSID = -1
             System.Reflection.Assembly.GetExecutingAssembly().GetName().Name = Internationalization.I18N(177, "Compass Job Viewer")
-            nInitResult = Module14.init()
-            ' When Module14.init returns 0, the message is shown and the process ends.
+            nInitResult = DllVersionCheck.init()
+            ' When DllVersionCheck.init returns 0, the message is shown and the process ends.
             If nInitResult = 0 Then
                 MsgBox(Internationalization.I18N(178, "One or More of the Files Required to Run the") & vbCr & Internationalization.I18N(179, " Downloader is out of date.") & vbCr & Internationalization.I18N(180, "Please Contact NORVIBEX Technical Support."), MsgBoxStyle.Critical, "Fatal Downloader Error")
                 End

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Module Module14
+Module DllVersionCheck
     ''' <summary>
     ''' Layout for the kernel32 OpenFile path buffer. Each array field is marshalled inline at the
     ''' size given, and szPathName holds 128 chars, matching OFS_MAXPATHNAME.
