@@ -754,7 +754,7 @@ ErrLine:
         Dim dtmOperatorOpenedTime As Double
         Dim strBatchID As String
         Dim ID_Cnt As Short
-        Dim GGet_JobDetails1 As String
+        Dim strBatchSQL As String
         Dim Status As Short
 
         On Error GoTo ErrHandler_Renamed
@@ -874,13 +874,13 @@ ErrLine:
 
                 ' Jobs are not removed here. Their batches get state 10 and the current user_id,
                 ' and only the batch IDs gathered above are affected.
-                GGet_JobDetails1 = "UPDATE unattended_batches SET state = " & 10
+                strBatchSQL = "UPDATE unattended_batches SET state = " & 10
 
-                GGet_JobDetails1 = GGet_JobDetails1 & " , user_id = " & user_id
+                strBatchSQL = strBatchSQL & " , user_id = " & user_id
 
-                GGet_JobDetails1 = GGet_JobDetails1 & " WHERE Unattended_Batch_ID in " & strBatchID
+                strBatchSQL = strBatchSQL & " WHERE Unattended_Batch_ID in " & strBatchID
 
-                GetDownloadRecords1(GGet_JobDetails1)
+                GetDownloadRecords1(strBatchSQL)
 
             End If
 
@@ -938,17 +938,17 @@ ErrLine:
 
             If ID_Cnt = 0 Then GoTo DelSelectedRow_EXIT
 
-            GGet_JobDetails1 = "DELETE FROM Unattended_Log"
+            strBatchSQL = "DELETE FROM Unattended_Log"
 
-            GGet_JobDetails1 = GGet_JobDetails1 & " WHERE Panel_ID IN " & strBatchID
+            strBatchSQL = strBatchSQL & " WHERE Panel_ID IN " & strBatchID
 
 
             If gODBC Then
-                Success = ODBC_Execute(hdbc, GGet_JobDetails1, "DELETE From Unattended_Log", rcDelete)
+                Success = ODBC_Execute(hdbc, strBatchSQL, "DELETE From Unattended_Log", rcDelete)
 
             Else
 
-                If Not UpdateDownloadRecords(GGet_JobDetails1) Then
+                If Not UpdateDownloadRecords(strBatchSQL) Then
 
                     MsgBox(I18N(105, "Unable to connect to Database!"), MsgBoxStyle.Critical, Me.Text)
 
