@@ -784,7 +784,7 @@ SetScroller_Error:
         myStringFormat.Alignment = StringAlignment.Near
 
         numPageNumber = numPageNumber + 1
-        Dim yPos_Elate As Integer = 100
+        Dim yPos As Integer = 100
         Try
 
             e.Graphics.DrawString("Rcvr-Acct#: ", fontTitle, myBrush, 30, 10)
@@ -812,16 +812,16 @@ SetScroller_Error:
                     ' A row is drawn while the position is still within MarginBounds.Height. With
                     ' a height of 900 and an ItemHeight of 15, each page holds 54 rows, drawn from
                     ' y = 115 to y = 910.
-                    If yPos_Elate > e.MarginBounds.Height Then
-                        yPos_Elate = 100
+                    If yPos > e.MarginBounds.Height Then
+                        yPos = 100
                         e.HasMorePages = True
                         Exit Sub
                     Else
-                        yPos_Elate = yPos_Elate + lstResults.ItemHeight
+                        yPos = yPos + lstResults.ItemHeight
                         If numLstResultsCount Mod 2 = 1 Then
-                            e.Graphics.FillRectangle(Brushes.LightGray, New Rectangle(leftMargin, yPos_Elate, 730, lstResults.ItemHeight))
+                            e.Graphics.FillRectangle(Brushes.LightGray, New Rectangle(leftMargin, yPos, 730, lstResults.ItemHeight))
                         End If
-                        e.Graphics.DrawString(lstResults.Items.Item(numLstResultsCount).ToString(), fontRow, Brushes.Black, New RectangleF(leftMargin, yPos_Elate, 730, lstResults.ItemHeight), myStringFormat)
+                        e.Graphics.DrawString(lstResults.Items.Item(numLstResultsCount).ToString(), fontRow, Brushes.Black, New RectangleF(leftMargin, yPos, 730, lstResults.ItemHeight), myStringFormat)
                         numLstResultsCount = numLstResultsCount + 1
                     End If
                 Loop
