@@ -101,7 +101,7 @@ ErrHandler:
 	
 	Public Sub frmMDI_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 		
-		Dim mdiouch As Short
+		Dim form_index As Short
 		Dim mdiret As Object
 		Dim str As String
 		
@@ -111,12 +111,12 @@ ErrHandler:
 		
         ' Runs backwards because Dispose removes each form from OpenForms; counting forwards would
         ' skip the form after each one disposed.
-        For mdiouch = (System.Windows.Forms.Application.OpenForms.Count - 1) To 0 Step -1
+        For form_index = (System.Windows.Forms.Application.OpenForms.Count - 1) To 0 Step -1
             'don't unload my container form (this form!)
-            If System.Windows.Forms.Application.OpenForms.Item(mdiouch).Handle.ToInt32 <> Me.Handle.ToInt32 Then
-                System.Windows.Forms.Application.OpenForms.Item(mdiouch).Dispose()
+            If System.Windows.Forms.Application.OpenForms.Item(form_index).Handle.ToInt32 <> Me.Handle.ToInt32 Then
+                System.Windows.Forms.Application.OpenForms.Item(form_index).Dispose()
             End If
-        Next mdiouch
+        Next form_index
         
         str = get_option_value(0, 0)
         
