@@ -347,8 +347,7 @@ cmdrefresh_Click_Error:
 
     Private Function MakeBookmark(ByRef Index As Integer) As Object
         ' Make bookmark from index
-        Dim bstrBookmark As Object = Str(Index)
-        Return bstrBookmark
+        Return Str(Index)
     End Function
     Private Function IndexFromBookmark(ByRef Bookmark As Object, ByRef offset As Integer) As Integer
         ' Accept a bookmark, and convert it to an index in the grid.
