@@ -827,14 +827,14 @@ ErrorHandler:
         Else
             sql = "DELETE DISTINCTROW ComPiranha_Site.* FROM ComPiranha_Site WHERE ((ComPiranha_Site.AM_Site_ID=" & CStr(account_id) & "));"
         End If
-        ExecuteSQLQueries(CStr(sql))
+        ExecuteSQLQueries(sql)
 
         If gODBC Then
             sql = "DELETE FROM Site_Details WHERE Site_Details.AM_Site_ID=" & CStr(account_id)
         Else
             sql = "DELETE DISTINCTROW Site_Details.* FROM Site_Details WHERE ((Site_Details.AM_Site_ID=" & CStr(account_id) & "));"
         End If
-        ExecuteSQLQueries(CStr(sql))
+        ExecuteSQLQueries(sql)
 
 
 
@@ -874,7 +874,7 @@ ErrorHandler:
 
         sql = "UPDATE Site_Details SET Record_Deleted = 0"
 		sql = sql & " WHERE AM_Site_ID = " & account_id
-        ExecuteSQLQueries(CStr(sql))
+        ExecuteSQLQueries(sql)
 		
 ExitProc: 
         RestoreDeletedAccount = ret
@@ -1659,7 +1659,7 @@ DBErrorHandler:
 		' Description  : Executes qry passed as a parameter.
         On Error GoTo DBErrorHandler
 
-        GeneralUpdateQry = ExecuteSQLQueries(CStr(sql))
+        GeneralUpdateQry = ExecuteSQLQueries(sql)
 
 ExitProc:
         Exit Function
