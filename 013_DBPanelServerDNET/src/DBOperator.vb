@@ -95,7 +95,7 @@ ErrorHandle:
         Dim rs As New ADODB.Recordset
         Dim Properties As Operator_Renamed.OperatorProps
 
-        LogTraceInfo(CInt(0), "DBOperatorProperties", "fUNCTION eNTRY")
+        LogTraceInfo(0, "DBOperatorProperties", "fUNCTION eNTRY")
         rc = Map_str_to_OperatorProperties(str_properties, Properties)
         Sql = "SELECT User_ID, name, password"
         Sql = Sql & " FROM Users"
@@ -109,9 +109,9 @@ ErrorHandle:
         cds = New clsDisconnectedRecordset
         rs = cds.Execute(Sql)
         If Properties.operator_id > 0 Then
-            LogTraceInfo(CInt(0), "DBOperatorProperties", "Executed sql = " & Sql)
+            LogTraceInfo(0, "DBOperatorProperties", "Executed sql = " & Sql)
         Else
-            LogTraceInfo(CInt(0), "DBOperatorProperties", "Executed sql for name = " & Trim(CStr(Properties.Name)))
+            LogTraceInfo(0, "DBOperatorProperties", "Executed sql for name = " & Trim(CStr(Properties.Name)))
         End If
 
         DBOperatorProperties = rs
@@ -120,7 +120,7 @@ ErrorHandle:
 BailOut:
         Exit Function
 ErrorHandle:
-        LogTraceError(CInt(0), "DBPAnelServer.dll->DBOperator->Get_DBOperatorProperties", Err.Description, Err.Number)
+        LogTraceError(0, "DBPAnelServer.dll->DBOperator->Get_DBOperatorProperties", Err.Description, Err.Number)
         Select Case Err.Number
             Case Else
                 Err.Raise(Err.Number, Err.Source, Err.Description)
