@@ -240,7 +240,7 @@ tagError:
                 System.Windows.Forms.Application.DoEvents()
                 ' Waits a random 1 to 4 seconds (86400 seconds per day) while pumping
                 ' messages, then Resume repeats the statement that hit the busy error.
-                dblEndTime = CDbl(Now.ToOADate + (3 * Rnd() + 1) / 86400)
+                dblEndTime = Now.ToOADate + (3 * Rnd() + 1) / 86400
                 While Now <= DateTime.FromOADate(dblEndTime)
                     System.Windows.Forms.Application.DoEvents()
                 End While
@@ -445,7 +445,7 @@ tagError:
                 ' Waits a random 1 to 4 seconds, then retries the statement. If the user
                 ' cancels the prompt, the function returns the MsgBox result (Cancel is 2)
                 ' instead of -1.
-                dblEndTime = CDbl(Now.ToOADate + (3 * Rnd() + 1) / 86400)
+                dblEndTime = Now.ToOADate + (3 * Rnd() + 1) / 86400
                 While Now <= DateTime.FromOADate(dblEndTime)
                     System.Windows.Forms.Application.DoEvents()
                 End While
@@ -539,7 +539,7 @@ tagError:
                 End If
                 System.Windows.Forms.Application.DoEvents()
                 Dim dblEndTime As Double
-                dblEndTime = CDbl(Now.ToOADate + (3 * Rnd() + 1) / 86400)
+                dblEndTime = Now.ToOADate + (3 * Rnd() + 1) / 86400
                 While Now <= DateTime.FromOADate(dblEndTime)
                     System.Windows.Forms.Application.DoEvents()
                 End While
