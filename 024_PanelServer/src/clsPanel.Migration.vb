@@ -451,7 +451,7 @@ Partial Public Class clsPanel
                         ' The audit log path is
                         ' <InstalledPath>\Storage\<Receiver_Group>_<account_number>.txt, one file
                         ' per account.
-                        temp_path = temp_path & "\Storage\" & CStr(Receiver_Group) & "_" & CStr(account_number) & ".txt"
+                        temp_path = temp_path & "\Storage\" & Receiver_Group & "_" & account_number & ".txt"
                         If Not iniFile Is Nothing Then
                             iniFile = Nothing
                         End If
