@@ -85,7 +85,7 @@ ErrorHandler:
             If Not .EOF Then
                 ' Find accepts a single criterion, so gfid and index are searched in two separate
                 ' passes.
-                searchstr = "gfid=" & CInt(gfid)
+                searchstr = "gfid=" & gfid
                 .Find(searchstr)
                 If .EOF Then
                     Exit Function
@@ -100,7 +100,7 @@ ErrorHandler:
                     .MoveFirst()
                     .Find(searchstr, , , bm)
                     Do While Not .EOF
-                        If .Fields("gfid").Value = CInt(gfid) Then Exit Do
+                        If .Fields("gfid").Value = gfid Then Exit Do
                         .Find(searchstr, 1)
                     Loop
                     If .EOF Then
@@ -149,7 +149,7 @@ ErrorHandler:
         With recPanelvalues
             .MoveFirst()
             If Not .EOF Then
-                searchstr = "gfid=" & CInt(gfid)
+                searchstr = "gfid=" & gfid
                 .Find(searchstr)
                 If .EOF Then
                     Exit Function
@@ -161,7 +161,7 @@ ErrorHandler:
                     .MoveFirst()
                     .Find(searchstr, , , bm)
                     Do While Not .EOF
-                        If .Fields("gfid").Value = CInt(gfid) Then Exit Do
+                        If .Fields("gfid").Value = gfid Then Exit Do
                         .Find(searchstr, 1)
                     Loop
                     If .EOF Then
