@@ -102,7 +102,7 @@ PROC_ERR:
     If Right(Path, 1) = "\" Then Path = Left(Path, Len(Path) - 1)
     OF_INFO.szPathName = CType("", Char())
 
-    LogTraceInfo(0, "SessionServer->SessionMain->parse_path", CStr("Path_before_parse=" & Path))
+    LogTraceInfo(0, "SessionServer->SessionMain->parse_path", "Path_before_parse=" & Path)
     errcode = OpenFile(Path, OF_INFO, 256)
     If errcode = FILE_NOT_FOUND Then
       MsgBox(Msg(CStr(2), "File :") & UCase(Path) & Msg(CStr(3), " was not parsed."), MsgBoxStyle.Critical, "get_command_line")
@@ -111,7 +111,7 @@ PROC_ERR:
       ' Drops the final character of the trimmed buffer, which therefore must not be empty.
       Path = Left(Path, Len(Path) - 1)
     End If
-    LogTraceInfo(0, "SessionServer->SessionMain->parse_path", CStr("Parsed_path=" & Path))
+    LogTraceInfo(0, "SessionServer->SessionMain->parse_path", "Parsed_path=" & Path)
     parse_path = Path
 PROC_EXIT:
     LogTraceInfo(0, "SessionServer->SessionMain->parse_path", "Funcion Exit")
@@ -197,7 +197,7 @@ PROC_ERR:
     Else
       noINI = 0
     End If
-    If InStr(Key, " ") Then get_command_line_option = CStr("")
+    If InStr(Key, " ") Then get_command_line_option = ""
     ' Key may arrive as "/key=" or "key"; both reduce to "key".
     If Right(Key, 1) = "=" Then
       Key = Left(Key, Len(Key) - 1)
