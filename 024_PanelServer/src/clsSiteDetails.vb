@@ -189,7 +189,7 @@ Err_ExportFile:
         Dim objSecurity As Object = Session.Operator
         ' the secutyOption enum is defined in the dbpanelserver, but can not be commen access
         ' from VB.net due to p_get_value
-        If objSecurity.SecurityOption(CShort(22)) Then
+        If objSecurity.SecurityOption(IMPORT_EXPORT_PANELS) Then
             SiteDetails = make_sitedetail_recordset()
 
             If ret = 0 Then

@@ -243,7 +243,7 @@ ErrSection:
 		
 		' The operator id is taken before the permission check, so it is set even when the import
 		' is refused.
-		If Session.Operator_Renamed.SecurityOption(CShort(22)) Then
+		If Session.Operator_Renamed.SecurityOption(IMPORT_EXPORT_PANELS) Then
             recPanel = PanelMain.make_panel_recordset
             recSubscriber = PanelMain.make_subscriber_recordset
             recNonE2Save = New ADODB.Recordset
