@@ -1127,14 +1127,12 @@ Errhand:
     End Function
     Public Function checkForDuplicateTemplate(ByRef templateName As String, _
     ByVal panel_type_rev_id As Integer) As Integer
-        Dim resultCode As Integer
 
         If mobjDBSubscriber Is Nothing Then
             mobjDBSubscriber = New DBPanelServerDNET.DBSubscriber
         End If
         ' Only the name is checked; panel_type_rev_id is not passed on.
-        resultCode = mobjDBSubscriber.CheckTemplateExists(templateName)
-        checkForDuplicateTemplate = resultCode
+        checkForDuplicateTemplate = mobjDBSubscriber.CheckTemplateExists(templateName)
     End Function
 
     Public Function Copy(ByVal accountId As Integer, Optional ByVal From_Receiver_Group As String = "", Optional ByVal From_account_number As String = "") As Short
@@ -1258,13 +1256,11 @@ Errhand:
         Resume ErrTrapExit
     End Function
     Public Function Update(ByVal recSubscriberDetail As ADODB.Recordset) As Integer
-        Dim lngResult As Integer
 
         If mobjDBSubscriber Is Nothing Then
             mobjDBSubscriber = New DBPanelServerDNET.DBSubscriber
         End If
-        lngResult = mobjDBSubscriber.Update(mAccountId, recSubscriberDetail)
-        Update = lngResult
+        Update = mobjDBSubscriber.Update(mAccountId, recSubscriberDetail)
 
     End Function
 
@@ -1998,13 +1994,10 @@ ErrSection:
 
         On Error GoTo ErrTrapExit
 
-        Dim resultCode As Short
-
         If mobjDBSubscriber Is Nothing Then
             mobjDBSubscriber = New DBPanelServerDNET.DBSubscriber
         End If
-        resultCode = mobjDBSubscriber.CheckForDuplicatePNum(phoneNumber)
-        Return resultCode
+        Return mobjDBSubscriber.CheckForDuplicatePNum(phoneNumber)
 
 ErrTrapExit:
 
@@ -2014,13 +2007,10 @@ ErrTrapExit:
 
         On Error GoTo ErrTrapExit
 
-        Dim resultCode As Short
-
         If mobjDBSubscriber Is Nothing Then
             mobjDBSubscriber = New DBPanelServerDNET.DBSubscriber
         End If
-        resultCode = mobjDBSubscriber.CheckForDuplicateMacAddress(macNetAddress)
-        Return resultCode
+        Return mobjDBSubscriber.CheckForDuplicateMacAddress(macNetAddress)
 
 ErrTrapExit:
 
@@ -2174,10 +2164,8 @@ ErrSection:
         If mobjDBSubscriber Is Nothing Then
             mobjDBSubscriber = New DBPanelServerDNET.DBSubscriber
         End If
-        Dim lngResult As Short
 
-        lngResult = mobjDBSubscriber.checkAccountInDeletedList(strRcvrGrp, strAcctNum)
-        checkAccountInDeletedList = lngResult
+        checkAccountInDeletedList = mobjDBSubscriber.checkAccountInDeletedList(strRcvrGrp, strAcctNum)
 
 ErrTrapExit:
 
