@@ -345,13 +345,11 @@ errHandler:
     Public Function CompareViews(ByVal base_field As String, ByVal compare_field As String, Optional ByRef recPanelvalues As ADODB.Recordset = Nothing) As clsHistory.HistoryProps()
 
         Dim error_return As Short
-        Dim temp_history As clsHistory.HistoryProps()
 
 
         Dim my_e2_current As New clsE2
         If (compare_field = "") And (Not recPanelvalues Is Nothing) Then
-            temp_history = Me.ViewChanges(recPanelvalues, base_field)
-            CompareViews = temp_history
+            CompareViews = Me.ViewChanges(recPanelvalues, base_field)
         Else
             error_return = create_compare_e2(recPanelvalues, 10, base_field, compare_field, my_e2_current, 0)
 
