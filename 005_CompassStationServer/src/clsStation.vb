@@ -410,12 +410,9 @@ Error_Renamed:
 			mDBHistory = New DBPanelServerDNET.DBHistory
 		End If
 		
-		Dim result As Integer
-		
 		LogTraceInfo(0, "CompassStationServer->clsStation->PurgeAllAccountHistory", "Function Entry")
 		LogTraceInfo(0, "CompassStationServer->clsStation->PurgeAllAccountHistory", "date_gate=" & date_gate)
-		result = mDBHistory.PurgeAllAccountHistory(date_gate)
-		PurgeAllAccountHistory = result
+		PurgeAllAccountHistory = mDBHistory.PurgeAllAccountHistory(date_gate)
 		LogTraceInfo(0, "CompassStationServer->clsStation->PurgeAllAccountHistory", "Function Exit")
 	End Function
 	
