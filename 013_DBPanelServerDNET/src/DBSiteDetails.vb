@@ -1494,14 +1494,12 @@ DBErrorHandler:
 		
 		Dim General As ADODB.Recordset
 		Dim rs As ADODB.Recordset
-		Dim RetCode As Short
 		Dim notFound As Object
 		
 		rs = New ADODB.Recordset
 		rs = SiteByAccountNum(new_account_number)
 		If rs.EOF = True Then
-			RetCode = UpdateRecvrGrpAcctNum(account_id, new_receiver_group, new_account_number)
-			ChangeAccountNumber = RetCode
+			ChangeAccountNumber = UpdateRecvrGrpAcctNum(account_id, new_receiver_group, new_account_number)
 		Else
 			ChangeAccountNumber = notFound
 		End If
