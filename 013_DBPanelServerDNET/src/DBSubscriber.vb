@@ -2444,7 +2444,6 @@ L1:
     Public Function ChangeAccountNumber(ByVal account_id As Integer, ByRef new_account_number As String, ByRef new_receiver_group As String) As Short
 
 
-        Dim CustomerServiceAssigned As Short
         Dim rs As ADODB.Recordset
         rs = New ADODB.Recordset
 
@@ -2453,8 +2452,7 @@ L1:
         ' 703 when any subscriber already holds the new pair. Otherwise the result of
         ' UpdateRecvrGrpAcctNum is returned.
         If rs.EOF Then
-            CustomerServiceAssigned = UpdateRecvrGrpAcctNum(account_id, new_receiver_group, new_account_number)
-            ChangeAccountNumber = CustomerServiceAssigned
+            ChangeAccountNumber = UpdateRecvrGrpAcctNum(account_id, new_receiver_group, new_account_number)
             Exit Function
         Else
             ChangeAccountNumber = 703
