@@ -1529,10 +1529,8 @@ errors:
     Public ReadOnly Property ReceiverGroups_With_Sec() As ADODB.Recordset
         Get
             Dim dbr As New clsDisconnectedRecordset
-            Dim rec As ADODB.Recordset
             Dim Select_stmt As String = "SELECT receiver_CS_Phone_ID, Receiver_Group, CS_Phone , Secondary_phone FROM Receiver_CS_Phones"
-            rec = dbr.Execute(Select_stmt)
-            ReceiverGroups_With_Sec = rec
+            ReceiverGroups_With_Sec = dbr.Execute(Select_stmt)
         End Get
     End Property
 	Public Function GloballyRenameReceiverGroup(ByVal old_receiver As String, ByVal new_receiver As String) As Integer
