@@ -26,8 +26,6 @@ Imports ADODB
             Dim KeyBitmapPath As String
             Dim defBitmapPath As String
             Dim delimBitmapPath As String
-            Dim BitmapPath123 As String
-            Dim vTemp As Object
 
             idxBitmapPath = "bitmaps"
             KeyBitmapPath = "bitmap_path"
@@ -36,9 +34,7 @@ Imports ADODB
             defBitmapPath = My.Application.Info.DirectoryPath & "\..\BITMAPS\"
             delimBitmapPath = "\"
 
-            vTemp = get_command_line_option(idxBitmapPath, KeyBitmapPath, defBitmapPath, delimBitmapPath, Nothing)
-            BitmapPath123 = CStr(vTemp)
-            BitmapPath = BitmapPath123
+            BitmapPath = CStr(get_command_line_option(idxBitmapPath, KeyBitmapPath, defBitmapPath, delimBitmapPath, Nothing))
         End Get
         Set(ByVal Value As String)
             Dim objINIFile As clsIniFile
