@@ -170,7 +170,7 @@ Err_ExportFile:
 
         Dim ret As Short
         Dim lngAddResult As Integer
-        Dim site_name, account_number, mobjContactDetail As String
+        Dim site_name, account_number, contact_name As String
         Dim strPostCode As String
         Dim blnIsTemplate As Boolean
         Dim lngPanelTypeRevId As Integer
@@ -198,7 +198,7 @@ Err_ExportFile:
             End If
             site_name = SiteDetails.Fields("Site_Name").Value
             account_number = SiteDetails.Fields("account_number").Value
-            mobjContactDetail = SiteDetails.Fields("Contact_Name").Value
+            contact_name = SiteDetails.Fields("Contact_Name").Value
 
             strPostCode = SiteDetails.Fields("Post_Code").Value
             ' Every imported account is found, created and compared using panel type rev id 861.
