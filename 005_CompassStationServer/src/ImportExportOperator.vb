@@ -603,7 +603,7 @@ ImportOperator_Error:
         ReDim s(UBound(ImpExp_Operator_Security_Option))
 
         ' Reads exactly one value per slot. Any bytes left after the last option are ignored.
-        For i = 0 To CInt(UBound(ImpExp_Operator_Security_Option))
+        For i = 0 To UBound(ImpExp_Operator_Security_Option)
             s(i).option_id = ImpExp_Operator_Security_Option(i)
             If Not ImportFieldFits(import_array, next_read_location, LEN_INT_DATA_TYPE) Then Exit Function
             dat_len = StaminaModule.DxBACvi(import_array, next_read_location)
