@@ -134,8 +134,8 @@ PROC_ERR:
   Public Function command_Line_Get(ByVal CommandLine As String, ByVal command_option As String, ByVal default_Renamed As Object) As Object
     On Error GoTo PROC_ERR
     LogTraceInfo(0, "SessionServer->SessionMain->command_Line_Get", "Funcion Entry")
-    Dim Temp As Short
-    Dim temp2 As Short
+    Dim value_end As Short
+    Dim option_start As Short
     Dim cmd As Object
 
     ' An option name containing a space raises error 822.
@@ -152,13 +152,13 @@ PROC_ERR:
     ' Matches the first occurrence anywhere and ignores case, so "/path=" also matches inside
     ' "/mdbpath=".
     If InStr(1, CommandLine, command_option, CompareMethod.Text) Then
-      temp2 = InStr(1, CommandLine, command_option, CompareMethod.Text)
+      option_start = InStr(1, CommandLine, command_option, CompareMethod.Text)
       ' The value ends at the first space after the option, so values cannot contain spaces.
-      Temp = InStr(temp2, CommandLine, " ")
-      If Temp = 0 Then
-        cmd = Mid(CommandLine, temp2 + Len(command_option))
+      value_end = InStr(option_start, CommandLine, " ")
+      If value_end = 0 Then
+        cmd = Mid(CommandLine, option_start + Len(command_option))
       Else
-        cmd = Mid(CommandLine, temp2 + Len(command_option), Temp - temp2 - Len(command_option))
+        cmd = Mid(CommandLine, option_start + Len(command_option), value_end - option_start - Len(command_option))
       End If
     Else
       cmd = default_Renamed
