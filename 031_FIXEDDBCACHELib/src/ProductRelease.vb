@@ -10,7 +10,7 @@ Public Class ProductRelease
         Status = 0
         rs = CachedRows("Releases", "")
         Do While Not rs.EOF
-            If StrComp(CStr("" & rs.Fields("Release_Name").Value), ReleaseName, CompareMethod.Text) = 0 Then Status = 1
+            If StrComp("" & rs.Fields("Release_Name").Value, ReleaseName, CompareMethod.Text) = 0 Then Status = 1
             rs.MoveNext()
         Loop
     End Sub
