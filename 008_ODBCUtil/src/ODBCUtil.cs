@@ -114,8 +114,7 @@ namespace ODBCUtil {
 				My.MyProject.Computer.FileSystem.DeleteFile(fileName);
 			}
 			connection = EncryptDecrypt.EncryptDecryptEngine.Encrypt(connection.Trim(), true);
-			var bStatus = WriteToTextFile(fileName, connection);
-			return bStatus;
+			return WriteToTextFile(fileName, connection);
 		}
 
 		public string ReadConnectionEx (int formHandle )
@@ -219,8 +218,7 @@ namespace ODBCUtil {
 		{
 			// The server segment is read from the current file before WriteConnection deletes it,
 			// and is appended to the new string.
-			var blnWrited = WriteConnection ( GetODBCTxtFileFolderPath (), connection + ";" + GetServerFromFile ());
-			return blnWrited;
+			return WriteConnection ( GetODBCTxtFileFolderPath (), connection + ";" + GetServerFromFile ());
 		}
 
 		private void CreateTextFile( string fileName)
@@ -314,8 +312,7 @@ namespace ODBCUtil {
 		}
 		private string GetLogFolderPath()
 		{
-			var logPath = System.Convert.ToString(My.MyProject.Computer.Registry.LocalMachine.OpenSubKey ( REGPATH_LOG ).GetValue ( "LogPath" ));
-			return logPath;
+			return System.Convert.ToString(My.MyProject.Computer.Registry.LocalMachine.OpenSubKey ( REGPATH_LOG ).GetValue ( "LogPath" ));
 		}
 
 		private void WriteLog(string strlogs)
