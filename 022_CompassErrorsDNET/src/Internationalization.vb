@@ -90,8 +90,7 @@ Public Module Internationalization
       If nStartPos > 0 Then
          nEndPos = InStr(nStartPos + 1, CStr(strTag), "#")
          If nEndPos > nStartPos Then
-            Dim strFoundId As String = Mid(CStr(strTag), nStartPos + 1, nEndPos - 1 - nStartPos)
-            strCtrlId = strFoundId
+            strCtrlId = Mid(CStr(strTag), nStartPos + 1, nEndPos - 1 - nStartPos)
          End If
       End If
       ' -1 is returned whether or not an id was found, and 0 only when an error occurs.
