@@ -5,7 +5,7 @@ Partial Friend Class frmcustomeradd
 	
 	
 	Private Sub Print_Customer_Detail_page()
-		Dim z1500_check_menu_renrevel As String
+		Dim notes_to_print As String
 		Dim l As Short
 		Dim l1 As Short
 		Dim j As Single
@@ -342,15 +342,15 @@ Partial Friend Class frmcustomeradd
         ' the single PrintData in the Else branch.
         If txtNotes.Text = "" Then
         Else
-            z1500_check_menu_renrevel = txtNotes.Text
-            z1500_check_menu_renrevel = StaminaModule.DxReplaceChar(z1500_check_menu_renrevel, 13, 32)
+            notes_to_print = txtNotes.Text
+            notes_to_print = StaminaModule.DxReplaceChar(notes_to_print, 13, 32)
         End If
         'Truncate text to 1200 characters.
-        If Len(z1500_check_menu_renrevel) > 1200 Then
-            z1500_check_menu_renrevel = Strings.Left(z1500_check_menu_renrevel, 1200)
+        If Len(notes_to_print) > 1200 Then
+            notes_to_print = Strings.Left(notes_to_print, 1200)
         End If
 
-        l = InStr(z1500_check_menu_renrevel, " ")
+        l = InStr(notes_to_print, " ")
 
         If l <> 0 Then
             l4 = 1
@@ -361,7 +361,7 @@ Partial Friend Class frmcustomeradd
             ' then every 55 lines (68, 123, 178, 233, 288). After the 288th line no further break
             ' is made.
             While l <> 0
-                text_data_to_print(1) = text_data_to_print(1) & Mid(z1500_check_menu_renrevel, l4, l - l4 + 1)
+                text_data_to_print(1) = text_data_to_print(1) & Mid(notes_to_print, l4, l - l4 + 1)
 
                 l2 = fTextWidth(text_data_to_print(1))
                 ' A line is printed only once its width passes 100. The word that crossed the
@@ -384,7 +384,7 @@ Partial Friend Class frmcustomeradd
 
                 ' The next word starts after the space just used. When l is 0 the loop ends.
                 l4 = l + 1
-                l = InStr(l4, z1500_check_menu_renrevel, " ")
+                l = InStr(l4, notes_to_print, " ")
 
                 'check if page has ended
 
@@ -426,12 +426,12 @@ Partial Friend Class frmcustomeradd
             End While
 
             'Make sure the last word gets into the string to be printed at the end of the string
-            text_data_to_print(1) = text_data_to_print(1) & Mid(z1500_check_menu_renrevel, l4)
+            text_data_to_print(1) = text_data_to_print(1) & Mid(notes_to_print, l4)
 
             PrintHelpers.PrintData(text_data_to_print(1), position(2), 1, -1, 0, " ", 0, "", 0, "")
         Else
             ' Notes without a space are printed as one piece, with no wrapping and no page break.
-            PrintHelpers.PrintData(z1500_check_menu_renrevel, position(2), 0, -1, 0, " ", 0, "", 0, "")
+            PrintHelpers.PrintData(notes_to_print, position(2), 0, -1, 0, " ", 0, "", 0, "")
         End If
 
         ' The unnumbered footer is printed only when no page break happened. Otherwise the
