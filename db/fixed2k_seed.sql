@@ -2,8 +2,8 @@
 -- their revisions, their features, choices and words, CID codes, a release and the security options. A revision's text
 -- is "<panel name>-<revision>": 012's and 016's All Revisions and 014's and 016's panel name cut it at the dash.
 INSERT INTO Companies VALUES (1, 'Company One', NULL, -1, 0), (2, 'Company Two', 1, -1, 0), (5, 'Company Five', NULL, 0, 0);
--- The Piranha product, as 012 frmcustomer.12.vb:62 (company 1002) and 014 SubscriberDetail.vb:2225 (revision 905) take it.
--- An IP device: its tcp_ip_value shows 014's network frame (frmCustomerAdd.ControlUpdates.vb:100), which holds the site's IP address.
+-- The Piranha product, as 012 Frmcustomer.PiranhaControls.vb:62 (company 1002) and 014 SubscriberDetail.vb:2225 (revision 905) take it.
+-- An IP device: its tcp_ip_value shows 014's network frame (frmCustomerAdd.8.vb:100), which holds the site's IP address.
 -- It is 32-bit (UI feature 40001): 012's Customers Detail, Modify and View Log open a site only past that check.
 INSERT INTO Companies VALUES (1002, 'Piranha', NULL, -1, 0);
 INSERT INTO panel_names VALUES (1002, 'Piranha', 1002, 1002, 'Piranha.exe', 512, NULL, 256);
@@ -26,7 +26,7 @@ INSERT INTO panel_names VALUES (1, 'Panel One', 1, 1, 'Panel1.exe', 512, NULL, 2
 INSERT INTO Panel_type_revision VALUES (10, 1, NULL, 1, 0, 'Panel One-Rev 1', 1, NULL, NULL, NULL),
   (11, 1, 10, 2, 0, 'Panel One-Rev 2', 1, NULL, NULL, NULL), (20, 2, NULL, 1, 0, 'Panel Two-Rev 1', 2, NULL, NULL, NULL);
 -- A panel that migrates and the one it migrates to (names 555 -> 565, as 012 frmGenericMigrate.vb:289 lists them for the
--- Generic release; 555 is the panel name MODULE_CONSTANTS gives ADS_SESCOMSDC4, which frmcustomer.12.vb:82 lets migrate).
+-- Generic release; 555 is the panel name MODULE_CONSTANTS gives ADS_SESCOMSDC4, which Frmcustomer.PiranhaControls.vb:82 lets migrate).
 INSERT INTO panel_names VALUES (555, 'Panel 555', 1, 555, 'Panel555.exe', 512, NULL, 256),
   (565, 'Panel 565', 1, 565, 'Panel565.exe', 512, NULL, 256);
 INSERT INTO Panel_type_revision VALUES (30, 555, NULL, 1, 0, 'Panel 555-Rev 1', 1, NULL, NULL, NULL),

@@ -1,5 +1,5 @@
 
-' Customers > Copy through clsSubscriberTools.ShowCopyForm (012 frmcustomer.5.vb:57): account to existing or new account.
+' Customers > Copy through clsSubscriberTools.ShowCopyForm (012 Frmcustomer.CopyTemplateRefresh.vb:57): account to existing or new account.
 Public Class CopyTests
 
     Private Shared Function CopyForm(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing) As Integer

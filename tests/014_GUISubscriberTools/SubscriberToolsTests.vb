@@ -1,5 +1,5 @@
 
-' Customer Detail through clsSubscriberTools as 012 calls it (Frmcustomer.4.vb, FrmCustomers.vb).
+' Customer Detail through clsSubscriberTools as 012 calls it (Frmcustomer.SubscriberDetail.vb, Frmcustomer.ViewLogAndDelete.vb).
 Public Class SubscriberToolsTests
 
     ' A receiver group of its own for each run, so account 1234 is free in it.
@@ -136,7 +136,7 @@ Public Class SubscriberToolsTests
         Next
     End Sub
 
-    ' Opens Customer Detail of a Piranha site (0 = add) as 012 Frmcustomer.4.vb:74 does and runs the step on it.
+    ' Opens Customer Detail of a Piranha site (0 = add) as 012 Frmcustomer.SubscriberDetail.vb:74 does and runs the step on it.
     Private Shared Sub SiteDetail(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing)
         Dim sess = AdminSession()
         Call If(messages, New List(Of String)).AddRange(ModalForm.Run("frmCustomerAdd", Sub() Call New GUISubscriberTools.clsSubscriberTools().ShowDetailFormPiranha(sess, id, New PanelServer.clsSiteDetails),

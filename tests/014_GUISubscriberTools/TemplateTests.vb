@@ -63,7 +63,7 @@ Public Class TemplateTests
         Drop(id)
     End Sub
 
-    ' Customers > Update from Template (012 frmcustomer.5.vb:114): the template's panel data replaces the account's.
+    ' Customers > Update from Template (012 Frmcustomer.CopyTemplateRefresh.vb:114): the template's panel data replaces the account's.
     <Fact> Public Sub UpdateFromTemplate_CopiesTheTemplatesPanelData()
         Dim account = SubscriberToolsTests.AddAccount(SubscriberToolsTests.Rcvr("U"))
         Dim id = AddTemplate(SubscriberToolsTests.Rcvr("TPL"))
