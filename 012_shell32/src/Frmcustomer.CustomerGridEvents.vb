@@ -326,7 +326,7 @@ Partial Friend Class Frmcustomer
                 Else
                     Exit Sub
                 End If
-                ' The column is named Account_ID (Frmcustomer.8.vb); Mono's Columns.Contains matches names case-sensitively.
+                ' The column is named Account_ID (Frmcustomer.GridColumns.vb); Mono's Columns.Contains matches names case-sensitively.
                 If tg_customer.Columns.Contains("Account_ID") = True Then
                     mSelectedAccountId = CInt(tg_customer.Rows(e.Row.Index).Cells("Account_id").Value)
                 Else
