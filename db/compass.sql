@@ -192,7 +192,7 @@ BEGIN
     SET accountid = LAST_INSERT_ID();
   END IF;
 END //
--- The accounts of the Focus users report (012 FrmReports.3/.6): type 6 gives their count, type 5 the rows
+-- The accounts of the Focus users report (012 FrmReports.ReportTypes/.FocusUserReport): type 6 gives their count, type 5 the rows
 -- record1..record2 (1-based, by receiver group and account number). A range bound left out (NULL, T-SQL's default for a
 -- parameter the call does not give) leaves that end open.
 CREATE PROCEDURE ADTREPORTS(IN ReportType int, IN record1 varchar(20), IN record2 varchar(20))

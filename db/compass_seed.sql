@@ -124,7 +124,7 @@ INSERT INTO Unattended_Errors (Batch_ID, Account_ID, Error_text, Date_Time, rout
 INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number,
   Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, Last_Attempt_DateTime, state, mode) VALUES
   (5, 2, 1, 1, 0, '5555678', NOW() - INTERVAL 4 HOUR, NOW() - INTERVAL 4 HOUR, NOW() + INTERVAL 5 DAY, 2, NOW() - INTERVAL 2 HOUR, 9, 0);
--- Reports > Accounts Information (012 FrmReports.11.vb:155) lists the panels with a MAC address on the network panel
+-- Reports > Accounts Information (012 FrmReports.CsidPhoneReports.vb:155) lists the panels with a MAC address on the network panel
 -- names 555-569: a deleted customer on Panel 565-Rev 1 (revision 40) with its MAC address and stored image, and an
 -- active customer on Panel 555-Rev 1 (revision 30), whose revision the other reports list too.
 INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload, NetworkDeviceMACAddr) VALUES
