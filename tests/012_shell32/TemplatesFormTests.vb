@@ -4,7 +4,7 @@ Public Class TemplatesFormTests
 
     ' Opens Templates from the main window's toolbar, makes the template's row current and runs the step on the form.
     Private Shared Function OnTemplate(ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal steps As Dictionary(Of String, Action(Of Object)) = Nothing, Optional ByVal filePath As String = Nothing) As List(Of String)
-        ' As Sub Main sets it at start (global_Renamed.4.vb:507).
+        ' As Sub Main sets it at start (GLOBAL_Renamed.Startup.vb:507).
         MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True).GetField("blnSupport16BitApps").SetValue(Nothing, New SystemUtilityDNET.ClsCommonFunctions().Support16BitApps())
         Return MdiTests.RunMdi(Sub(m)
                                    MdiTests.Click(m, "toolbarTemplates")
