@@ -1,5 +1,5 @@
 
-' Templates > Add / Edit through clsSubscriberTools.ShowTemplateDetailForm (012 frmTemplates.2.vb:305, frmTemplates.4.vb:177).
+' Templates > Add / Edit through clsSubscriberTools.ShowTemplateDetailForm (012 frmTemplates.TemplateGrid.vb:305, frmTemplates.EditDelete.vb:177).
 Public Class TemplateTests
 
     Private Shared Sub TemplateForm(ByVal tools As GUISubscriberTools.clsSubscriberTools, ByVal id As Integer, ByVal stepAction As Action(Of Object), Optional ByVal messages As List(Of String) = Nothing)
