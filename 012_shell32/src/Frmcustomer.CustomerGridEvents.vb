@@ -121,7 +121,7 @@ Partial Friend Class Frmcustomer
                 If TotalRowCount Mod PAGE_SIZE > 0 Then
                     varTotalRowPages = CInt(TotalRowCount \ PAGE_SIZE) + 1
                 Else
-                    varTotalRowPages = CInt(CInt(TotalRowCount) / PAGE_SIZE)
+                    varTotalRowPages = CInt(TotalRowCount / PAGE_SIZE)
                 End If
             ElseIf TotalRowCount < 1 Then
                 ' With no rows, the method leaves before computing boundaries, record IDs and

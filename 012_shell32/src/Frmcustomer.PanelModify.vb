@@ -242,7 +242,7 @@ Partial Friend Class Frmcustomer
                 If Not blnSecurityResetter Then
                     blnSecurityResetter = True
                     strSecurityLevel = gobjSession.Station.SecurityLevel
-                    sSecurityB = " /S=" & CStr(strSecurityLevel)
+                    sSecurityB = " /S=" & strSecurityLevel
                 End If
 
                 '********************************************************************************************************************
@@ -567,7 +567,7 @@ Partial Friend Class Frmcustomer
                 If Not blnSecurityResetter Then
                     blnSecurityResetter = True
                     strSecurityLevel = gobjSession.Station.SecurityLevel
-                    sSecurityB = " /S=" & CStr(strSecurityLevel)
+                    sSecurityB = " /S=" & strSecurityLevel
                 End If
 
                 '********************************************************************************************************************
