@@ -373,7 +373,7 @@ TraceError:
 		' The value must start and end with a delimiter: "#A#B#" becomes "A#B", then A and B. A
 		' one-character value ends in the error path and returns FALSE.
 		strTemp = strTemp.Substring(1, strTemp.Length - 2)
-		arrTemp = strTemp.Split(CStr("#"))
+		arrTemp = strTemp.Split("#")
 		lCount = arrTemp.GetLength(0) - 1
 		For i = 0 To lCount			 
 			strTemp = String.Empty
