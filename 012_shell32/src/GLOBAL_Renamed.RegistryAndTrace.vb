@@ -508,8 +508,7 @@ L0:
         Exit Sub
 
 L1:
-        Dim nErr As Integer = Err.Number
-        Select Case nErr
+        Select Case Err.Number
             Case 462
                 objTrace = Nothing
             Case Else
@@ -553,8 +552,7 @@ L0:
         Exit Sub
 
 L1:
-        Dim nErr2 As Integer = Err.Number
-        Select Case nErr2
+        Select Case Err.Number
             Case 462
                 objTrace = Nothing
             Case Else
