@@ -18,8 +18,7 @@ Partial Public Class FrmReports
 #End Region
 
     Private Function DatesValidation() As Boolean
-        Dim ok As Boolean = True
-        Return ok
+        Return True
     End Function
 
     Private Sub GetDates()
