@@ -108,7 +108,7 @@ ErrHandler:
                     End If
                     ' Fix truncates. 1234 records give 2 full pages plus lngModGp 1, so 3 pages in
                     ' total. Exactly 1000 records give 2 pages.
-                    lngPageNoGp = Fix(Records_CountGp / 500)
+                    lngPageNoGp = Fix(Records_CountGp / PAGE_FIVE_HUNDRED)
                     lngTotalPagesGp = lngPageNoGp + lngModGp
                     If lngTotalPagesGp > 1 Then
                         ' 9011807 start
@@ -170,7 +170,7 @@ ErrHandler:
                     If lngModGp > 0 Then
                         lngModGp = 1
                     End If
-                    lngPageNoGp = Fix(Records_CountGp / 500)
+                    lngPageNoGp = Fix(Records_CountGp / PAGE_FIVE_HUNDRED)
                     If lngStartNumGp = 0 Then
                         txtPageNumberMDll.Text = CStr(1)
                     End If
@@ -440,7 +440,7 @@ notexist1:
                 If lngModGp > 0 Then
                     lngModGp = 1
                 End If
-                lngPageNoGp = Fix(Records_CountGp / 500)
+                lngPageNoGp = Fix(Records_CountGp / PAGE_FIVE_HUNDRED)
                 txtPageNumberMDll.Text = CStr(lngPageNoGp + lngModGp)
             End If
         ElseIf (intGoNextLastGp = 3) Then
