@@ -3,7 +3,7 @@
 -- is "<panel name>-<revision>": 012's and 016's All Revisions and 014's and 016's panel name cut it at the dash.
 INSERT INTO Companies VALUES (1, 'Company One', NULL, -1, 0), (2, 'Company Two', 1, -1, 0), (5, 'Company Five', NULL, 0, 0);
 -- The Piranha product, as 012 Frmcustomer.PiranhaControls.vb:62 (company 1002) and 014 SubscriberDetail.vb:2225 (revision 905) take it.
--- An IP device: its tcp_ip_value shows 014's network frame (frmCustomerAdd.8.vb:100), which holds the site's IP address.
+-- An IP device: its tcp_ip_value shows 014's network frame (frmCustomerAdd.ControlUpdates.vb:100), which holds the site's IP address.
 -- It is 32-bit (UI feature 40001): 012's Customers Detail, Modify and View Log open a site only past that check.
 INSERT INTO Companies VALUES (1002, 'Piranha', NULL, -1, 0);
 INSERT INTO panel_names VALUES (1002, 'Piranha', 1002, 1002, 'Piranha.exe', 512, NULL, 256);

@@ -18,8 +18,8 @@ place() { # place FOLDER NAME...
   done
 }
 
-# The exe folder ([Programs] exepath): 012 frmMDI.10/.12/.7, frmPassword, GLOBAL_Renamed.Startup, Frmmdi.11,
-# Subscribers, Frmcustomer.PanelModify/.ControlsAndLogs/.ViewSwitch, frmTemplates.ImportExport, FrmCustomerSL; 016 frmCustomer.4; 007 and
+# The exe folder ([Programs] exepath): 012 frmMDI.GUIStationEvents/.EventLogViewer/.ToolbarSetupClosing, frmPassword, GLOBAL_Renamed.Startup,
+# frmMDI.ToolbarButtons, Subscribers, Frmcustomer.PanelModify/.ControlsAndLogs/.ViewSwitch, frmTemplates.ImportExport, FrmCustomerSL; 016 FrmCustomer.ActionButtons; 007 and
 # 012 ODBC20; 004 msinfo32; from PATH: 025 regsvr32/regtlib, 001 explorer. INI entries [EventViewer]
 # exepath/LogViewerExe/ComServerExe, [SchedulerUI] AppFilePath, [Viewer] exepath, [PanelSupported]
 # FBII16BitApp/NORVIBEX16BitApp name some of these programs.
