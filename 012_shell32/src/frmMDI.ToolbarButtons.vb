@@ -314,7 +314,7 @@ Err_Renamed:
                 strCmdLine = strCmdLine & " /LaunchedFrom20=1 /odbc=" & gODBC & " /u=" & Trim(Str(gSignonId))
                 retVal = 0
                 ' The button is disabled while the launch runs, so a second click cannot start
-                ' another copy. It is re-enabled below on this path.
+                ' another copy. It is re-enabled below on this path, and by the error handler.
                 ToolbarUnAttended.Enabled = False
                 blnUnattendedOpen = True
                 If nCmdOption = QS_PAINT Then
@@ -388,8 +388,10 @@ Err_Renamed:
             Case Else
                 Call DisplayErrorMsg(Err.Number, Err.Description, "ToolbarUnattended_click")
         End Select
-        ' Resume clears the error and still runs Cleanup, which restores the cursor and writes the
-        ' exit traces.
+        ' A failed launch leaves the button disabled above, so it is enabled again here. Resume
+        ' clears the error and still runs Cleanup, which restores the cursor and writes the exit
+        ' traces.
+        ToolbarUnAttended.Enabled = True
         Resume Cleanup
     End Sub
 
