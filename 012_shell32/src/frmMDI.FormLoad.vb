@@ -398,18 +398,23 @@ Partial Friend Class frmMDI
             ' lookup is made.
             If strTmp = "," Then strTmp = Nothing
 
+            m_strAppendE2fileOption = ""
             If Not strTmp = Nothing Then
                 ' 36701
                 objPanelTypeRevData = New FIXEDDBCACHELib.PanelTypeRevData
                 If Not objPanelTypeRevData Is Nothing Then
-                    ' The panel list is converted with CInt, and the result recordset is returned
-                    ' through objPanelRS. It is closed at L1.
-                    objPanelTypeRevData.GetRSFromPanelNameAndPanelrev(CInt(strTmp), -1, objPanelRS)
+                    ' Each panel of the list is converted with CInt and looked up in turn, and
+                    ' the revisions of all of them are joined. The last result recordset is left
+                    ' in objPanelRS and closed at L1.
+                    For Each strPanel As String In Split(strTmp, ",")
+                        objPanelTypeRevData.GetRSFromPanelNameAndPanelrev(CInt(strPanel), -1, objPanelRS)
+                        m_strAppendE2fileOption = m_strAppendE2fileOption & GetString(objPanelRS, "")
+                    Next
                     objPanelTypeRevData = Nothing
                 End If
             End If
 
-			m_strAppendE2fileOption = GetString(objPanelRS, "152#")
+			If m_strAppendE2fileOption = "" Then m_strAppendE2fileOption = "152#"
 
 
 			'   Create All tables to save Default Settings

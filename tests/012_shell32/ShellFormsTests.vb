@@ -445,3 +445,30 @@ Public Class CustomerModifyTests
         End Try
     End Sub
 End Class
+
+' Customers > Modify with the ini's supported panels, on a customer form of its own process.
+Public Class CustomerModifySupportedPanelsTests
+    ' The ini's supported panels #1#2#: a revision (20) of the second panel of the list gets e2file.
+    <Fact> Public Sub Modify_GivesE2fileToARevisionOfASupportedPanel()
+        Dim ini As New SystemUtilityDNET.clsIniFile
+        Dim before = ini.ini_get("PanelSupported", "1", "")
+        ini.ini_write("PanelSupported", "1", "#1#2#")
+        Dim id = ShellFormsTests.NewAccount("A00016", 1)
+        Sql("UPDATE panel SET panel_type_rev_id = 20 WHERE panel_id = (SELECT panel_id FROM subscriber WHERE account_id = " & id & ")")
+        Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
+        Dim start = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                MdiTests.Click(ShellFormsTests.SelectCustomer(m, id), "cmdPanelModify")
+                                Dim t = Now.AddSeconds(20)
+                                While Now < t AndAlso Not (IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).Length > start)
+                                    Application.DoEvents()
+                                End While
+                            End Sub)
+            Assert.Contains(" e2file", IO.File.ReadAllText(log).Substring(start))
+        Finally
+            ini.ini_write("PanelSupported", "1", before)
+            Sql("DELETE FROM subscriber WHERE account_id = " & id)
+        End Try
+    End Sub
+End Class
