@@ -375,9 +375,9 @@ Get_Security_AccessErr:
 	''' trimmed title starts with task_list_name. It returns 0 when none does. For example,
 	''' "Compass" matches the title "Compass - Main".
 	''' </summary>
-	Public Function gethandle(ByVal task_list_name As String, ByRef First_Form As System.Windows.Forms.Form) As Short
+	Public Function gethandle(ByVal task_list_name As String, ByRef First_Form As System.Windows.Forms.Form) As Integer
 		
-		Dim hwnd As Short
+		Dim hwnd As Integer
 		Dim l As Short
 		Dim slen As Short
 		Dim sSearchName As String

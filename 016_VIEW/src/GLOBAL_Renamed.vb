@@ -796,8 +796,8 @@ ErrorHandler:
         build_Suffix = strSuffix
     End Function
 
-    Public Function gethandle(ByVal task_list_name As String, ByRef First_Form As Form) As Short
-        Dim hWndNext, nTextLength As Short
+    Public Function gethandle(ByVal task_list_name As String, ByRef First_Form As Form) As Integer
+        Dim hWndNext, nTextLength As Integer
         ' Returns the first window whose trimmed title starts with task_list_name, or 0. The
         ' prefix length comes from the untrimmed name.
         Dim nNameLength As Short = Len(task_list_name)
