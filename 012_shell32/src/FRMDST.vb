@@ -23,7 +23,7 @@ Friend Class Frmdst
         kstr = New String(Chr(0), 255)
         iniobj = New SystemUtilityDNET.clsIniFile
 
-        ini_get = iniobj.ini_get(section, key, default_Renamed)
+        If inifile = "download.ini" Then ini_get = iniobj.ini_get_16(section, key, default_Renamed) Else ini_get = iniobj.ini_get(section, key, default_Renamed)
 
 L0:
         Exit Function

@@ -205,6 +205,24 @@ Public Class ShellFormsTests
             ini.ini_write("New Daylight Saving Time Defaults", "Start Month", before)
         End Try
     End Sub
+    ' Tools > Update DST: a default that Download32.ini lacks is taken from the older download.ini and kept.
+    <Fact> Public Sub Dst_TakesAMissingDefaultFromTheOlderIni()
+        Dim ini As New SystemUtilityDNET.clsIniFile
+        Dim before = ini.ini_get("New Daylight Saving Time Defaults", "Start Month", "3")
+        Dim shown As Integer
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("Frmdst") = Sub(x) shown = CType(Ctl(x, "_Cmbdstmonth_0"), ComboBox).SelectedIndex
+        ini.ini_write("New Daylight Saving Time Defaults", "Start Month", Nothing)
+        ini.ini_write_16("New Daylight Saving Time Defaults", "Start Month", "5")
+        Try
+            MdiTests.RunMdi(Sub(m) MdiTests.Click(m, "mnuDSTUpdateDownloadIni"), steps)
+            Assert.Equal(5, shown)
+            Assert.Equal("5", ini.ini_get("New Daylight Saving Time Defaults", "Start Month", ""))
+        Finally
+            ini.ini_write("New Daylight Saving Time Defaults", "Start Month", before)
+            ini.ini_write_16("New Daylight Saving Time Defaults", "Start Month", Nothing)
+        End Try
+    End Sub
     ' Options > Language > OK: the chosen language is written to Frontshell.ini and download.ini (the Windows folder).
     <Fact> Public Sub LanguageSelect_WritesTheChosenLanguage()
         Dim steps As New Dictionary(Of String, Action(Of Object))
