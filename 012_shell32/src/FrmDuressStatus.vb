@@ -138,6 +138,7 @@ TheError:
             MsgBox("Invalid Page Number Specified. Displaying the First Page...", vbInformation, DOWNLOAD_CAPTION)
             txtPageNumber.Focus()
         End If
+        txtPageNumber.Text = CStr(nPageNo)
         btnsearch_Click(_cmdPrevPage_4, New System.EventArgs())
         ' After a reset, later searches fall to Case Else in DeterminePageBoundaries and keep
         ' CurrentPage.
