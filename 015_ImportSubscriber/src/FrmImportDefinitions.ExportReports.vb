@@ -399,6 +399,7 @@ WriteRows:
 				' Pass the AccountId to get the product info for that subscriber from Database
 				If rs_Products.Fields(llJ).Name <> "Account_ID" Then
 					strFldName = Nothing
+					vColValue = Nothing
 					If llJ = nPosPanelName Then  ' check whether it is Message field 
 						strFldName = GetReportFormat(lAccountId, lPanelTypeRevId)
 					ElseIf llJ = lPanelNamePos Then

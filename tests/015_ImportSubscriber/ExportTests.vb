@@ -81,6 +81,14 @@ Public Class ExportTests
         Assert.Equal({"Receiver_Group,account_number,Panel_name,Owner Name", "A01001,1234,Panel One-Rev 1,Smith"}, lines)
     End Sub
 
+    ' A customer with no notes gets an empty notes column, not the value of the column before it.
+    <Fact> Public Sub Export_NullNotesStayEmpty()
+        Dim source = ImportTests.NewSource(0, ",")
+        Sql("INSERT INTO Import_sources_Fields (Import_source_ID, Field_ID, Field_length, Field_order) SELECT Import_Source_ID, 12, 20, 5 FROM Import_sources WHERE Description = '" & source & "'")
+        Dim lines = ExportIds(source, {1}, False, Products({10, "Panel One-Rev 1"}))
+        Assert.Equal({"Receiver_Group,account_number,Panel_name,last_name,notes", "A01001,1234,Panel One-Rev 1,Smith,"}, lines)
+    End Sub
+
     ' The site's query names Account_Number of two tables (refused), so these sources hold no account column.
     Private Shared Function SourceWithoutAccount() As String
         Dim source = ImportTests.NewSource(0, ",")
