@@ -431,6 +431,9 @@ ErrHandler:
 					If gODBC Then
 						strSQL = strSQL & ODBC_DateToSQL(dtFrom)
 						strSQL = strSQL & " And " & ODBC_DateToSQL(dtTo) & "));"
+					Else
+						strSQL = strSQL & JET_DateToSQL(dtFrom.ToOADate)
+						strSQL = strSQL & " And " & JET_DateToSQL(dtTo.ToOADate) & "));"
 					End If
 
 					rsLog = GetDownloadRecords(strSQL)
