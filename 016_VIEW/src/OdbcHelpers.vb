@@ -351,7 +351,7 @@ ODBC_executeInsert_Err:
     End Function
 
     '//////////////////////////////////////////////////////////////////////////////
-    Function ODBC_GetData(ByVal hstmt As Integer, ByVal Col As Integer, ByRef field_data As VariantType, ByRef indicator As Short) As Integer
+    Function ODBC_GetData(ByVal hstmt As Integer, ByVal Col As Integer, ByRef field_data As Object, ByRef indicator As Short) As Integer
         Dim double_data As Double
         Dim real_data As Integer
         Dim char_data(256) As Byte
