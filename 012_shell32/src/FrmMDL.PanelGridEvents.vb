@@ -34,10 +34,10 @@ Partial Friend Class FrmMDL
 		' current selection. When the count is 0 the old array is kept unchanged.
 		If mtpanel_count > 0 Then ReDim mmarkedRemove(mtpanel_count - 1)
 		If mtpanel_count1 > 0 Then ReDim mmarkedAssign(mtpanel_count1 - 1)
-		If nSelFromRight > 0 And Me.tg_panel_0.SelectedRows.Count > 0 Then
+		If nSelFromRight > 0 And Me.tg_panel_1.SelectedRows.Count > 0 Then
 			For i = 0 To nSelFromRight - 1
-				If i < Me.tg_panel_0.SelectedRows.Count Then
-					nRowIndex = Me.tg_panel_0.SelectedRows.Item(i).Index
+				If i < Me.tg_panel_1.SelectedRows.Count Then
+					nRowIndex = Me.tg_panel_1.SelectedRows.Item(i).Index
 					If tgsender.Name = "tg_panel_1" And mtpanel_count1 > 0 Then
 						' Xor -1 turns 0 into -1 (VB True). Because the array was just cleared,
 						' every selected row ends up as -1. Selected rows are distinct, so no
@@ -50,10 +50,10 @@ Partial Friend Class FrmMDL
 				End If
 			Next
 		End If
-		If nCount1 > 0 And Me.tg_panel_1.SelectedRows.Count > 0 Then
+		If nCount1 > 0 And Me.tg_panel_0.SelectedRows.Count > 0 Then
 			For i = 0 To nCount1 - 1
-				If i < Me.tg_panel_1.SelectedRows.Count Then
-					nRowIndex = Me.tg_panel_1.SelectedRows.Item(i).Index
+				If i < Me.tg_panel_0.SelectedRows.Count Then
+					nRowIndex = Me.tg_panel_0.SelectedRows.Item(i).Index
 					If tgsender.Name = "tg_panel_0" And mtpanel_count > 0 Then
 						mmarkedRemove(nRowIndex) = (mmarkedRemove(nRowIndex)) Xor (-1)
 						mmr(nRowIndex) = -1 '2364
