@@ -502,7 +502,7 @@ optView_Click_Error:
                 selSortItem = " CompiranhaView.date_modify "
             Case 10
                 txtbegin.MaxLength = 50
-                selSortItem = " CompiranhaView.User_Field2 "
+                selSortItem = " CompiranhaView.Date_Order "
             ' Indices 11 and 12 change meaning with g_IsIntl to match the sort list. International
             ' uses MAC Address then Class Name; otherwise Mass Download Job Name then MAC Address.
             Case 11

@@ -322,6 +322,32 @@ Public Class CustomerFormTests
     End Sub
 End Class
 
+' The sort list on a customer form of its own process.
+Public Class CustomerSortTests
+    ' Customers, sort 11 - Last Communication Date, All Accounts, over more than a page (1024) of accounts: the first page
+    ' holds the account of the earliest last communication (Date_Order), though its second user field sorts last.
+    <Fact> Public Sub LastCommunicationSort_PagesByLastCommunication()
+        Sql("INSERT INTO panel (panel_id, panel_type_rev_id, e2_file) SELECT seq, 10, 'e20001.mdb' FROM seq_5000_to_6024; " &
+            "INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, user_field2, date_modify, msg_enable) " &
+            "SELECT seq, seq, 'S11000', seq, 1, IF(seq = 5000, 'ZZZ', 'A'), IF(seq = 5000, '2000-01-01', '2025-01-01'), 0 FROM seq_5000_to_6024")
+        Dim shown As New List(Of Integer)
+        Try
+            Assert.Empty(MdiTests.RunMdi(Sub(m)
+                                             m.toolbarCustomer.PerformClick()
+                                             Dim c = MdiTests.DefaultForm("Frmcustomer")
+                                             c.cmbsort.SelectedIndex = 10
+                                             Dim load = CType(c.GetType().GetField("_BackgroundWorker1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(c), ComponentModel.BackgroundWorker)
+                                             While load.IsBusy : Application.DoEvents() : End While ' the opening's load is done
+                                             MdiTests.Click(c, "cmdrefresh_1")
+                                             shown.AddRange(CType(ShellFormsTests.Ctl(c, "tg_customer"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("Account_id").Value)))
+                                         End Sub))
+        Finally
+            Sql("DELETE FROM subscriber WHERE account_id BETWEEN 5000 AND 6024; DELETE FROM panel WHERE panel_id BETWEEN 5000 AND 6024")
+        End Try
+        Assert.Contains(5000, shown)
+    End Sub
+End Class
+
 ' The grid's context menu on a customer form of its own process (one opening of the customer list per process).
 Public Class CustomerContextMenuTests
     ' The grid's context menu > Copy (a 32-bit panel, revision 20) to a new panel: the selected row's panel is copied to the new account.
