@@ -483,10 +483,11 @@ Partial Friend Class FrmMDL
 
         'Display at least one record on all condition
         mtstatus_count = 0
+        rs.Move(lngStartNumSt)
         Do While rs.EOF = False
-            ' Rows are counted from zero across the whole result. Only those from lngStartNumSt up
-            ' to, but not including, lngEndNumSt are copied into mtstatus, at their own position.
-            If mtstatus_count >= lngStartNumSt And mtstatus_count < lngEndNumSt Then
+            ' Reading starts at the page's first row, lngStartNumSt, and rows up to lngEndNumSt are
+            ' copied into mtstatus from slot 0.
+            If mtstatus_count < lngEndNumSt - lngStartNumSt Then
                 mtstatus(mtstatus_count).groupname = GROUPNAMES.Value & ""
                 mtstatus(mtstatus_count).group_id = GROUP_ID.Value & ""
                 If state1 <> 11 Then

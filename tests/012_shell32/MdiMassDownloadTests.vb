@@ -59,6 +59,25 @@ Public Class MdiMassDownloadTests
         End Try
     End Sub
 
+    ' Status tab with 501 runs of the job (its own and 500 more, one account each), Next: the second page shows the 501st.
+    <Fact> Public Sub StatusNextPage_ShowsTheRowsPastTheFirst500()
+        Sql("INSERT INTO Unattended_Groups (Unattended_GroupID, Group_ID, state, PC_Initiated, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, User_ID) SELECT seq, 1, 0, 0, NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 1 FROM seq_1001_to_1500; " &
+            "INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, state, group_id, unattended_Group_ID) SELECT seq, 1, 1, 0, 1, seq FROM seq_1001_to_1500")
+        Dim rows = -1
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("FrmMDL") = Sub(x)
+                              x.MdlTab.SelectedIndex = 2
+                              x.cmdNextMDll.PerformClick()
+                              rows = CType(x.tg_status, DataGridView).Rows.Count
+                          End Sub
+        Try
+            MdiTests.RunMdi(AddressOf OpenJob, steps)
+        Finally
+            Sql("DELETE FROM Unattended_Batches WHERE Unattended_Batch_ID BETWEEN 1001 AND 1500; DELETE FROM Unattended_Groups WHERE Unattended_GroupID BETWEEN 1001 AND 1500")
+        End Try
+        Assert.Equal(1, rows)
+    End Sub
+
     ' Status tab > More Info, the job's second account chosen > Delete: that account's batch is deleted, not the first's.
     <Fact> Public Sub MoreInfoDelete_DeletesTheChosenAccountsBatch()
         Sql("INSERT INTO Unattended_Batches (Unattended_Batch_ID, Account_ID, User_ID, Communications_exe, PC_Initiated, Panel_Phone_Number, Submit_DateTime, Start_DateTime, End_DateTime, Retry_Count, state, mode, group_id, unattended_Group_ID) VALUES (41, 21, 1, 1, 0, '5553456', NOW() - INTERVAL 1 HOUR, NOW() - INTERVAL 1 HOUR, NOW() + INTERVAL 5 DAY, 0, 0, 0, 1, 1)")
