@@ -841,6 +841,7 @@ errors:
             Dim record_Deleted As Short
             Dim objda As System.Data.OleDb.OleDbDataAdapter
             Dim ADOQuery As String
+            Dim cmd As ADODB.Command
 			On Error GoTo errors
 
             If subscriber_status = 1 Then
@@ -941,12 +942,12 @@ errors:
                     order_by = " ORDER BY CompiranhaView.user_field2"
                 Case 8
                     If includeBegin Then
-                        whereClause = whereClause & " AND (CompiranhaView.create_date Between " & Begin & " AND " & rcvr & ")"
+                        whereClause = whereClause & " AND (CompiranhaView.create_date Between ? AND ?)"
                     End If
                     order_by = " ORDER BY CompiranhaView.date_entered"
                 Case 9
                     If includeBegin Then
-                        whereClause = whereClause & " AND (CompiranhaView.date_modify Between " & Begin & " AND " & rcvr & ")"
+                        whereClause = whereClause & " AND (CompiranhaView.date_modify Between ? AND ?)"
                     End If
                     order_by = " ORDER BY CompiranhaView.date_modify"
                 Case 11
@@ -961,7 +962,7 @@ errors:
                     order_by = " ORDER BY CompiranhaView.NetworkDeviceMACAddr"
                 Case 10
                     If includeBegin Then
-                        whereClause = whereClause & " AND (CompiranhaView.Date_Order Between " & Begin & " AND " & rcvr & ")"
+                        whereClause = whereClause & " AND (CompiranhaView.Date_Order Between ? AND ?)"
                     End If
                     order_by = " ORDER BY CompiranhaView.Date_Order"
             End Select
@@ -1012,7 +1013,17 @@ errors:
                 ADOQuery = ADOQuery & " WHERE " & whereClause & order_by
             End If
 
-            rectest = dbr.Execute(ADOQuery)
+            If includeBegin And (nIndex = 8 Or nIndex = 9 Or nIndex = 10) Then
+                ' The two dates go to the ? marks of the date range as parameters, in order.
+                cmd = New ADODB.Command
+                cmd.ActiveConnection = cn
+                cmd.CommandText = ADOQuery
+                cmd.Parameters.Append(cmd.CreateParameter("Begin", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(Begin), Begin))
+                cmd.Parameters.Append(cmd.CreateParameter("rcvr", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(rcvr), rcvr))
+                rectest = cmd.Execute
+            Else
+                rectest = dbr.Execute(ADOQuery)
+            End If
             If Not rectest Is Nothing Then
                 If rectest.RecordCount > 0 Then
                     rectest.PageSize = 1024
@@ -1068,6 +1079,7 @@ errors:
 			Dim cn As ADODB.Connection
             Dim record_Deleted As Short
             Dim ADOQuery As String
+            Dim cmd As ADODB.Command
 			On Error GoTo errors
 
             If subscriber_status = 1 Then
@@ -1154,12 +1166,12 @@ errors:
                     order_by = " ORDER BY CompiranhaView.user_field2"
                 Case 8
                     If includeBegin Then
-                        whereClause = whereClause & " AND (CompiranhaView.create_date Between " & Begin & " AND " & rcvr & ")"
+                        whereClause = whereClause & " AND (CompiranhaView.create_date Between ? AND ?)"
                     End If
                     order_by = " ORDER BY CompiranhaView.date_entered"
                 Case 9
                     If includeBegin Then
-                        whereClause = whereClause & " AND (CompiranhaView.date_modify Between " & Begin & " AND " & rcvr & ")"
+                        whereClause = whereClause & " AND (CompiranhaView.date_modify Between ? AND ?)"
                     End If
                     order_by = " ORDER BY CompiranhaView.date_modify"
                 Case 11
@@ -1174,7 +1186,7 @@ errors:
                     order_by = " ORDER BY CompiranhaView.NetworkDeviceMACAddr"
                 Case 10
                     If includeBegin Then
-                        whereClause = whereClause & " AND (CompiranhaView.Date_Order Between " & Begin & " AND " & rcvr & ")"
+                        whereClause = whereClause & " AND (CompiranhaView.Date_Order Between ? AND ?)"
                     End If
                     order_by = " ORDER BY CompiranhaView.Date_Order"
             End Select
@@ -1226,7 +1238,17 @@ errors:
                 ADOQuery = ADOQuery & " WHERE " & whereClause & order_by
             End If
 
-            rectest = dbr.Execute(ADOQuery)
+            If includeBegin And (nIndex = 8 Or nIndex = 9 Or nIndex = 10) Then
+                ' The two dates go to the ? marks of the date range as parameters, in order.
+                cmd = New ADODB.Command
+                cmd.ActiveConnection = cn
+                cmd.CommandText = ADOQuery
+                cmd.Parameters.Append(cmd.CreateParameter("Begin", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(Begin), Begin))
+                cmd.Parameters.Append(cmd.CreateParameter("rcvr", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(rcvr), rcvr))
+                rectest = cmd.Execute
+            Else
+                rectest = dbr.Execute(ADOQuery)
+            End If
 
             If Not rectest Is Nothing Then
                 If rectest.RecordCount > 0 Then

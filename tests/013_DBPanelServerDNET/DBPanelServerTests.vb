@@ -20,6 +20,12 @@ Public Class DBPanelServerTests
         Assert.Equal(page.Tables(0).Rows.Count, station.TotalRowCount)
     End Sub
 
+    ' Customers modified in a date range given as text (sort choice 9): the seeded customer of 2026-01-01 is listed.
+    <Fact> Public Sub AllSubscribers_ByModifyDate_ListsTheCustomersOfTheRange()
+        Dim rs As ADODB.Recordset = New DBPanelServerDNET.DBStation().AllSubscribers(9, "2099-12-31", "2000-01-01", {0}, 1, 1)
+        Assert.Equal(1, FindId(rs, "account_number", "1234"))
+    End Sub
+
     ' A receiver group added, renamed and deleted; the first call on a new object opens the database by itself.
     <Fact> Public Sub ReceiverGroup_IsAddedRenamedAndDeleted()
         Dim station As New DBPanelServerDNET.DBStation()
