@@ -227,11 +227,11 @@ AllFilesError:
         Dim SysInfoPath As String
 
         ' Try To Get System Info Program Path\Name From Registry...
-        SysInfoPath = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFO).GetValue(gREGVALSYSINFO)
+        SysInfoPath = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFO)?.GetValue(gREGVALSYSINFO)
 
         ' Try To Get System Info Program Path Only From Registry...
         If SysInfoPath = vbNullString Then
-            SysInfoPath = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFOLOC).GetValue(gREGVALSYSINFOLOC)
+            SysInfoPath = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFOLOC)?.GetValue(gREGVALSYSINFOLOC)
         End If
 
         ' Validate Existance Of Known 32 Bit File Version

@@ -53,6 +53,30 @@ Public Class AboutBoxTests
         Assert.Contains(IO.File.ReadAllLines(export), Function(l) l.StartsWith("CompassDiagnostics.exe" & vbTab & "0.0.0.0" & vbTab))
     End Sub
 
+    ' System Information on a machine without the MSINFO program key starts the program that the Shared Tools Location
+    ' key names.
+    <Fact> Public Sub SystemInformation_WithoutTheProgramKey_StartsTheLocationKeysProgram()
+        Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
+        Dim before = If(IO.File.Exists(log), IO.File.ReadAllLines(log).Length, 0)
+        Dim hklm = Microsoft.Win32.Registry.LocalMachine
+        Dim program = CStr(hklm.OpenSubKey("SOFTWARE\Microsoft\Shared Tools\MSINFO").GetValue("PATH"))
+        hklm.DeleteSubKey("SOFTWARE\Microsoft\Shared Tools\MSINFO")
+        hklm.CreateSubKey("SOFTWARE\Microsoft\Shared Tools Location").SetValue("MSINFO", program)
+        Try
+            ' On a failure the job shows a message box, so it runs on a thread of its own.
+            Dim job As New Threading.Thread(Sub() GetType(ShowAboutBox.clsAboutBox).Assembly.GetType("ShowAboutBox.GetVersion", True).GetMethod("StartSysInfo").Invoke(Nothing, Nothing)) With {.IsBackground = True}
+            job.Start()
+            Dim deadline = Date.Now.AddSeconds(20)
+            While (Not IO.File.Exists(log) OrElse IO.File.ReadAllLines(log).Length = before) AndAlso Date.Now < deadline
+                Threading.Thread.Sleep(200)
+            End While
+        Finally
+            hklm.DeleteSubKeyTree("SOFTWARE\Microsoft\Shared Tools Location")
+            hklm.CreateSubKey("SOFTWARE\Microsoft\Shared Tools\MSINFO").SetValue("PATH", program)
+        End Try
+        Assert.Equal(before + 1, IO.File.ReadAllLines(log).Length)
+    End Sub
+
     ' An export cancelled in the save dialog writes nothing, not even to the file name chosen before.
     <Fact> Public Sub Export_CancelledDialog_WritesNoFile()
         Dim export = IO.Path.Combine(IO.Path.GetTempPath(), "t004cancelled.xls")
