@@ -133,8 +133,10 @@ CREATE VIEW CompiranhaView AS
     INNER JOIN ComPiranha_Site cs ON cs.AM_Site_ID = d.AM_Site_ID;
 
 DELIMITER //
-CREATE FUNCTION SQLDATE(s varchar(30)) RETURNS varchar(30) DETERMINISTIC
-  RETURN IFNULL(DATE_FORMAT(STR_TO_DATE(s, '%c/%e/%Y %l:%i:%s %p'), '%Y-%m-%d %H:%i:%s'), s) //
+-- A date given as text, read as SQL Server reads it: "m/d/yyyy h:mm:ss AM" or the ODBC form "{ts 'yyyy-mm-dd hh:mm:ss'}".
+CREATE FUNCTION SQLDATE(s varchar(40)) RETURNS varchar(40) DETERMINISTIC
+  RETURN IFNULL(DATE_FORMAT(IFNULL(STR_TO_DATE(s, '%c/%e/%Y %l:%i:%s %p'), STR_TO_DATE(s, '{ts ''%Y-%m-%d %H:%i:%s''}')),
+    '%Y-%m-%d %H:%i:%s'), s) //
 CREATE TRIGGER User_Login_Info_bi BEFORE INSERT ON User_Login_Info FOR EACH ROW
   SET NEW.Login_DateTime = SQLDATE(NEW.Login_DateTime), NEW.Logout_DateTime = SQLDATE(NEW.Logout_DateTime) //
 CREATE TRIGGER User_Login_Info_bu BEFORE UPDATE ON User_Login_Info FOR EACH ROW
@@ -143,7 +145,7 @@ CREATE TRIGGER User_Login_Info_bu BEFORE UPDATE ON User_Login_Info FOR EACH ROW
 -- One page of the customer grid (013 DBStation.AllSubscribers_Paging) and the row count of all pages.
 CREATE PROCEDURE proc_Paging_Customers(IN Page int, IN RecsPerPage int, IN p_subscriber_status tinyint,
   IN Record_Deleted tinyint, IN p_Receiver_Group varchar(11), IN p_panel_type_rev_id varchar(4000),
-  IN BeginAccNum varchar(10), IN StartDate datetime, IN EndDate datetime, IN p_Index int, IN SortStr varchar(255),
+  IN BeginAccNum varchar(10), IN StartDate varchar(40), IN EndDate varchar(40), IN p_Index int, IN SortStr varchar(255),
   OUT TotalRec int)
 BEGIN
   DECLARE w text DEFAULT CONCAT(' WHERE ((CompiranhaView.subscriber_status = ? AND NOT',
@@ -154,7 +156,7 @@ BEGIN
   DECLARE col varchar(30) DEFAULT ELT(IFNULL(p_Index, 0) + 1, 'account_number', 'last_name', 'first_name', 'zip',
     'Business', 'panel_phone', 'User_Field1', 'User_Field2', NULL, NULL, NULL, 'Groupname', 'NetworkDeviceMACAddr');
   SET @st = p_subscriber_status, @rd = Record_Deleted, @rg = p_Receiver_Group, @pt = p_panel_type_rev_id, @ba = BeginAccNum,
-      @sd = StartDate, @ed = EndDate;
+      @sd = SQLDATE(StartDate), @ed = SQLDATE(EndDate);
   SET w = CONCAT(w, ' AND (? IS NULL OR ? = '''' OR CompiranhaView.Receiver_Group = ?)',
     ' AND (? IS NULL OR ? = '''' OR FIND_IN_SET(CompiranhaView.panel_type_rev_id, ?) > 0)',
     IF(col IS NULL, ' AND (? IS NULL OR ? IS NOT NULL OR ? IS NULL)',

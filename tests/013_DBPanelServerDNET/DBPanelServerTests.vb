@@ -20,10 +20,13 @@ Public Class DBPanelServerTests
         Assert.Equal(page.Tables(0).Rows.Count, station.TotalRowCount)
     End Sub
 
-    ' Customers modified in a date range given as text (sort choice 9): the seeded customer of 2026-01-01 is listed.
+    ' Customers modified in a date range (sort choice 9), given as text, and as the customer list's Search gives it to
+    ' the paging procedure (ODBC timestamps): the seeded customer of 2026-01-01 is listed.
     <Fact> Public Sub AllSubscribers_ByModifyDate_ListsTheCustomersOfTheRange()
         Dim rs As ADODB.Recordset = New DBPanelServerDNET.DBStation().AllSubscribers(9, "2099-12-31", "2000-01-01", {0}, 1, 1)
         Assert.Equal(1, FindId(rs, "account_number", "1234"))
+        Dim page = New DBPanelServerDNET.DBStation().AllSubscribers_Paging(9, "", "", {0}, 1, 1, "", "{ts '2000-01-01 00:00:01'}", "{ts '2099-12-31 23:59:59'}")
+        Assert.Contains(page.Tables(0).Select(), Function(r) CStr(r("account_number")).Trim() = "1234")
     End Sub
 
     ' A receiver group added, renamed and deleted; the first call on a new object opens the database by itself.
