@@ -121,13 +121,13 @@ CREATE TABLE user_codeinfo (Rcvr_Grp varchar(11), acc_num varchar(10), Data varc
 CREATE VIEW CompiranhaView AS
   SELECT s.account_id AS Account_Id, s.account_number, s.receiver_group AS Receiver_Group, s.first_name, s.last_name, s.zip,
     s.business AS Business, s.user_field1 AS User_Field1, s.user_field2 AS User_Field2, s.subscriber_status, s.group_id,
-    s.date_entered AS create_date, s.date_modify, s.date_modify AS Date_Order, g.Groupname, p.panel_id AS panel_ID,
+    s.date_entered AS create_date, s.date_entered, s.date_modify, s.date_modify AS Date_Order, g.Groupname, p.panel_id AS panel_ID,
     p.panel_type_rev_id, p.panel_phone, p.NetworkDeviceMACAddr, p.last_upload, p.last_download, c.Class_text
   FROM subscriber s INNER JOIN panel p ON p.panel_id = s.panel_id LEFT JOIN Groupname g ON g.group_id = s.group_id
     LEFT JOIN Class c ON c.Class_ID = s.class_id
   UNION ALL
   SELECT d.AM_Site_ID, d.account_number, d.Site_Name, d.Contact_Name, NULL, d.Post_Code, NULL, u.User_Field_1,
-    u.User_Field_2, d.Record_Deleted, NULL, NULL, NULL, NULL, NULL, NULL, cs.panel_type_rev_id, d.Remote_Tel_Number,
+    u.User_Field_2, d.Record_Deleted, NULL, NULL, NULL, NULL, NULL, NULL, NULL, cs.panel_type_rev_id, d.Remote_Tel_Number,
     NULL, NULL, NULL, NULL
   FROM Site_Details d INNER JOIN Site_User_Fields u ON u.AM_Site_ID = d.AM_Site_ID
     INNER JOIN ComPiranha_Site cs ON cs.AM_Site_ID = d.AM_Site_ID;

@@ -25,6 +25,8 @@ Public Class DBPanelServerTests
     <Fact> Public Sub AllSubscribers_ByModifyDate_ListsTheCustomersOfTheRange()
         Dim rs As ADODB.Recordset = New DBPanelServerDNET.DBStation().AllSubscribers(9, "2099-12-31", "2000-01-01", {0}, 1, 1)
         Assert.Equal(1, FindId(rs, "account_number", "1234"))
+        ' Creation date (choice 8), sorted by the date the account was entered.
+        Assert.Equal(1, FindId(New DBPanelServerDNET.DBStation().AllSubscribers(8, "2099-12-31", "2000-01-01", {0}, 1, 1), "account_number", "1234"))
         Dim page = New DBPanelServerDNET.DBStation().AllSubscribers_Paging(9, "", "", {0}, 1, 1, "", "{ts '2000-01-01 00:00:01'}", "{ts '2099-12-31 23:59:59'}")
         Assert.Contains(page.Tables(0).Select(), Function(r) CStr(r("account_number")).Trim() = "1234")
     End Sub
