@@ -334,6 +334,8 @@ err_frmZoneAlphaMapping_Load:
         Dim strFocus As String
         Dim strAlpha As String
         Dim nMapId2 As Integer
+        ' An empty result or a grid with no selected row leaves nothing to delete.
+        If dgZoneAlphaMap.SelectedRows.Count = 0 Then Exit Sub
         strFocus = dgZoneAlphaMap.SelectedRows(0).Cells("focus_point_desc").Value.ToString
         strAlpha = dgZoneAlphaMap.SelectedRows(0).Cells("alpha_word").Value
         ' In BOTH mode the selected row is the group 53 mapping. The matching group 47 mapping is

@@ -59,6 +59,17 @@ Public Class ShellFormsTests
         Sql("DELETE FROM Zone_Alpha_Mapping WHERE focus_point_desc = 'T901'")
     End Sub
 
+    ' Zone alpha mapping, a search that finds nothing, Delete: nothing is asked and the form stays usable.
+    <Fact> Public Sub AlphaMapDelete_WithNoRowsAsksNothing()
+        Dim f = CType(MdiTests.DefaultForm("frmZoneAlphaMapping"), Form)
+        Dim messages = ModalForm.Run("frmZoneAlphaMapping", Sub() f.ShowDialog(), Sub(x)
+                                                                                     Ctl(x, "txtFocusSearch").Text = "NO SUCH T902"
+                                                                                     CType(Ctl(x, "btnSearch"), Button).PerformClick()
+                                                                                     CType(Ctl(x, "btn_Delete"), Button).PerformClick()
+                                                                                 End Sub)
+        Assert.Empty(messages)
+    End Sub
+
     ' Reports > Installer Code: one row per active account whose panel image holds user code 1 (here a feature row for
     ' user codes on revision 10 and one account whose stored image carries 4321 there).
     <Fact> Public Sub InstallerCodeReport_WritesEachAccountsCode()
