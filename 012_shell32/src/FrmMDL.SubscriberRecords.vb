@@ -127,13 +127,13 @@ ErrorHandler:
         Dim strCount As String
         strCount = intgroupid
         If Len(strCount) = 1 Then
-            strCount = strCount & "0000"
+            strCount = "0000" & strCount
         ElseIf Len(strCount) = 2 Then
-            strCount = strCount & "000"
+            strCount = "000" & strCount
         ElseIf Len(strCount) = 3 Then
-            strCount = strCount & "00"
+            strCount = "00" & strCount
         ElseIf Len(strCount) = 4 Then
-            strCount = strCount & "0"
+            strCount = "0" & strCount
         ElseIf Len(strCount) = 5 Then
             strCount = strCount
         End If

@@ -199,7 +199,25 @@ Public Class MdiMassDownloadTests
                           "A01001-3456|A01001-1234,A01001-1600,A01001-1700,A01001-3000,A01001-5678,A01001-9012"}, shown)
         Finally
             ' the job's panel-type accounts that the assignment added
-            Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id IN (2, 3, 21); DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*10000'); DELETE FROM subscriber WHERE receiver_group = '*10000'")
+            Sql("UPDATE Subscriber SET group_id = NULL WHERE Account_id IN (2, 3, 21); DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*00001'); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber WHERE receiver_group = '*00001'); DELETE FROM subscriber WHERE receiver_group = '*00001'")
+        End Try
+    End Sub
+
+    ' Jobs 1 and 10 each given their panel-type placeholder account (revision 10): each job's placeholder has a
+    ' receiver group of its own.
+    <Fact> Public Sub Placeholders_OfJobs1And10_TakeReceiverGroupsOfTheirOwn()
+        Dim job = Assembly.Load("Download32").GetType("shell32.GLOBAL_Renamed", True).GetField("intgroupid")
+        Dim f As Object = ShellFormsTests.NewForm("FrmMDL")
+        Const Rows As String = " WHERE group_id IN (1, 10) AND subscriber_status = 3 AND receiver_group LIKE '*%'"
+        Try
+            For Each g As Short In {1, 10}
+                job.SetValue(Nothing, g)
+                f.AddDummyRecord(10)
+            Next
+            Assert.Equal(2, CInt(Sql("SELECT COUNT(DISTINCT receiver_group) FROM subscriber" & Rows)))
+        Finally
+            job.SetValue(Nothing, 0S)
+            Sql("DELETE FROM panel_e2 WHERE panel_id IN (SELECT panel_id FROM subscriber" & Rows & "); DELETE FROM panel WHERE panel_id IN (SELECT panel_id FROM subscriber" & Rows & "); DELETE FROM subscriber" & Rows)
         End Try
     End Sub
 
