@@ -273,6 +273,7 @@ Err_GetFullPath:
                             ' low word, e.g. &H00020032 gives major 2 and minor 50.
                             product_version_actual_major = fileinfo.dwProductVersionMS \ &H10000
                             product_version_actual_minor = fileinfo.dwProductVersionMS And &HFFFF&
+                            product_version_actual_test = fileinfo.dwProductVersionLS And &HFFFF&
                             file_version_actual_major = fileinfo.dwfileVersionMS \ &H10000
                             file_version_actual_minor = fileinfo.dwfileVersionMS And &HFFFF&
                             ' 11-3-98 These lines added to change from using Actual file Version (which has been wrong)
@@ -288,6 +289,7 @@ Err_GetFullPath:
                 '11-3-98 Use Actual Product Version for Error Checking
                 product_version_actual = product_version_actual_major & _
                                          "." & product_version_actual_minor & _
+                                         "." & (fileinfo.dwProductVersionLS \ &H10000) & _
                                          "." & product_version_actual_test
 
 
@@ -349,8 +351,10 @@ Err_GetFullPath:
                             Else
                                 file_version_actual_major = fileinfo.dwfileVersionMS \ &H10000
                                 file_version_actual_minor = fileinfo.dwfileVersionMS And &HFFFF&
+                                file_version_actual_test = fileinfo.dwfileVersionLS And &HFFFF&
                                 real_file_version_actual = file_version_actual_major & _
                                                     "." & file_version_actual_minor & _
+                                                    "." & (fileinfo.dwfileVersionLS \ &H10000) & _
                                                     "." & file_version_actual_test
                                 If real_file_version_actual <> file_version_expected Then
                                     retstat = False
