@@ -178,7 +178,7 @@ Partial Friend Class Frmcustomer
                             ' from the grid cell read above.
                             AccountId = CInt(AcctRs.Fields("Account_ID").Value)
                             PanelId = CInt(AcctRs.Fields("Panel_ID").Value)
-                            Call DeleteAccount(AccountId, PanelId, gSignonId)
+                            Call DeleteAccount(AccountId, PanelType, gSignonId)
                         End If
                     Else '*** For PIs
                         ClsSite = New PanelServer.clsSiteDetails

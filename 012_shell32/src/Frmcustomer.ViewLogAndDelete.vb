@@ -350,7 +350,7 @@ LogError:
 
                     account_id = CInt(objRst.Fields("Account_ID").Value)
                     panel_id = CInt(objRst.Fields("Panel_ID").Value)
-                    DeleteAccount(account_id, panel_id, GLOBAL_Renamed.gSignonId)
+                    DeleteAccount(account_id, panel_type_rev_id, GLOBAL_Renamed.gSignonId)
                 Else
 
                     accountSite = New PanelServer.clsSiteDetails

@@ -331,6 +331,24 @@ Public Class CustomerFormTests
             Sql("DELETE FROM subscriber WHERE account_id = " & id)
         End Try
     End Sub
+
+    ' Customers > Delete (selected customer) of an ordinary account whose panel's id (905) is also the Piranha
+    ' revision's id: the account itself is deleted.
+    <Fact> Public Sub DeleteCustomer_OnPanel905DeletesTheAccount()
+        Sql("INSERT INTO panel (panel_id, panel_type_rev_id, e2_file) VALUES (905, 10, 'e20001.mdb'); INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, msg_enable) VALUES (905, 905, 'A00905', '0905', 1, 0)")
+        Dim steps As New Dictionary(Of String, Action(Of Object))
+        steps("frmOptions") = Sub(x) x.btnOk.PerformClick()
+        Try
+            MdiTests.RunMdi(Sub(m)
+                                m.toolbarCustomer.PerformClick()
+                                MdiTests.DefaultForm("Frmcustomer").RefreshMe()
+                                ShellFormsTests.SelectCustomer(m, 905).calldelete()
+                            End Sub, steps)
+            Assert.Equal(0, CInt(Sql("SELECT subscriber_status FROM subscriber WHERE account_id = 905")))
+        Finally
+            Sql("DELETE FROM subscriber WHERE account_id = 905; DELETE FROM panel WHERE panel_id = 905")
+        End Try
+    End Sub
 End Class
 
 ' The sort list on a customer form of its own process.
