@@ -937,10 +937,10 @@ ErrorHandler:
             LogTraceInfo(0, "CompassStationServer->clsOperator->CancelEdit", "Password=*****")
 
             'RESTORE SECURITY OPTIONS
-            options_count = UBound(mSavedSecurityOptions)
+            options_count = UBound(mSavedSecurityOptions) + 1
             LogTraceInfo(0, "CompassStationServer->clsOperator->CancelEdit", "options_Count=" & CStr(options_count))
             If options_count > 0 Then
-                ReDim mSecurityOptions(options_count)
+                ReDim mSecurityOptions(options_count - 1)
                 For counter = 0 To options_count - 1
                     mSecurityOptions(counter).option_id = mSavedSecurityOptions(counter).option_id
                     mSecurityOptions(counter).Value = mSavedSecurityOptions(counter).Value

@@ -39,6 +39,18 @@ Public Class OperatorTests
         Assert.True(op.Validate(name, "PW2"))
     End Sub
 
+    ' A cancelled edit puts back every security option as it was, the last one too.
+    <Fact> Public Sub CancelEdit_RestoresEverySecurityOption()
+        Dim op As New CompassStationServer.clsOperator
+        op.Load_New(1, "", "", 0)
+        Dim before As String = op.GetSecurityOptions()
+        Dim lastId As Integer = BitConverter.ToInt32(before.Substring(before.Length - 6, 4).Select(Function(c) CByte(AscW(c))).ToArray(), 0)
+        op.BeginEdit(op)
+        op.Let_SecurityOption(lastId, 0)
+        op.CancelEdit()
+        Assert.Equal(before, op.GetSecurityOptions())
+    End Sub
+
     ' Export's byte trace (Storage\ExportArra.txt) masks the 5 password bytes of ADMIN, as its item trace does.
     <Fact> Public Sub Export_ByteTraceMasksThePassword()
         Assert.NotNull(New CompassStationServer.clsOperator().ExportFile(1))
