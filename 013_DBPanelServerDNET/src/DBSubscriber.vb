@@ -91,7 +91,8 @@ L1:
     ''' <summary>
     ''' Copies the source account's e2_new data and non-E2 features onto the target panel, then
     ''' writes one history row on the target. Stops early when the two accounts share a panel,
-    ''' when the source has no panel type revision, or when the revisions differ.
+    ''' when the source has no panel type revision, or when the revisions differ. Returns -1
+    ''' (RC_SUCCESS) when copied, 713, 718 or 717 when stopped, 715 when the E2 write failed.
     ''' </summary>
     Public Function Copy(ByVal FromAccount_id As Integer, ByVal ToAccount_id As Integer) As Integer
         'purpose:  copy all old subscriber data from one account to a new account.  Note that the new account
@@ -137,7 +138,7 @@ L1:
         ' Also true when neither account exists, since FindPanelID returns 0 for both. Nothing
         ' is copied.
         If (from_panel_id = to_panel_id) Then
-            rc = 713
+            Copy = 713
             Exit Function
         End If
 
@@ -151,14 +152,14 @@ L1:
 
         'precondition:  Panel_type and Panel_times_Revision must be the same
         If (panel_type_rev_id <= 0) Then
-            rc = 718
+            Copy = 718
             Exit Function
         End If
 
         'PreCondition:  Both templates must exist or only edits to E2file are performed.
         If panel_type_rev_id <> to_panel_type_rev_id Then
 
-            rc = 717
+            Copy = 717
             Exit Function
         End If
 
@@ -171,7 +172,7 @@ L1:
         rc = objE2Data.E2_Write_Data(to_panel_id, e2_seg, "e2_new")
         ' A failed E2 write sets 715, but the non-E2 copy below still runs.
         If (rc <> RC_SUCCESS) Then
-            rc = 715
+            Copy = 715
         End If
 
         objE2Data = Nothing
@@ -207,6 +208,7 @@ L1:
         End With
 
         rc = objHistory.SaveRec(rec_History, curr_history, to_panel_id, ret_history)
+        If Copy = 0 Then Copy = rc
 
 
         rec_History = Nothing

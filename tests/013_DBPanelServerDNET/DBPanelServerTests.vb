@@ -98,6 +98,11 @@ Public Class DBPanelServerTests
         Assert.Null(segment(999999, "e2_new"))
     End Sub
 
+    ' A copy of an account onto itself (one panel) stops before any write and says why.
+    <Fact> Public Sub Copy_OntoTheSamePanelReturnsWhyItStopped()
+        Assert.Equal(713, New DBPanelServerDNET.DBSubscriber().Copy(1, 1))
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
