@@ -319,7 +319,11 @@ ErrHandler:
 		Dim OperatorPass As OperatorPass
 		On Error GoTo ErrHandler
 		LogTraceInfo(0, "DBPanelServer   Operator.bas   Map_SecurityOptions_to_Str", "Function Entry")
-        OperatorPass.Buffer = LSet(OperatorProperties.ToString, OperatorProperties.ToString.Length)
+        Dim id_part As String = ""
+        Dim group_part As String = ""
+        ByteArrayToString(BitConverter.GetBytes(OperatorProperties.operator_id), id_part)
+        ByteArrayToString(BitConverter.GetBytes(OperatorProperties.group_id), group_part)
+        OperatorPass.Buffer = id_part & LSet(New String(OperatorProperties.Name), 50) & LSet(New String(OperatorProperties.new_name), 50) & LSet(New String(OperatorProperties.password), 20) & group_part
         str_OperatorProperties = OperatorPass.Buffer
 		Map_OperatorProperties_to_str = True
 		LogTraceInfo(0, "DBPanelServer   Operator.bas   Map_SecurityOptions_to_Str", "Function Exit")
