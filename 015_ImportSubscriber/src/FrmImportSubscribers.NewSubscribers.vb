@@ -161,7 +161,7 @@ ErrHandler:
 
 
         ' rc is both input and output: nothing is read or written unless it is 0 on entry, and
-        ' afterwards it holds the Add_UserFields result.
+        ' afterwards it holds the Update result, or the Add_UserFields result once Update succeeded.
         On Error GoTo ErrHandler
 
         Dim i As Short
@@ -284,13 +284,13 @@ ErrHandler:
                     Next i
                     LogTraceInfo(0, "frmimpor.frm -> UpdateTheSiteDatabase", "b4 calling rc = MobjSiteDetail.Update(MrecSiteDetail)")
                     ' Update must run before Add_UserFields, which is called on the same site
-                    ' detail object.
+                    ' detail object, and only an update that succeeded goes on to it.
                     rc = MobjSiteDetail.Update(MrecSiteDetail)
 
-                    rc = MobjSiteDetail.Add_UserFields(user_field1, user_field2)
+                    If rc = -1 Then rc = MobjSiteDetail.Add_UserFields(user_field1, user_field2)
 
-                    ' -1 is the success value for Add_UserFields; any other code is looked up and
-                    ' shown.
+                    ' -1 is the success value for Update and Add_UserFields; any other code is
+                    ' looked up and shown.
                     If rc <> -1 Then
                         strErr = mobjCompassErrRes.Description(rc)
                         Call MsgBox(strErr & vbCr & CStr(rc), MsgBoxStyle.Critical, DOWNLOAD_CAPTION)

@@ -120,4 +120,18 @@ Public Class ImportTests
         Assert.Equal("NEW", CStr(Sql("SELECT last_name FROM subscriber WHERE receiver_group = '" & r & "' AND account_number = '1235'")))
         Assert.Contains(messages, Function(m) m.Contains("Already existing Accounts have been ignored"))
     End Sub
+
+    ' A Piranha site (Piranha-100) whose update is refused, a subscriber holding its receiver group and account too: the refusal is shown.
+    <Fact> Public Sub Import_SiteUpdateRefusedIsShown()
+        Dim r = SubscriberToolsTests.Rcvr("P")
+        Dim source = NewSource(0, ",")
+        Import(source, TempFile(r & ",1234,Piranha-100,FIRST"))
+        Dim site = CInt(Sql("SELECT AM_Site_ID FROM Site_Details WHERE Site_Name = '" & r & "'"))
+        Sql("INSERT INTO subscriber (receiver_group, account_number, subscriber_status) VALUES ('" & r & "', '1234', 1)")
+        Dim messages = Import(source, TempFile(r & ",1234,Piranha-100,SECOND"))
+        SubscriberToolsTests.DropSite(site)
+        Sql("DELETE FROM subscriber WHERE receiver_group = '" & r & "'")
+        ' The refusal's code is shown ahead of Done.
+        Assert.Equal(2, messages.Count)
+    End Sub
 End Class
