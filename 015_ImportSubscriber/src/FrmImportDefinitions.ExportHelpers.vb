@@ -112,6 +112,7 @@ GetOdbc_Error:
         Dim strExpression, strFind, strProducts As String
         Dim lPhFeatureId As Integer
         Dim PanelFamily, PanelName, lNewPhLen As Integer
+        Dim lGlobalFeatureId As Integer
         Dim strTemp As String
         On Error GoTo GetReportFormat_Error
 
@@ -124,8 +125,10 @@ GetOdbc_Error:
 
 
         If IsObjectBasedPanel(lPaneltypeRevId) = True Then
+            lGlobalFeatureId = 6742
             feature_data = m_objDecodeUtil.GetGlobalFeature(lAccountId, 6742)
         Else
+            lGlobalFeatureId = 392
             feature_data = m_objDecodeUtil.GetGlobalFeature(lAccountId, 392)
         End If      'GlobalFeature 392 has default choice of lPhFeatureId
 
@@ -164,14 +167,15 @@ GetOdbc_Error:
             PanelName = m_rsProducts.Fields(FLDNameId).Value
         End If
         ' The filters are tried from most to least specific: exact revision, then family and name,
-        ' then family alone. The first non-empty match supplies Choices.
-        strExpression = "panel_type_rev_id=" & lPaneltypeRevId & " AND panel_family_id=" & PanelFamily & " AND panel_name_id=" & PanelName
+        ' then family alone, each on the global feature read above. The first non-empty match
+        ' supplies Choices.
+        strExpression = "global_feature_id=" & lGlobalFeatureId & " AND panel_type_rev_id=" & lPaneltypeRevId & " AND panel_family_id=" & PanelFamily & " AND panel_name_id=" & PanelName
         m_rsFeatures.Filter = strExpression
         If m_rsFeatures.RecordCount <= 0 Then
-            strExpression = "panel_family_id=" & PanelFamily & " AND panel_name_id=" & PanelName
+            strExpression = "global_feature_id=" & lGlobalFeatureId & " AND panel_family_id=" & PanelFamily & " AND panel_name_id=" & PanelName
             m_rsFeatures.Filter = strExpression
             If m_rsFeatures.RecordCount <= 0 Then
-                strExpression = "panel_family_id=" & PanelFamily
+                strExpression = "global_feature_id=" & lGlobalFeatureId & " AND panel_family_id=" & PanelFamily
                 m_rsFeatures.Filter = strExpression
                 If m_rsFeatures.RecordCount <= 0 Then Exit Function
             End If
