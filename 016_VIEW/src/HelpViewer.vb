@@ -154,6 +154,7 @@ Errorhandler:    'Error trapping code.
         Dim strInstance As String
 
 
+        objHelpProvider.HelpNamespace = GetFilePath()
         strInstance = frmRef.Tag
 
         If nProtocolID <> 0 Then

@@ -43,6 +43,13 @@ Public Class ViewerTests
         Return CType(Ctl(cust, "tg_customer"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Rcvr - Acct #").Value)).ToList()
     End Function
 
+    ' The help file that the providers answering F1 on the control name (each provider hooks HelpRequested).
+    Private Shared Function HelpNamespaces(ByVal ctl As Control) As List(Of String)
+        Dim key = GetType(Control).GetField("HelpRequestedEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim events = CType(GetType(System.ComponentModel.Component).GetProperty("Events", Flags).GetValue(ctl), System.ComponentModel.EventHandlerList)
+        Return events(key).GetInvocationList().Select(Function(d) d.Target).OfType(Of HelpProvider).Select(Function(p) p.HelpNamespace).ToList()
+    End Function
+
     ' The scheduled jobs of a panel type with All revs: the seeded jobs of both revisions of Panel-Three, and no other.
     <Fact>
     Public Sub SearchByPanelTypeWithAllRevisionsListsTheJobsOfEachRevision()
@@ -152,6 +159,23 @@ Public Class ViewerTests
         Finally
             Sql("DELETE FROM Unattended_Log WHERE Panel_ID = 2")
         End Try
+    End Sub
+
+    ' Information opens the batch commands window: F1 on its Print Log button goes to the help file of [helpfileinfo]
+    ' helpfilepath, for the keywords GenerateHelpIds gave as well.
+    <Fact>
+    Public Sub InformationWindowPointsItsHelpKeywordsAtTheHelpFile()
+        Dim found As List(Of String) = Nothing
+        RunViewer(Sub(cust)
+                      Search(cust, 1)
+                      Dim grid = CType(Ctl(cust, "tg_customer"), DataGridView)
+                      grid.CurrentCell = grid.Rows(0).Cells("Rcvr - Acct #")
+                      ' The test's user 0 has no options read (see above), so Information stays off: its handler is called.
+                      cust.GetType().GetMethod("CmdCopy_Click", Flags).Invoke(cust, {Nothing, EventArgs.Empty})
+                  End Sub, steps:=New Dictionary(Of String, Action(Of Object)) From {{"frmUBCommands", Sub(d) found = HelpNamespaces(d.cmdPrintLog)}})
+        Dim chm = New SystemUtilityDNET.clsIniFile().ini_get("helpfileinfo", "helpfilepath", "") & "\Compass20Help.chm"
+        Assert.NotEmpty(found)
+        Assert.All(found, Sub(n) Assert.Equal(chm, n))
     End Sub
 
     ' With Option > Save & Use Layout on, closing the job screen stores the option and the receiver searched for.
