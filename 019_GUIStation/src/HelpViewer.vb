@@ -173,6 +173,7 @@ ErrHndlr:
         Dim nHelpId As Integer
         Dim strTypeOfControl As String, strCtrlId As String, strFormToolTipText As String, strModuleCaption As String, strDefaultHelpId As String
 
+        objHelpProvider.HelpNamespace = GetFilePath() & "\Compass20Help.chm"
         strFormToolTipText = frmRef.Tag
 
         If nProtocolID Then

@@ -35,6 +35,20 @@ Public Class StationFormTests
         End Try
     End Sub
 
+    ' F1 on the station window goes to the help file of [helpfileinfo] helpfilepath, for the keywords that
+    ' GenerateHelpIds gave its panel as well (the providers answering F1 are those that hook HelpRequested).
+    <Fact> Public Sub Open_PointsTheHelpKeywordsAtTheHelpFile()
+        Dim found As List(Of String) = Nothing
+        WithStationForm(Sub(f)
+                            Dim key = GetType(Control).GetField("HelpRequestedEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                            Dim events = CType(GetType(System.ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f.vseForm), System.ComponentModel.EventHandlerList)
+                            found = events(key).GetInvocationList().Select(Function(d) d.Target).OfType(Of HelpProvider).Select(Function(p) p.HelpNamespace).ToList()
+                        End Sub)
+        Dim chm = New SystemUtilityDNET.clsIniFile().ini_get("helpfileinfo", "helpfilepath", "") & "\Compass20Help.chm"
+        Assert.NotEmpty(found)
+        Assert.All(found, Sub(n) Assert.Equal(chm, n))
+    End Sub
+
     ' Without the help file only the help setup is skipped: the station data is still shown.
     <Fact> Public Sub Open_ShowsTheStationWithoutTheHelpFile()
         Dim ini As New SystemUtilityDNET.clsIniFile
