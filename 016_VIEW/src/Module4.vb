@@ -781,6 +781,8 @@ PROC_ERR:
 
                 First_Name = New String(Chr(0), 21)
 
+                Last_Name = New String(Chr(0), 21)
+
                 Business = New String(Chr(0), 31)
 
 
@@ -800,6 +802,7 @@ PROC_ERR:
                 If rv <> SQL_SUCCESS And rv <> SQL_SUCCESS_WITH_INFO Then
                     GoTo GET_OUT
                 End If
+                customer_name_out = First_Name & " " & Last_Name
                 rv = ODBC_GetData(hstmt, 3, Business, ptr)
                 If rv <> SQL_SUCCESS And rv <> SQL_SUCCESS_WITH_INFO Then
                     GoTo GET_OUT
