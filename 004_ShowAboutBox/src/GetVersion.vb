@@ -133,13 +133,13 @@ Module GetVersion
     ''' on the way in.
     ''' </summary>
     Private Declare Function GetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
-    Private Declare Function GetFileVersionInfo Lib "Version.dll" Alias "GetFileVersionInfoA" (ByVal lptstrFilename As String, ByVal dwhandle As Integer, ByVal dwlen As Integer, ByRef lpData As Object) As Integer
+    Private Declare Function GetFileVersionInfo Lib "Version.dll" Alias "GetFileVersionInfoA" (ByVal lptstrFilename As String, ByVal dwhandle As Integer, ByVal dwlen As Integer, ByRef lpData As Byte) As Integer
     Private Declare Function GetFileVersionInfoSize Lib "Version.dll" Alias "GetFileVersionInfoSizeA" (ByVal lptstrFilename As String, ByRef lpdwHandle As Integer) As Integer
-    Private Declare Function VerQueryValue Lib "Version.dll" Alias "VerQueryValueA" (ByRef pBlock As Object, ByVal lpSubBlock As String, ByRef lplpBuffer As Object, ByRef puLen As Integer) As Integer
+    Private Declare Function VerQueryValue Lib "Version.dll" Alias "VerQueryValueA" (ByRef pBlock As Byte, ByVal lpSubBlock As String, ByRef lplpBuffer As Integer, ByRef puLen As Integer) As Integer
 	''' <summary>
 	''' Source is a raw address passed by value, such as the pointer VerQueryValue returns.
 	''' </summary>
-	Private Declare Sub MoveMemory Lib "kernel32" Alias "RtlMoveMemory" (ByRef dest As Object, ByVal Source As Integer, ByVal length As Integer)
+	Private Declare Sub MoveMemory Lib "kernel32" Alias "RtlMoveMemory" (ByRef dest As Byte, ByVal Source As Integer, ByVal length As Integer)
 
 #End Region
 
