@@ -401,7 +401,7 @@ Partial Public Module Decoder
                     If store_history Or ((store_change And 8) = 8) Then
                         If Not fldHideHistory.Value Then
                             e2_segment.diffs = e2_segment.diffs + diffs
-                            create_compare_return = create_compare_store_values(diffs, My_history_array, store_change, store_history, gfid, return_array)
+                            create_compare_return = create_compare_store_values(diffs, My_history_array, store_history, store_change, gfid, return_array)
                         End If
                     Else
                         'This is a Verify, just exit

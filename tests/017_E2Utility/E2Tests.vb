@@ -36,6 +36,16 @@ Public Class E2Tests
         Assert.Equal("FRONT DOOR      ", decoded.Fields("value").Value)
     End Sub
 
+    ' A compare that keeps its changes for merging (bit 8 of store_change, no history flag) marks each change safe to merge.
+    <Fact> Public Sub Compare_KeptForMerging_MarksChangesSafeToMerge()
+        Dim e2 = New clsE2().Initialize_e2(clsE2.E2_Action.E2_INITIALIZE_WITH_ZEROS, 128, Nothing)
+        Assert.Equal(0S, e2.create_compare(Values({875, 1, "12A4"}, {100, 1, "FRONT DOOR"}), Features(), Nothing, 1, 0, 8, 0, ""))
+        Dim history = e2.CompareHistory
+        Assert.Equal(3, history.Length)
+        Assert.Equal(-1S, history(1).safe_to_merge)
+        Assert.Equal(-1S, history(2).safe_to_merge)
+    End Sub
+
     ' An image with no zero byte in its first 128 is blank (erased): decoding gives each feature's default.
     <Fact> Public Sub BlankImage_DecodesToDefaults()
         Dim data(128) As Byte
