@@ -1504,10 +1504,10 @@ ErrHandler:
                        RecordID2 = dsPages.Tables(0).Rows((intEndIndex - 1)).Item("receiver_CS_Phone_ID").ToString
                        txtPageNumber.Text = CurrentPage.ToString
                    Case Else
-                       ' Reached when NavClicked is still empty, as on the first load, so the
-                       ' page in CurrentPage is redrawn unchanged.
+                       ' Reached when NavClicked is empty, as on the first load and on each reload
+                       ' or search, so the page in CurrentPage is redrawn.
                        StartIndex = PageSize * CurrentPage - (PageSize - 1)
-                       If PageSize < RowCount Then
+                       If PageSize < RowCount And CurrentPage <> intMaxPages Then ' the last page ends at the last row
                            intEndIndex = PageSize * CurrentPage
                        Else
                            intEndIndex = RowCount
@@ -1518,6 +1518,8 @@ ErrHandler:
 
                End Select
            End If
+           ' A button's move is made once: a later reload or search redraws the page reached.
+           NavClicked = ""
        End Sub
        '<Summary>
        'Search Method to Search the Receiver Group Name in each page

@@ -138,6 +138,41 @@ Public Class ReceiverGroupsTests
         Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGS%'")
     End Sub
 
+    Private Shared Sub SeedPages()
+        For i = 1 To 11
+            Seed("RGP" & i.ToString("000"), "55520" & i.ToString("00"))
+        Next
+    End Sub
+
+    Private Shared Function Shown(ByVal grid As DataGridView) As String
+        Return String.Join(",", grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+    End Function
+
+    ' A reload (here a change of order) after Next shows the same page again.
+    <Fact> Public Sub NextThenOrderChange_StaysOnThePage()
+        SeedPages()
+        Try
+            Dim messages = WithReceiverGroups(Sub(c)
+                                                  Dim g As DataGridView = Part(c, "tg_Receiver")
+                                                  Part(c, "btnNext").PerformClick()
+                                                  Dim page = Shown(g)
+                                                  Part(c, "cmbOrderBy").SelectedIndex = 1
+                                                  Assert.Equal("2", Part(c, "txtPageNumber").Text)
+                                                  Assert.Equal(page, Shown(g))
+                                                  ' and so on the last page, which ends before a full page
+                                                  Part(c, "btnLast").PerformClick()
+                                                  page = Shown(g)
+                                                  Dim last As String = Part(c, "txtPageNumber").Text
+                                                  Part(c, "cmbOrderBy").SelectedIndex = 0
+                                                  Assert.Equal(last, Part(c, "txtPageNumber").Text)
+                                                  Assert.Equal(page, Shown(g))
+                                              End Sub)
+            Assert.Empty(messages)
+        Finally
+            Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGP%'")
+        End Try
+    End Sub
+
     <Fact> Public Sub ExportThenImport_BringsTheGroupBack()
         Seed("RGX001", "5551021")
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "RGX001.WDL")
