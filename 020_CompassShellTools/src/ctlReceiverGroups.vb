@@ -1505,7 +1505,11 @@ ErrHandler:
                        txtPageNumber.Text = CurrentPage.ToString
                    Case Else
                        ' Reached when NavClicked is empty, as on the first load and on each reload
-                       ' or search, so the page in CurrentPage is redrawn.
+                       ' or search, so the page in CurrentPage is redrawn, or the last page when
+                       ' fewer rows now end before it.
+                       If CurrentPage > intMaxPages Then
+                           CurrentPage = intMaxPages
+                       End If
                        StartIndex = PageSize * CurrentPage - (PageSize - 1)
                        If PageSize < RowCount And CurrentPage <> intMaxPages Then ' the last page ends at the last row
                            intEndIndex = PageSize * CurrentPage

@@ -173,6 +173,24 @@ Public Class ReceiverGroupsTests
         End Try
     End Sub
 
+    ' A search on a later page that finds fewer rows than that page starts at shows the rows found.
+    <Fact> Public Sub SearchFromALaterPage_ShowsTheRowsFound()
+        SeedPages()
+        Try
+            Dim messages = WithReceiverGroups(Sub(c)
+                                                  Part(c, "btnNext").PerformClick()
+                                                  Part(c, "txtReceiverSearch").Text = "RGP01"
+                                                  Part(c, "btnSearch").PerformClick()
+                                                  Dim g As DataGridView = Part(c, "tg_Receiver")
+                                                  Assert.Equal("Total Records: 2", Part(c, "Label3").Text)
+                                                  Assert.NotEqual(-1, RowOf(g, "RGP010"))
+                                              End Sub)
+            Assert.Empty(messages)
+        Finally
+            Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGP%'")
+        End Try
+    End Sub
+
     <Fact> Public Sub ExportThenImport_BringsTheGroupBack()
         Seed("RGX001", "5551021")
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "RGX001.WDL")
