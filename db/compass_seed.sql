@@ -50,7 +50,7 @@ INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, c
 INSERT INTO Unattended_Log (Panel_ID, Date_Time, New_Panel) VALUES (1, NOW() - INTERVAL 2 HOUR, 1);
 -- Mass-download window (FrmMDL, frmUBCommands, frmGDelog): account 21 with a last communication in the Assign tab's
 -- default search range (two days back to one ahead); a command and an activity-log entry of JOB1's batch 4 (Status >
--- More Info > Activity Log); a deleted job JOB21 holding its panel-type account (*21000, status 3) with the panel's
+-- More Info > Activity Log); a deleted job JOB21 holding its panel-type account (*00021, status 3) with the panel's
 -- change history and a finished batch with its command and error (Tools > Restore/Purge Mass Download Jobs > Purge).
 INSERT INTO panel (panel_id, panel_type_rev_id, e2_file, panel_phone, new_upload, last_upload, last_download) VALUES
   (21, 10, 'e20001.mdb', '5553456', 0, NOW() - INTERVAL 1 DAY, NOW() - INTERVAL 10 DAY), (22, 10, 'E20001.mdb', NULL, 0, NULL, NULL);
@@ -58,7 +58,7 @@ INSERT INTO panel_e2 (panel_id) VALUES (21), (22);
 INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status, business, last_name,
   first_name, zip, class_id, date_entered, date_modify, group_id, msg_enable) VALUES
   (21, 21, 'A01001', '3456', 1, '', 'Green', 'Paul', '12345', 1, '2026-01-01', '2026-01-01', NULL, 0),
-  (22, 22, '*21000', '0001', 3, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 21, 0);
+  (22, 22, '*00021', '0001', 3, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 21, 0);
 INSERT INTO Unattended_Batch_Commands (Unattended_Batch_ID, sequence, command, command_text, [partition], results_success) VALUES
   (4, 1, 'DOWNLOAD', 'Download', 1, 0);
 INSERT INTO Unattended_Errors (Batch_ID, Account_ID, Error_text, Date_Time) VALUES (4, 1, 'Dialing 5551234', NOW() - INTERVAL 1 HOUR);

@@ -917,16 +917,16 @@ ErrorHandler:
         objSubsPanel.UpdateDbE20001(panel_Id)
 
         grp_id = group_id
-        ' Right-pads the group id with zeros to five characters: group 42 becomes "42000" and the
-        ' receiver group becomes "*42000". Ids of six or more digits are used as they are.
+        ' Left-pads the group id with zeros to five characters: group 42 becomes "00042" and the
+        ' receiver group becomes "*00042". Ids of six or more digits are used as they are.
         If Len(grp_id) = 1 Then
-            grp_id = grp_id & "0000"
+            grp_id = "0000" & grp_id
         ElseIf Len(grp_id) = 2 Then
-            grp_id = grp_id & "000"
+            grp_id = "000" & grp_id
         ElseIf Len(grp_id) = 3 Then
-            grp_id = grp_id & "00"
+            grp_id = "00" & grp_id
         ElseIf Len(grp_id) = 4 Then
-            grp_id = grp_id & "0"
+            grp_id = "0" & grp_id
         ElseIf Len(grp_id) = 5 Then
             grp_id = grp_id
         End If

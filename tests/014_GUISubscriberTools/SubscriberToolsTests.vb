@@ -111,8 +111,8 @@ Public Class SubscriberToolsTests
             Assert.Empty(messages)
             Assert.IsType(Of DBNull)(Sql("SELECT group_id FROM subscriber WHERE account_id = " & id))
         Finally
-            ' The account and job 1's placeholder (receiver *10000), with their panel rows.
-            Dim rows = " WHERE account_id = " & id & " OR receiver_group = '*10000'"
+            ' The account and job 1's placeholder (receiver *00001), with their panel rows.
+            Dim rows = " WHERE account_id = " & id & " OR receiver_group = '*00001'"
             For Each t In {"panel_e2", "panel"}
                 Sql("DELETE FROM " & t & " WHERE panel_id IN (SELECT panel_id FROM subscriber" & rows & ")")
             Next
