@@ -841,7 +841,6 @@ errors:
             Dim record_Deleted As Short
             Dim objda As System.Data.OleDb.OleDbDataAdapter
             Dim ADOQuery As String
-            Dim cmd As ADODB.Command
 			On Error GoTo errors
 
             If subscriber_status = 1 Then
@@ -1014,13 +1013,7 @@ errors:
             End If
 
             If includeBegin And (nIndex = 8 Or nIndex = 9 Or nIndex = 10) Then
-                ' The two dates go to the ? marks of the date range as parameters, in order.
-                cmd = New ADODB.Command
-                cmd.ActiveConnection = cn
-                cmd.CommandText = ADOQuery
-                cmd.Parameters.Append(cmd.CreateParameter("Begin", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(Begin), Begin))
-                cmd.Parameters.Append(cmd.CreateParameter("rcvr", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(rcvr), rcvr))
-                rectest = cmd.Execute
+                rectest = ExecuteDateRange(cn, ADOQuery, Begin, rcvr)
             Else
                 rectest = dbr.Execute(ADOQuery)
             End If
@@ -1066,6 +1059,18 @@ errors:
 		End Get
 	End Property
 
+    ''' <summary>
+    ''' Runs a subscriber search whose date range is two ? marks, with the two dates as its parameters, in order.
+    ''' </summary>
+    Private Function ExecuteDateRange(ByVal cn As ADODB.Connection, ByVal ADOQuery As String, ByVal Begin As String, ByVal rcvr As String) As ADODB.Recordset
+        Dim cmd As New ADODB.Command
+        cmd.ActiveConnection = cn
+        cmd.CommandText = ADOQuery
+        cmd.Parameters.Append(cmd.CreateParameter("Begin", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(Begin), Begin))
+        cmd.Parameters.Append(cmd.CreateParameter("rcvr", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(rcvr), rcvr))
+        Return cmd.Execute
+    End Function
+
 	Public ReadOnly Property AllSubscribers(ByVal nIndex As Short, ByVal rcvr As String, ByVal Begin As String, ByVal PTR_ID() As Integer, ByVal subscriber_status As Short, ByVal nPageNo As Short) As ADODB.Recordset
 		Get
 			Dim i As Short
@@ -1079,7 +1084,6 @@ errors:
 			Dim cn As ADODB.Connection
             Dim record_Deleted As Short
             Dim ADOQuery As String
-            Dim cmd As ADODB.Command
 			On Error GoTo errors
 
             If subscriber_status = 1 Then
@@ -1239,13 +1243,7 @@ errors:
             End If
 
             If includeBegin And (nIndex = 8 Or nIndex = 9 Or nIndex = 10) Then
-                ' The two dates go to the ? marks of the date range as parameters, in order.
-                cmd = New ADODB.Command
-                cmd.ActiveConnection = cn
-                cmd.CommandText = ADOQuery
-                cmd.Parameters.Append(cmd.CreateParameter("Begin", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(Begin), Begin))
-                cmd.Parameters.Append(cmd.CreateParameter("rcvr", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Len(rcvr), rcvr))
-                rectest = cmd.Execute
+                rectest = ExecuteDateRange(cn, ADOQuery, Begin, rcvr)
             Else
                 rectest = dbr.Execute(ADOQuery)
             End If
