@@ -66,56 +66,50 @@ Public Class ReportsTests
         Assert.Equal(New String() {"Panel Details", "RF Jamming Report", "Accounts Information report", "CS Phone Number Report"}, items.ToArray())
     End Sub
 
-    ' Reports > Duress Status (BRARANIX edition): the accounts of the panels with UI feature 60030 (seeded: Panel Two-Rev
-    ' 1) with their duress state, off where the panel holds no programming.
-    <Fact> Public Sub DuressStatus_ListsTheFocusPanelsAccounts()
+    ' Reports > Duress Status (BRARANIX edition) generated from the Reports screen; onScreen is given the status screen.
+    Private Shared Sub RunDuressStatus(ByVal onScreen As Action(Of Object))
         Dim glob = MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True)
         glob.GetField("g_IsBRARANIX").SetValue(Nothing, True)
         Dim odbc = glob.GetField("gODBC").GetValue(Nothing)
-        Dim rows As New List(Of String)
         Dim steps As New Dictionary(Of String, Action(Of Object))
         steps("FrmReports") = Sub(x)
                                   CType(ShellFormsTests.Ctl(x, "cboReportType"), ComboBox).SelectedItem = "Duress Status"
                                   CType(ShellFormsTests.Ctl(x, "CmdGenerate"), Button).PerformClick()
                               End Sub
-        steps("FrmDuressStatus") = Sub(d)
-                                       For Each r As DataGridViewRow In CType(ShellFormsTests.Ctl(d, "DgDuressRpt"), DataGridView).Rows
-                                           rows.Add(r.Cells(0).Value & "|" & r.Cells(1).Value & "|" & r.Cells(2).Value)
-                                       Next
-                                   End Sub
+        steps("FrmDuressStatus") = onScreen
         Try
             MdiTests.RunMdi(Sub(m) m.BtnReports.PerformClick(), steps)
         Finally
             glob.GetField("g_IsBRARANIX").SetValue(Nothing, False)
             glob.GetField("gODBC").SetValue(Nothing, odbc)
         End Try
+    End Sub
+
+    ' Reports > Duress Status: the accounts of the panels with UI feature 60030 (seeded: Panel Two-Rev 1) with their
+    ' duress state, off where the panel holds no programming.
+    <Fact> Public Sub DuressStatus_ListsTheFocusPanelsAccounts()
+        Dim rows As New List(Of String)
+        RunDuressStatus(Sub(d)
+                            For Each r As DataGridViewRow In CType(ShellFormsTests.Ctl(d, "DgDuressRpt"), DataGridView).Rows
+                                rows.Add(r.Cells(0).Value & "|" & r.Cells(1).Value & "|" & r.Cells(2).Value)
+                            Next
+                        End Sub)
         Assert.Contains("A01001-5678|Panel Two-Rev 1|False", rows)
     End Sub
 
     ' Duress Status > Go with a page number past the last page: the last page is fetched and shown as the current one.
     <Fact> Public Sub DuressStatus_GoPastTheLastPageShowsTheLastPage()
-        Dim glob = MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True)
-        glob.GetField("g_IsBRARANIX").SetValue(Nothing, True)
-        Dim odbc = glob.GetField("gODBC").GetValue(Nothing)
         Dim page As String = "", rows As Integer
-        Dim steps As New Dictionary(Of String, Action(Of Object))
-        steps("FrmReports") = Sub(x)
-                                  CType(ShellFormsTests.Ctl(x, "cboReportType"), ComboBox).SelectedItem = "Duress Status"
-                                  CType(ShellFormsTests.Ctl(x, "CmdGenerate"), Button).PerformClick()
-                              End Sub
-        steps("FrmDuressStatus") = Sub(d)
-                                       ShellFormsTests.Ctl(d, "txtPageNumber").Text = "9"
-                                       CType(ShellFormsTests.Ctl(d, "_cmdPrevPage_4"), Button).PerformClick()
-                                       page = ShellFormsTests.Ctl(d, "lblRecords").Text
-                                       rows = CType(ShellFormsTests.Ctl(d, "DgDuressRpt"), DataGridView).Rows.Count
-                                   End Sub
         Sql("INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status) SELECT 900000 + seq, 2, 'D05000', seq, 1 FROM seq_1_to_1100")
         Try
-            MdiTests.RunMdi(Sub(m) m.BtnReports.PerformClick(), steps)
+            RunDuressStatus(Sub(d)
+                                ShellFormsTests.Ctl(d, "txtPageNumber").Text = "9"
+                                CType(ShellFormsTests.Ctl(d, "_cmdPrevPage_4"), Button).PerformClick()
+                                page = ShellFormsTests.Ctl(d, "lblRecords").Text
+                                rows = CType(ShellFormsTests.Ctl(d, "DgDuressRpt"), DataGridView).Rows.Count
+                            End Sub)
         Finally
             Sql("DELETE FROM subscriber WHERE receiver_group = 'D05000'")
-            glob.GetField("g_IsBRARANIX").SetValue(Nothing, False)
-            glob.GetField("gODBC").SetValue(Nothing, odbc)
         End Try
         Assert.Equal("Page 2 Of 2", page)
         Assert.True(rows > 0)

@@ -494,23 +494,29 @@ End Class
 
 ' Customers > Modify on a customer form of its own process.
 Public Class CustomerModifyTests
+    ' Customers > Modify on the account (beforeClick runs once it is selected): the start of the panel program that the
+    ' child-program log took.
+    Friend Shared Function ModifyLaunch(ByVal id As Integer, Optional ByVal beforeClick As Action = Nothing) As String
+        Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
+        Dim before = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
+        MdiTests.RunMdi(Sub(m)
+                            Dim c = ShellFormsTests.SelectCustomer(m, id)
+                            If beforeClick IsNot Nothing Then beforeClick()
+                            MdiTests.Click(c, "cmdPanelModify")
+                            Dim t = Now.AddSeconds(20)
+                            While Now < t AndAlso Not (IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).Length > before)
+                                Application.DoEvents()
+                            End While
+                        End Sub)
+        Return IO.File.ReadAllText(log).Substring(before)
+    End Function
+
     ' A 32-bit panel (revision 20) while the e2file option lists revision 120 only: its panel program gets no e2file.
     <Fact> Public Sub Modify_GivesNoE2fileToARevisionTheListDoesNotHold()
         Dim id = ShellFormsTests.NewAccount("A00015", 1)
         Sql("UPDATE panel SET panel_type_rev_id = 20 WHERE panel_id = (SELECT panel_id FROM subscriber WHERE account_id = " & id & ")")
-        Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
-        Dim before = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
         Try
-            MdiTests.RunMdi(Sub(m)
-                                Dim c = ShellFormsTests.SelectCustomer(m, id)
-                                MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True).GetField("m_strAppendE2fileOption").SetValue(Nothing, "120#")
-                                MdiTests.Click(c, "cmdPanelModify")
-                                Dim t = Now.AddSeconds(20)
-                                While Now < t AndAlso Not (IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).Length > before)
-                                    Application.DoEvents()
-                                End While
-                            End Sub)
-            Dim line = IO.File.ReadAllText(log).Substring(before)
+            Dim line = ModifyLaunch(id, Sub() MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True).GetField("m_strAppendE2fileOption").SetValue(Nothing, "120#"))
             Assert.Contains("PanelEeEditor.exe" & vbTab & id & ";", line)
             Assert.DoesNotContain("e2file", line)
         Finally
@@ -528,17 +534,8 @@ Public Class CustomerModifySupportedPanelsTests
         ini.ini_write("PanelSupported", "1", "#1#2#")
         Dim id = ShellFormsTests.NewAccount("A00016", 1)
         Sql("UPDATE panel SET panel_type_rev_id = 20 WHERE panel_id = (SELECT panel_id FROM subscriber WHERE account_id = " & id & ")")
-        Dim log = Environment.GetEnvironmentVariable("CHILD_PROGRAM_LOG")
-        Dim start = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
         Try
-            MdiTests.RunMdi(Sub(m)
-                                MdiTests.Click(ShellFormsTests.SelectCustomer(m, id), "cmdPanelModify")
-                                Dim t = Now.AddSeconds(20)
-                                While Now < t AndAlso Not (IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).Length > start)
-                                    Application.DoEvents()
-                                End While
-                            End Sub)
-            Assert.Contains(" e2file", IO.File.ReadAllText(log).Substring(start))
+            Assert.Contains(" e2file", CustomerModifyTests.ModifyLaunch(id))
         Finally
             ini.ini_write("PanelSupported", "1", before)
             Sql("DELETE FROM subscriber WHERE account_id = " & id)

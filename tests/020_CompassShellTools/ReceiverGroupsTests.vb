@@ -138,11 +138,17 @@ Public Class ReceiverGroupsTests
         Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGS%'")
     End Sub
 
-    Private Shared Sub SeedPages()
+    ' The control over eleven seeded groups RGP001 to RGP011, more than a page; the messages it showed.
+    Private Shared Function WithPages(ByVal stepAction As Action(Of Object)) As List(Of String)
         For i = 1 To 11
             Seed("RGP" & i.ToString("000"), "55520" & i.ToString("00"))
         Next
-    End Sub
+        Try
+            Return WithReceiverGroups(stepAction)
+        Finally
+            Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGP%'")
+        End Try
+    End Function
 
     Private Shared Function Shown(ByVal grid As DataGridView) As String
         Return String.Join(",", grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
@@ -150,45 +156,33 @@ Public Class ReceiverGroupsTests
 
     ' A reload (here a change of order) after Next shows the same page again.
     <Fact> Public Sub NextThenOrderChange_StaysOnThePage()
-        SeedPages()
-        Try
-            Dim messages = WithReceiverGroups(Sub(c)
-                                                  Dim g As DataGridView = Part(c, "tg_Receiver")
-                                                  Part(c, "btnNext").PerformClick()
-                                                  Dim page = Shown(g)
-                                                  Part(c, "cmbOrderBy").SelectedIndex = 1
-                                                  Assert.Equal("2", Part(c, "txtPageNumber").Text)
-                                                  Assert.Equal(page, Shown(g))
-                                                  ' and so on the last page, which ends before a full page
-                                                  Part(c, "btnLast").PerformClick()
-                                                  page = Shown(g)
-                                                  Dim last As String = Part(c, "txtPageNumber").Text
-                                                  Part(c, "cmbOrderBy").SelectedIndex = 0
-                                                  Assert.Equal(last, Part(c, "txtPageNumber").Text)
-                                                  Assert.Equal(page, Shown(g))
-                                              End Sub)
-            Assert.Empty(messages)
-        Finally
-            Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGP%'")
-        End Try
+        Assert.Empty(WithPages(Sub(c)
+                                   Dim g As DataGridView = Part(c, "tg_Receiver")
+                                   Part(c, "btnNext").PerformClick()
+                                   Dim page = Shown(g)
+                                   Part(c, "cmbOrderBy").SelectedIndex = 1
+                                   Assert.Equal("2", Part(c, "txtPageNumber").Text)
+                                   Assert.Equal(page, Shown(g))
+                                   ' and so on the last page, which ends before a full page
+                                   Part(c, "btnLast").PerformClick()
+                                   page = Shown(g)
+                                   Dim last As String = Part(c, "txtPageNumber").Text
+                                   Part(c, "cmbOrderBy").SelectedIndex = 0
+                                   Assert.Equal(last, Part(c, "txtPageNumber").Text)
+                                   Assert.Equal(page, Shown(g))
+                               End Sub))
     End Sub
 
     ' A search on a later page that finds fewer rows than that page starts at shows the rows found.
     <Fact> Public Sub SearchFromALaterPage_ShowsTheRowsFound()
-        SeedPages()
-        Try
-            Dim messages = WithReceiverGroups(Sub(c)
-                                                  Part(c, "btnNext").PerformClick()
-                                                  Part(c, "txtReceiverSearch").Text = "RGP01"
-                                                  Part(c, "btnSearch").PerformClick()
-                                                  Dim g As DataGridView = Part(c, "tg_Receiver")
-                                                  Assert.Equal("Total Records: 2", Part(c, "Label3").Text)
-                                                  Assert.NotEqual(-1, RowOf(g, "RGP010"))
-                                              End Sub)
-            Assert.Empty(messages)
-        Finally
-            Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGP%'")
-        End Try
+        Assert.Empty(WithPages(Sub(c)
+                                   Part(c, "btnNext").PerformClick()
+                                   Part(c, "txtReceiverSearch").Text = "RGP01"
+                                   Part(c, "btnSearch").PerformClick()
+                                   Dim g As DataGridView = Part(c, "tg_Receiver")
+                                   Assert.Equal("Total Records: 2", Part(c, "Label3").Text)
+                                   Assert.NotEqual(-1, RowOf(g, "RGP010"))
+                               End Sub))
     End Sub
 
     <Fact> Public Sub ExportThenImport_BringsTheGroupBack()
