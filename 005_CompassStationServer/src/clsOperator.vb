@@ -280,7 +280,7 @@ Imports System.IO
     '************************************************************************************
     Public ReadOnly Property NumAvailableOptions() As Short
         Get
-            Dim lngRetStatus As Short
+            Dim lngRetStatus As Short = -1
             If mAvailableOptionsCount = 0 Then
                 lngRetStatus = get_DefaultSecurityOptions()
             End If
@@ -431,6 +431,7 @@ ErrorHandler:
 
         lngRetStatus = Operator_Renamed.SetDefaultPropsFromRec(rsTempRecordset, mDefaultSecurityOptions)
         mAvailableOptionsCount = mDefaultSecurityOptions.Length
+        get_DefaultSecurityOptions = -1
 
         If Not objSite Is Nothing Then
             objSite = Nothing

@@ -71,4 +71,12 @@ Public Class OperatorTests
             rs.MoveNext()
         Loop
     End Sub
+
+    ' The count of available security options is the site's count of default options, read first and once loaded.
+    <Fact> Public Sub NumAvailableOptions_CountsTheDefaultOptions()
+        Dim count = CShort(New PTServerDNET.clsSite().OperatorDefaultSecurityOptions().RecordCount)
+        Dim op As New CompassStationServer.clsOperator
+        Assert.Equal(count, op.NumAvailableOptions)
+        Assert.Equal(count, op.NumAvailableOptions)
+    End Sub
 End Class
