@@ -1281,7 +1281,7 @@ ErrorHandler:
     Public Sub LetProperties(ByRef properties As String)
         Dim lngRetStatus As Short
 
-        lngRetStatus = Operator_Renamed.Map_OperatorProperties_to_str(mProperties, properties)
+        lngRetStatus = Operator_Renamed.Map_str_to_OperatorProperties(properties, mProperties)
         If Not lngRetStatus Then
         End If
 

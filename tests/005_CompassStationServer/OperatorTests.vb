@@ -79,4 +79,14 @@ Public Class OperatorTests
         Assert.Equal(count, op.NumAvailableOptions)
         Assert.Equal(count, op.NumAvailableOptions)
     End Sub
+
+    ' Setting the properties reads the string passed in and leaves it as it was.
+    <Fact> Public Sub LetProperties_LeavesTheStringPassedIn()
+        Dim admin As New CompassStationServer.clsOperator
+        admin.Load_New(1, "", "", 0)
+        Dim props As String = admin.GetProperties()
+        Dim op As New CompassStationServer.clsOperator
+        op.LetProperties(props)
+        Assert.Equal(admin.GetProperties(), props)
+    End Sub
 End Class
