@@ -625,7 +625,7 @@ Done:
 
         'check operator values to make sure they are good
         Dim objIniFile As New clsIniFile
-        If Not objIniFile Is Nothing Then
+        If Not objIniFile Is Nothing And Not mDefaultSecurityOptions Is Nothing And Not mSecurityOptions Is Nothing Then
             Dim strInstallFolderPath As String
             strInstallFolderPath = objIniFile.ini_get("InstallationInfo", "InstalledPath", "c:\compass")
             Dim sOut As New StreamWriter(strInstallFolderPath & "\Storage\VBNet_clsOpLoad.txt")
@@ -771,7 +771,7 @@ Done:
 
         'check operator values to make sure they are good
         Dim objIniFile As New clsIniFile
-        If Not objIniFile Is Nothing Then
+        If Not objIniFile Is Nothing And Not mDefaultSecurityOptions Is Nothing And Not mSecurityOptions Is Nothing Then
             Dim strInstallFolderPath As String
             strInstallFolderPath = objIniFile.ini_get("InstallationInfo", "InstalledPath", "c:\compass")
             Dim sOut As New StreamWriter(strInstallFolderPath & "\Storage\VBNet_clsOpLoad.txt")

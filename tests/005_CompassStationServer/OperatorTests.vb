@@ -89,4 +89,12 @@ Public Class OperatorTests
         op.LetProperties(props)
         Assert.Equal(admin.GetProperties(), props)
     End Sub
+
+    ' Loading an operator id that is not there loads nothing and raises nothing.
+    <Fact> Public Sub Load_OfAnIdNotThereRaisesNothing()
+        Dim op As New CompassStationServer.clsOperator
+        op.Load(999999)
+        op.Load_New(999999)
+        Assert.Equal(0, op.id)
+    End Sub
 End Class
