@@ -388,6 +388,8 @@ Partial Public Module Decoder
                     e2_segment.diffs = diffs
                     If (diffs > 0) Or (create_compare_return = 64) Then
                         new_create_compare_panel = 32
+                        System.Runtime.InteropServices.Marshal.FreeHGlobal(data_start)
+                        System.Runtime.InteropServices.Marshal.FreeHGlobal([myBase])
                         Exit Function
                     End If
                 End If
@@ -411,6 +413,8 @@ Partial Public Module Decoder
                 ' The updated buffer is then not copied back.
                 If create_compare_return Then
                     new_create_compare_panel = create_compare_return
+                    System.Runtime.InteropServices.Marshal.FreeHGlobal(data_start)
+                    System.Runtime.InteropServices.Marshal.FreeHGlobal([myBase])
                     Exit Function
                 End If 'Something unexpected
             End If
@@ -430,7 +434,7 @@ L0Nxt:
             e2_segment.CompareHistory = VB6.CopyArray(My_history_array)
         End If
 ' This point is reached both after normal completion and from Err_Handler through Resume. The
-' clones are closed here, and the caller's recordsets stay open.
+' clones are closed and the image buffers freed here, and the caller's recordsets stay open.
 MEMOBUS_SHORTCUT:
         diffs = 0
         Erase nArr, lArr, bytArr, e2_error
@@ -440,6 +444,8 @@ MEMOBUS_SHORTCUT:
         If rsCopy IsNot Nothing Then
             rsCopy.Close()
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(data_start)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal([myBase])
         Exit Function
 
 Err_Handler:
