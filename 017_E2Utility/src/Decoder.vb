@@ -667,6 +667,7 @@ Err_HandlerNxt:
         If lArr Is Nothing = False Then Erase lArr
         If bytArr Is Nothing = False Then Erase bytArr
         If e2_error Is Nothing = False Then Erase e2_error
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(E2_Data)
         Exit Function
 
 Err_Handler:
