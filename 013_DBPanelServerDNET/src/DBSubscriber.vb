@@ -749,9 +749,6 @@ L1:
 
             If Not rs Is Nothing Then
                 SubscriberByRcvrGrpAccountNum = rs
-                If rs.State = 1 Then
-                    rs.Close()
-                End If
                 rs = Nothing
             End If
             If Not clsDisconnRS Is Nothing Then

@@ -103,6 +103,14 @@ Public Class DBPanelServerTests
         Assert.Equal(713, New DBPanelServerDNET.DBSubscriber().Copy(1, 1))
     End Sub
 
+    ' An account moved to an account number that no other account holds.
+    <Fact> Public Sub ChangeAccountNumber_ToAFreeNumberStoresIt()
+        Dim subscriber As New DBPanelServerDNET.DBSubscriber()
+        Assert.Equal(-1S, subscriber.ChangeAccountNumber(2, "5679", "A01001"))
+        Assert.Equal(2, subscriber.FindAccountID("A01001", "5679"))
+        subscriber.ChangeAccountNumber(2, "5678", "A01001")
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
