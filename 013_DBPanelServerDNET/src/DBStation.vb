@@ -1246,6 +1246,8 @@ errors:
                 rectest = ExecuteDateRange(cn, ADOQuery, Begin, rcvr)
             Else
                 rectest = dbr.Execute(ADOQuery)
+                ' cn is left open only for the date search, whose recordset reads through it.
+                cn.Close()
             End If
 
             If Not rectest Is Nothing Then
@@ -1272,6 +1274,7 @@ errors:
                     End If
                 Case Else
                     MsgBox(ErrorToString(), MsgBoxStyle.Critical, "All Subscribers")
+                    If Not cn Is Nothing AndAlso cn.State = 1 Then cn.Close()
             End Select
             Resume ExitHere
             Resume
