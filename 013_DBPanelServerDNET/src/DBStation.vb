@@ -1043,6 +1043,7 @@ errors:
             End If
 
 ExitHere:
+            If Not cn Is Nothing AndAlso cn.State = 1 Then cn.Close()
             Exit Property
 errors:
 			Select Case Err.Number
