@@ -2555,6 +2555,9 @@ errors:
             TotalRecords = TotalRowCount
 
 ExitHere:
+            If Not cn Is Nothing AndAlso cn.State = 1 Then cn.Close()
+            If Not m_connection Is Nothing AndAlso m_connection.State = 1 Then m_connection.Close()
+            If Not cnGates Is Nothing AndAlso cnGates.State = ConnectionState.Open Then cnGates.Close()
             Exit Property
 
 Handler:
