@@ -2444,7 +2444,7 @@ ErrorHandler:
                 LogTraceInfo(0, "View.exe -> global.bas->setPrinter", "prThis.DeviceName = " & prThis.DeviceName)
                 If prThis.DeviceName = Name Then
                     LogTraceInfo(0, "View.exe -> global.bas->setPrinter", "prThis.DeviceName = Name")
-                    prSelected = prThis
+                    mPrinter = prThis
                     Exit For
                 End If
             Next prThis

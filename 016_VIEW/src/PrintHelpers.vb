@@ -76,7 +76,7 @@ Module PrintHelpers
 	''' <summary>
 	''' The one printer that every routine of a print run draws on, so that its scale, font and pages are shared.
 	''' </summary>
-	Private mPrinter As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+	Friend mPrinter As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
 	Public BOLD_ON, BOLD_OFF, ITALIC_ON, ITALIC_OFF, MULTI_ON, MULTI_OFF, UNDERLINE_ON, UNDERLINE_OFF As String
 	
 	''' <summary>
