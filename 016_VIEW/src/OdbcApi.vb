@@ -36,7 +36,12 @@ Module OdbcApi
 '  Parameter functions
 '-------------------------------------------------------------------------
 
-    Declare Function SQLBindParameter Lib "odbc32.dll" (ByVal StatementHandle As Integer, ByVal iParameterNumber As Short, ByVal InputOutputType As Short, ByVal ValueType As Short, ByVal ParameterType As Short, ByVal ColumnSize As Integer, ByVal DecimalDigits As Short, ByRef ParameterValuePtr As Object, ByVal BufferLength As Short, ByRef StrLen_or_IndPtr As Short) As Short
+    ''' <summary>
+    ''' The driver reads the value and its length or indicator (a pointer-sized integer) when the
+    ''' statement executes, not during this call, so both are addresses of buffers that the caller
+    ''' keeps until then.
+    ''' </summary>
+    Declare Function SQLBindParameter Lib "odbc32.dll" (ByVal StatementHandle As Integer, ByVal iParameterNumber As Short, ByVal InputOutputType As Short, ByVal ValueType As Short, ByVal ParameterType As Short, ByVal ColumnSize As Integer, ByVal DecimalDigits As Short, ByVal ParameterValuePtr As IntPtr, ByVal BufferLength As Short, ByVal StrLen_or_IndPtr As IntPtr) As Short
 
 '-------------------------------------------------------------------------
 '  Column binding functions
