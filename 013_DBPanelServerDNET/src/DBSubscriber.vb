@@ -1095,8 +1095,8 @@ L1:
     ''' <summary>
     ''' Copies every field of recSubscriber's current record onto the subscriber row with that
     ''' account_id, except account_id, panel_id and upsize_ts. Returns RC_SUCCESS on success,
-    ''' 700 for an empty recordset, 701 for a zero, mismatched or missing account, and 703 for a
-    ''' duplicate.
+    ''' 700 for an empty recordset, 701 for a zero, mismatched or missing account, 703 for a
+    ''' duplicate, and 705 when the field copy or the save fails.
     ''' </summary>
     Public Function Update(ByVal account_id As Integer, ByVal recSubscriber As ADODB.Recordset) As Short
         'Purpose:  To update a subscriber record regardless if it is an active account or a template
@@ -1295,8 +1295,10 @@ L1:
                     Resume Next
                 End If
             ' Any other error shows a message box with the receiver group and account number
-            ' and returns the rc reached so far; nothing is raised to the caller.
+            ' and returns the rc reached so far, or 705 once rc was set to success, as nothing
+            ' was saved; nothing is raised to the caller.
             Case Else
+                If rc = RC_SUCCESS Then rc = 705
                 Update = rc
                 MessageBox.Show(Err.Description & " in DBSubscriber->Update  rcver grp =  " & _
                                 ReceiverGroup & "Accout number = " & account_num)

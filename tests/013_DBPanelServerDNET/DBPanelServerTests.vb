@@ -119,6 +119,21 @@ Public Class DBPanelServerTests
         Assert.Equal(before, Sql("SELECT COUNT(*) FROM information_schema.PROCESSLIST"))
     End Sub
 
+    ' A subscriber row given a blank group where the table holds a number: nothing is saved, and the update says so.
+    <Fact> Public Sub Update_ThatSavesNothingDoesNotReportSuccess()
+        Dim rs As New ADODB.Recordset
+        rs.Fields.Append("account_id", ADODB.DataTypeEnum.adInteger)
+        rs.Fields.Append("subscriber_status", ADODB.DataTypeEnum.adSmallInt)
+        rs.Fields.Append("account_number", ADODB.DataTypeEnum.adVarChar, 10)
+        rs.Fields.Append("receiver_group", ADODB.DataTypeEnum.adVarChar, 11)
+        rs.Fields.Append("group_id", ADODB.DataTypeEnum.adVarChar, 10)
+        rs.Open()
+        rs.AddNew(New Object() {"account_id", "subscriber_status", "account_number", "receiver_group", "group_id"}, New Object() {2, 1, "5678", "A01001", ""})
+        Dim rc As Short
+        ModalForm.Run(Nothing, Sub() rc = New DBPanelServerDNET.DBSubscriber().Update(2, rs), Nothing)
+        Assert.Equal(705S, rc)
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
