@@ -2371,6 +2371,7 @@ errors:
                 AllSubscribers_Paging = rstCustomers
             End If
 ExitHere:
+            If Not objconn Is Nothing Then objconn.Close()
 
             Exit Property
 

@@ -134,6 +134,14 @@ Public Class DBPanelServerTests
         Assert.Equal(705S, rc)
     End Sub
 
+    ' A page of the customer grid leaves no connection open on the server.
+    <Fact> Public Sub AllSubscribersPaging_LeavesNoConnectionOpen()
+        Dim station As New DBPanelServerDNET.DBStation()
+        Dim before As Object = Sql("SELECT COUNT(*) FROM information_schema.PROCESSLIST")
+        Assert.NotNull(station.AllSubscribers_Paging(0, "A01001", "", {0}, 1, 1, "", Nothing, Nothing))
+        Assert.Equal(before, Sql("SELECT COUNT(*) FROM information_schema.PROCESSLIST"))
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
