@@ -1048,7 +1048,7 @@ ErrorHandler:
                 LogTraceInfo(0, "CompassStationServer->clsOperator.cls->ApplyEdit", "b4 Map_SecurityOptions_to_Str")
                 lngRetStatus = Operator_Renamed.Map_SecurityOptions_to_Str(mSecurityOptions, strTempArrayC)
 
-                If mIsNew And actionPasswordChanged And actionNameChanged And actionSaveUser_Type Then
+                If mIsNew And actionPasswordChanged And actionNameChanged Then
                     mProperties.operator_id = objDBOperator.Add(mName, mPassword, mUser_Type)
                     moperatorId = mProperties.operator_id
                 Else

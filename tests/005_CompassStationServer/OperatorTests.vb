@@ -97,4 +97,17 @@ Public Class OperatorTests
         op.Load_New(999999)
         Assert.Equal(0, op.id)
     End Sub
+
+    ' A new operator given a name and a password, its user type left as it is, is added.
+    <Fact> Public Sub ApplyEdit_AddsANewOperatorWithItsUserTypeLeftAsItIs()
+        Dim mgr As New SessionServer.clsSessionManager
+        Dim sess = mgr.Login(SessionManagerTests.Request(mgr, "ADMIN", "ADMIN"))
+        Dim name = "NT" & (DateTime.Now.Ticks Mod 100000000).ToString()
+        Dim op As New CompassStationServer.clsOperator
+        op.AddNew(sess.Operator_Renamed)
+        op.Name = name
+        op.password = "PW1"
+        op.ApplyEdit()
+        Assert.True(op.Validate(name, "PW1"))
+    End Sub
 End Class
