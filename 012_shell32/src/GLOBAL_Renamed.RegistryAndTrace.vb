@@ -576,7 +576,7 @@ L1:
                 LogTraceInfo(0, "Download32.exe -> global.bas->setPrinter", "prThis.DeviceName = " & prLoop.DeviceName)
                 If prLoop.DeviceName = Name Then
                     LogTraceInfo(0, "Download32.exe -> global.bas->setPrinter", "prThis.DeviceName = Name")
-                    prThis = prLoop
+                    mPrinter = prLoop
                     Exit For
                 End If
             Next prLoop

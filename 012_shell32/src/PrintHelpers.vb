@@ -891,7 +891,7 @@ ProcErr:
 
 	Private mGeneric_printer As Short
 
-	Private mPrinter As New Printer
+	Friend mPrinter As New Printer
 
 	Private mFont_exists() As font_exists_structure, mFont_exists_count As Short
 
