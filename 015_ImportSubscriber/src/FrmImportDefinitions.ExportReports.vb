@@ -198,7 +198,7 @@ Partial Friend Class FrmImportDefinitions
 				strColumnPiranha = "panel_type_rev_id AS panel_type_rev_id"
 				' This is the zero-based position of the panel column in the result set, which is
 				' the same index llJ uses in the row loop.
-				lPanelNamePos = lloop - 1
+				lPanelNamePos = lloop - 1 - (lColCount - lColUsed)
 				bIsLastName = True
 
 			ElseIf (lFldId = 19) Then

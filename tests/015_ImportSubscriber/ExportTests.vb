@@ -35,6 +35,14 @@ Public Class ExportTests
         Assert.Contains("A01001" & "1234" & "Panel One-Rev 1".PadRight(16) & "Smith".PadRight(10), lines)
     End Sub
 
+    ' A column of no width (here -1, which the screen lets through; 0 it refuses) ahead of the panel column is left out,
+    ' and the panel name still goes in the panel column.
+    <Fact> Public Sub Export_FixedLengthSkipsAColumnOfNoWidthBeforeThePanel()
+        Dim source = ImportTests.NewSource(1, ",")
+        Sql("UPDATE Import_sources_Fields SET Field_length = -1 WHERE Field_ID = 16 AND Import_source_ID = (SELECT Import_Source_ID FROM Import_sources WHERE Description = '" & source & "')")
+        Assert.Contains("A01001" & "Panel One-Rev 1".PadRight(16) & "Smith".PadRight(10), Export(source))
+    End Sub
+
     <Fact> Public Sub Export_SpreadsheetWritesTabSeparatedColumns()
         Dim lines = Export(ImportTests.NewSource(101, vbTab))
         Assert.Equal(String.Join(vbTab, "Receiver_Group", "account_number", "Panel_name", "last_name"), lines(0))
