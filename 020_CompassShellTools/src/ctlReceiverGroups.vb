@@ -53,7 +53,7 @@ Imports VB = Microsoft.VisualBasic
        Private intOrder As Short
        'Current records count as per the order chosen for display in the grid.
        Private intRecCount As Short
-       Private lngPhoneNumber As Integer
+       Private lngPhoneNumber As Long
        Private lngPhoneNumber2 As Integer
 
 

@@ -53,13 +53,14 @@ Public Class ReceiverGroupsTests
                                TypeCell(g, 3, g.CurrentRow.Index, "5551042")
                                Part(c, "cmdAdd").PerformClick()
                                Part(c, "cmdAdd").PerformClick()
+                               ' then the group and a ten-digit primary phone
                                Dim row = g.CurrentRow.Index
                                TypeCell(g, 1, row, "RGA001")
-                               TypeCell(g, 2, row, "5551041")
+                               TypeCell(g, 2, row, "5551041234")
                                TypeCell(g, 3, row, "5551042")
                                Part(c, "cmdAdd").PerformClick()
                            End Sub)
-        Assert.Equal("5551042", CStr(Sql("SELECT Secondary_phone FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGA001' AND CS_Phone = '5551041'")))
+        Assert.Equal("5551042", CStr(Sql("SELECT Secondary_phone FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGA001' AND CS_Phone = '5551041234'")))
         Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGA001'")
     End Sub
 
