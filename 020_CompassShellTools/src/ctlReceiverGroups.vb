@@ -533,6 +533,7 @@ ErrHandler:
            MsgBox(I18N(49, "Successfully Exported Receiver Group: ") & mSelectedReceiverGroupName)
            ' Binary mode writes the bytes exactly as they are, with no record structure.
            cFileNum = FreeFile()
+           If Dir(strFileName) <> "" Then Kill(strFileName)
            FileOpen(cFileNum, strFileName, OpenMode.Binary)
            FilePut(cFileNum, filebuffer)
            FileClose(CInt(cFileNum))

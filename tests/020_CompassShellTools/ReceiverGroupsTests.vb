@@ -186,6 +186,22 @@ Public Class ReceiverGroupsTests
                                End Sub))
     End Sub
 
+    ' Export over a longer file, its replacement confirmed: the file holds the export alone.
+    <Fact> Public Sub Export_ReplacesALongerFile()
+        Seed("RGX002", "5551022")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "RGX002.WDL")
+        IO.File.WriteAllBytes(file, Enumerable.Repeat(CByte(&HEE), 100000).ToArray())
+        WithReceiverGroups(Sub(c)
+                               Dim g As DataGridView = Part(c, "tg_Receiver")
+                               g.CurrentCell = g(1, RowOf(g, "RGX002"))
+                               ' the control's own question is the one answered here, not the dialog's
+                               c.CMDialog1Save.OverwritePrompt = False
+                               Part(c, "cmdExport").PerformClick()
+                           End Sub, file)
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group = 'RGX002'")
+        Assert.InRange(New IO.FileInfo(file).Length, 1L, 99999L)
+    End Sub
+
     <Fact> Public Sub ExportThenImport_BringsTheGroupBack()
         Seed("RGX001", "5551021")
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "RGX001.WDL")
