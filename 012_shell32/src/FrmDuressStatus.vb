@@ -828,6 +828,7 @@ TheError:
                 objReader = objCommand.ExecuteReader
 
                 ' If several rows come back, the last row read decides the value.
+                compressed1E2 = Nothing
                 While objReader.Read = True
                     If DBNull.Value.Equals(objReader.Item(0)) Then 'e2_new was null, so try e2_new_longbinary
                         If Not DBNull.Value.Equals(objReader.Item(1)) Then 'e2_new_longbinary is not null, e2_new was null

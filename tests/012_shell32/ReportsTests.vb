@@ -67,7 +67,7 @@ Public Class ReportsTests
     End Sub
 
     ' Reports > Duress Status (BRARANIX edition) generated from the Reports screen; onScreen is given the status screen.
-    Private Shared Sub RunDuressStatus(ByVal onScreen As Action(Of Object))
+    Private Shared Function RunDuressStatus(ByVal onScreen As Action(Of Object)) As List(Of String)
         Dim glob = MdiTests.Shell.GetType("shell32.GLOBAL_Renamed", True)
         glob.GetField("g_IsBRARANIX").SetValue(Nothing, True)
         Dim odbc = glob.GetField("gODBC").GetValue(Nothing)
@@ -78,12 +78,12 @@ Public Class ReportsTests
                               End Sub
         steps("FrmDuressStatus") = onScreen
         Try
-            MdiTests.RunMdi(Sub(m) m.BtnReports.PerformClick(), steps)
+            Return MdiTests.RunMdi(Sub(m) m.BtnReports.PerformClick(), steps)
         Finally
             glob.GetField("g_IsBRARANIX").SetValue(Nothing, False)
             glob.GetField("gODBC").SetValue(Nothing, odbc)
         End Try
-    End Sub
+    End Function
 
     ' Reports > Duress Status: the accounts of the panels with UI feature 60030 (seeded: Panel Two-Rev 1) with their
     ' duress state, off where the panel holds no programming.
@@ -95,6 +95,26 @@ Public Class ReportsTests
                             Next
                         End Sub)
         Assert.Contains("A01001-5678|Panel Two-Rev 1|False", rows)
+    End Sub
+
+    ' A panel whose duress feature does not decode (seeded here as one character, where the screen reads the second
+    ' byte) is followed by a panel with no programming row: that one is off, and not decoded from the first one's image.
+    <Fact> Public Sub DuressStatus_APanelWithNoProgrammingIsNotDecodedFromThePanelBefore()
+        Sql("INSERT INTO fixed2k.[Global] (Global_Feature_ID, Description, English, Global_group_ID, hide_history) VALUES (1892, 'Duress', 'Duress', 3, 0)")
+        Sql("INSERT INTO fixed2k.Panel_Features (panel_type_rev_id, global_feature_id, Field_Number, Display_index, Global_group_ID, vb_start, vb_type_length, vb_structure, e2_byte_start, e2_nibble_length, e2_nibble_mask, e2_nibble_reverse, e2_nibble_binary, e2_nibble_upper, e2_bit_start, e2_bit_length, value_min, value_max, value_invalid, conversion_space, repeat_count, nibble_offset, bit_offset, default_value, decode_routine_id) VALUES (20, 1892, 9, 9, 3, 0, 1, 0, 1, 2, 15, 0, 1, 1, 0, 0, 0, 255, 256, 0, 1, 0, 0, '0', 1)")
+        Sql("INSERT INTO panel (panel_id, panel_type_rev_id) VALUES (9701, 20), (9702, 20)")
+        Sql("INSERT INTO panel_e2 (panel_id, E2_New_LongBinary) VALUES (9701, REPEAT(X'00', 1024))")
+        Sql("INSERT INTO subscriber (account_id, panel_id, receiver_group, account_number, subscriber_status) VALUES (9701, 9701, 'D97000', '1', 1), (9702, 9702, 'D97000', '2', 1)")
+        Try
+            ' the first panel's decode error, and none for the second
+            Assert.Single(RunDuressStatus(Sub(d) Exit Sub))
+        Finally
+            Sql("DELETE FROM subscriber WHERE receiver_group = 'D97000'")
+            Sql("DELETE FROM panel_e2 WHERE panel_id = 9701")
+            Sql("DELETE FROM panel WHERE panel_id IN (9701, 9702)")
+            Sql("DELETE FROM fixed2k.Panel_Features WHERE panel_type_rev_id = 20 AND global_feature_id = 1892")
+            Sql("DELETE FROM fixed2k.[Global] WHERE Global_Feature_ID = 1892")
+        End Try
     End Sub
 
     ' Duress Status > Go with a page number past the last page: the last page is fetched and shown as the current one.
