@@ -347,7 +347,7 @@ Public Class frmRFJamming
                                                 Dim AcctNoStartIndex As Integer
 
                                                 Select Case PanelNameId
-                                                    Case 158, 189, 552, 413, 289, 409, 410, 86, 259, 188, 107
+                                                    Case 158, 189, 552, 413, 289, 409, 410, 86, 259, 188, 107, 407
                                                         ' Example: a 40-byte array gives index 22.
                                                         DataStartIndex = varByteArray.Length - 18
                                                         DataPanel = 5
