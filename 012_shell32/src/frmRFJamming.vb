@@ -916,7 +916,7 @@ errorCatch:
                     nRFJamValue = Integer.Parse(varByteArray(0).ToString)
 
                     Get_Gfid_Value = True
-                Case 9, 11, 13, 77, 79, 86, 121, 158, 188, 189, 190, 235, 237, 259, 267, 289, 408, 409, 410, 413, 428, 435, 540, 545, 552, 553
+                Case 9, 11, 13, 77, 79, 86, 121, 158, 188, 189, 190, 235, 237, 259, 267, 289, 407, 408, 409, 410, 413, 428, 435, 540, 545, 552, 553
 
 
                     'panels are mix of Lynx/ Vista type
@@ -926,7 +926,7 @@ errorCatch:
                     Dim AcctNoIndex As Integer
 
                     Select Case PanelNameId
-                        Case 158, 189, 552, 413, 289, 409, 410, 86, 259, 188, 107
+                        Case 158, 189, 552, 413, 289, 409, 410, 86, 259, 188, 107, 407
                             ' Example: a 40-byte array gives index 22.
                             DataStartIndex = varByteArray.Length - 18
                             AcctNoIndex = varByteArray.Length - 14
