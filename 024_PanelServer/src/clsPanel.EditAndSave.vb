@@ -228,10 +228,11 @@ Partial Public Class clsPanel
                 End While
             End If
             ' This is reached only when the whole loop succeeds. Any exception shows a message box
-            ' instead of being raised, and no rows are written.
+            ' and is then raised to the caller, and no rows are written.
             da.Update(ds, "non_e2_features")
         Catch ex As Exception
             MsgBox(ex.Message)
+            Throw
         End Try
     End Sub
 
