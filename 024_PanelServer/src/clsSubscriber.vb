@@ -211,7 +211,8 @@ ErrSection:
 	''' Imports a parsed account or template file into the database. Return values: True on success,
 	''' 0 when Session is Nothing or the import is refused or declined, 612 without security option
 	''' 22, and 723, 724 or 725 for refused files. A negative value is passed through when adding
-	''' the account fails.
+	''' the account fails, and the code of an account's subscriber row write or of an E2 segment
+	''' write that does not return -1 ends the import as its result.
 	''' </summary>
 	Public Function ImportFile(ByRef Session As Object, ByRef ImportArray() As Byte, ByRef lngImportType As Integer) As Integer
 		On Error GoTo ErrSection
@@ -439,6 +440,11 @@ ErrSection:
                 ' targets the found or newly added account rather than any id carried in the file.
                 recSubscriber.Fields("account_id").Value = mAccountId
                 lngResult = mobjDBSubscriber.Update(mAccountId, recSubscriber)
+                ' A refused account row ends the import with its code; a template's row result does not.
+                If lngResult <> -1 And Not blnDuplicate Then
+                    ImportFile = lngResult
+                    GoTo JustExitThisFunction
+                End If
 
                 ' The panel id is looked up only after the subscriber row is written. Every write
                 ' below (panel row, non-E2 rows, E2 segments) is keyed on mPanelId, so this order
@@ -465,19 +471,35 @@ ErrSection:
                     If array_length(vBuf2) > 0 Then
 
                         lngResult = objE2Segment.E2_Write_Data(mPanelId, vBuf2, "e2_new")
+                        If lngResult <> -1 Then
+                            ImportFile = lngResult
+                            GoTo JustExitThisFunction
+                        End If
                     End If
                     If array_length(vBuf3) > 0 Then
 
                         lngResult = objE2Segment.E2_Write_Data(mPanelId, vBuf3, "e2_upload")
+                        If lngResult <> -1 Then
+                            ImportFile = lngResult
+                            GoTo JustExitThisFunction
+                        End If
                     End If
                     If array_length(vBuf1) > 0 Then
 
                         lngResult = objE2Segment.E2_Write_Data(mPanelId, vBuf1, "e2_dos")
+                        If lngResult <> -1 Then
+                            ImportFile = lngResult
+                            GoTo JustExitThisFunction
+                        End If
                     End If
 
                     If array_length(vBuf0) > 0 Then
 
                         lngResult = objE2Segment.E2_Write_Data(mPanelId, vBuf0, "e2_current")
+                        If lngResult <> -1 Then
+                            ImportFile = lngResult
+                            GoTo JustExitThisFunction
+                        End If
                     End If
                 End If
             End If

@@ -54,6 +54,31 @@ Public Class SubscriberTests
         Assert.Equal(e2, CType(Sql("SELECT E2_DOS_LongBinary FROM panel_e2 WHERE panel_id = " & panel), Byte()))
     End Sub
 
+    ' An import whose subscriber row is refused (its number is also a site's) reports the refusal, not success.
+    <Fact> Public Sub ImportFile_RefusedSubscriberWrite_IsNotSuccess()
+        Dim mgr As New SessionServer.clsSessionManager
+        Dim sess = mgr.Login(SessionManagerTests.Request(mgr, "ADMIN", "ADMIN"))
+        Dim acct = (DateTime.Now.Ticks Mod 10000000000).ToString("D10")
+        Dim id As Integer
+        Assert.Equal(0, New PanelServer.clsSubscriber().AddNew(sess, 10, "7", acct, id))
+        Dim subscriber As New PanelServer.clsSubscriber
+        subscriber.Load(sess, id, "", "")
+        Dim wdl = subscriber.ExportFile()
+        Sql("INSERT INTO Site_Details (Site_Name, account_number) VALUES ('7', '" & acct & "')")
+        Try
+            Using answers As New DialogDriver()
+                Assert.Equal(703, New PanelServer.clsSubscriber().ImportFile(sess, wdl, 1))
+            End Using
+        Finally
+            Sql("DELETE FROM ComPiranha_Site WHERE Account_Number = '" & acct & "'")
+            Sql("DELETE FROM Site_Details WHERE account_number = '" & acct & "'")
+            Dim panel = CInt(Sql("SELECT panel_id FROM subscriber WHERE account_id = " & id))
+            Sql("DELETE FROM subscriber WHERE account_id = " & id)
+            Sql("DELETE FROM panel_e2 WHERE panel_id = " & panel)
+            Sql("DELETE FROM panel WHERE panel_id = " & panel)
+        End Try
+    End Sub
+
     ' A panel's stored E2 image (as get_e2Data reads it) comes back from its compressed form at the panel type's length.
     <Fact> Public Sub StoredE2_IsDecompressedToItsLength()
         Dim image(299) As Byte
