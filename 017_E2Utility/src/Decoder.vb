@@ -388,9 +388,7 @@ Partial Public Module Decoder
                     e2_segment.diffs = diffs
                     If (diffs > 0) Or (create_compare_return = 64) Then
                         new_create_compare_panel = 32
-                        System.Runtime.InteropServices.Marshal.FreeHGlobal(data_start)
-                        System.Runtime.InteropServices.Marshal.FreeHGlobal([myBase])
-                        Exit Function
+                        GoTo MEMOBUS_SHORTCUT
                     End If
                 End If
                 If diffs < 0 Then
@@ -413,9 +411,7 @@ Partial Public Module Decoder
                 ' The updated buffer is then not copied back.
                 If create_compare_return Then
                     new_create_compare_panel = create_compare_return
-                    System.Runtime.InteropServices.Marshal.FreeHGlobal(data_start)
-                    System.Runtime.InteropServices.Marshal.FreeHGlobal([myBase])
-                    Exit Function
+                    GoTo MEMOBUS_SHORTCUT
                 End If 'Something unexpected
             End If
 L0Nxt:
@@ -433,7 +429,7 @@ L0Nxt:
         If store_history Or ((store_change And 8) = 8) Then
             e2_segment.CompareHistory = VB6.CopyArray(My_history_array)
         End If
-' This point is reached both after normal completion and from Err_Handler through Resume. The
+' This point is reached after normal completion, from a stop at a feature, and from Err_Handler through Resume. The
 ' clones are closed and the image buffers freed here, and the caller's recordsets stay open.
 MEMOBUS_SHORTCUT:
         diffs = 0
