@@ -1351,7 +1351,8 @@ ErrHandler:
 
                            ' Set Sort and Filter Criteria ....
                            .RowFilter = "Receiver_CS_phone_id >= " & RecordID2 & " and Receiver_CS_phone_id <= " & RecordID1
-                           .Sort = "Receiver_CS_phone_id DESC"
+                           ' The page's rows are shown in the order chosen in cmbOrderBy.
+                           .Sort = mrecReceiverGroups.Sort
                        End With
                        tg_Receiver.DataSource = dvTemp ' Data Source For The DGV
                    Else

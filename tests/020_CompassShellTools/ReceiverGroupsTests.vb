@@ -139,6 +139,19 @@ Public Class ReceiverGroupsTests
         Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGS%'")
     End Sub
 
+    ' The rows of a page are shown in the order chosen in Order By: group, then primary phone.
+    <Fact> Public Sub OrderBy_ShowsTheRowsInTheChosenOrder()
+        Seed("RGO001", "5553002")
+        Seed("RGO002", "5553001")
+        WithReceiverGroups(Sub(c)
+                               Dim g As DataGridView = Part(c, "tg_Receiver")
+                               Assert.InRange(RowOf(g, "RGO001"), 0, RowOf(g, "RGO002") - 1)
+                               Part(c, "cmbOrderBy").SelectedIndex = 1
+                               Assert.InRange(RowOf(g, "RGO002"), 0, RowOf(g, "RGO001") - 1)
+                           End Sub)
+        Sql("DELETE FROM Receiver_CS_Phones WHERE Receiver_Group LIKE 'RGO%'")
+    End Sub
+
     ' The control over eleven seeded groups RGP001 to RGP011, more than a page; the messages it showed.
     Private Shared Function WithPages(ByVal stepAction As Action(Of Object)) As List(Of String)
         For i = 1 To 11
