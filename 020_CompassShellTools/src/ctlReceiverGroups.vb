@@ -1708,7 +1708,7 @@ ErrHandler:
 
        'Test purposes 
        Private Sub tg_Receiver_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tg_Receiver.DoubleClick
-           MessageBox.Show(Me.tg_Receiver.Rows(2).Cells(2).Value.ToString)
+           If Me.tg_Receiver.Rows.Count > 2 Then MessageBox.Show(Convert.ToString(Me.tg_Receiver.Rows(2).Cells(2).Value))
 
        End Sub
 

@@ -133,6 +133,8 @@ Public Class ReceiverGroupsTests
                                Assert.Equal("Total Records: 2", Part(c, "Label3").Text)
                                Dim g As DataGridView = Part(c, "tg_Receiver")
                                Assert.Equal("5551011", CStr(g(2, RowOf(g, "RGS001")).Value))
+                               ' a double-click on the two rows found shows nothing and raises nothing
+                               GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
                                Part(c, "btnAllAccounts").PerformClick()
                                Assert.Equal("Total Records: " & CInt(Sql("SELECT COUNT(*) FROM Receiver_CS_Phones")), Part(c, "Label3").Text)
                            End Sub)
