@@ -1164,9 +1164,9 @@ ErrHandler:
                    MessageBox.Show("The Secondary phone # " & Secondary_Receiver_CS_phone & " length should be less than or equal to 32.")
                    intValid = 0
                End If
-               ' cmdEdit.Tag reads "Cancel" when the Cancel button started this save, so nothing
-               ' is written. Cancel is recognised only while I18N(14) returns exactly "Cancel".
-               If Receiver_Group_Name = "" Or Receiver_CS_Phone = "" Or cmdEdit.Tag = "Cancel" Then
+               ' cmdEdit.Tag reads I18N(14) when the Cancel button started this save, so nothing
+               ' is written.
+               If Receiver_Group_Name = "" Or Receiver_CS_Phone = "" Or cmdEdit.Tag = I18N(14, "Cancel") Then
 
                    intValid = 0
 
