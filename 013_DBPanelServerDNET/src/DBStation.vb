@@ -1531,6 +1531,7 @@ errors:
 
             End If
 ExitHere:
+            If Not cn Is Nothing AndAlso cn.State = 1 Then cn.Close()
             If Not dbr Is Nothing Then
                 dbr = Nothing
             End If
