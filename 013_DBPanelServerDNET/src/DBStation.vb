@@ -2207,6 +2207,7 @@ errors:
             DBTempTrack2 = Nothing
 
 ExitHere:
+            If Not ConnectionOdbc Is Nothing Then ConnectionOdbc.Close()
 
             Exit Property
 errors:

@@ -142,6 +142,16 @@ Public Class DBPanelServerTests
         Assert.Equal(before, Sql("SELECT COUNT(*) FROM information_schema.PROCESSLIST"))
     End Sub
 
+    ' The template list's page, in both its forms (ADO recordset and DataSet), leaves no connection open on the server.
+    <Fact> Public Sub AllTemplatesForPaging_LeavesNoConnectionOpen()
+        Dim station As New DBPanelServerDNET.DBStation()
+        Dim before As Object = Sql("SELECT COUNT(*) FROM information_schema.PROCESSLIST")
+        Assert.NotNull(station.AllTemplatesForPaging(4, "", {0}, 1))
+        Assert.Equal(before, Sql("SELECT COUNT(*) FROM information_schema.PROCESSLIST"))
+        Assert.NotNull(station.AllTemplatesForPaging_pri(4, "", {0}, 1))
+        Assert.Equal(before, Sql("SELECT COUNT(*) FROM information_schema.PROCESSLIST"))
+    End Sub
+
     Private Function FindId(ByVal rs As ADODB.Recordset, ByVal column As String, ByVal value As String) As Integer
         Do While rs IsNot Nothing AndAlso Not rs.EOF
             If CStr(rs.Fields(column).Value) = value Then Return CInt(rs.Fields(0).Value)
