@@ -1354,6 +1354,7 @@ L1:
         Dim history_ts As Double
 
         Dim log_header_id As Integer
+        Dim log_headers As String
         Dim objHistory As DBHistory
 
         ReturnCode = -1
@@ -1488,43 +1489,45 @@ L1:
             ' rows.
             db.Execute(sql, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)
 
-            ' The log detail deletes run only when the panel has a log header.
+            ' The log detail deletes run only when the panel has a log header, and take the rows of
+            ' each of its headers.
             log_header_id = FindLogHeaderID(panel_id)
             If log_header_id Then
+                log_headers = "(SELECT Log_Header_id FROM Log_Header WHERE Panel_id = " & panel_id & ")"
                 If gODBC <> 0 Then
-                    sql = "DELETE FROM Log_ECP_detail WHERE Log_ECP_detail.Log_Header_id = " & log_header_id
+                    sql = "DELETE FROM Log_ECP_detail WHERE Log_ECP_detail.Log_Header_id IN " & log_headers
                 Else
-                    sql = "DELETE DISTINCTROW Log_ECP_detail.* FROM Log_ECP_detail WHERE ((Log_ECP_detail.Log_Header_id=" & log_header_id & "));"
+                    sql = "DELETE DISTINCTROW Log_ECP_detail.* FROM Log_ECP_detail WHERE ((Log_ECP_detail.Log_Header_id IN " & log_headers & "));"
                 End If
                 db.Execute(sql, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)
 
                 If gODBC <> 0 Then
-                    sql = "DELETE FROM Log_Alarm_detail WHERE Log_Alarm_detail.Log_Header_id = " & log_header_id
+                    sql = "DELETE FROM Log_Alarm_detail WHERE Log_Alarm_detail.Log_Header_id IN " & log_headers
                 Else
-                    sql = "DELETE DISTINCTROW Log_Alarm_detail.* FROM Log_Alarm_detail WHERE ((Log_Alarm_detail.Log_Header_id=" & log_header_id & "));"
+                    sql = "DELETE DISTINCTROW Log_Alarm_detail.* FROM Log_Alarm_detail WHERE ((Log_Alarm_detail.Log_Header_id IN " & log_headers & "));"
                 End If
                 db.Execute(sql, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)
 
                 If gODBC <> 0 Then
-                    sql = "DELETE FROM Log_Event_Detail WHERE Log_Event_Detail.Log_Header_id = " & log_header_id
+                    sql = "DELETE FROM Log_Event_Detail WHERE Log_Event_Detail.Log_Header_id IN " & log_headers
                 Else
-                    sql = "DELETE DISTINCTROW Log_Event_Detail.* FROM Log_Event_Detail WHERE ((Log_Event_Detail.Log_Header_id=" & log_header_id & "));"
-                End If
-
-                db.Execute(sql, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)
-
-                If gODBC <> 0 Then
-                    sql = "DELETE FROM Log_FireTest_detail WHERE Log_FireTest_detail.Log_Header_id = " & log_header_id
-                Else
-                    sql = "DELETE DISTINCTROW Log_FireTest_detail.* FROM Log_FireTest_detail WHERE ((Log_FireTest_detail.Log_Header_id=" & log_header_id & "));"
+                    sql = "DELETE DISTINCTROW Log_Event_Detail.* FROM Log_Event_Detail WHERE ((Log_Event_Detail.Log_Header_id IN " & log_headers & "));"
                 End If
 
                 db.Execute(sql, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)
 
                 If gODBC <> 0 Then
-                    sql = "DELETE FROM Log_FireTestTime WHERE Log_FireTestTime.Log_Header_id = " & log_header_id
+                    sql = "DELETE FROM Log_FireTest_detail WHERE Log_FireTest_detail.Log_Header_id IN " & log_headers
                 Else
-                    sql = "DELETE DISTINCTROW Log_FireTestTime.* FROM Log_FireTestTime WHERE ((Log_FireTestTime.Log_Header_id=" & log_header_id & "));"
+                    sql = "DELETE DISTINCTROW Log_FireTest_detail.* FROM Log_FireTest_detail WHERE ((Log_FireTest_detail.Log_Header_id IN " & log_headers & "));"
+                End If
+
+                db.Execute(sql, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)
+
+                If gODBC <> 0 Then
+                    sql = "DELETE FROM Log_FireTestTime WHERE Log_FireTestTime.Log_Header_id IN " & log_headers
+                Else
+                    sql = "DELETE DISTINCTROW Log_FireTestTime.* FROM Log_FireTestTime WHERE ((Log_FireTestTime.Log_Header_id IN " & log_headers & "));"
                 End If
 
                 db.Execute(sql, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)

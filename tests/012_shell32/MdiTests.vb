@@ -52,8 +52,8 @@ Public Class MdiTests
         End Try
     End Sub
 
-    ' Tools > Restore/Purge Customer > Purge: the deleted account chosen in the list, its panel and the panel's history
-    ' are gone.
+    ' Tools > Restore/Purge Customer > Purge: the deleted account chosen in the list, its panel, the panel's history and
+    ' the rows of each of its log headers are gone.
     <Fact> Public Sub PurgeCustomer_RemovesTheAccountAndItsHistory()
         Sql("INSERT INTO panel (panel_type_rev_id, e2_file, panel_phone) VALUES (10, 'e20001.mdb', '5559901')")
         Dim panel = CInt(Sql("SELECT MAX(panel_id) FROM panel WHERE panel_phone = '5559901'"))
@@ -62,6 +62,9 @@ Public Class MdiTests
         Sql("INSERT INTO panel_changes_header (panel_id, user_id, date_time) VALUES (" & panel & ", 1, NOW())")
         Sql("INSERT INTO panel_changes_detail (change_header_id, global_feature_id, old_value, new_value) SELECT change_header_id, 1, 'a', 'b' FROM panel_changes_header WHERE panel_id = " & panel)
         Dim header = CInt(Sql("SELECT change_header_id FROM panel_changes_header WHERE panel_id = " & panel))
+        ' two log headers, each with an event row
+        Sql("INSERT INTO Log_Header (panel_id, Last_Modified_Date) VALUES (" & panel & ", NOW()), (" & panel & ", NOW())")
+        Sql("INSERT INTO Log_Event_Detail (Log_Header_id, Date_Time, Data) SELECT Log_Header_id, NOW(), 'P99001' FROM Log_Header WHERE panel_id = " & panel)
         Dim steps As New Dictionary(Of String, Action(Of Object))
         steps("frmdelete") = Sub(d)
                                  For Each r As DataGridViewRow In d.tg_deleted.Rows
@@ -73,6 +76,7 @@ Public Class MdiTests
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM subscriber WHERE account_id = " & id)))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel WHERE panel_id = " & panel)))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM panel_changes_detail WHERE change_header_id = " & header)))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Log_Event_Detail WHERE Data = 'P99001'")))
     End Sub
 
     ' Customer grid's context menu > View log: the event viewer is started for the selected account and waited for.
