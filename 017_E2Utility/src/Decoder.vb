@@ -76,8 +76,8 @@ Partial Public Module Decoder
         Public repeat As Short
 
         Public error_code As Short
-        <VBFixedArray(PANEL_VALUE_FIELD_SIZE + 1), MarshalAs(UnmanagedType.ByValArray, SizeConst:=1, ArraySubType:=UnmanagedType.AsAny)> Public error_value() As Byte
-        <VBFixedArray(PANEL_VALUE_FIELD_SIZE + 1), MarshalAs(UnmanagedType.ByValArray, SizeConst:=1, ArraySubType:=UnmanagedType.AsAny)> Public new_value() As Byte
+        <VBFixedArray(PANEL_VALUE_FIELD_SIZE + 1), MarshalAs(UnmanagedType.ByValArray, SizeConst:=PANEL_VALUE_FIELD_SIZE + 2, ArraySubType:=UnmanagedType.U1)> Public error_value() As Byte
+        <VBFixedArray(PANEL_VALUE_FIELD_SIZE + 1), MarshalAs(UnmanagedType.ByValArray, SizeConst:=PANEL_VALUE_FIELD_SIZE + 2, ArraySubType:=UnmanagedType.U1)> Public new_value() As Byte
         Public Sub Initialize()
             ReDim error_value(PANEL_VALUE_FIELD_SIZE + 1), new_value(PANEL_VALUE_FIELD_SIZE + 1)
         End Sub
